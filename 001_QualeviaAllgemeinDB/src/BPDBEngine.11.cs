@@ -1,0 +1,461 @@
+using Qualevia.Core;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using System;
+using System.Windows.Forms;
+using static Qualevia.Allgemein.FunktionenNET;
+using static Qualevia.Core.ModBpIniNET;
+
+namespace Qualevia.Allgemein.DB
+{
+    public partial class BPDBEngine
+    {
+        private partial class clsMistAusWrapper
+        {
+            /// <summary>
+            /// Splits a statement around its first "IN (SELECT " subquery. For "X IN (SELECT a FROM
+            /// (b)) y" the results are "X IN (", "SELECT a FROM (b)" and ") y". The parenthesis
+            /// that closes the subquery is left out of the inner part and put back at the front of
+            /// the right part.
+            /// </summary>
+            private void split_sql(string sSQL, ref string sSQLOuterLeft, ref string sSQLInner, ref string sSQLOuterRight)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+                try
+                {
+                    // The +3 makes the left part end with the opening "IN (". If the marker is
+                    // absent, InStr returns 0, so the left part is just the first three
+                    // characters.
+                    int i = Strings.InStr(Strings.UCase(sSQL), "IN (SELECT ", CompareMethod.Binary) + 3;
+                    sSQLOuterLeft = Left(sSQL, i);
+                    string text = Strings.Mid(sSQL, i + 1);
+                    sSQLInner = text;
+                    long num = 1L;
+                    // num is the parenthesis depth and starts at 1 for the opening "(" already
+                    // consumed. Each pass jumps past the next "(" or ")", whichever comes first.
+                    // The loop stops when the matching ")" has been passed, so text then holds
+                    // what follows it.
+                    while (true && num > 0)
+                    {
+                        int num2 = Strings.InStr(text, "(", CompareMethod.Binary);
+                        int num3 = Strings.InStr(text, ")", CompareMethod.Binary);
+                        if (num2 > 0 & num2 < num3)
+                        {
+                            num++;
+                            text = Strings.Mid(text, num2 + 1);
+                        }
+                        else
+                        {
+                            num--;
+                            text = Strings.Mid(text, num3 + 1);
+                        }
+                    }
+                    sSQLOuterRight = ")" + Left(text, Strings.Len(text));
+                    // The -1 removes the closing parenthesis from the inner part. It is carried
+                    // instead by the ")" prefix of the right part.
+                    sSQLInner = Left(sSQLInner, Strings.Len(sSQLInner) - Strings.Len(text) - 1);
+                }
+                catch (Exception projectError)
+                {
+                    Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(projectError);
+                    Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+                }
+            }
+            /// <summary>
+            /// Builds the final statement from the stored parts. mvarTyp selects the kind: 1
+            /// SELECT, 2 INSERT, 3 UPDATE, 4 DELETE. In temp mode every table name is first
+            /// prefixed with the set name, taken without path and without its first character, plus
+            /// "_".
+            /// </summary>
+            private string CreateSQL()
+            {
+                string fromContainsLower = "";
+
+                if (mvarIsTemp)
+                {
+                    mvarOutJoins = "";
+                    // For an UPDATE with a JOIN, the FROM clause must be split off. With commas,
+                    // the first two items stay as the target and the last comma item holding "
+                    // JOIN " becomes the join text. Without commas, the whole text is the join and
+                    // its first word is the target.
+                    if (mvarTyp == 3L & Strings.InStr(mvarOutTabellen, " JOIN ", CompareMethod.Binary) > 0)
+                    {
+                        if (Strings.InStr(mvarOutTabellen, ",", CompareMethod.Binary) > 0)
+                        {
+                            string[] array = Strings.Split(Strings.UCase(mvarOutTabellen), ",", -1, CompareMethod.Binary);
+                            mvarOutTabellen = array[0] + "," + array[1];
+                            int num = Information.UBound(array, 1);
+                            for (int i = 1; i <= num; i++)
+                            {
+                                if (Strings.InStr(array[i], " JOIN ", CompareMethod.Binary) > 0)
+                                {
+                                    mvarOutJoins = array[i];
+                                    fromContainsLower = Strings.Mid(OhnePfad(mvarName, true), 2);
+                                }
+                            }
+                            int num2 = Information.UBound(array, 1);
+                            for (int j = 1; j <= num2; j++)
+                            {
+                                // Prefixes every listed table inside the join text. Items are
+                                // taken from the uppercased split, so the join text is passed
+                                // through SmartUcase first to make the plain text match.
+                                mvarOutJoins = Strings.Replace(SmartUcase(mvarOutJoins), Strings.Trim(array[j]), fromContainsLower + "_" + Strings.Trim(array[j]));
+                            }
+                        }
+                        else
+                        {
+                            mvarOutJoins = mvarOutTabellen;
+                            mvarOutTabellen = Left(mvarOutTabellen, Strings.InStr(mvarOutTabellen, " ", CompareMethod.Binary) - 1);
+                        }
+                    }
+                    if (Strings.InStr(mvarOutTabellen, " JOIN ", CompareMethod.Binary) > 0)
+                    {
+                        fromContainsLower = seziere_join(mvarOutTabellen, 0L, 6);
+                    }
+                    else
+                    {
+                        fromContainsLower = mvarOutTabellen;
+                    }
+                    string[] array2 = Strings.Split(Strings.UCase(fromContainsLower), ",", -1, CompareMethod.Binary);
+                    // From here fromContainsLower holds the set-name prefix, not the table list.
+                    fromContainsLower = Strings.Mid(OhnePfad(mvarName, true), 2);
+
+                    var upperBound2 = array2.Length - 1;
+                    for (int k = 0; k <= upperBound2; k++)
+                    {
+                        if (Strings.Trim(array2[k]) != "")
+                        {
+                            var str = Strings.Trim(array2[k]);
+                            // Brackets are dropped only in the replacement name, so "[Kunden]"
+                            // becomes "PREFIX_Kunden" rather than "PREFIX_[Kunden]".
+                            if (str.StartsWith("[")) str = str.Substring(1);
+                            if (str.EndsWith("]")) str = str.Substring(0, str.Length - 1);
+                            mvarOutTabellen = Strings.Replace(SmartUcase(mvarOutTabellen), Strings.Trim(array2[k]), Strings.UCase(fromContainsLower) + "_" + str);
+                            // Replace also hits names that already carry the prefix, or that
+                            // contain an earlier table name. This collapses the doubled prefix
+                            // that results.
+                            mvarOutTabellen = Strings.Replace(mvarOutTabellen, Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            // A name that follows a dot is a qualified part and must keep its
+                            // original name, so the prefix is removed after ".".
+                            mvarOutTabellen = Strings.Replace(mvarOutTabellen, "." + Strings.UCase(fromContainsLower) + "_", ".");
+                            mvarOutJoins = Strings.Replace(SmartUcase(mvarOutJoins), Strings.Trim(array2[k]), Strings.UCase(fromContainsLower) + "_" + str);
+                            mvarOutJoins = Strings.Replace(mvarOutJoins, Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            mvarOutJoins = Strings.Replace(mvarOutJoins, "." + Strings.UCase(fromContainsLower) + "_", ".");
+                            // Fields, conditions, sorting and grouping are matched only with a
+                            // trailing ".". This way only table qualifiers are renamed, not column
+                            // names that equal a table name.
+                            mvarOutFelder = Strings.Replace(Strings.UCase(mvarOutFelder), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
+                            mvarOutFelder = Strings.Replace(Strings.UCase(mvarOutFelder), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            mvarOutBedingungen = Strings.Replace(Strings.UCase(mvarOutBedingungen), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
+                            mvarOutBedingungen = Strings.Replace(Strings.UCase(mvarOutBedingungen), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            mvarOutSortierung = Strings.Replace(Strings.UCase(mvarOutSortierung), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
+                            mvarOutSortierung = Strings.Replace(Strings.UCase(mvarOutSortierung), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            mvarOutGruppierung = Strings.Replace(Strings.UCase(mvarOutGruppierung), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
+                            mvarOutGruppierung = Strings.Replace(Strings.UCase(mvarOutGruppierung), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                        }
+                    }
+                    // For an UPDATE that has join text, only the first table remains as the
+                    // target. The rest of the table list is already part of the FROM join.
+                    if (mvarTyp == 3L && (Strings.InStr(mvarOutTabellen, ",", CompareMethod.Binary) > 0 & Operators.CompareString(mvarOutJoins, "", false) != 0))
+                    {
+                        array2 = Strings.Split(Strings.UCase(mvarOutTabellen), ",", -1, CompareMethod.Binary);
+                        mvarOutTabellen = array2[0];
+                    }
+                    // Rebuilds the INTO list with each name trimmed and no trailing comma. An
+                    // empty input stays empty.
+                    array2 = Strings.Split(mvarOutIntoTabellen, ",", -1, CompareMethod.Binary);
+                    mvarOutIntoTabellen = "";
+                    int num3 = Information.UBound(array2, 1);
+                    for (int l = 0; l <= num3; l++)
+                    {
+                        mvarOutIntoTabellen = mvarOutIntoTabellen + Strings.Trim(array2[l]) + ",";
+                    }
+                    if (Operators.CompareString(mvarOutIntoTabellen, "", false) != 0)
+                    {
+                        mvarOutIntoTabellen = Left(mvarOutIntoTabellen, Strings.Len(mvarOutIntoTabellen) - 1);
+                    }
+                }
+                else
+                {
+                    mvarOutJoins = "";
+                    if (mvarTyp == 3L & Strings.InStr(mvarOutTabellen, " JOIN ", CompareMethod.Binary) > 0)
+                    {
+                        if (Strings.InStr(mvarOutTabellen, ",", CompareMethod.Binary) > 0)
+                        {
+                            string[] array3 = Strings.Split(Strings.UCase(mvarOutTabellen), ",", -1, CompareMethod.Binary);
+                            mvarOutTabellen = array3[0] + "," + array3[1];
+                            int num4 = Information.UBound(array3, 1);
+                            for (int m = 1; m <= num4; m++)
+                            {
+                                if (Strings.InStr(array3[m], " JOIN ", CompareMethod.Binary) > 0)
+                                {
+                                    mvarOutJoins = array3[m];
+                                }
+                            }
+                        }
+                        else
+                        {
+                            mvarOutJoins = mvarOutTabellen;
+                            mvarOutTabellen = Left(mvarOutTabellen, Strings.InStr(mvarOutTabellen, " ", CompareMethod.Binary) - 1);
+                        }
+                    }
+                }
+                // A SELECT listed as "A,B,A JOIN B ..." names its tables twice. When the third
+                // item starts with the first or second name followed by a space, the join item
+                // alone is used.
+                if (mvarTyp == 1L & Strings.InStr(mvarOutTabellen, " JOIN ", CompareMethod.Binary) > 0)
+                {
+                    string[] tables = Strings.Split(Strings.UCase(mvarOutTabellen), ",", -1, CompareMethod.Binary);
+                    if (Information.UBound(tables, 1) == 2 && (Operators.CompareString(tables[0] + " ", Left(Strings.Trim(tables[2]), Strings.Len(tables[0]) + 1), false) == 0 | Operators.CompareString(tables[1] + " ", Left(Strings.Trim(tables[2]), Strings.Len(tables[1]) + 1), false) == 0))
+                    {
+                        mvarOutTabellen = tables[2];
+                    }
+                }
+                // Rewrites inequality with NULL into the server form. Both the spaced and unspaced
+                // spellings are handled.
+                mvarOutBedingungen = Strings.Replace(mvarOutBedingungen, "<> NULL", "is not NULL", 1, -1, CompareMethod.Binary);
+                mvarOutBedingungen = Strings.Replace(mvarOutBedingungen, "<>NULL", "is not NULL", 1, -1, CompareMethod.Binary);
+                string text = "";
+                switch (mvarTyp)
+                {
+                    case 1L:
+                        text = "SELECT " + mvarOutFelder;
+                        text = text + " FROM " + mvarOutTabellen;
+                        if (Operators.CompareString(mvarOutIntoTabellen, "", false) != 0)
+                        {
+                            text = text + " Into " + mvarOutIntoTabellen;
+                        }
+                        if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
+                        {
+                            text = text + " WHERE " + mvarOutBedingungen;
+                        }
+                        // The presence checks use the raw grouping and sorting values, while the
+                        // clause text uses the Out values.
+                        if (Operators.CompareString(mvarGruppierung, "", false) != 0)
+                        {
+                            text = text + " GROUP BY " + mvarOutGruppierung;
+                        }
+                        if (Operators.CompareString(mvarSortierung, "", false) != 0)
+                        {
+                            text = text + " ORDER BY " + mvarOutSortierung;
+                        }
+                        break;
+                    case 2L:
+                        text = "INSERT INTO " + mvarOutTabellen;
+                        text = text + " (" + mvarOutFelder + ") ";
+                        text = text + " VALUES (" + mvarOutWerte + ") ";
+                        break;
+                    case 3L:
+                        text = "UPDATE " + mvarOutTabellen;
+                        text = text + " SET " + mvarOutFelder;
+                        if (Operators.CompareString(mvarOutJoins, "", false) != 0)
+                        {
+                            text = text + " FROM " + mvarOutJoins;
+                        }
+                        if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
+                        {
+                            text = text + " WHERE " + mvarOutBedingungen;
+                        }
+                        break;
+                    case 4L:
+                        text = "DELETE FROM " + mvarOutTabellen;
+                        if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
+                        {
+                            text = text + " WHERE " + mvarOutBedingungen;
+                        }
+                        break;
+                }
+                text = SmartUcase(text);
+                // A ")" is appended so patterns ending in ")" also match a keyword at the very end
+                // of the statement. It is removed again on the later Left(..., Len - 1).
+                text += ")";
+                text = Strings.Replace(text, " DISTINCTROW ", " DISTINCT ", 1, -1, CompareMethod.Binary);
+                // Yes/no and true/false are turned into -1 and 0. The "=" forms run before the
+                // space-led forms so "=YES " is not left as "=-1" with a stray space variant.
+                // Literals are expected to be hidden by ExtractLiterals beforehand so quoted words
+                // are not changed.
+                text = Strings.Replace(text, "=YES ", "=-1 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=YES)", "=-1)", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " YES ", " -1 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " YES)", " -1)", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=NO ", "=0 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=NO)", "=0)", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " NO ", " 0 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=TRUE ", "=-1 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=TRUE)", "=-1)", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " TRUE", " -1", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=FALSE ", "=0 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "=FALSE)", "=0)", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " FALSE", " 0", 1, -1, CompareMethod.Binary);
+                // Reserved words used as table or column names are bracketed. They are matched
+                // only next to ".", ",", ")" or a space.
+                text = Strings.Replace(text, " USER.", " [USER].", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " TOP.", " [TOP].", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " LEFT.", " [LEFT].", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, ".KEY ", ".[KEY] ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " KEY)", " [KEY])", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, ".KEY,", ".[KEY],", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " KEY,", " [KEY],", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, ",KEY,", ",[KEY],", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "UCASE(", "Upper(", 1, -1, CompareMethod.Binary);
+                // TRIM becomes LTRIM, which only removes leading spaces.
+                text = Strings.Replace(text, "TRIM(", "LTRIM(", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, "MID(", "SUBSTRING(", 1, -1, CompareMethod.Binary);
+                // Clears a trailing comma before a closing parenthesis, including the one added
+                // above.
+                text = Strings.Replace(text, ",)", ")", 1, -1, CompareMethod.Binary);
+                text = Left(text, Strings.Len(text) - 1);
+                // Only the first LIKE pattern is converted. The text up to the next quote has "*"
+                // replaced by "%".
+                if (Strings.InStr(text, "LIKE '", CompareMethod.Binary) > 0)
+                {
+                    string text2 = Left(text, Strings.InStr(text, "LIKE '", CompareMethod.Binary) + 5);
+                    string text3 = Strings.Mid(text, Strings.InStr(text, "LIKE '", CompareMethod.Binary) + 6);
+                    string text4 = Strings.Mid(text3, Strings.InStr(text3, "'", CompareMethod.Binary));
+                    text3 = Left(text3, Strings.InStr(text3, "'", CompareMethod.Binary) - 1);
+                    text3 = Strings.Replace(text3, "*", "%", 1, -1, CompareMethod.Binary);
+                    text = text2 + text3 + text4;
+                }
+                // Turns IIF(c,a,b) into (CASE WHEN c THEN a ELSE b END). The arguments are cut at
+                // the first ")" and split on commas, so they must hold no parentheses or extra
+                // commas. Each pass removes one "IIF(", so the loop ends.
+                while (Strings.InStr(text, "IIF(", CompareMethod.Binary) > 0)
+                {
+                    string text2 = Left(text, Strings.InStr(text, "IIF(", CompareMethod.Binary) - 1);
+                    string text3 = Strings.Mid(text, Strings.InStr(text, "IIF(", CompareMethod.Binary) + 4);
+                    string text4 = Strings.Mid(text3, Strings.InStr(text3, ")", CompareMethod.Binary) + 1);
+                    text3 = Left(text3, Strings.InStr(text3, ")", CompareMethod.Binary) - 1);
+                    string[] array4 = Strings.Split(text3, ",", -1, CompareMethod.Binary);
+                    text = text2 + "(CASE WHEN " + array4[0] + " THEN " + array4[1] + " ELSE " + array4[2] + " END)" + text4;
+                }
+                // Expands STRING(n,'c') into a literal. The quotes of the second argument are
+                // stripped, so STRING(3,'x') becomes 'xxx'. The count must convert to an integer.
+                while (Strings.InStr(text, "STRING(", CompareMethod.Binary) > 0)
+                {
+                    string text2 = Left(text, Strings.InStr(text, "STRING(", CompareMethod.Binary) - 1);
+                    string text3 = Strings.Mid(text, Strings.InStr(text, "STRING(", CompareMethod.Binary) + 7);
+                    string text4 = Strings.Mid(text3, Strings.InStr(text3, ")", CompareMethod.Binary) + 1);
+                    text3 = Left(text3, Strings.InStr(text3, ")", CompareMethod.Binary) - 1);
+                    string[] array5 = Strings.Split(text3, ",", -1, CompareMethod.Binary);
+                    text = text2 + "'" + DupString(Conversions.ToInteger(array5[0]), Strings.Mid(array5[1], 2, Strings.Len(array5[1]) - 2)) + "'" + text4;
+                }
+                return text;
+            }
+            /// <summary>
+            /// Returns the string repeated the given number of times. Zero or a negative count
+            /// gives "".
+            /// </summary>
+            private string DupString(int parHowManyTimes, string parStrToDuplicate)
+            {
+                string text = "";
+                int num = parHowManyTimes;
+                checked
+                {
+                    for (int i = 1; i <= num; i++)
+                    {
+                        text += parStrToDuplicate;
+                    }
+                    return text;
+                }
+            }
+            /// <summary>
+            /// Hides each quoted literal behind a numbered marker so later text rewrites cannot
+            /// change it. After splitting on "'", the odd indexes are the inside of quotes. The
+            /// quotes themselves are kept around the marker. Numbering starts at 1 to match the
+            /// 1-based Collection that RestoreLiterals reads. Each call discards the previous
+            /// literals.
+            /// </summary>
+            private string ExtractLiterals(string s)
+            {
+                Literals = new Collection();
+                if (Strings.InStr(s, "'", CompareMethod.Binary) > 0)
+                {
+                    string[] array = Strings.Split(s, "'", -1, CompareMethod.Binary);
+                    string text = "";
+                    int num = 0;
+                    int num2 = Information.UBound(array, 1);
+                    for (int i = 0; i <= num2; i++)
+                    {
+                        if (i > 0)
+                        {
+                            text += "'";
+                        }
+                        if (i % 2 != 0)
+                        {
+                            Literals.Add(array[i], null, null, null);
+                            num = checked(num + 1);
+                            text = text + LiteralEnclosing + Conversions.ToString(num) + LiteralEnclosing;
+                        }
+                        else
+                        {
+                            text += array[i];
+                        }
+                    }
+                    s = text;
+                }
+                return s;
+            }
+            private string HardTrim(string s)
+            {
+                // Repeats until no double space is left, because one pass turns four spaces only
+                // into two.
+                while (Strings.InStr(s, "  ", CompareMethod.Binary) > 0)
+                {
+                    s = Strings.Replace(s, "  ", " ", 1, -1, CompareMethod.Binary);
+                }
+                return s;
+            }
+            /// <summary>
+            /// Puts the literals back in numbering order. Because the marker encloses the number on
+            /// both sides, marker 1 cannot match inside marker 11.
+            /// </summary>
+            private string RestoreLiterals(string s)
+            {
+                string text = s;
+                checked
+                {
+                    if (Literals != null)
+                    {
+                        long count = Literals.Count;
+                        for (long num = 1L; num <= count; num += 1L)
+                        {
+                            text = Strings.Replace(text, LiteralEnclosing + Conversions.ToString(num) + LiteralEnclosing, Literals[(object)num].ToString(), 1, -1, CompareMethod.Binary);
+                        }
+                    }
+                    return text;
+                }
+            }
+            /// <summary>
+            /// Lists the output column names of mvarFelder. "t.a AS x" gives "x". "b c" gives "c",
+            /// the part after the first space of the trimmed entry. Any other entry is kept as
+            /// written, including leading spaces.
+            /// </summary>
+            private string GetAllColumns()
+            {
+                string[] array = Strings.Split(mvarFelder, ",", -1, CompareMethod.Binary);
+                string text = "";
+                int num = Information.UBound(array, 1);
+                for (int i = 0; i <= num; i++)
+                {
+                    if (Operators.CompareString(text, "", false) != 0)
+                    {
+                        text += ", ";
+                    }
+                    if (Strings.InStr(Strings.UCase(array[i]), " AS ", CompareMethod.Binary) > 0)
+                    {
+                        text += Strings.Mid(array[i], Strings.InStr(Strings.UCase(array[i]), " AS ", CompareMethod.Binary) + 4);
+                    }
+                    else
+                    {
+                        if (Strings.InStr(Strings.Trim(array[i]), " ", CompareMethod.Binary) > 0)
+                        {
+                            array[i] = Strings.Mid(Strings.Trim(array[i]), Strings.InStr(Strings.Trim(array[i]), " ", CompareMethod.Binary) + 1);
+                        }
+                        text += array[i];
+                    }
+                }
+                return text;
+            }
+        }
+    }
+}

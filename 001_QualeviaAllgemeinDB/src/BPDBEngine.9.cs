@@ -1,0 +1,735 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.OleDb;
+using System.IO;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+
+#pragma warning disable
+
+namespace Qualevia.Allgemein.DB
+{
+    public partial class BPDBEngine
+    {
+        /// <summary>
+        /// Doubles single quotes for use inside a '...' literal. Null is passed through unchanged.
+        /// </summary>
+        private static string SqlText(string value)
+        {
+            if (value == null)
+            {
+                return value;
+            }
+
+            return value.Replace("'", "''");
+        }
+
+        /// <summary>
+        /// Wraps an identifier in brackets and doubles any "]". Null is treated as empty, giving
+        /// "[]".
+        /// </summary>
+        private static string SqlName(string value)
+        {
+            return "[" + (value ?? "").Replace("]", "]]") + "]";
+        }
+
+        public static bool Server_SicherungLoeschen(string parTyp, string parSicherungsName)
+        {
+            bool deleted = false;
+            try
+            {
+
+                if (GETDBMode() == 1L)
+                {
+                    return false;
+                }
+
+                string Update;
+
+                // A "*" in the backup name becomes the SQL "%" wildcard, and the Vorlagen delete
+                // then uses LIKE instead of equality.
+                if (Strings.InStr(parSicherungsName, "*", CompareMethod.Binary) > 0)
+                {
+                    parSicherungsName = Strings.Replace(parSicherungsName, "*", "%");
+                    Update = "@DELETE FROM Vorlagen WHERE Filename LIKE '" + SqlText(parSicherungsName) + "' AND Typ = '" + SqlText(parTyp) + "'";
+                    // The return value reflects only the Vorlagen row count. Deletes from the
+                    // per-table SAV tables do not affect it.
+                    deleted = SetUpNonSELECT("DUMMY.BP3DB", Update) > 0L;
+                    Update = "SELECT * FROM SavTables WHERE Kennung = '" + SqlText(parTyp) + "'";
+                    List<Hashtable> record3 = SetUpSELECT("DUMMY.BP3DB", Update);
+
+                    if (record3.Count > 0)
+                    {
+                        foreach (Hashtable x in record3)
+                        {
+                            // Each table listed in SavTables for this type is stored as
+                            // SAV<type>__<TabName>. SqlName brackets the name so that odd
+                            // characters cannot break the statement.
+                            Update = "@DELETE FROM " + SqlName("SAV" + parTyp + "__" + x["TabName".ToUpper()].ToString()) + " WHERE SicherungsName LIKE '" + SqlText(parSicherungsName) + "'";
+                            SetUpNonSELECT("DUMMY.BP3DB", Update);
+                        }
+                    }
+                }
+                else
+                {
+                    Update = "@DELETE FROM Vorlagen WHERE Filename = '" + SqlText(parSicherungsName) + "'";
+                    deleted = SetUpNonSELECT("DUMMY.BP3DB", Update) > 0L;
+                    Update = "SELECT * FROM SavTables where Kennung = '" + SqlText(parTyp) + "'";
+                    List<Hashtable> record5 = SetUpSELECT("DUMMY.BP3DB", Update);
+
+                    if (record5.Count > 0)
+                    {
+                        foreach (Hashtable x in record5)
+                        {
+                            // This delete uses LIKE even without a wildcard. Unescaped "%" or "_"
+                            // characters in the name still act as patterns here.
+                            Update = "@DELETE FROM " + SqlName("SAV" + parTyp + "__" + x["TabName".ToUpper()].ToString()) + " WHERE SicherungsName LIKE '" + SqlText(parSicherungsName) + "'";
+                            SetUpNonSELECT("DUMMY.BP3DB", Update);
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                Exception ex2 = ex;
+                if (FunktionenNET.bIstEntwicklungNET())
+                {
+                    Interaction.MsgBox("BPDBEngine -> Server_SicherungLoeschen fehlgeschlagen: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_SicherungLoeschen");
+                }
+
+                ProjectData.ClearProjectError();
+            }
+
+            return deleted;
+        }
+
+        /// <summary>
+        /// Maps .BP3LV to "LV" and .BP3LB to "LB", ignoring case. Any other extension gives "".
+        /// </summary>
+        private static string GetTablesRef_4SQL(string parDatei)
+        {
+            string text = Path.GetExtension(parDatei);
+            if (text.StartsWith("."))
+            {
+                text = text.Substring(1);
+            }
+
+            string result;
+            string a = "." + Strings.UCase(text);
+            if (Operators.CompareString(a, ".BP3LV", false) == 0)
+            {
+                result = "LV";
+            }
+            else if (Operators.CompareString(a, ".BP3LB", false) == 0)
+            {
+                result = "LB";
+            }
+            else
+            {
+                result = "";
+            }
+
+            return result;
+        }
+
+        /// <summary>
+        /// Returns a semicolon-terminated table list for the file's extension. Some types only set
+        /// parKenn4bpFiles and return "". For BP3DB the base file name decides the list.
+        /// </summary>
+        private static string GetTables_4SQL(string parDatei, ref string parKenn4bpFiles)
+        {
+            var text = "";
+            var tablenamesString = "";
+            var extensioninUcase = "";
+            text = Path.GetFileNameWithoutExtension(parDatei);
+            string extension = Path.GetExtension(parDatei);
+            if (extension.StartsWith("."))
+            {
+                extension = extension.Substring(1);
+            }
+
+            string a = extension.ToUpper();
+            if (Operators.CompareString(a, "BP3LV", false) == 0)
+            {
+                tablenamesString = "Abschlag;AbschlagZus;AufmassBlatt;Bieter;LV;LV_Preisteile;Notiz;Preis;PreisRP;Rahmenvertrag;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;ZeitDoku;";
+            }
+            else if (Operators.CompareString(a, "BP3AT", false) == 0)
+            {
+                parKenn4bpFiles = "ATX";
+            }
+            else if (Operators.CompareString(a, "BP3ET", false) == 0)
+            {
+                parKenn4bpFiles = "ETX";
+            }
+            else if (Operators.CompareString(a, "BP3BR", false) == 0 | Operators.CompareString(a, "DOC", false) == 0 | Operators.CompareString(a, "PDF", false) == 0)
+            {
+                parKenn4bpFiles = "TEXTE";
+            }
+            else if (Operators.CompareString(a, "BP3OB", false) == 0)
+            {
+                tablenamesString = "tblAbz;tblAufAdr;tblAuftrag;tblBank;tblBelast;tblBTAKS;tblBTDin06;tblBTDin81;tblBTDin93;tblBTLB;tblBTZahlAKS;tblBTZahlDIN06;tblBTZahlDIN81;tblBTZahlDIN93;tblBTZahlLB;tblEinbehalte;tblKTAuf;tblLeistMeld;tblLimit;tblNachtrag;tblQuickHeader;tblRechWeg;tblZahlAktiv;tblZahlung;tblZahlungKT;tblZusatzkosten;";
+            }
+            else if (Operators.CompareString(a, "BP3RB", false) == 0)
+            {
+                tablenamesString = "AufmassBlatt;Rb;RbFl;RbLbs;RbPos;TabMasFormel;TabMasHead;TabMasInfo;ZeitDoku;TabMassen;";
+            }
+            else if (Operators.CompareString(a, "BP3LB", false) == 0)
+            {
+                tablenamesString = "Texte;PreisNamen;Preise;LBInfo;LB_Preisteile;einfuegefelder;";
+            }
+            else if (Operators.CompareString(a, "BP3EK", false) == 0)
+            {
+                tablenamesString = "Elprj_Header;Kalk_Ele;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;";
+            }
+            else if (Operators.CompareString(a, "BP3KS", false) == 0)
+            {
+                tablenamesString = "Aufmassblatt;BKBNetDetail;BKBNetKenngroessen;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;";
+            }
+            else if (Operators.CompareString(a, "BP3KO", false) == 0 | Operators.CompareString(a, "BP3AB", false) == 0)
+            {
+                tablenamesString = "NachAKS;NachAKS_Flaechen;NachAKS_Original;NachDIN06;NachDIN06_Flaechen;NachDIN06_Original;NachDin81;NachDin81_Flaechen;NachDin81_Original;NachDin93;NachDin93_Flaechen;NachDin93_Original;NachLB;NachLB_Flaechen;NachLB_Original;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;";
+            }
+            else if (Operators.CompareString(a, "BP3DB", false) == 0)
+            {
+                extensioninUcase = Strings.UCase(text);
+                if (Operators.CompareString(extensioninUcase, "LBINHALT", false) == 0)
+                {
+                    tablenamesString = "Untertitel;LBTabelle;CAD_Verweis;";
+                }
+                else if (Operators.CompareString(extensioninUcase, "ELKAT", false) == 0)
+                {
+                    tablenamesString = "Ele_Hierarchie;Ele_Inhalte;Elkat_Elemente;Elkat_Header;LB_Bezeichnungen;";
+                }
+            }
+            else if (FunktionenNET.bIstEntwicklungNET())
+            {
+                Interaction.MsgBox("BPDBEngine - GetTables_4SQL (noch nicht implementiert): " + parDatei, MsgBoxStyle.SystemModal, "bIstEntwicklungNET");
+            }
+
+            return tablenamesString;
+        }
+
+        /// <summary>
+        /// The TabMassen/TabMasHead check runs first. A query naming both groups only gets the
+        /// KennVon filter.
+        /// </summary>
+        public static string AddWhereToMassenSQL(string parDbName, string parSQL)
+        {
+            string returnSQL;
+            if (Strings.InStr(Strings.UCase(parSQL), "TABMASSEN", CompareMethod.Binary) > 0 | Strings.InStr(Strings.UCase(parSQL), "TABMASHEAD", CompareMethod.Binary) > 0)
+            {
+                returnSQL = AddKennvon2MassenSQL(parDbName, parSQL);
+            }
+            else if (Strings.InStr(Strings.UCase(parSQL), "AUFMASSBLATT", CompareMethod.Binary) > 0 | Strings.InStr(Strings.UCase(parSQL), "TABMASINFO", CompareMethod.Binary) > 0)
+            {
+                returnSQL = AddDBExtension2MassenSQL(parDbName, parSQL);
+            }
+            else
+            {
+                returnSQL = parSQL;
+            }
+
+            return returnSQL;
+        }
+
+        /// <summary>
+        /// Filters AufmassBlatt/TabMasInfo rows by the file's upper-cased extension, always with a
+        /// leading dot. Example: "x.bp3lv" gives WHERE DBExtension = '.BP3LV'.
+        /// </summary>
+        private static string AddDBExtension2MassenSQL(string parDbName, string parSQL)
+        {
+            string text = "";
+            if (Strings.InStr(Strings.UCase(parSQL), "AUFMASSBLATT", CompareMethod.Binary) > 0 | Strings.InStr(Strings.UCase(parSQL), "TABMASINFO", CompareMethod.Binary) > 0)
+            {
+                string text2 = Path.GetExtension(parDbName);
+                text2 = Strings.UCase(Strings.Trim(text2));
+                if (Operators.CompareString(ModBpIniNET.Left(text2, 1), ".", false) != 0)
+                {
+                    text2 = "." + text2;
+                }
+
+                text = "WHERE DBExtension = '" + text2 + "' ";
+            }
+
+            return sWhereSQL(parSQL, text);
+        }
+
+        /// <summary>
+        /// Limits TabMassen/TabMasHead rows to the KennVon values of the file type. An unlisted
+        /// type gives an empty filter, and the SQL is returned unchanged.
+        /// </summary>
+        private static string AddKennvon2MassenSQL(string parDbName, string parSQL)
+        {
+            string text = "";
+            if (Strings.InStr(Strings.UCase(parSQL), "TABMASSEN", CompareMethod.Binary) > 0 | Strings.InStr(Strings.UCase(parSQL), "TABMASHEAD", CompareMethod.Binary) > 0)
+            {
+                bool parBeideTabellen;
+                if (Strings.InStr(Strings.UCase(parSQL), "TABMASSEN", CompareMethod.Binary) > 0 & Strings.InStr(Strings.UCase(parSQL), "TABMASHEAD", CompareMethod.Binary) > 0)
+                {
+                    parBeideTabellen = true;
+                }
+                else
+                {
+                    parBeideTabellen = false;
+                }
+                // Only the last six characters of the database name are compared, the length of
+                // ".BP3LV". Example: "Projekt.bp3rb" gives ".BP3RB".
+                string x = Strings.UCase(ModBpIniNET.Right(parDbName, Strings.Len(".BP3LV")));
+                if (Operators.CompareString(x, ".BP3LV", false) != 0)
+                {
+                    if (Operators.CompareString(x, ".BP3RB", false) == 0)
+                    {
+                        text = " WHERE (KennVon = 'RB_F' OR KennVon = 'RB_P') ";
+                        // When both TabMasHead and TabMassen appear, each condition is qualified
+                        // with its table name. This avoids an ambiguous KennVon column in a join.
+                        if (parBeideTabellen)
+                        {
+                            text = " WHERE (TabMasHead.KennVon = 'RB_F' OR TabMasHead.KennVon = 'RB_P') AND ";
+                            text += "(TabMassen.KennVon = 'RB_F' OR TabMassen.KennVon = 'RB_P')";
+                        }
+                    }
+                    else if (Operators.CompareString(x, ".BP3EK", false) == 0)
+                    {
+                        text = " WHERE (KennVon = 'EKM' OR KennVon = 'EKF') ";
+                        if (parBeideTabellen)
+                        {
+                            text = " WHERE (TabMasHead.KennVon = 'EKM' OR TabMasHead.KennVon = 'EKF') AND ";
+                            text += "(TabMassen.KennVon = 'EKM' OR TabMassen.KennVon = 'EKF')";
+                        }
+                    }
+                    else if (Operators.CompareString(x, ".BP3KS", false) == 0)
+                    {
+                        text = " WHERE (KennVon = 'KSDETAIL' OR KennVon = 'KSPARAM') ";
+                        if (parBeideTabellen)
+                        {
+                            text = " WHERE (TabMasHead.KennVon = 'KSDETAIL' OR TabMasHead.KennVon = 'KSPARAM') AND ";
+                            text += "(TabMassen.KennVon = 'KSDETAIL' OR TabMassen.KennVon = 'KSPARAM')";
+                        }
+                    }
+                }
+                else
+                {
+                    text = " WHERE (KennVon = 'LV' OR KennVon = 'RP' OR KennVon = 'RPA') ";
+                    if (parBeideTabellen)
+                    {
+                        text = " WHERE (TabMasHead.KennVon = 'LV' OR TabMasHead.KennVon = 'RP' OR TabMasHead.KennVon = 'RPA') AND ";
+                        text += "(TabMassen.KennVon = 'LV' OR TabMassen.KennVon = 'RP' OR TabMassen.KennVon = 'RPA')";
+                    }
+                }
+            }
+
+            string wheredazu = text;
+            return sWhereSQL(parSQL, wheredazu);
+        }
+
+        /// <summary>
+        /// Splices a WHERE fragment into a SELECT. The result keeps the order: base query,
+        /// WHERE/AND filter, then GROUP BY, then ORDER BY.
+        /// </summary>
+        private static string sWhereSQL(string parSQL, string parWhereDazu)
+        {
+            string returnSQL;
+            var text = "";
+            // An empty filter returns the SQL unchanged. An empty SQL returns the filter alone.
+            if (Operators.CompareString(parWhereDazu, "", false) == 0)
+            {
+                text = parSQL;
+                returnSQL = text;
+            }
+            else if (Operators.CompareString(parSQL, "", false) == 0)
+            {
+                text = parWhereDazu;
+                returnSQL = text;
+            }
+            else
+            {
+                // Strips a trailing ORDER BY and then GROUP BY so the filter can be inserted
+                // before them. The search runs on the upper-cased text, but the cut is made by
+                // length on the original text, so the caller's casing is kept.
+                string text2 = FunktionenNET.ParseStringRueck(0, Strings.UCase(parSQL), " ORDER BY ", true, false);
+                string lastgroupbystring;
+                if (Operators.CompareString(text2, "", false) != 0)
+                {
+                    text2 = " ORDER BY " + text2;
+                    lastgroupbystring = Strings.Mid(parSQL, 1, checked(Strings.Len(parSQL) - Strings.Len(text2)));
+                }
+                else
+                {
+                    lastgroupbystring = parSQL;
+                }
+
+                string text3 = FunktionenNET.ParseStringRueck(0, Strings.UCase(lastgroupbystring), " GROUP BY ", true, false);
+                if (Operators.CompareString(text3, "", false) != 0)
+                {
+                    text3 = " GROUP BY " + text3;
+                    lastgroupbystring = Strings.Mid(lastgroupbystring, 1, checked(Strings.Len(lastgroupbystring) - Strings.Len(text3)));
+                }
+
+                // Takes the text after "WHERE " in the upper-cased filter. A leading "AND" is then
+                // dropped, so " WHERE A AND " style fragments still join cleanly.
+                string wherein = FunktionenNET.ParseStringRueck(0, Strings.UCase(parWhereDazu), "WHERE ", false, false);
+                if (Operators.CompareString(Strings.UCase(ModBpIniNET.Left(Strings.LTrim(wherein), 3)), "AND", false) == 0)
+                {
+                    wherein = Strings.Mid(Strings.LTrim(wherein), 4);
+                }
+
+                // A leading space is added so that a WHERE at the very start still matches " WHERE
+                // ". If the statement already has a WHERE anywhere, the filter is joined with AND.
+                // Otherwise it becomes the WHERE clause.
+                if (Strings.InStr(" " + Strings.UCase(lastgroupbystring), " WHERE ", CompareMethod.Binary) > 0)
+                {
+                    text = lastgroupbystring + " AND " + wherein + " " + text3 + text2;
+                }
+                else
+                {
+                    text = lastgroupbystring + " WHERE " + wherein + " " + text3 + text2;
+                }
+
+                string returnSQL2 = text;
+                returnSQL = returnSQL2;
+            }
+
+            return returnSQL;
+        }
+
+        public static int Server_UnserKill_Absolutly_All_TempTables()
+        {
+            int returnAnzahl = 0;
+            string tableList = "";
+            string x = "";
+            string mySQL = "";
+            try
+            {
+                mySQL = "@SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME LIKE 'BEC%'";
+                List<Hashtable> record = SetUpSELECT("DUMMY.BP3DB", mySQL);
+                foreach (Hashtable hashTable in record)
+                {
+                    x = hashTable["TABLE_NAME".ToUpper()].ToString();
+                    // Keeps only BEC tables whose characters 4 to 9 are numeric, for example
+                    // "BEC240101_X". This check is repeated because LIKE matching may ignore case
+                    // and other patterns.
+                    if (Operators.CompareString(ModBpIniNET.Left(Strings.UCase(x), 3), "BEC", false) == 0)
+                    {
+                        if (Versioned.IsNumeric(Strings.Mid(x, 4, 6)))
+                        {
+                            tableList = tableList + x + ",";
+                        }
+                    }
+                }
+
+                if (Operators.CompareString(tableList, "", false) == 0)
+                {
+                    return returnAnzahl;
+                }
+
+                if (tableList.EndsWith(","))
+                {
+                    tableList = tableList.Substring(0, checked(tableList.Length - 1));
+                }
+
+                string[] array = tableList.Split(',');
+                // Each table is dropped by its unbracketed name. The count is incremented even if
+                // a drop has no effect.
+                for (int i = 0; i < array.Length; i++)
+                {
+                    string x2 = array[i];
+                    mySQL = "@DROP TABLE " + x2;
+                    SetUpNonSELECT("DUMMY.BP3DB", mySQL);
+                    returnAnzahl = checked(returnAnzahl + 1);
+                }
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                Exception ex2 = ex;
+                if (FunktionenNET.bIstEntwicklungNET())
+                {
+                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_Absolutly_All_TempTables: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_TempTables bIstEntwicklung");
+                }
+
+                ProjectData.ClearProjectError();
+            }
+
+            return returnAnzahl;
+        }
+
+        public static bool Server_UnserKill_TempTables(string parFileName)
+        {
+            string tableList = "";
+            string x = "";
+            int num = 0;
+            string mySQL = "";
+            string strEineName = "";
+            string saveDate = "";
+            bool returnOK = false;
+            try
+            {
+                strEineName = parFileName;
+                // "BP_LEICHEN" is a sentinel for removing stale BEC tables. Any other value is
+                // reduced to the file name without its extension and without its first character.
+                // Example: "C:\x\~Abc.bp3lv" gives "Abc".
+                if (Operators.CompareString(strEineName, "BP_LEICHEN", false) != 0)
+                {
+                    strEineName = Path.GetFileName(strEineName.Trim());
+                    num = Path.GetExtension(strEineName).Length;
+                    strEineName = strEineName.Substring(0, checked(strEineName.Length - num));
+                    strEineName = strEineName.Substring(1);
+                }
+
+                mySQL = "@SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME LIKE 'BEC%'";
+                List<Hashtable> record = SetUpSELECT("DUMMY.BP3DB", mySQL);
+                // The prefix length includes the "_" separator. Example: "Abc" matches tables
+                // starting with "ABC_".
+                num = checked(strEineName.Length + 1);
+                DateTime today;
+                // After 21:00 the cutoff is yesterday. Tables from today and yesterday are then
+                // kept, and only older ones are dropped.
+                if (Operators.CompareString(Strings.Format(DateTime.Now, "HH:mm"), "21:00", false) > 0)
+                {
+                    today = DateTime.Today;
+                    saveDate = Strings.Format(today.AddDays(-1.0), "yyMMdd");
+                }
+                else
+                {
+                    saveDate = Strings.Format(DateTime.Today, "yyMMdd");
+                }
+
+                foreach (Hashtable hashTable in record)
+                {
+                    x = hashTable["TABLE_NAME".ToUpper()].ToString();
+                    if (Operators.CompareString(strEineName, "BP_LEICHEN", false) != 0)
+                    {
+                        if (Operators.CompareString(Strings.UCase(strEineName) + "_", ModBpIniNET.Left(Strings.UCase(x), num), false) == 0)
+                        {
+                            tableList = tableList + x + ",";
+                        }
+                    }
+                    else if (Operators.CompareString(ModBpIniNET.Left(Strings.UCase(x), 3), "BEC", false) == 0 && Operators.CompareString(Strings.Mid(x, 4, 6), saveDate, false) < 0)
+                    {
+                        tableList = tableList + x + ",";
+                    }
+                }
+
+                if (Operators.CompareString(tableList, "", false) == 0)
+                {
+                    return returnOK;
+                }
+
+                if (tableList.EndsWith(","))
+                {
+                    tableList = tableList.Substring(0, checked(tableList.Length - 1));
+                }
+
+                string[] array = tableList.Split(',');
+                for (int i = 0; i < array.Length; i++)
+                {
+                    string x2 = array[i];
+                    mySQL = "@DROP TABLE " + x2;
+                    SetUpNonSELECT("DUMMY.BP3DB", mySQL);
+                    // Reports true once at least one drop statement has been issued. It stays
+                    // false when nothing matches.
+                    returnOK = true;
+                }
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                Exception ex2 = ex;
+                if (FunktionenNET.bIstEntwicklungNET())
+                {
+                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_TempTables: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_TempTables bIstEntwicklung");
+                }
+
+                returnOK = false;
+                ProjectData.ClearProjectError();
+            }
+
+            return returnOK;
+        }
+
+        public static bool Server_CopyStruk(string parQuellStrukName, string parZielFileName)
+        {
+            try
+            {
+                if (GETDBMode() == 1L)
+                {
+                    return false;
+                }
+
+                // Any "~" in the name causes the first character to be removed. This assumes the
+                // "~" is a leading marker.
+                if (Strings.InStr(parZielFileName, "~", CompareMethod.Binary) > 0)
+                {
+                    parZielFileName = Strings.Mid(parZielFileName, 2);
+                }
+
+                string mySQL = "@SELECT Tablename FROM Temp_Files WHERE Filename = '" + SqlText(parQuellStrukName) + "'";
+                List<Hashtable> collection = SetUpSELECT("DUMMY.BP3DB", mySQL);
+
+
+                if (collection.Count > 0)
+                {
+                    foreach (Hashtable hashTable in collection)
+                    {
+                        // SELECT INTO creates each target table from TMP__<source>__<table>. It
+                        // fails if the target already exists, which ends the loop through the
+                        // catch.
+                        mySQL = "@SELECT *  INTO " + SqlName(parZielFileName + "_" + hashTable["Tablename".ToUpper()].ToString()) + " FROM " + SqlName("TMP__" + parQuellStrukName + "__" + hashTable["Tablename".ToUpper()].ToString());
+                        SetUpNonSELECT("DUMMY.BP3DB", mySQL);
+                    }
+                }
+
+                // True is returned even when Temp_Files lists no tables.
+                return true;
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                Exception ex2 = ex;
+                if (FunktionenNET.bIstEntwicklungNET())
+                {
+                    Interaction.MsgBox("BPDBEngine -> Server_CopyStruk fehlgeschlagen: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_CopyStruk bIstEntwicklung");
+                }
+
+                ProjectData.ClearProjectError();
+            }
+
+            return false;
+        }
+
+        public static bool IsServerReachable()
+        {
+            // Mode 1 is treated as reachable without a connection attempt.
+            if (DBMode == 1L)
+            {
+                return true;
+            }
+
+            int num = 0;
+            OleDbConnection connection = getConnection("DUMMY.BP3DB", ref num);
+            try
+            {
+                OpenConnection(connection);
+            }
+            catch (ExceptionOpenConnectionFailed ex)
+            {
+                ProjectData.SetProjectError(ex);
+                ExceptionOpenConnectionFailed ex2 = ex;
+                ProjectData.ClearProjectError();
+                return false;
+            }
+            finally
+            {
+                if (connection.State == ConnectionState.Open)
+                {
+                    connection.Close();
+                }
+            }
+
+            return true;
+        }
+
+        private partial class clsMistAusWrapper
+        {
+            private int locVID_IN;
+
+            public clsMistAusWrapper()
+            {
+                this.locVID_IN = 0;
+            }
+
+            public int VID
+            {
+                get
+                {
+                    return this.locVID_IN;
+                }
+                set
+                {
+                    this.locVID_IN = value;
+                }
+            }
+
+            /// <summary>
+            /// Upper-cases only the text outside single-quoted literals. Split on "'" puts the
+            /// quoted parts at odd indices, so literal values keep their case.
+            /// </summary>
+            private string SmartUcase(string s)
+            {
+                string result;
+                if (Strings.InStr(s, "'", CompareMethod.Binary) > 0)
+                {
+                    string[] array = Strings.Split(s, "'");
+                    var strSmartOut = "";
+                    int num = Information.UBound(array, 1);
+                    for (int i = 0; i <= num; i = checked(i + 1))
+                    {
+                        if (i > 0)
+                        {
+                            strSmartOut += "'";
+                        }
+
+                        if (i % 2 != 0)
+                        {
+                            strSmartOut += array[i];
+                        }
+                        else
+                        {
+                            strSmartOut += Strings.UCase(array[i]);
+                        }
+                    }
+
+                    string strSmartOut2 = strSmartOut;
+                    result = strSmartOut2;
+                }
+                else
+                {
+                    result = Strings.UCase(s);
+                }
+
+                return result;
+            }
+
+            private string SmartTrim(string s)
+            {
+                string result;
+                if (Strings.InStr(s, "'", CompareMethod.Binary) > 0)
+                {
+                    string[] array = Strings.Split(s, "'");
+                    var strSmartOut = "";
+                    int num = Information.UBound(array, 1);
+                    for (int i = 0; i <= num; i = checked(i + 1))
+                    {
+                        if (i > 0)
+                        {
+                            strSmartOut += "'";
+                        }
+
+                        if (i % 2 != 0)
+                        {
+                            strSmartOut += array[i];
+                        }
+                        else
+                        {
+                            // Replaces double spaces twice outside quotes. Runs of up to four
+                            // spaces collapse to one, and longer runs are only shortened.
+                            strSmartOut += Strings.Replace(Strings.Replace(array[i], "  ", " "), "  ", " ");
+                        }
+                    }
+
+                    string strSmartOut2 = strSmartOut;
+                    result = strSmartOut2;
+                }
+                else
+                {
+                    result = Strings.Replace(Strings.Replace(s, "  ", " "), "  ", " ");
+                }
+
+                return result;
+            }
+        }
+    }
+}

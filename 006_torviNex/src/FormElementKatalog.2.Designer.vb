@@ -1,0 +1,51 @@
+Partial Class FormElementKatalog
+  Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+  Friend WithEvents ImageListElementKatalog As System.Windows.Forms.ImageList
+  Friend WithEvents ContextMenuStripTree As System.Windows.Forms.ContextMenuStrip
+  Friend WithEvents NeueGruppeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents NeuesElementToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents AusschneidenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents KopierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents EinfügenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents ContextMenuStripDetail As System.Windows.Forms.ContextMenuStrip
+  Friend WithEvents PositionstypToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents NormalpositionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents EventualpositionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents GrundpositionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents AlternativpositionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ÜberschriftEinfügenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents PositionEinfügenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ElementEinfügenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents AusschneidenToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents KopierenToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents EinfügenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents LöschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents C1Ribbon1 As C1.Win.C1Ribbon.C1Ribbon
+  Friend WithEvents RibbonApplicationMenu1 As C1.Win.C1Ribbon.RibbonApplicationMenu
+  Friend WithEvents RibbonConfigToolBar1 As C1.Win.C1Ribbon.RibbonConfigToolBar
+  Friend WithEvents RibbonQat1 As C1.Win.C1Ribbon.RibbonQat
+  Friend WithEvents RibbonTab1 As C1.Win.C1Ribbon.RibbonTab
+  Friend WithEvents RibbonGroup1 As C1.Win.C1Ribbon.RibbonGroup
+  Friend WithEvents RibbonButtonTake As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonButtonTakeExit As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonGroup2 As C1.Win.C1Ribbon.RibbonGroup
+  Friend WithEvents RibbonButtonCopy As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonButtonCut As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonButtonDelete As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonGroup3 As C1.Win.C1Ribbon.RibbonGroup
+  Friend WithEvents RibbonButtonPaste As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonButtonNeueUeberschrift As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonButtonNeuesElement As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents RibbonButtonNeuePosition As C1.Win.C1Ribbon.RibbonButton
+  Friend WithEvents C1StatusBar1 As C1.Win.C1Ribbon.C1StatusBar
+  Friend WithEvents SplitContainerLayout As System.Windows.Forms.SplitContainer
+  Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+  Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+  Friend WithEvents ToolStripButtonExit As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,54 @@
+Partial Class FormElementKatalog
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton6 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents Punkt1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NeueHierarchieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NeueGruppeToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NeuesElementToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SchließenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Punkt2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AusschneidenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KopierenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Punkt3ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AktualisierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DiensteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExtrasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TabControlAnsicht As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageHierarchie As System.Windows.Forms.TabPage
+    Friend WithEvents BechFlexTree As EleTreeGrid
+    Friend WithEvents TabPageDetail As System.Windows.Forms.TabPage
+    Friend WithEvents SplitContainerHorizontal As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents BechFlexDetail As EleDetailGrid
+    Friend WithEvents RibbonButtonBeenden As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents TabControlDetail As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageDetailElement As System.Windows.Forms.TabPage
+    Friend WithEvents TextBoxPreishinweis As System.Windows.Forms.RichTextBox
+    Friend WithEvents RichTextBoxKomplexbeschreibung As System.Windows.Forms.RichTextBox
+    Friend WithEvents RichTextBoxHinweistext As System.Windows.Forms.RichTextBox
+    Friend WithEvents LabelPreishinweis As System.Windows.Forms.Label
+    Friend WithEvents LabelHinweistext As System.Windows.Forms.Label
+    Friend WithEvents LabelKomplexbeschreibung As System.Windows.Forms.Label
+    Friend WithEvents TabPagePositionLangtext As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageSkizze As System.Windows.Forms.TabPage
+    Friend WithEvents PictureBox1 As PictureBoxSkizze
+    Friend WithEvents Axbp_HE1 As AxbpHE.Axbp_HE
+    Friend WithEvents TabPageSubDetail As System.Windows.Forms.TabPage
+    Friend WithEvents TextBoxPreishinweisSub As System.Windows.Forms.RichTextBox
+    Friend WithEvents RichTextBoxKomplexbeschreibungSub As System.Windows.Forms.RichTextBox
+    Friend WithEvents RichTextBoxHinweistextSub As System.Windows.Forms.RichTextBox
+    Friend WithEvents LabelPreishinweisSub As System.Windows.Forms.Label
+    Friend WithEvents LabelHinweistextSub As System.Windows.Forms.Label
+    Friend WithEvents LabelKomplexbeschreibungSub As System.Windows.Forms.Label
+    Friend WithEvents RibbonTabImport As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup6 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonButtonMDIImport As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroupImportQualevia As C1.Win.C1Ribbon.RibbonGroup
+End Class

@@ -1,0 +1,4 @@
+Imports System.Xml.Serialization
+
+#Region "SAP KLG"
+#End Region

@@ -1,0 +1,53 @@
+Partial Class frmAnsichtLB_DIN
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
+    Friend WithEvents LBAktDetailAnzeige As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents LBPosition As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuDateiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuUebernehmenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuNeuToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDruckvorschauToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSchnelldruckToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAbbrechenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBearbeitenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAusschneidenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuKopierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEinfuegenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuLoeschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditiermodusToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMehrfachauswahlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAllesSelektierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSelektierungAufhebenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSucheToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeitersuchenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnsichtToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSymbolleisteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuStatusleisteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiensteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportierenNachToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PBFortschritt As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents TabControlAnsichten As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageLB As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageDIN06 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageDIN93 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageDIN81 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPageFreieKG As System.Windows.Forms.TabPage
+    Friend WithEvents C1FlexGridLB As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents C1FlexGridDIN06 As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents C1FlexGridDIN93 As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents TabPageAKS As System.Windows.Forms.TabPage
+    Friend WithEvents C1FlexGridDIN81 As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents C1FlexGridFreieKG As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents C1FlexGridAKS As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents LBGesamtbetrag As ToolStripStatusLabel
+End Class

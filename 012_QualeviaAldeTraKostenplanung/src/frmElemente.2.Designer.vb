@@ -1,0 +1,50 @@
+Partial Class frmElemente
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuDateiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuUebernehmenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparatorNeuStart As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparatorNeuEnde As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDruckvorschauToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSchnelldruckToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBearbeitenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAusschneidenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuKopierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEinfuegenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuLoeschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditiermodusToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMehrfachauswahlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAllesSelektierenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSelektierungAufhebenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSucheToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeitersuchenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnsichtToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSymbolleisteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuStatusleisteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDiensteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportierenNachToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
+    Friend WithEvents LBAktDetailAnzeige As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents LBPosition As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SplitContainerMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainerUnten As System.Windows.Forms.SplitContainer
+    Friend WithEvents C1FlexRootElementDetail As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents lblELERootMenge As System.Windows.Forms.Label
+    Friend WithEvents lblELERootGP As System.Windows.Forms.Label
+    Friend WithEvents lblELERootEP As System.Windows.Forms.Label
+    Friend WithEvents lblELERootDimension As System.Windows.Forms.Label
+    Friend WithEvents txtELERootMenge As System.Windows.Forms.TextBox
+    Friend WithEvents lblWaehrungEP As System.Windows.Forms.Label
+    Friend WithEvents txtELERootGP As System.Windows.Forms.TextBox
+    Friend WithEvents txtELERootEP As System.Windows.Forms.TextBox
+    Friend WithEvents lblWaehrungGP As System.Windows.Forms.Label
+    Friend WithEvents TSBOk As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSBCloseApp As ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class frmStart
+	Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+	End Class

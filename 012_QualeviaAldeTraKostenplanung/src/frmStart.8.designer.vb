@@ -1,0 +1,49 @@
+Partial Class frmStart
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents mnuSchaetzungsparameterEingeben As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpeichernToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSBDrucken As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolStripSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AusschneidenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents KopierenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents EinfuegenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents HilfeToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSDDBCollapseGridVgl As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents TSMIProjektebeneVgl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMIKostengruppenebeneVgl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSDDBNeu As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents TSBCloseApp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSBDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSMIDummyNeuToolbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuNeuKostenschaetzungNachDIN06 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExtras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDienste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSchaetzungsparameterBearbeiten As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+    Friend WithEvents mnuEigeneKostengruppenBearbeiten As ToolStripMenuItem
+    Friend WithEvents mnuSetNullAktPos As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents mnuSichernKostenschaetzung As ToolStripMenuItem
+    Friend WithEvents mnuZuruecksichernKostenschaetzung As ToolStripMenuItem
+    Friend WithEvents mnuSchnelldruck As ToolStripMenuItem
+    Friend WithEvents ContextMenuFlexDetail As ContextMenuStrip
+    Friend WithEvents popmnuLosEinfuegen As ToolStripMenuItem
+    Friend WithEvents popmnuBauteilEinfuegen As ToolStripMenuItem
+    Friend WithEvents popmnuKostengruppenEinfuegen As ToolStripMenuItem
+    Friend WithEvents popmnuFreieEingabeEinfuegen As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents popmnuLoescheAktPos As ToolStripMenuItem
+    Friend WithEvents popmnuSetNullAktPos As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
+    Friend WithEvents popmnuGridEinstellungenZuruecksetzen As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
+    Friend WithEvents mnuDimensionenBearbeiten As ToolStripMenuItem
+    Friend WithEvents popmnuDimensionEinfuegen As ToolStripMenuItem
+    Friend WithEvents popmnuSchaetzungsparameterEinfuegen As ToolStripMenuItem
+End Class

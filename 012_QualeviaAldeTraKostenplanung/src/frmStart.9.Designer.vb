@@ -1,0 +1,49 @@
+Partial Class frmStart
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents ToolStripSeparator15 As ToolStripSeparator
+    Friend WithEvents ContextMenuTVProjekte As ContextMenuStrip
+    Friend WithEvents popmnuNeuKostenschaetzung As ToolStripMenuItem
+    Friend WithEvents mnuKostenschaetzungSpeichernUnter As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator17 As ToolStripSeparator
+    Friend WithEvents mnuGesamtschaetzsummeSperren As ToolStripMenuItem
+    Friend WithEvents LBBruttoNetto As ToolStripStatusLabel
+    Friend WithEvents mnuOptionen As ToolStripMenuItem
+    Friend WithEvents popmnuPositionEinfuegen As ToolStripMenuItem
+    Friend WithEvents popmnuBearbeiteAktuellePosition As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As ToolStripSeparator
+    Friend WithEvents mnuLVfuerAVAerstellen As ToolStripMenuItem
+    Friend WithEvents popmnuPositionFreieEingabeEinfuegen As ToolStripMenuItem
+    Friend WithEvents popmnuPositionStammtexteEinfuegen As ToolStripMenuItem
+    Friend WithEvents cmbProFilter As ComboBox
+    Friend WithEvents btnProFilter As Button
+    Friend WithEvents imlBtnProFilter As ImageList
+    Friend WithEvents mnuKopiereAktSchaetzung As ToolStripMenuItem
+    Friend WithEvents mnuAktivleisteEinAusblenden As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents popmnuPositionEinfuegenAVA As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As ToolStripSeparator
+    Friend WithEvents mnuAktualisieren As ToolStripMenuItem
+    Friend WithEvents mnuImport As ToolStripMenuItem
+    Friend WithEvents mnuAusAlterKostenschaetzung As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparatorImport As ToolStripSeparator
+    Friend WithEvents popmnuLetzteSchaetzungKopieren As ToolStripMenuItem
+    Friend WithEvents popmnuSchaetzungKopieren As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As ToolStripSeparator
+    Friend WithEvents C1FlexBudgetPuffer As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents mnuOptAllgOpt As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator21 As ToolStripSeparator
+    Friend WithEvents mnuOptDatenfelderEinstellen As ToolStripMenuItem
+    Friend WithEvents TestRAToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents mnuAusSAP As ToolStripMenuItem
+    Friend WithEvents OFDialog As OpenFileDialog
+    Friend WithEvents mnuAufStandardZuruecksetzen As ToolStripMenuItem
+    Friend WithEvents popmnuSchaetzungAKTIVSetzen As ToolStripMenuItem
+    Friend WithEvents LBAktiveSchaetzung As ToolStripStatusLabel
+    Friend WithEvents mnuProjektLoeschenKostenplanung As ToolStripMenuItem
+    Friend WithEvents popmnuBudgetAlsSchaetzwertUebernehmen As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator23 As ToolStripSeparator
+    Friend WithEvents TSMIAllesMitSchaetzwerten As ToolStripMenuItem
+    Friend WithEvents mnuFragezeichen As ToolStripMenuItem
+End Class

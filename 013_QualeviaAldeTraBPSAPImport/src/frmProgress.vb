@@ -1,0 +1,6 @@
+''' <summary>
+''' PgBar and txtInfo are Friend, so the caller drives them directly.
+''' </summary>
+Public Class frmProgress
+
+End Class

@@ -1,0 +1,86 @@
+using System.Xml.XPath;
+using Microsoft.VisualBasic;
+using System.IO;
+
+namespace GXMLMerger
+{
+    partial class clsModifyStlbBauItems
+    {
+        private string _FileName;
+        private clsMergeInfo _StlbBauItemsInfo;
+        private string FileName
+        {
+            get
+            {
+                return _FileName;
+            }
+            set
+            {
+                _FileName = value;
+            }
+        }
+
+        private clsMergeInfo StlbBauItemsInfo
+        {
+            get
+            {
+                return _StlbBauItemsInfo;
+            }
+            set
+            {
+                _StlbBauItemsInfo = value;
+            }
+        }
+
+        public clsModifyStlbBauItems(string AStlbBauItemsInfo, string AFileName)
+        {
+            FileName = AFileName;
+            StlbBauItemsInfo = new clsMergeInfo(AStlbBauItemsInfo);
+        }
+        /// <summary>
+        /// Returns false when the file is missing or when no item yields a modified result. In the
+        /// success case the output string is always empty, because it comes from
+        /// clsModifyInfo.ToString.
+        /// </summary>
+        public bool Execute(ref string AModifiedStlbBauItemsInfo)
+        {
+            bool result;
+            bool bResult = false;
+
+            XPathNavigator iNavigator;
+
+
+            if (!File.Exists(FileName))
+            {
+                result = bResult;
+            }
+            else
+            {
+                XPathDocument iDoc = new XPathDocument(FileName);
+                iNavigator = iDoc.CreateNavigator();
+                clsModifyInfo iModItems = new clsModifyInfo();
+                clsMergeInfoItem iModItem = null;
+                foreach (clsMergeInfoItem iItem in StlbBauItemsInfo.Items)
+                {
+                    // Only the result for the last item is left in bResult, and iModItem carries
+                    // over between iterations.
+                    bResult = this.DoModifyItem(iItem, iNavigator, ref iModItem);
+                    if (bResult && !Information.IsNothing(iModItem))
+                    {
+                        iModItems.Items.Add(iModItem);
+                    }
+                }
+                if (iModItems.Items.Count > 0)
+                {
+                    AModifiedStlbBauItemsInfo = iModItems.ToString();
+                    result = true;
+                }
+                else
+                {
+                    result = false;
+                }
+            }
+            return result;
+        }
+    }
+}

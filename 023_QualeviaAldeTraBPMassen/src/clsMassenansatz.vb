@@ -1,0 +1,10 @@
+Public Class clsMassenansatz
+    ''' <summary>
+    ''' Nothing means no header record.
+    ''' </summary>
+    Public Property BPMassenTabMasHead As cBPMassenTabMasHead = Nothing
+    ''' <summary>
+    ''' Never Nothing; callers fill this list but cannot replace it.
+    ''' </summary>
+    Public ReadOnly Property CollOfBPMassenTabMassen As New List(Of cBPMassenTabMassen)
+End Class

@@ -1,0 +1,49 @@
+Partial Class FormTextEditor
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents RibbonSettings As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonGroup10 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonPrintSerienbrief As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator9 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonNextInputField As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonMenuDruck As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RibbonPrintMenuScratch As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonPrintMenuFilled As C1.Win.C1Ribbon.RibbonButton
+    Private WithEvents _pnlMain As System.Windows.Forms.Panel
+    Private WithEvents _TextControl As TXTextControl.TextControl
+    Private WithEvents _rulerBarHor As TXTextControl.RulerBar
+    Private WithEvents _StatusBar As TXTextControl.StatusBar
+    Private WithEvents _rulerBarVert As TXTextControl.RulerBar
+    Friend WithEvents RibbonTab4 As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RibbonGroup11 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonTogglePageView As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonToggleDraftView As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonGroup6 As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonZoom As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RibbonGroupStyles As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RibbonFontFace As C1.Win.C1Ribbon.RibbonFontComboBox
+    Friend WithEvents RibbonStyles As C1.Win.C1Ribbon.RibbonSplitButton
+    Friend WithEvents RibbonSenctenceCase As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonToggleCase As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSelectAll As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonZoom25 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonZoom50 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonZoom75 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonZoom100 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonZoom150 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonZoom200 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonZoom400 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents TxSpellChecker1 As TXTextControl.Proofing.TXSpellChecker
+    Friend WithEvents RibbonChangeStyles As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparatorStyles As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonSettingsSet As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rmnuRibbonMenuHelp As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RibbonButtonHelpContents As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparatorHelp1 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonButtonSoftwareServiceHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonMenuQualeviaImInternet As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RibbonButtonProduktInformationHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator10 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RibbonButtonKontakteHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonButtonSchulungHelp As C1.Win.C1Ribbon.RibbonButton
+End Class
