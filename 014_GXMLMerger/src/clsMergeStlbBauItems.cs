@@ -171,15 +171,19 @@ namespace GXMLMerger
             XPathNavigator iNode = ANavigator.SelectSingleNode(sQuery, nsMgr);
             if (!Information.IsNothing(iNode))
             {
-                // Throws if the attribute already exists, which is the case when the file is
-                // merged a second time.
-                iNode.CreateAttribute("", "ArtChrIdent", "", Convert.ToString(AItem.PropertyID));
+                // A file merged a second time already holds the attribute and ComplBodyDec:
+                // their values are replaced.
+                SetAttribute(iNode, "ArtChrIdent", Convert.ToString(AItem.PropertyID));
 
                 if (AItem.IsNumeric)
                 {                  
+                    if (iNode.MoveToChild("ComplBodyDec", Doc.DocumentElement.NamespaceURI))
+                    {
+                        SetAttribute(iNode, "Value", this.FormatAsGaebDecimal(AItem.ComplBodyDec));
+                    }
                     // The child name is given without prefix but with the document namespace, so
                     // it matches ComplBody in the default namespace.
-                    if(iNode.MoveToChild("ComplBody", Doc.DocumentElement.NamespaceURI))
+                    else if(iNode.MoveToChild("ComplBody", Doc.DocumentElement.NamespaceURI))
                     {
                         // The new sibling goes directly before ComplBody; the move back to the
                         // parent and then to the child is needed to position on it.
@@ -193,6 +197,19 @@ namespace GXMLMerger
                  }
             }
             return bResult;
+        }
+
+        private static void SetAttribute(XPathNavigator ANode, string AName, string AValue)
+        {
+            if (ANode.MoveToAttribute(AName, ""))
+            {
+                ANode.SetValue(AValue);
+                ANode.MoveToParent();
+            }
+            else
+            {
+                ANode.CreateAttribute("", AName, "", AValue);
+            }
         }
 
         /// <summary>

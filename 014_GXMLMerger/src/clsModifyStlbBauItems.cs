@@ -1,5 +1,6 @@
 using System.Xml.XPath;
 using Microsoft.VisualBasic;
+using System;
 using System.IO;
 
 namespace GXMLMerger
@@ -81,6 +82,33 @@ namespace GXMLMerger
                 }
             }
             return result;
+        }
+
+        /// <summary>
+        /// Looks the item up in the tender XML and hands back a copy of it with the complements
+        /// that the file holds (ArtChrIdent and ComplBodyDec of each TextComplement).
+        /// </summary>
+        private bool DoModifyItem(clsMergeInfoItem AItem, XPathNavigator ANavigator, ref clsMergeInfoItem AModItem)
+        {
+            System.Xml.XmlNamespaceManager nsMgr = new System.Xml.XmlNamespaceManager(ANavigator.NameTable);
+            nsMgr.AddNamespace("BP", "BP");
+            XPathNavigator iEntity = ANavigator.SelectSingleNode(string.Format("//BP:Entity[@ID=\"{0}\"]", AItem.ID), nsMgr);
+            if (iEntity == null || !iEntity.MoveToParent())
+            {
+                return false;
+            }
+            AModItem = new clsMergeInfoItem();
+            AModItem.ID = AItem.ID;
+            foreach (XPathNavigator iNode in iEntity.Select("descendant::*[local-name()='TextComplement']"))
+            {
+                clsMergeItemComplement iComplement = new clsMergeItemComplement();
+                iComplement.PropertyID = Convert.ToInt32("0" + iNode.GetAttribute("ArtChrIdent", ""));
+                XPathNavigator iDec = iNode.SelectSingleNode("*[local-name()='ComplBodyDec']/@Value");
+                iComplement.IsNumeric = iDec != null;
+                iComplement.ComplBodyDec = iDec == null ? iNode.Value : iDec.Value;
+                AModItem.Complements.Add(iComplement);
+            }
+            return true;
         }
     }
 }
