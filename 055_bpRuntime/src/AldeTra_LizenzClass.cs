@@ -35,5 +35,13 @@ namespace bp_Runtime
         public virtual extern void Logout([In, Out] ref int lModul);
         [MethodImpl(MethodImplOptions.InternalCall), DispId(1610809350)]
         public virtual extern bool Login([In, Out] ref int lModul, [In, Out] ref typeLicenseData tLicenseData);
+        [DispId(1745027074)]
+        public virtual extern object Application { [DispId(1745027074), MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IDispatch)] get; [DispId(1745027074), MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.IDispatch), In] set; }
+        [DispId(1745027073)]
+        public virtual extern int ErrNumber { [DispId(1745027073), MethodImpl(MethodImplOptions.InternalCall)] get; }
+        [DispId(1745027072)]
+        public virtual extern string ErrDescription { [DispId(1745027072), MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+        [DispId(1745027098)]
+        public virtual extern int lErrorNumber { [DispId(1745027098), MethodImpl(MethodImplOptions.InternalCall)] get; }
     }
 }

@@ -196,6 +196,15 @@ namespace bp_Runtime {
 		[System.Runtime.InteropServices.DispIdAttribute(1610809380)]
 		[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
 		public virtual extern void ReduceLicense([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.OutAttribute()] ref short nLicenseAppID, [System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.BStr)] [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.OutAttribute()] ref string sCheckSumm);
+
+		[System.Runtime.InteropServices.DispIdAttribute(1745027079)]
+		public virtual extern typeCorporateData CorporateData_Customer {
+			[System.Runtime.InteropServices.DispIdAttribute(1745027079)]
+			[System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+			get;
+		}
+
+		public virtual extern event __bp_LS_ErrorEventEventHandler ErrorEvent;
     }
 	
 	/// <summary>

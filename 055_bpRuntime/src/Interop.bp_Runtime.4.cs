@@ -31,6 +31,8 @@ namespace bp_Runtime
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public virtual extern bool TimeRegisterSave(
             [In, Out, MarshalAs(UnmanagedType.BStr)] ref string sValue);
+
+        public virtual extern bool EndApplication { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; }
     }
     
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
@@ -84,6 +86,8 @@ ref object vTag,
 ref enumCLIP_StorageArea eCLIP_StorageArea, 
             [In, Out, Optional] ref bool bSendback, 
             [In, Out, Optional] ref bool bPostReceiveOff);
+
+        public virtual extern event __bp_Post_PostReceiveEventHandler PostReceive;
     }
     
     [TypeLibType(TypeLibTypeFlags.FCanCreate)]
@@ -221,6 +225,8 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         BP_CLIP_PASTE = 4,
         BP_CLIP_DELETE = 8,
         BP_CLIP_MOVE = 16,
+        // The names the calling parts use for the same values.
+        CLIP_ACT_Copy = BP_CLIP_COPY,
     }
     
     [Guid("CF2A7331-DAC1-42E9-89D8-58F734FDE4B0")]
@@ -230,6 +236,11 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         BP_CLIP_DELETE_OLE = 2,
         BP_CLIP_DELETE_POST = 3,
         BP_CLIP_DELETE_EXT = 4,
+        // The names the calling parts use for the same areas as enumCLIP_StorageArea's.
+        Area_All = BP_CLIP_DELETE_ALL,
+        bp_Clip_AllProjects = BP_CLIP_DELETE_ALL,
+        BothDBs = BP_CLIP_DELETE_CLIP,
+        CLIP_ClipTable = BP_CLIP_DELETE_CLIP,
     }
     
     /// <summary>
@@ -243,6 +254,20 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         BP_CLIP_STORAGE_OLE = 2,
         BP_CLIP_STORAGE_POST = 3,
         BP_CLIP_STORAGE_EXT = 4,
+        // The names the calling parts use for the same areas: the area shared by all projects,
+        // which also stands for data carried in the message itself; the clip table; the drag and
+        // drop area; the post's own area.
+        bp_Clip_AllProjects = BP_CLIP_STORAGE_ALL,
+        CLIP_LOCAL = BP_CLIP_STORAGE_ALL,
+        CLIP_StorageArea_RAM = BP_CLIP_STORAGE_ALL,
+        CLIP_ClipTable = BP_CLIP_STORAGE_CLIP,
+        BothDBs = BP_CLIP_STORAGE_CLIP,
+        CLIPBOARD = BP_CLIP_STORAGE_CLIP,
+        bp_StorageAreaClipboard = BP_CLIP_STORAGE_CLIP,
+        Area_EDV = BP_CLIP_STORAGE_OLE,
+        CLIP_SYS = BP_CLIP_STORAGE_OLE,
+        IPC_STG = BP_CLIP_STORAGE_OLE,
+        Status = BP_CLIP_STORAGE_POST,
     }
     
     [Guid("92C62A7C-DCDB-440E-AAEF-78DDEDE6E609")]
@@ -291,6 +316,16 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         POST_MESSAGE_SHOW = 15,
         POST_MESSAGE_UNLOAD = 16,
         POST_MESSAGE_CLIP = 17,
+        // The names the calling parts use for the same values.
+        Request = POST_MESSAGE,
+        MSG_EVENT = POST_MESSAGE,
+        POST_MESSAGE_COMMAND = POST_MESSAGE,
+        POST_MessageType_Ole_Command = POST_MESSAGE,
+        enumPOST_Message_info = POST_MESSAGE,
+        bp_Message_PRG_START_But_Already_Running_Stop_Do_Nothing = POST_MESSAGE,
+        DATEN_AKTUALISIEREN = POST_MESSAGE_REFRESH,
+        POST_ReloadHut = POST_MESSAGE_REFRESH,
+        Config_Changing = POST_MESSAGE_UPDATE,
     }
     
     [Guid("608D368D-8B3E-4A17-8099-3D2AE778933E")]
@@ -301,6 +336,16 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         POST_RECEIVER_KOS = 3,
         POST_RECEIVER_OBJ = 4,
         POST_RECEIVER_ELE = 5,
+        // The names the calling parts use: any program or module, and the named programs.
+        Modul = POST_RECEIVER,
+        POST_RECEIVER_ALL = POST_RECEIVER,
+        POST_RECEIVER_PROGRAM = POST_RECEIVER,
+        POST_ReceiverType_Programm = POST_RECEIVER,
+        enumPOST_Receiver_ApplicationExe = POST_RECEIVER,
+        POST_SBOSERVICE_REQUEST = POST_RECEIVER,
+        Client = POST_RECEIVER_ADR,
+        bp_Post_ReceiverType_PROJEKT_LvInDB = POST_RECEIVER_AVA,
+        KOPLANUNG_START = POST_RECEIVER_KOS,
     }
     
     [Guid("C7BC605C-7B2C-4613-8865-1582DD3743C2")]
@@ -311,6 +356,17 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         POST_SENDER_KOS = 3,
         POST_SENDER_OBJ = 4,
         POST_SENDER_ELE = 5,
+        // The names the calling parts use: any program or module, and the named programs.
+        POST_NONE = POST_SENDER,
+        Modul = POST_SENDER,
+        POST_SENDER_PROGRAM = POST_SENDER,
+        POST_SenderType_Programm = POST_SENDER,
+        enumPOST_Sender_ApplicationExe = POST_SENDER,
+        ClassPost = POST_SENDER_ADR,
+        AllgTextNetStarter = POST_SENDER_AVA,
+        Dokument = POST_SENDER_AVA,
+        KOSTENPLANUNG = POST_SENDER_KOS,
+        bp_Post_SenderType_nicht_MODUL = POST_SENDER_KOS,
     }
     
     /// <summary>
@@ -359,6 +415,19 @@ ref enumCLIP_StorageArea eCLIP_StorageArea,
         BP_WWW_ORDER = 5,
         BP_WWW_HOMPAGE = 6,
         BP_WWW_16BIT = 7,
+        // The names the calling parts use for the same pages.
+        Produktinformation = BP_WWW_INFO,
+        WWW_CONTACT_PRODUKTINFO = BP_WWW_INFO,
+        Software_Service = BP_WWW_SERVICE,
+        WWW_CONTACT_SOFTWARESERVICE = BP_WWW_SERVICE,
+        Schulung = BP_WWW_LEARNING,
+        WWW_CONTACT_SCHULUNGSZENTRUM = BP_WWW_LEARNING,
+        Kontakt = BP_WWW_CONTACTS,
+        WWW_CONTACT_KONTAKTE = BP_WWW_CONTACTS,
+        Onlinebestellung = BP_WWW_ORDER,
+        WWW_CONTACT_ONLINEBESTELLUNG = BP_WWW_ORDER,
+        BP_Internet = BP_WWW_HOMPAGE,
+        WWW_CONTACT_HOMEPAGE = BP_WWW_HOMPAGE,
     }
     
     /// <summary>

@@ -507,5 +507,9 @@ namespace bp_Runtime
         [global::System.Runtime.InteropServices.DispId(1610809366)]
         [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         public extern virtual void Show();
+
+        public extern virtual int lAktWert { [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; }
+
+        public extern virtual event bp_Runtime.__bp_Meter_AbbruchEventHandler Abbruch;
     }
 }

@@ -315,11 +315,11 @@ namespace bp_Runtime
         
         /// <summary>
         /// lParentHwnd is a VARIANT while lHwnd is an int. bShowCancel is a 16-bit short, not a
-        /// bool. lMinVal and lMaxVal are 32-bit ints.
+        /// bool, and may be left out (no cancel button). lMinVal and lMaxVal are 32-bit ints.
         /// </summary>
         [DispId(1610809364)]
         [MethodImpl(MethodImplOptions.InternalCall)]
-        bool AllgmeterStart([In, Out, MarshalAs(UnmanagedType.Struct)] ref object lParentHwnd, [In, Out, MarshalAs(UnmanagedType.BStr)] ref string sFormCaption, [In, Out, MarshalAs(UnmanagedType.BStr)] ref string sBeschriftung, [In, Out] ref int lMinVal, [In, Out] ref int lMaxVal, [In, Out] ref short bShowCancel);
+        bool AllgmeterStart([In, Out, MarshalAs(UnmanagedType.Struct)] ref object lParentHwnd, [In, Out, MarshalAs(UnmanagedType.BStr)] ref string sFormCaption, [In, Out, MarshalAs(UnmanagedType.BStr)] ref string sBeschriftung, [In, Out] ref int lMinVal, [In, Out] ref int lMaxVal, [In, Out, Optional] ref short bShowCancel);
         
         /// <summary>
         /// Unlike the other members, eAnimation is passed by value and in one direction only.
