@@ -1,10 +1,9 @@
-using Qualevia.Core;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.Windows.Forms;
-using static Qualevia.Allgemein.FunktionenNET;
-using static Qualevia.Core.ModBpIniNET;
+using static Qualevia.Allgemein.DB.FunktionenNET;
+using static Qualevia.Allgemein.DB.ModBpIniNET;
 
 namespace Qualevia.Allgemein.DB
 {

@@ -3,7 +3,7 @@ using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.Collections;
 using System.Data;
-using System.Data.OleDb;
+using OleDbStandIn;
 using System.Diagnostics;
 using System.Runtime.CompilerServices;
 

@@ -49,10 +49,10 @@ namespace Qualevia.Allgemein.DB
             var f_Connection = getConnection(parFullDatabaseName, ref f_VID);
             f_SQL = (new clsMistAusWrapper() { VID = f_VID }).ModifySQLForServer(f_SQL);
 
-            System.Data.OleDb.OleDbCommand f_Command = new System.Data.OleDb.OleDbCommand(f_SQL, f_Connection);
+            OleDbStandIn.OleDbCommand f_Command = new OleDbStandIn.OleDbCommand(f_SQL, f_Connection);
             OpenConnection(f_Connection);
             
-            System.Data.OleDb.OleDbDataReader f_Reader;
+            OleDbStandIn.OleDbDataReader f_Reader;
             try
             {
                 f_Reader = f_Command.ExecuteReader();
@@ -329,10 +329,10 @@ namespace Qualevia.Allgemein.DB
             var f_Connection = getConnection(parFullDatabaseName, ref f_VID);
             f_SQL = (new clsMistAusWrapper() { VID = f_VID }).ModifySQLForServer(f_SQL);
 
-            System.Data.OleDb.OleDbCommand f_Command = new System.Data.OleDb.OleDbCommand(f_SQL, f_Connection);
+            OleDbStandIn.OleDbCommand f_Command = new OleDbStandIn.OleDbCommand(f_SQL, f_Connection);
             OpenConnection(f_Connection);
             
-            System.Data.OleDb.OleDbDataReader f_Reader;
+            OleDbStandIn.OleDbDataReader f_Reader;
             try
             {
                 f_Reader = f_Command.ExecuteReader();
@@ -627,10 +627,10 @@ namespace Qualevia.Allgemein.DB
             var f_Connection = getConnection(parFullDatabaseName, ref f_VID);
             f_SQL = (new clsMistAusWrapper() { VID = f_VID }).ModifySQLForServer(f_SQL);
             
-            System.Data.OleDb.OleDbCommand f_Command = new System.Data.OleDb.OleDbCommand(f_SQL, f_Connection);
+            OleDbStandIn.OleDbCommand f_Command = new OleDbStandIn.OleDbCommand(f_SQL, f_Connection);
             OpenConnection(f_Connection);
 
-            System.Data.OleDb.OleDbDataReader f_Reader;
+            OleDbStandIn.OleDbDataReader f_Reader;
             try
             {
                 f_Reader = f_Command.ExecuteReader();

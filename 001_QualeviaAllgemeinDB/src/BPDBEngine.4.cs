@@ -1,7 +1,7 @@
 using System;
 using System.Collections;
 using System.Data;
-using System.Data.OleDb;
+using OleDbStandIn;
 using System.Runtime.CompilerServices;
 using Microsoft.VisualBasic;
 

@@ -4,7 +4,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.OleDb;
+using OleDbStandIn;
 using System.Runtime.CompilerServices;
 using System.Runtime.Versioning;
 using System.Windows.Forms;
@@ -38,7 +38,7 @@ namespace Qualevia.Allgemein.DB
             var VID = 0;
             var myConn = getConnection(parFullDatabaseName, ref VID);
             parSQL = new clsMistAusWrapper { VID = VID }.ModifySQLForServer(parSQL);
-            var cmd = new System.Data.OleDb.OleDbCommand(parSQL, myConn);
+            var cmd = new OleDbStandIn.OleDbCommand(parSQL, myConn);
             OpenConnection(myConn);
             OleDbDataReader myReader;
             try

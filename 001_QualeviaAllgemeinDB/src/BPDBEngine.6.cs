@@ -4,7 +4,7 @@ using System.Data;
 using System.Collections.Generic;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using System.Data.OleDb;
+using OleDbStandIn;
 
 namespace Qualevia.Allgemein.DB
 {

@@ -2,7 +2,7 @@ using System;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System.Data;
-using System.Data.OleDb;
+using OleDbStandIn;
 
 namespace Qualevia.Allgemein.DB
 {

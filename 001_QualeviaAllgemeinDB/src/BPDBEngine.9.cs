@@ -2,7 +2,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.OleDb;
+using OleDbStandIn;
 using System.IO;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
@@ -548,6 +548,91 @@ namespace Qualevia.Allgemein.DB
             }
 
             return returnOK;
+        }
+
+        /// <summary>
+        /// Deletes a file that the server database holds: its rows in the tables of its kind of file
+        /// (the tables that Server_UFileCopy_4SQL copies), or its BPFiles entry. False in Access mode
+        /// and for a kind of file that the server does not hold, which the caller then deletes on
+        /// disk.
+        /// </summary>
+        public static bool Server_UnserKill_4SQL(string parDatei)
+        {
+            bool bReturn = false;
+            OleDbConnection conn = null;
+            try
+            {
+                if (GETDBMode() == 1L)
+                {
+                    return false;
+                }
+                string strKenn4bpFiles = "";
+                string strTO = GetTables_4SQL(parDatei, ref strKenn4bpFiles);
+                List<string> tables = new List<string>();
+                // BPFiles and SavTables hold all files (no VID), so these commands need no rewrite.
+                int iVID = 0;
+                conn = getConnection("DUMMY.BP3DB", ref iVID);
+                OpenConnection(conn);
+                if (Operators.CompareString(strTO, "", false) == 0)
+                {
+                    if (Operators.CompareString(strKenn4bpFiles, "", false) != 0)
+                    {
+                        OleDbCommand cmd = new OleDbCommand("DELETE FROM BPFiles WHERE Dateiname = ? AND Dateityp = ?", conn);
+                        cmd.Parameters.AddWithValue("?", FunktionenNET.OhnePfad(parDatei, false));
+                        cmd.Parameters.AddWithValue("?", strKenn4bpFiles);
+                        bReturn = cmd.ExecuteNonQuery() > 0;
+                    }
+                    return bReturn;
+                }
+                if (Operators.CompareString(GetTablesRef_4SQL(parDatei), "", false) == 0)
+                {
+                    // The list ends with ";", so the empty last piece is left out.
+                    string[] arrTR = Strings.Split(strTO, ";");
+                    for (int lngi = 0; lngi <= Information.UBound(arrTR, 1) - 1; lngi++)
+                    {
+                        tables.Add(arrTR[lngi]);
+                    }
+                }
+                else
+                {
+                    OleDbCommand cmd = new OleDbCommand("SELECT TabName FROM SavTables WHERE Kennung = ?", conn);
+                    cmd.Parameters.AddWithValue("?", GetTablesRef_4SQL(parDatei));
+                    OleDbDataReader reader = cmd.ExecuteReader();
+                    while (reader.Read())
+                    {
+                        tables.Add(reader["TabName"].ToString());
+                    }
+                    reader.Close();
+                }
+                conn.Close();
+
+                // The rewrite adds the file's VID to each DELETE, so only the file's rows go.
+                foreach (string table in tables)
+                {
+                    SetUpNonSELECT(parDatei, AddWhereToMassenSQL(parDatei, "DELETE * FROM " + table));
+                    bReturn = true;
+                }
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                if (FunktionenNET.bIstEntwicklungNET())
+                {
+                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_4SQL: " + ex.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_4SQL bIstEntwicklung");
+                }
+
+                bReturn = false;
+                ProjectData.ClearProjectError();
+            }
+            finally
+            {
+                if (conn != null)
+                {
+                    conn.Close();
+                }
+            }
+
+            return bReturn;
         }
 
         public static bool Server_CopyStruk(string parQuellStrukName, string parZielFileName)

@@ -2,12 +2,11 @@ using System;
 using System.Collections;
 using System.Data;
 using System.Data.Common;
-using System.Data.OleDb;
+using OleDbStandIn;
 using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Threading;
 using System.Windows.Forms;
-using Qualevia.BPBrowser;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 

@@ -1,8 +1,8 @@
 using Microsoft.VisualBasic;
 using System;
 using System.Windows.Forms;
-using FM = Qualevia.Allgemein.Funktionen.FunktionenNET;
-using static Qualevia.Allgemein.Ini.ModBpIniNET;
+using FM = Qualevia.Allgemein.DB.FunktionenNET;
+using static Qualevia.Allgemein.DB.ModBpIniNET;
 
 namespace Qualevia.Allgemein.DB
 {

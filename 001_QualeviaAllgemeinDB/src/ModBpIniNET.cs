@@ -8,7 +8,7 @@ using Qualevia.Allgemein.DB;
 namespace Qualevia.Allgemein.DB;
 
 [StandardModule]
-	public sealed partial class ModBpIniNET
+	internal sealed partial class ModBpIniNET
 	{
 		private static string lizPfadCache;
 
@@ -91,6 +91,49 @@ namespace Qualevia.Allgemein.DB;
 				ProjectData.ClearProjectError();
 			}
 			return num2;
+		}
+
+		/// <summary>
+		/// The folder that AldeTra.INI names under [Datei Verzeichnisse] for sKennung ("Strukturen",
+		/// "PROJEKT" ...), ending in "\", or "" when the entry is missing (with a message unless
+		/// bNoMsgIfNotFound is set). The copy of the suite's WinPfad for this engine, which only
+		/// compares and joins these folders.
+		/// </summary>
+		internal static string WinPfad(ref string sKennung, ref bool bNoMsgIfNotFound)
+		{
+			string result = "";
+			try
+			{
+				string sAppGruppe = "Datei Verzeichnisse";
+				string sAppSchluessel = Strings.Trim(sKennung);
+				string sAppDefault = new string('\0', 255);
+				string sAppNichtGefunden = "Entry Not Found";
+				string sAppInifile = "AldeTra.INI";
+				int nAppLen = KonstantenNET.GetPrivateProfileString(ref sAppGruppe, ref sAppSchluessel, ref sAppNichtGefunden, ref sAppDefault, Strings.Len(sAppDefault), ref sAppInifile);
+				// Compared with Left, because a line end can come along with the placeholder.
+				if (Operators.CompareString(ModBpIniNET.Left(sAppDefault, nAppLen), "Entry Not Found", false) == 0)
+				{
+					if (!bNoMsgIfNotFound)
+					{
+						Interaction.MsgBox("Eintrag '" + sAppSchluessel + "'=.. oder Gruppe [" + sAppGruppe + "] oder Datei '" + sAppInifile + "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER");
+					}
+				}
+				else
+				{
+					sAppDefault = ModBpIniNET.Left(sAppDefault, nAppLen);
+					if (Operators.CompareString(ModBpIniNET.Right(sAppDefault, 1), ":", false) != 0 & Operators.CompareString(ModBpIniNET.Right(sAppDefault, 1), "\\", false) != 0)
+					{
+						sAppDefault += "\\";
+					}
+					result = sAppDefault;
+				}
+			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				ProjectData.ClearProjectError();
+			}
+			return result;
 		}
 
 		public static byte[] TextStringToByteArray(ref string str)

@@ -7,7 +7,7 @@ using Qualevia.Allgemein.DB;
 namespace Qualevia.Allgemein.DB;
 
 	[StandardModule]
-	public sealed class modDebug
+	internal sealed class modDebug
 	{
 		/// <summary>
 		/// True only while a debugger is attached, not in a designer.
