@@ -1,6 +1,6 @@
 Imports System.IO
 Imports Qualevia.Allgemein.Base.ModAllgTranNet
-Imports Qualevia.Allgemein.DB.ModBpIniNET
+Imports Qualevia.Allgemein.Base.ModBpIniNET
 Imports Microsoft.Web.WebView2.Core
 
 ''' <summary>

@@ -6,7 +6,7 @@ Imports System.Collections.Generic
 Imports System.Globalization
 
 
-Module FunktionenNET
+Public Module FunktionenNET
 
     'Wrapper-Functions
 
@@ -909,7 +909,7 @@ L_Error:
 
 
     ''' <summary>
-    ''' Keeps a most-recent-first list of work files under "Users\&lt;CurrUserID&gt;\LastWorkFile",
+    ''' Keeps a most-recent-first list of work files under "App\&lt;iAppID&gt;\LastWorkFile",
     ''' in entries "1" to "n". The new entry goes to slot 1 and existing entries move down by one.
     ''' An older entry with the same sub id and path is dropped, so the path appears only once.
     ''' </summary>
@@ -917,7 +917,7 @@ L_Error:
                                       ByVal sWorkFilePath As String, ByVal iMaxEntry As Int32, Optional ByVal sTag As String = "") As Boolean
 
 
-        'users\<id>\LastWorkFile_iAppId
+        'App\<iAppID>\LastWorkFile
 
         Dim iLastPos As Integer = 0
         Dim iZeile As Integer
@@ -929,7 +929,7 @@ L_Error:
         Dim akt(1000) As String
         Dim sSektion As String
 
-        sSektion = "Users\" & CurrUserID & "\" & "LastWorkFile"
+        sSektion = "App\" & iAppID & "\" & "LastWorkFile"
 
         ' The sub id is capped at 9 so it stays one digit. Id, space, the 14-digit timestamp and a
         ' space take 17 characters, which is why the path is compared from column 18.

@@ -83,6 +83,18 @@ Public Module ModBpIniNET
             Return iRueck
         End Try
     End Function
+    ''' <summary>
+    ''' Bechwin_Eintrag under the other name that callers read AldeTra.INI by.
+    ''' </summary>
+    Public Function Calletra_Eintrag(ByRef sAppGruppenname As String, ByRef sAppKey As String, vSetDefault As Object) As String
+        Return Bechwin_Eintrag(sAppGruppenname, sAppKey, vSetDefault)
+    End Function
+    ''' <summary>
+    ''' Bechwin_Schreiben under the other name that callers write AldeTra.INI by.
+    ''' </summary>
+    Public Function Calletra_Schreiben(ByRef sAppGruppenname As String, ByRef sAppKey As String, vToSet As Object) As Integer
+        Return Bechwin_Schreiben(sAppGruppenname, sAppKey, vToSet)
+    End Function
     '
     Public Function TextStringToByteArray(ByRef str As String) As Byte()
         ' Encoding.Default is the system ANSI code page. Characters outside it are not preserved.
@@ -170,9 +182,9 @@ Public Module ModBpIniNET
 
         'Bei Windows NT wird im zurückgegebenen String an versch. Stellen das ASCII-Zeichen
         'Nullbinärzahl angehängt.
-        If InStr(sFile, Chr$(0)) > 0 Then
+        If InStr(sFile, Chr(0)) > 0 Then
             ' Everything from the first nul onward is padding from the fixed buffer.
-            sFile = Left(sFile, InStr(sFile, Chr$(0)) - 1)
+            sFile = Left(sFile, InStr(sFile, Chr(0)) - 1)
         End If
 
 

@@ -204,7 +204,7 @@ Public Class clsLanguage
     ''' parFirstSearchTabBeschriftung chooses which table is searched first and where unknown texts
     ''' are recorded: cBaseBeschriftung with the form name, or cBaseAusgaben.
     ''' </summary>
-    Protected Function Translate(parOriginalString As String, _
+    Protected Overridable Function Translate(parOriginalString As String, _
                                  parFirstSearchTabBeschriftung As Boolean, _
                                  parFormName As String, parDotNetControl As Boolean) As String
         ' A Static local of an instance method lives per instance. Once creating the COM server

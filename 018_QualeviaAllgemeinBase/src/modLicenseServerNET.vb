@@ -306,7 +306,7 @@ ErrIsLicensed:
             If lKundennummer = 0 Then
                 If clsbp_LS IsNot Nothing Then
                     lKundennummer = Val(Left(clsbp_LS.CorporateData_Customer.sCode, 4))
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(clsbp_LS)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(clsbp_LS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(clsbp_LS)
                 End If
                 clsbp_LS = Nothing
             End If

@@ -52,7 +52,7 @@ Friend Class clsTranslation
 
 
     ' Allgemeine internationale Übersetzung
-    Protected Overloads Function Translate(parOriginalString As String, parFirstSearchTabBeschriftung As Boolean, parFormName As String, parDotNetControl As Boolean) As String
+    Protected Overrides Function Translate(parOriginalString As String, parFirstSearchTabBeschriftung As Boolean, parFormName As String, parDotNetControl As Boolean) As String
         ' This guard must stay first, because the dictionaries exist only for a found DB in a
         ' language other than 1.
         If (iTransKZ = 1 Or Me.bLanguageDBnotFound = True) Then

@@ -255,7 +255,7 @@ Partial Class FormTextEditor
             Dim SubKey As String
             SubKey = "Version"
             ' Shows an empty version when the entry is missing.
-            AvaVersion = Qualevia.Allgemein.DB.ModBpIniNET.Bechwin_Eintrag("Programm Version", SubKey, "")
+            AvaVersion = Qualevia.Allgemein.Base.ModBpIniNET.Bechwin_Eintrag("Programm Version", SubKey, "")
 
             Dim s3 As String = ""
             For Each a As Assembly In My.Application.Info.LoadedAssemblies
