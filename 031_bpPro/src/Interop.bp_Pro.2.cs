@@ -249,6 +249,67 @@ namespace bp_Pro
 		[SpecialName]
 		[DispId(1745027381)]
 		void set_sInfo([In][Out][MarshalAs(UnmanagedType.BStr)] ref string p0);
+
+		// The plain properties, as the interface generations (bp_Projekt___v4) list them.
+		[DispId(1745027090)]
+		bool bDontAsk_Delete { set; }
+
+		[DispId(1745027089)]
+		bool bIsHandwerker { set; }
+
+		[DispId(1745027088)]
+		string sAdrSortField { [return: MarshalAs(UnmanagedType.BStr)] get; }
+
+		[DispId(-512)]
+		stdole.StdFont Font { [return: MarshalAs(UnmanagedType.Interface)] get; [param: MarshalAs(UnmanagedType.Interface)] set; }
+
+		[DispId(1745027087)]
+		int lProjID { get; }
+
+		[DispId(1745027085)]
+		string sProjBez { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(1745027084)]
+		object oStatusPanel { [return: MarshalAs(UnmanagedType.IDispatch)] get; [param: MarshalAs(UnmanagedType.IDispatch)] set; }
+
+		[DispId(1745027083)]
+		bool Enabled { get; set; }
+
+		[DispId(1745027082)]
+		bool bDirty { get; set; }
+
+		[DispId(1745027081)]
+		bool bReadOnly { get; set; }
+
+		[DispId(1745027080)]
+		bool bHidePreise { set; }
+
+		[DispId(1745027079)]
+		object bIsEasy { [param: MarshalAs(UnmanagedType.Struct)] set; }
+
+		[DispId(1745027078)]
+		object sProjWaehrung { [return: MarshalAs(UnmanagedType.Struct)] get; [param: MarshalAs(UnmanagedType.Struct)] set; }
+
+		[DispId(1745027077)]
+		string sProgKey { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(1745027076)]
+		object oToolbar { [return: MarshalAs(UnmanagedType.IDispatch)] get; [param: MarshalAs(UnmanagedType.IDispatch)] set; }
+
+		[DispId(1745027075)]
+		object oSuch { [return: MarshalAs(UnmanagedType.IDispatch)] get; [param: MarshalAs(UnmanagedType.IDispatch)] set; }
+
+		[DispId(1745027074)]
+		int hwnd { get; }
+
+		[DispId(1745027073)]
+		string sFormName { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(1745027072)]
+		bool bClicked_Yes { get; set; }
+
+		[DispId(1745027378)]
+		bool bIsRVProjekt { get; set; }
 	}
 	/// <summary>
 	/// ComConversionLoss marks that some type information was lost when the type library was

@@ -1,6 +1,7 @@
 namespace bp_Pro
 {
     using System;
+    using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
     /// <summary>
@@ -91,5 +92,77 @@ namespace bp_Pro
         public extern virtual bool bLoeschLV([In, Out, MarshalAs(UnmanagedType.Interface)] ref bp_Databasewrapper.Database DbProOpt, [In, Out, MarshalAs(UnmanagedType.Interface)] ref bp_Databasewrapper.RecordSet RsProLvOpt, [In, Out] ref int lLvid, [In, Out, Optional, DefaultParameterValue(false)] ref bool bPapierkorb);
         [DispId(0x60030131)]
         public extern virtual bool Save_Flex_ProjAdr_KostenTR();
+
+        public extern virtual event __bp_Projekt_oErrEventHandler oErr;
+        public extern virtual event __bp_Projekt_KeyPressEventHandler KeyPress;
+        public extern virtual event __bp_Projekt_MouseDownEventHandler MouseDown;
+        public extern virtual event __bp_Projekt_MouseMoveEventHandler MouseMove;
+        public extern virtual event __bp_Projekt_MouseUpEventHandler MouseUp;
+        public extern virtual event __bp_Projekt_ChangeEventHandler Change;
+        public extern virtual event __bp_Projekt_ErrorLoadEventHandler ErrorLoad;
+        public extern virtual event __bp_Projekt_ErrorSaveEventHandler ErrorSave;
+        public extern virtual event __bp_Projekt_ProjektNrUpdateEventHandler ProjektNrUpdate;
+        public extern virtual event __bp_Projekt_ElementRenamedEventHandler ElementRenamed;
+        public extern virtual event __bp_Projekt_ProjektSavedEventHandler ProjektSaved;
+        public extern virtual event __bp_Projekt_SumGliederungEventHandler SumGliederung;
+        [DispId(1745027090)]
+        public extern virtual bool bDontAsk_Delete { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027089)]
+        public extern virtual bool bIsHandwerker { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027088)]
+        public extern virtual string sAdrSortField { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.BStr)] get; }
+
+        [DispId(-512)]
+        public extern virtual stdole.StdFont Font { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.Interface)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.Interface)] set; }
+
+        [DispId(1745027087)]
+        public extern virtual int lProjID { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; }
+
+        [DispId(1745027085)]
+        public extern virtual string sProjBez { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        [DispId(1745027084)]
+        public extern virtual object oStatusPanel { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.IDispatch)] set; }
+
+        [DispId(1745027083)]
+        public extern virtual bool Enabled { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027082)]
+        public extern virtual bool bDirty { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027081)]
+        public extern virtual bool bReadOnly { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027080)]
+        public extern virtual bool bHidePreise { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027079)]
+        public extern virtual object bIsEasy { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.Struct)] set; }
+
+        [DispId(1745027078)]
+        public extern virtual object sProjWaehrung { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.Struct)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.Struct)] set; }
+
+        [DispId(1745027077)]
+        public extern virtual string sProgKey { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        [DispId(1745027076)]
+        public extern virtual object oToolbar { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.IDispatch)] set; }
+
+        [DispId(1745027075)]
+        public extern virtual object oSuch { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.IDispatch)] set; }
+
+        [DispId(1745027074)]
+        public extern virtual int hwnd { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; }
+
+        [DispId(1745027073)]
+        public extern virtual string sFormName { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+        [DispId(1745027072)]
+        public extern virtual bool bClicked_Yes { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
+
+        [DispId(1745027378)]
+        public extern virtual bool bIsRVProjekt { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] set; }
     }
 }

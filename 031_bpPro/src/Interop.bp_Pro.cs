@@ -930,7 +930,7 @@ namespace bp_Pro {
         }
         
         public void Dispose() {
-            this.Finalize();System.GC.SuppressFinalize(this);
+            System.GC.SuppressFinalize(this);
         }
     }
 }

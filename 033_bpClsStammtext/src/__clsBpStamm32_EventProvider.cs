@@ -264,7 +264,6 @@ namespace bpClsStammtext
 
 		public void Dispose ()
 		{
-			this.Finalize();
 			GC.SuppressFinalize(this);
 		}
 

@@ -41,6 +41,23 @@ namespace bpClsStammtext
 		[MethodImpl(MethodImplOptions.InternalCall)]
 		[DispId(1610809353)]
 		double dblGetSelNr([In(), Out()] ref double dbZielNr, [In(), Out()] ref bool bInsAfter);
+		[DispId(0x68030004)]
+		bool bIsMainWin { get; set; }
+
+		[DispId(0x68030003)]
+		bool bMitUebernahme { get; set; }
+
+		[DispId(0x68030002)]
+		int lPosId { get; set; }
+
+		[DispId(0x68030001)]
+		string sUgUtkey { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(0x68030000)]
+		string sLvDbName { [return: MarshalAs(UnmanagedType.BStr)] get; [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(0x6803000A)]
+		bool bIsEasy { get; set; }
 	}
 
 	/// <summary>
@@ -69,16 +86,38 @@ namespace bpClsStammtext
 		[MethodImpl(MethodImplOptions.InternalCall)]
 		[DispId(1610809353)]
 		public virtual extern double dblGetSelNr([In(), Out()] ref double dbZielNr, [In(), Out()] ref bool bInsAfter);
+		[DispId(0x68030004)]
+		public virtual extern bool bIsMainWin { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(0x68030003)]
+		public virtual extern bool bMitUebernahme { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(0x68030002)]
+		public virtual extern int lPosId { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(0x68030001)]
+		public virtual extern string sUgUtkey { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(0x68030000)]
+		public virtual extern string sLvDbName { [MethodImpl(MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [MethodImpl(MethodImplOptions.InternalCall)] [param: MarshalAs(UnmanagedType.BStr)] set; }
+
+		[DispId(0x6803000A)]
+		public virtual extern bool bIsEasy { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		public virtual extern event __clsBpStamm32_SchliessenEventHandler Schliessen;
+		public virtual extern event __clsBpStamm32_bUeberEventHandler bUeber;
+		public virtual extern event __clsBpStamm32_TakeDataEventHandler TakeData;
 	}
 
 	/// <summary>
-	/// Lets callers write new clsBpStamm32() and get a clsBpStamm32Class instance through this
-	/// interface.
+	/// Lets callers write new clsBpStamm32() and get the class that CoClass names through this
+	/// interface: here the stand-in in stubs/bpClsStammtext, since the registered component is
+	/// not to be had.
 	/// </summary>
 	[ComImport()]
 	[Guid("9B2D57E0-53AD-4B31-A78E-673EB06F8040")]
-	[CoClass(typeof(clsBpStamm32Class))]
-	public interface clsBpStamm32 : _clsBpStamm32
+	[CoClass(typeof(clsBpStamm32StandIn))]
+	public interface clsBpStamm32 : _clsBpStamm32, __clsBpStamm32_Event
 	{
 	}
 }

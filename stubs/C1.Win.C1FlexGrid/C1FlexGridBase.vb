@@ -411,7 +411,7 @@ Namespace C1.Win.C1FlexGrid
 #End Region
 
 #Region "Rows and text"
-        ''' <summary>Appends a row; the tab-separated text fills its cells from the first column.</summary>
+        ''' <summary>Appends a row; the tab-separated text fills its cells from the first column (an empty piece as "").</summary>
         Public Function AddItem(item As String) As Row
             Return AddItem(item, _rows.Count)
         End Function
@@ -421,7 +421,19 @@ Namespace C1.Win.C1FlexGrid
             If item IsNot Nothing Then
                 Dim parts As String() = item.Split(ControlChars.Tab)
                 For i As Integer = 0 To Math.Min(parts.Length, _cols.Count) - 1
-                    If parts(i) <> "" Then SetData(index, i, parts(i))
+                    SetData(index, i, parts(i))
+                Next
+            End If
+            Return r
+        End Function
+
+        ''' <summary>Appends a row whose cells, from the first column, hold the items.</summary>
+        Public Function AddItem(items As Object()) As Row
+            Dim index As Integer = _rows.Count
+            Dim r As Row = _rows.Insert(index)
+            If items IsNot Nothing Then
+                For i As Integer = 0 To Math.Min(items.Length, _cols.Count) - 1
+                    If items(i) IsNot Nothing Then SetData(index, i, items(i))
                 Next
             End If
             Return r

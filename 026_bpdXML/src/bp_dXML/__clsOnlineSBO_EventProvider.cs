@@ -121,6 +121,12 @@ namespace bp_dXML
 			}
 		}
 
+		event global::bp_dXML.__clsOnlineSBO_SBODataAvaiableEventHandler global::bp_dXML.__clsOnlineSBO_Event.SBODataAvaiable
+		{
+			add { this.add_SBODataAvaiable(value); }
+			remove { this.remove_SBODataAvaiable(value); }
+		}
+
 		public __clsOnlineSBO_EventProvider(object connectionPointContainer)
 		{
 			this.m_ConnectionPointContainer = (global::System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)connectionPointContainer;

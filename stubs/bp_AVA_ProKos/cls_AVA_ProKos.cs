@@ -1,0 +1,26 @@
+// Stand-in for the cost-state class cls_AVA_ProKos of the outside tendering component
+// bp_AVA_ProKos (a VB6 program that is not to be had). Plain: it takes the settings and writes
+// no cost state, so the version the caller passes stays as it is.
+namespace bp_AVA_ProKos
+{
+    using System.Runtime.InteropServices;
+
+    [ProgId("bp_AVA_ProKos.cls_AVA_ProKos"), ClassInterface(ClassInterfaceType.AutoDispatch)]
+    public class cls_AVA_ProKos
+    {
+        /// <summary>
+        /// Which quantities the cost state is reckoned with (the kind of actual costs).
+        /// </summary>
+        public int nMitMenge { get; set; }
+
+        /// <summary>
+        /// The LVs taken into the cost state, as ids separated by commas.
+        /// </summary>
+        public string sLVIds_withKommas { get; set; } = "";
+
+        public bool Make_ProKos_Kostenstand(string sProNr, object vNachLBOderDin, object vBrutto, ref int lVersionId, string sMitLosBTNrs = "", bool bMitLosBTNr = false, bool bMitSchaetzGP = false)
+        {
+            return false;
+        }
+    }
+}
