@@ -32,7 +32,7 @@ Public Class clsBPOutlook
         Finally
 
             If Not objApp Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objApp)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objApp)
                 objApp = Nothing
             End If
         End Try

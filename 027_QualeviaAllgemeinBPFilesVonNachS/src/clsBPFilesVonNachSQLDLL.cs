@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using System.Data.OleDb;
+using OleDbStandIn;
 using Microsoft.VisualBasic;
 
 namespace Qualevia.Allgemein.BPFilesVonNachSQLDLL

@@ -5,6 +5,35 @@ Public Class frmStart
         AddHandler Shown, AddressOf frmStart_Shown
     End Sub
 
+    ' The interop wrappers of the suite, by assembly name.
+    Private Shared ReadOnly InteropWrappers As String() = {"bpRuntime", "bradaVel", "bpdXML", "bpPro", "bpClsStammtext"}
+
+    ''' <summary>
+    ''' Loads each interop wrapper with all its types, naming the one in hand in lblActualInteropWrapper. The
+    ''' protocol lists each with its file or its error; btnEmail.Tag keeps it for the clipboard.
+    ''' </summary>
+    Private Sub frmStart_Shown(sender As Object, e As EventArgs)
+        Dim Loaded As New List(Of String)
+        Dim Protokoll As New System.Text.StringBuilder
+        For Each Wrapper As String In InteropWrappers
+            lblActualInteropWrapper.Text = Wrapper
+            lblActualInteropWrapper.Refresh()
+            Try
+                Dim WrapperAssembly As Reflection.Assembly = Reflection.Assembly.Load(Wrapper)
+                WrapperAssembly.GetTypes()
+                Loaded.Add(WrapperAssembly.GetName.Name & " " & WrapperAssembly.GetName.Version.ToString)
+                Protokoll.AppendLine(Wrapper & ": OK (" & WrapperAssembly.Location & ")")
+            Catch ex As Reflection.ReflectionTypeLoadException
+                Protokoll.AppendLine(Wrapper & ": FEHLER " & String.Join(" ", ex.LoaderExceptions.Select(Function(LoaderException) LoaderException.Message).Distinct))
+            Catch ex As Exception
+                Protokoll.AppendLine(Wrapper & ": FEHLER " & ex.Message)
+            End Try
+        Next
+        lblActualInteropWrapper.Text = String.Join(", ", Loaded)
+        txtErrorProtokoll.Text = Protokoll.ToString
+        btnEmail.Tag = Protokoll.ToString
+    End Sub
+
     Private Sub frmStart_ContextMenuStripChanged(sender As Object, e As EventArgs) Handles Me.ContextMenuStripChanged
 
     End Sub

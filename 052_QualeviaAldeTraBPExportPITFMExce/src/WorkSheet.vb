@@ -20,7 +20,9 @@ Public Class WorkSheet
             xstruct.RowNumber = 0
             xstruct.ColumnString = Nothing
             xstruct.Range = Nothing
-            Dim Line As Integer = objWorkSheet.Cells.Find(SearchFor).Row()
+            ' Find gives Nothing when no cell holds the value; the empty structure is returned then.
+            Dim Found As Object = objWorkSheet.Cells.Find(SearchFor)
+            Dim Line As Integer = If(Found Is Nothing, 0, Found.Row())
             If Line > 0 Then
                 xstruct.RowNumber = Line
                 xstruct.ColumnNumber = objWorkSheet.Cells.Find(SearchFor).Column()
