@@ -341,6 +341,11 @@ Public Class FilterTree
     End Sub
 
     Private Sub OnFilterApply(ByVal filter As cFilterBase)
+        ' The project nodes hold SQL on the project database; it is resolved here into the
+        ' addresses it names, so the host always gets a filter on ADR.
+        If TypeOf filter Is AuftragnehmerNewSQL Then
+            filter = New AuftragnehmerFilter(getAdrIdFromSQL(filter.SqlWhereExpression, "ADRID"))
+        End If
         RaiseEvent FilterApply(Me, New FilterEventArgs(filter))
     End Sub
 #End Region
@@ -956,7 +961,7 @@ Public Class FilterTree
     ''' </summary>
     Private Function getAdrIdFromSQL(ByVal parSQL As String, ByVal parFeldName As String) As String
         Dim sRueckgabe As String = ""
-        Dim o As List(Of Hashtable) = Me.InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Projekt), parSQL)
+        Dim o As List(Of Hashtable) = Me.InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_Projekt), parSQL)
         For Each hst As Hashtable In o
             sRueckgabe &= CStr(hst(parFeldName)) & ","
         Next

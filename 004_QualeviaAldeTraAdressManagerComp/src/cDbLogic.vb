@@ -39,7 +39,7 @@ Friend Class cDbLogic
 
 		Dim sSQL As String = "SELECT [ID],[ParentID],[Key],[Text],[Tag] FROM [Tree_Filter]"
 
-		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrFilt), sSQL)
+		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
 
 		Dim entries As New List(Of cDbFilterEntry)
 		For Each entry In queryResult
@@ -57,7 +57,7 @@ Friend Class cDbLogic
 	''' <remarks></remarks>
 	Public Function DbGetFilterResultCount(ByVal filter As cFilterBase) As Integer
 		Dim sSql = "SELECT COUNT(ADR.ID) AS Anzahl FROM(" & filter.CreateSelectSQL({"ADR.ID"}) & ")"
-		Return CInt(InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrMain), sSql)(0)("ANZAHL"))
+		Return CInt(InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSql)(0)("ANZAHL"))
 	End Function
 
 	''' <summary>Fügt einen neuen Filtereintrag in die Datenbank ein und setzt die für anschließende Aktionen benötigte DB-ID</summary>
@@ -74,9 +74,9 @@ Friend Class cDbLogic
 
 		Dim sSQL As String = "INSERT INTO Tree_Filter([ParentID],[Text],[Tag],[Image]) VALUES (" & dbEntry.ParentID.ToString & ",""" & Replace(dbEntry.Text, """", """""") & """,""" & Replace(dbEntry.Tag, """", """""") & """,""" & sImage & """)"
 		Try
-			InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrFilt), sSQL)
+			InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
 			sSQL = "SELECT MAX(ID) AS MAXID FROM Tree_Filter"
-			dbEntry.ID = CInt(InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrFilt), sSQL)(0)("MAXID"))
+			dbEntry.ID = CInt(InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)(0)("MAXID"))
 		Catch ex As Exception
 			bReturn = False
 		End Try
@@ -90,7 +90,7 @@ Friend Class cDbLogic
 		Dim bReturn As Boolean = True
 		Dim sSQL As String = "UPDATE Tree_Filter SET [ParentID]=" & dbEntry.ParentID.ToString & ",[Text]=""" & Replace(dbEntry.Text, """", """""") & """,[Tag]=""" & Replace(dbEntry.Tag, """", """""") & """ WHERE [ID]=" & dbEntry.ID.ToString
 		Try
-			InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrFilt), sSQL)
+			InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
 		Catch ex As Exception
 			bReturn = False
 		End Try
@@ -119,7 +119,7 @@ Friend Class cDbLogic
 			sbSQL.Append(")")
 		End If
 
-		If Not sSQL = "" Or i > 0 Then InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrFilt), sbSQL.ToString)
+		If Not sSQL = "" Or i > 0 Then InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sbSQL.ToString)
 	End Sub
 
 	Public Sub DbDeleteFilterEntries(ByVal dbEntry As cDbFilterEntry)
@@ -141,7 +141,7 @@ Friend Class cDbLogic
 		End If
 
 		Dim sSQL = "SELECT DISTINCT " & Feld & " FROM " & sTable & " WHERE (" & Feld & " IS NOT NULL) AND (" & Feld & " <> '') ORDER BY " & Feld
-		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrMain), sSQL)
+		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
 
 		Dim listofStrings(queryResult.Count - 1) As String
 		For i = 0 To queryResult.Count - 1
@@ -157,7 +157,7 @@ Friend Class cDbLogic
 
 		Dim sSQL As String = "SELECT DISTINCT KAT_HauptKat,KAT_UnterKat FROM KAT"
 
-		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrMain), sSQL)
+		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
 
 		Dim Ret As New List(Of cKAT)
 
@@ -178,7 +178,7 @@ Friend Class cDbLogic
 
 		Dim sSQL As String = "SELECT DISTINCT ASGEWERK FROM ADR"
 
-		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrMain), sSQL)
+		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
 
 		Dim Ret As New List(Of cAS_ADR)
 
@@ -196,7 +196,7 @@ Friend Class cDbLogic
 	Public Function GetAuftragnehmer() As IList(Of cProNr_ProBez)
 
 		Dim sSQL As String = "SELECT DISTINCT Projekt.ProNr, Projekt.ProBez, Projekt.ID FROM Projekt inner join ProjAdr on Projekt.ID = ProjAdr.ProjId where ProjAdr.LVID > 0"
-		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.AdrProje), sSQL)
+		Dim queryResult = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_Projekt), sSQL)
 
 		Dim Ret As New List(Of cProNr_ProBez)
 

@@ -52,7 +52,7 @@ Public Class cDbLogic
         End If
         Dim tb As List(Of Hashtable)
         Try
-            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), "SELECT KAT_HauptKat,KAT_UnterKat FROM KAT WHERE KAT_AdrID=" & ID.ToString)
+            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), "SELECT KAT_HauptKat,KAT_UnterKat FROM KAT WHERE KAT_AdrID=" & ID.ToString)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -74,7 +74,7 @@ Public Class cDbLogic
         End If
         Dim tb As List(Of Hashtable)
         Try
-            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.LB), "SELECT LBNummer,Bezeichnung" & " FROM LBTabelle group by LBNummer,Bezeichnung" & " ORDER BY LBNummer,Bezeichnung")
+            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_LBINHALT), "SELECT LBNummer,Bezeichnung" & " FROM LBTabelle group by LBNummer,Bezeichnung" & " ORDER BY LBNummer,Bezeichnung")
         Catch ex As Exception
             Return Nothing
         End Try
@@ -92,7 +92,7 @@ Public Class cDbLogic
         Dim tb As List(Of Hashtable)
         Try
             ' The 'LB' main category is left out of this list.
-            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), "SELECT DISTINCT HauptKat" & " FROM Kategorien WHERE HauptKat<>'LB'")
+            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), "SELECT DISTINCT HauptKat" & " FROM Kategorien WHERE HauptKat<>'LB'")
         Catch ex As Exception
             Return Nothing
         End Try
@@ -110,7 +110,7 @@ Public Class cDbLogic
         Dim tb As List(Of Hashtable)
         Try
             ' Rows with an empty UnterKat are main-category placeholders and are left out.
-            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), "SELECT DISTINCT UnterKat" & " FROM Kategorien WHERE HauptKat='" & SqlText(HauptKAT) & "' AND UnterKat<>''")
+            tb = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), "SELECT DISTINCT UnterKat" & " FROM Kategorien WHERE HauptKat='" & SqlText(HauptKAT) & "' AND UnterKat<>''")
         Catch ex As Exception
             Return Nothing
         End Try
@@ -128,7 +128,7 @@ Public Class cDbLogic
         If InterfaceDB Is Nothing Then
             Return False
         End If
-        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         If lRows.Count > 0 Then
             Return True
         Else
@@ -141,7 +141,7 @@ Public Class cDbLogic
         If InterfaceDB Is Nothing Then
             Return False
         End If
-        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         If lRows.Count > 0 Then
             Return True
         Else
@@ -153,7 +153,7 @@ Public Class cDbLogic
         If ID > 0 And HauptKAT.Length > 0 Then
             Dim sSQL As String
             sSQL = "DELETE FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "'"
-            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         End If
     End Sub
 
@@ -167,13 +167,13 @@ Public Class cDbLogic
             Dim sSQL As String
             Dim lRows As List(Of Hashtable)
             sSQL = "SELECT KAT_ID FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND KAT_UnterKat<>'" & SqlText(UnterKAT) & "'"
-            lRows = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+            lRows = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
             If lRows.Count > 0 Then
                 sSQL = "DELETE FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND KAT_UnterKat='" & SqlText(UnterKAT) & "'"
             Else
                 sSQL = "UPDATE KAT SET KAT_UnterKat='' WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND KAT_UnterKat='" & SqlText(UnterKAT) & "'"
             End If
-            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         End If
     End Sub
 
@@ -181,7 +181,7 @@ Public Class cDbLogic
         If ID > 0 Then
             Dim sSQL As String
             sSQL = "DELETE FROM KAT WHERE KAT_AdrID=" & ID.ToString
-            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         End If
     End Sub
 
@@ -191,7 +191,7 @@ Public Class cDbLogic
     Public Function SetHauptKatForAdrID(ID As Int32, HauptKAT As String) As Boolean
         Dim sSQL As String
         sSQL = "INSERT INTO KAT(KAT_AdrID,KAT_HauptKAT) VALUES (" & ID.ToString & ",'" & SqlText(HauptKAT) & "')"
-        InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+        InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         TryInsertHauptKatInAdrVorgabe(HauptKAT)
         Return True
     End Function
@@ -209,13 +209,13 @@ Public Class cDbLogic
         Else
             sSQL = "SELECT KAT_ID FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND KAT_UnterKat='" & SqlText(UnterKAT) & "'"
         End If
-        lRows = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+        lRows = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         If lRows.Count > 0 Then
             sSQL = "UPDATE KAT SET KAT_UnterKat='" & SqlText(UnterKAT) & "' WHERE KAT_ID=" & lRows.Item(0)("KAT_ID").ToString
         Else
             sSQL = "INSERT INTO KAT(KAT_AdrID,KAT_HauptKat,KAT_UnterKat) VALUES(" & ID.ToString & ",'" & SqlText(HauptKAT) & "','" & SqlText(UnterKAT) & "')"
         End If
-        InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+        InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         TryInsertUnterKatInAdrVorgabe(HauptKAT, UnterKAT)
         Return True
     End Function
@@ -225,7 +225,7 @@ Public Class cDbLogic
     ''' </summary>
     Public Function HauptKatIsExclusivelyUsedByAdrID(ID As Int32, HauptKAT As String) As Boolean
         Dim sSQL As String = "SELECT KAT_ID FROM KAT WHERE KAT_AdrID<>" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "'"
-        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Kategorie), sSQL)
+        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
         If lRows.Count > 0 Then
             Return False
         Else
@@ -240,18 +240,18 @@ Public Class cDbLogic
     Public Sub DeleteHauptKatFromAdrVorgabe(HauptKAT As String)
         If HauptKAT.Length > 0 Then
             Dim sSQL As String = "DELETE FROM Kategorien WHERE HauptKat='" & SqlText(HauptKAT) & "'"
-            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), sSQL)
+            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), sSQL)
         End If
     End Sub
 
     Private Sub TryInsertHauptKatInAdrVorgabe(HauptKAT As String)
         Dim sSQL As String = "SELECT ID FROM Kategorien WHERE HauptKat='" & SqlText(HauptKAT) & "'"
-        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), sSQL)
+        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), sSQL)
         If lRows.Count = 0 Then
             ' Placeholder row with empty UnterKat, which GetUnterKategorien skips. Aktualisierung
             ' is stored as text in the current culture's format.
             sSQL = "INSERT INTO Kategorien(HauptKat,UnterKat,Aktualisierung) VALUES ('" & SqlText(HauptKAT) & "','','" & Now.ToString & "')"
-            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), sSQL)
+            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), sSQL)
         End If
     End Sub
 
@@ -260,10 +260,10 @@ Public Class cDbLogic
     ''' </summary>
     Private Sub TryInsertUnterKatInAdrVorgabe(HauptKAT As String, UnterKAT As String)
         Dim sSQL As String = "SELECT ID FROM Kategorien WHERE HauptKat='" & SqlText(HauptKAT) & "' AND UnterKat='" & SqlText(UnterKAT) & "'"
-        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), sSQL)
+        Dim lRows As List(Of Hashtable) = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), sSQL)
         If lRows.Count = 0 Then
             sSQL = "INSERT INTO Kategorien(HauptKat,UnterKat,Aktualisierung) VALUES ('" & SqlText(HauptKAT) & "','" & SqlText(UnterKAT) & "','" & Now.ToString & "')"
-            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.Adr_Vorgabe), sSQL)
+            InterfaceDB.ExecuteNonSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_AdrVorgabe), sSQL)
         End If
     End Sub
 

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports Qualevia.Allgemein.DB
 
 Public Class DatabaseWrapper

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDbStandIn
 
 Public Interface IDatabase
     Function ExecuteSelectSQL(ByVal DbName As String, ByVal SQL As String) As List(Of Hashtable)

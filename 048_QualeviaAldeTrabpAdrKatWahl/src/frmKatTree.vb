@@ -146,6 +146,7 @@ Public Class frmKatTree
                             .Tag = ofc
                         End With
                         myMemoHauptKategorie = ofc.HauptKat
+                        myMemoUnterKategorie = ""
                     End If
 
                     If ofc.UnterKat.Trim <> "" Then
@@ -157,7 +158,7 @@ Public Class frmKatTree
                                 .SelectedImageKey = "UnterKategorie"
                                 .Tag = ofc
                             End With
-                            myMemoHauptKategorie = ofc.HauptKat
+                            myMemoUnterKategorie = ofc.UnterKat
                         End If
                     End If
                 End If

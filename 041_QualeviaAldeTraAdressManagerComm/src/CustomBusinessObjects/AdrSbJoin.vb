@@ -1,8 +1,8 @@
 Option Strict On
 Option Explicit On
 Option Infer Off
-Imports BPCoreLib.Classes.Bindings
-Imports BPCoreLib.Interfaces
+Imports Qualevia.AldeTra.AdressManager.Common
+Imports Qualevia.AldeTra.AdressManager.COM.Business
 
 Namespace CustomBusinessObjects
 ''' <summary>

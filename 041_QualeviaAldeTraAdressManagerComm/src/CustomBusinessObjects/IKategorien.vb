@@ -1,4 +1,4 @@
-Namespace CustomBusinessObjects
+Namespace Global.Qualevia.AldeTra.AdressManager.COM.Business
 ''' <summary>
 ''' Contract for a category entry tied to an address. Implementers have to provide the
 ''' PropertyChanged event themselves, since this interface only inherits INotifyPropertyChanged.
