@@ -7,7 +7,6 @@ using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Selection;
 using RevitObjects;
 using System.IO;
-using Draw_Lines_For_Edges;
 
 namespace RevitTCPServerPlugin
 {

@@ -8,7 +8,7 @@ using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Selection;
 using RevitObjects;
 using System.IO;
-using Draw_Lines_For_Edges;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {
@@ -64,7 +64,9 @@ namespace RevitTCPServerPlugin
                 }
                 RevitTCPServerPlugin.command = null;
 
-                RevitTCPServerPlugin.result = new RevitObjects.RevitObjects("REVIT_INFO", "Export action has been performed", RevitTCPServerPlugin.revitVersion, RevitTCPServerPlugin.revitFlavour, RevitTCPServerPlugin.revitBuild, RevitTCPServerPlugin.pluginVersion, RevitTCPServerPlugin.GetPluginPath(), 0);
+                // The handlers answer with their own data; this reply stands only where none did.
+                if (RevitTCPServerPlugin.result == null)
+                    RevitTCPServerPlugin.result = new RevitObjects.RevitObjects("REVIT_INFO", "Export action has been performed", RevitTCPServerPlugin.revitVersion, RevitTCPServerPlugin.revitFlavour, RevitTCPServerPlugin.revitBuild, RevitTCPServerPlugin.pluginVersion, RevitTCPServerPlugin.GetPluginPath(), 0);
                 RevitTCPServerPlugin.result.IsCompleted = true;
                 RevitTCPServerPlugin.isCompleted = true;
                 RevitTCPServerPlugin.command = null;

@@ -15,19 +15,14 @@ using Autodesk.Revit.Attributes;
 using System.Xml.Serialization;
 using Microsoft.Win32;
 using System.Windows;
-using System.Windows.Controls;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.DB.Architecture;
-using Autodesk.Revit.DB.Analysis;
 using System.ComponentModel;
 using System.Linq.Expressions;
 using System.Runtime.Remoting.Lifetime;
 
 using RevitTCPServerPlugin;
-using RevitServer.RevitCommands;
-using RevitServer.ServerUtilities.Extensions;
 using RevitObjects;
-using RevitFileLoader;
 
 namespace RevitTCPServerPlugin
 {

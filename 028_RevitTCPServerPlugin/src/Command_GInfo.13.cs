@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.UI;
-using RevitTCPServerPlugin_Addin;
 using System.Xml.Serialization;
 using RevitObjects;
 using Autodesk.Revit.Attributes;
@@ -172,7 +171,7 @@ namespace RevitTCPServerPlugin
                         {
                             RevitTCPServerPlugin.command.udl = RevitTCPServerPlugin.command.udl.Replace("Microsoft.Jet.OLEDB.4.0", "Microsoft.ACE.OLEDB.12.0");
                         }
-                        System.Data.OleDb.OleDbConnection conn = new System.Data.OleDb.OleDbConnection(RevitTCPServerPlugin.command.udl);
+                        OleDbStandIn.OleDbConnection conn = new OleDbStandIn.OleDbConnection(RevitTCPServerPlugin.command.udl);
                         // Open connection to the database
                         try
                         {
@@ -397,7 +396,7 @@ namespace RevitTCPServerPlugin
             {
                 alias = testData.alias;
             }
-            System.Data.OleDb.OleDbConnection conn = new System.Data.OleDb.OleDbConnection(RevitTCPServerPlugin.command.udl);
+            OleDbStandIn.OleDbConnection conn = new OleDbStandIn.OleDbConnection(RevitTCPServerPlugin.command.udl);
             // Open connection to the database
             try
             {
@@ -407,8 +406,8 @@ namespace RevitTCPServerPlugin
                 string selectSQLString;
 
                 selectSQLString = "select ID from id_info where (tb_name ='sys_cad_links')";
-                System.Data.OleDb.OleDbDataReader dataReader = null;
-                System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+                OleDbStandIn.OleDbDataReader dataReader = null;
+                OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
 
                 dataReader = command.ExecuteReader();
 
@@ -427,12 +426,12 @@ namespace RevitTCPServerPlugin
                 // now do a little bit more to ensure that we don't have CID_id conflicts (in the case that we already have 
                 // syscadlinks)
                 selectSQLString = "select count(cid) from sys_cad_links";
-                System.Data.OleDb.OleDbCommand cmd = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+                OleDbStandIn.OleDbCommand cmd = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
                 int direntryCount = (int)cmd.ExecuteScalar();
                 if (direntryCount > 0)
                 {
                     selectSQLString = "select max(cid) from sys_cad_links";
-                    System.Data.OleDb.OleDbCommand cmd1 = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+                    OleDbStandIn.OleDbCommand cmd1 = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
                     idcurrent_CID = (int)cmd1.ExecuteScalar();
                 }
 
@@ -511,7 +510,7 @@ namespace RevitTCPServerPlugin
                 {
                     //update the current CID
                     string updateSQLString = "UPDATE id_info SET ID = " + idcurrent_CID + " where (tb_name ='sys_cad_links')";
-                    System.Data.OleDb.OleDbCommand command1 = new System.Data.OleDb.OleDbCommand(updateSQLString, conn);
+                    OleDbStandIn.OleDbCommand command1 = new OleDbStandIn.OleDbCommand(updateSQLString, conn);
                     command1.ExecuteNonQuery();
                 }
             }
@@ -531,13 +530,13 @@ namespace RevitTCPServerPlugin
             idcurrent_CID = -1;
         }
 
-        private string GetTB_DEF_FELD_BY(System.Data.OleDb.OleDbConnection conn, string cad_object_name, string cad_property_name)
+        private string GetTB_DEF_FELD_BY(OleDbStandIn.OleDbConnection conn, string cad_object_name, string cad_property_name)
         {
             string FELD = "";
 
             string selectSQLString = "select FELD from tb_def where (cad_object = ? AND cad_property = ?)";
-            System.Data.OleDb.OleDbDataReader dataReader = null;
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbDataReader dataReader = null;
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", cad_object_name ?? "");
             command.Parameters.AddWithValue("?", cad_property_name ?? "");
 
@@ -556,13 +555,13 @@ namespace RevitTCPServerPlugin
 
             return FELD;
         }
-        private string GetTB_DEF_FELD_BY(System.Data.OleDb.OleDbConnection conn, string cad_object_name, string cad_property_name, string thema)
+        private string GetTB_DEF_FELD_BY(OleDbStandIn.OleDbConnection conn, string cad_object_name, string cad_property_name, string thema)
         {
             string FELD = "";
 
             string selectSQLString = "select FELD from tb_def where (cad_object = ? AND cad_property = ? AND thema = ?)";
-            System.Data.OleDb.OleDbDataReader dataReader = null;
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbDataReader dataReader = null;
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", cad_object_name ?? "");
             command.Parameters.AddWithValue("?", cad_property_name ?? "");
             command.Parameters.AddWithValue("?", thema ?? "");
@@ -582,13 +581,13 @@ namespace RevitTCPServerPlugin
 
             return FELD;
         }
-        private int GetTB_DEF_ID_BY(System.Data.OleDb.OleDbConnection conn, string cad_object_name, string cad_property_name)
+        private int GetTB_DEF_ID_BY(OleDbStandIn.OleDbConnection conn, string cad_object_name, string cad_property_name)
         {
             int TDID = -1;
 
             string selectSQLString = "select TDID from tb_def where (cad_object = ? AND cad_property = ?)";
-            System.Data.OleDb.OleDbDataReader dataReader = null;
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbDataReader dataReader = null;
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", cad_object_name ?? "");
             command.Parameters.AddWithValue("?", cad_property_name ?? "");
 
@@ -607,13 +606,13 @@ namespace RevitTCPServerPlugin
 
             return TDID;
         }
-        private int GetTB_DEF_ID_BY(System.Data.OleDb.OleDbConnection conn, string cad_object_name, string cad_property_name, string thema)
+        private int GetTB_DEF_ID_BY(OleDbStandIn.OleDbConnection conn, string cad_object_name, string cad_property_name, string thema)
         {
             int TDID = -1;
 
             string selectSQLString = "select TDID from tb_def where (cad_object = ? AND cad_property = ? AND thema = ?)";
-            System.Data.OleDb.OleDbDataReader dataReader = null;
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbDataReader dataReader = null;
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", cad_object_name ?? "");
             command.Parameters.AddWithValue("?", cad_property_name ?? "");
             command.Parameters.AddWithValue("?", thema ?? "");
@@ -633,13 +632,13 @@ namespace RevitTCPServerPlugin
 
             return TDID;
         }
-        private int GetTB_DEF_ID_BY(System.Data.OleDb.OleDbConnection conn, string cad_property_name)
+        private int GetTB_DEF_ID_BY(OleDbStandIn.OleDbConnection conn, string cad_property_name)
         {
             int TDID = -1;
 
             string selectSQLString = "select TDID from tb_def where (feld = ? and feldtype ='FREI')";
-            System.Data.OleDb.OleDbDataReader dataReader = null;
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbDataReader dataReader = null;
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", cad_property_name ?? "");
 
             dataReader = command.ExecuteReader();
@@ -658,10 +657,10 @@ namespace RevitTCPServerPlugin
             return TDID;
         }
 
-        private bool isAlreadyDefinedAsFreeParameter(System.Data.OleDb.OleDbConnection conn, string tableName, string feld, string feld_display, string feldart)
+        private bool isAlreadyDefinedAsFreeParameter(OleDbStandIn.OleDbConnection conn, string tableName, string feld, string feld_display, string feldart)
         {
             string selectSQLString = "select count(*) from tb_def where (thema = ? and feld = ? and feld_display = ? and feldtype = 'FREI')";
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", tableName ?? "");
             command.Parameters.AddWithValue("?", feld ?? "");
             command.Parameters.AddWithValue("?", feld_display ?? "");
@@ -669,28 +668,28 @@ namespace RevitTCPServerPlugin
             return (count > 0);
         }
 
-        private bool isAlreadyInTable(System.Data.OleDb.OleDbConnection conn, string tableName, int cadHandle)
+        private bool isAlreadyInTable(OleDbStandIn.OleDbConnection conn, string tableName, int cadHandle)
         {
             string selectSQLString = "select count(*) from " + tableName + " where (gid_handle = '" + cadHandle + "')";
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             int count = (int)command.ExecuteScalar();
             return (count > 0);
         }
 
-        private bool isAlreadyInSysCadLinks(System.Data.OleDb.OleDbConnection conn, string cad_property, int cadHandle)
+        private bool isAlreadyInSysCadLinks(OleDbStandIn.OleDbConnection conn, string cad_property, int cadHandle)
         {
             string selectSQLString = "select count(*) from sys_cad_links where (gid_handle = '" + cadHandle + "' and cad_property = ?)";
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", cad_property ?? "");
             int count = (int)command.ExecuteScalar();
             return (count > 0);
         }
 
-        private string GetGIDFromTable(System.Data.OleDb.OleDbConnection conn, string tableName, int cadHandle, string gi_aks)
+        private string GetGIDFromTable(OleDbStandIn.OleDbConnection conn, string tableName, int cadHandle, string gi_aks)
         {
             string selectSQLString = "select GID from " + tableName + " where (gid_handle ='" + cadHandle + "' and gi_aks = ?)";
-            System.Data.OleDb.OleDbDataReader dataReader = null;
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbDataReader dataReader = null;
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", gi_aks ?? "");
             dataReader = command.ExecuteReader();
             string gid = "-1";
@@ -713,10 +712,10 @@ namespace RevitTCPServerPlugin
             }
         }
 
-        private bool IsDefined_Cad_Object_In_Table(System.Data.OleDb.OleDbConnection conn, GInfoCADObject gInfoCADObject, string tableName)
+        private bool IsDefined_Cad_Object_In_Table(OleDbStandIn.OleDbConnection conn, GInfoCADObject gInfoCADObject, string tableName)
         {
             string selectSQLString = "select count(*) from tb_def where (thema = ? and cad_object = ?)";
-            System.Data.OleDb.OleDbCommand command = new System.Data.OleDb.OleDbCommand(selectSQLString, conn);
+            OleDbStandIn.OleDbCommand command = new OleDbStandIn.OleDbCommand(selectSQLString, conn);
             command.Parameters.AddWithValue("?", tableName ?? "");
             command.Parameters.AddWithValue("?", gInfoCADObject.cadObject ?? "");
             int count = (int)command.ExecuteScalar();

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Net.Sockets;
 using System.Text.RegularExpressions;
-using System.Data.OleDb;
+using OleDbStandIn;
 
 using System.Reflection;
 using System.Globalization;
@@ -12,7 +12,6 @@ using System.ComponentModel;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Selection;
 using Autodesk.Revit.DB;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.Attributes;
 
 using RevitTCPServerPlugin;

@@ -17,18 +17,15 @@ using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.DB.Architecture;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.DB.Mechanical;
 using Autodesk.Revit.DB.Electrical;
 using Autodesk.Revit.DB.Events;
 
-using RevitTCPServerPlugin.Enums;
 
 using static log4net.Appender.RollingFileAppender;
 using System.Windows.Media;
 using Autodesk.Revit.Exceptions;
 using System.Windows.Automation;
-using System.Windows.Automation.Provider;
 #endregion
 
 namespace RevitTCPServerPlugin

@@ -6,6 +6,7 @@ using Autodesk.Revit.Attributes;
 using Autodesk.Revit.UI;
 using log4net;
 using RevitObjects;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {

@@ -243,7 +243,7 @@ namespace RevitTCPServerPlugin
 
     private string getLetterByLevel(int level)
     {
-      return letters[level - 2].ToString();
+      return letterstring[level - 2].ToString();
     }
 
     private List<Element> GetElementsByToRoom(Document doc, Room room, ref List<FamilyInstance> openings, ref List<Phase> phases)

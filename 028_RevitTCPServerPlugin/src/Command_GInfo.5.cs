@@ -10,12 +10,10 @@ using System.Windows.Threading;
 using System.Net.Sockets;
 using System.IO;
 using System.Windows.Automation;
-using RevitCommands;
 using Autodesk.Revit.DB.Architecture;
 using Autodesk.Revit.DB.Electrical;
 using System.Security.Policy;
 
-using CommandEquipmentData = RevitTCPServerPlugin.EquipmentDataSocketEvent;
 using RevitObjects;
 
 namespace RevitTCPServerPlugin
@@ -63,7 +61,7 @@ namespace RevitTCPServerPlugin
 					bool result = documentReference.Close(saveBeforeClosing);
 					if (result)
 					{
-						RevitTCPServerPlugin.SendMessageToClient("File " + RevitTCPServerPlugin.command.filePath + " has been closed.", MessageLevel.Ready);
+						RevitTCPServerPlugin.SendMessageToClient("File " + documentReference.PathName + " has been closed.", MessageLevel.Ready);
 					}
 					else
 					{

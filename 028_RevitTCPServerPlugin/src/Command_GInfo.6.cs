@@ -9,7 +9,6 @@ using Autodesk.Revit.DB.Events;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI.Selection;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.DB.ExtensibleStorage;
 using System.Windows.Interop;
 using System.Windows;
@@ -24,6 +23,7 @@ using Autodesk.Revit.DB.Electrical;
 
 using Autodesk.Revit.Exceptions;
 using System.Linq;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 #endregion
 

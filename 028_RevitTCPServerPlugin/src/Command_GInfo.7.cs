@@ -351,7 +351,7 @@ namespace RevitTCPServerPlugin
                     {
                         // The room ID is looked up only when ROOM is requested, and whatever ID
                         // comes back is written as is.
-                        Int32 id = GetRoomObjectID(m_revit, element);
+                        Int32 id = RevitTCPServerPlugin.GetRoomObjectID(m_revit, element.Document, element);
                         dburo_parameters.Add(new GInfoFeld("ROOM", "Raum", "Room", "ROOM", "INTEGER", 0, true, id.ToString()));
                     }
                 }

@@ -10,7 +10,6 @@ using Autodesk.Revit.DB.ExtensibleStorage;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI;
 using System.Drawing;
-using RevitTCPServerPlugin.MEP;
 
 namespace RevitTCPServerPlugin
 {
@@ -422,7 +421,7 @@ namespace RevitTCPServerPlugin
           //TOUCHING_WALLS
           if (param.Equals("TOUCHING_WALLS"))
           {
-            var ret = RevitTCPServerPlugin.GetTouchingWalls(m_revit, (element as Element));
+            var ret = RevitTCPServerPlugin.GetTouchingWalls(m_revit, (element as Room));
             listFelds.Add(new RevitObjects.GInfoFeld("TOUCHING_WALLS", "Angrenzende Waende", "Touching walls", "ANGRENZENDEWAENDE", "STRING", 255, true, RevitTCPServerPlugin.GetList(ref ret)));
           }
 

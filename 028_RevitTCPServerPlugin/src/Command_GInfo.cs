@@ -19,7 +19,6 @@ using System.Xml;
 using Document = Autodesk.Revit.DB.Document;
 
 using Autodesk.Revit.Creation;
-using Autodesk.Revit.DB.Visual;
 using Autodesk.Revit.DB.Events;
 
 using Autodesk.Revit.DB.IFC;
@@ -32,6 +31,7 @@ using Line = Autodesk.Revit.DB.Line;
 using Form1 = System.Windows.Forms.Form;
 
 using System.IO.Compression;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {

@@ -9,6 +9,7 @@ using System.Linq;
 using System.Text;
 using System.Xml.Serialization;
 using System.Linq.Expressions;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {
@@ -84,7 +85,7 @@ namespace RevitTCPServerPlugin
                             // The suppressing processor is registered only for the duration of the
                             // sync and is replaced by the default one afterwards. If the sync
                             // throws past this point, the suppressing processor stays registered.
-                            SuppressFailuresProcessor handler = new SuppressFailuresProcessor();
+                            SkipElementsFailuresProcessor handler = new SkipElementsFailuresProcessor();
                             Autodesk.Revit.ApplicationServices.Application.RegisterFailuresProcessor(handler);
 
                             SyncElementsFromClientToRevit(m_revit);

@@ -1,6 +1,5 @@
 using System.Linq;
 using System.Windows;
-using System.Windows.Controls;
 using Autodesk.Revit.UI;
 using System.IO;
 using Autodesk.Revit.DB;

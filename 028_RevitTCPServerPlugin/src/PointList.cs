@@ -4,8 +4,6 @@ using Autodesk.Revit.UI;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows;
-using System.Windows.Controls;
-using System.Windows.Documents;
 using System;
 using System.Linq.Expressions;
 using System.Security.Policy;

@@ -1,18 +1,14 @@
 using System;
 using Autodesk.Revit.UI;
-using GARNENOR.Com.RevitTCPServerPlugin;
 using System.Drawing;
 using System.Windows.Forms;
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Architecture;
-using RevitTCPServerPlugin.RevitArchitectureLibrary;
 using System.IO;
 using System.Linq;
 using Autodesk.Revit.DB.Events;
 using System.Collections.Generic;
-using GARNENOR.Com.UpdateChecker;
-using GARNENOR.Com.PluginUsage;
 
 namespace RevitTCPServerPlugin
 {

@@ -8,11 +8,6 @@ using log4net;
 using log4net.Appender;
 using log4net.Core;
 using log4net.Layout;
-using RevitTCPServerPlugin.Producer.Consumer.TaskParameters;
-using RevitTCPServerPlugin.Producer.TCP;
-using RevitTCPServerPlugin.utilities.excArgs;
-using RevitTCPServerPlugin.utilities.updateArgs;
-using RevitTCPServerPlugin.Utilities;
 
 namespace RevitTCPServerPlugin
 {

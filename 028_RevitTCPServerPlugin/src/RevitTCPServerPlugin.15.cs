@@ -65,7 +65,7 @@ namespace RevitTCPServerPlugin
         /// Returns -1 when the element is not an Area, has no boundary, or no room of this document
         /// lies at its box centre.
         /// </summary>
-        private static int GetRoomObjectID(Autodesk.Revit.UI.UIApplication app, Autodesk.Revit.DB.Document doc, Autodesk.Revit.DB.Element areaElement)
+        internal static int GetRoomObjectID(Autodesk.Revit.UI.UIApplication app, Autodesk.Revit.DB.Document doc, Autodesk.Revit.DB.Element areaElement)
         {
             if (areaElement is Autodesk.Revit.DB.Area)
             {

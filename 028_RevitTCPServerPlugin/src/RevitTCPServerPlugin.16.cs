@@ -9,6 +9,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {
@@ -266,18 +267,18 @@ namespace RevitTCPServerPlugin
                     }
                 }
                 transRemove.Commit();
-                Log("Revit connected, diagrams have been deleted.", 0);
+                SendMessageToClient("Revit connected, diagrams have been deleted.", 0);
             }
             catch (Exception f)
             {
                 transRemove.RollBack();
-                Log("Revit connected, but an error occurred: " + f.StackTrace + ", " + f.InnerException, -1);
+                SendMessageToClient("Revit connected, but an error occurred: " + f.StackTrace + ", " + f.InnerException, -1);
             }
             isBusy = false;
         }
         private void DisplayInfosInRooms(UIApplication app)
         {
-            Log("Revit connected, diagrams have been displayed.", 0);
+            SendMessageToClient("Revit connected, diagrams have been displayed.", 0);
             isBusy = false;
         }
         private ViewPlan GetViewPlanByRoom(ref List<ViewPlan> availableViewPlans, Room room)

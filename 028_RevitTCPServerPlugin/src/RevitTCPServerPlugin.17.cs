@@ -7,6 +7,7 @@ using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.ApplicationServices;
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.UI;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 // These are our own implemented functions to avoid the freak dublications of basically each _Server* file
 // including similar functions like CreateArc, GetElement, etc...
@@ -352,7 +353,7 @@ namespace RevitTCPServerPlugin
             return inputCurve.CreateTransformed(transform);
         }
 
-        public static XYZ GetEndPoint(Curve inputCurve, int index)
+        public static XYZ GetEndPoint(Curve inputCurve, int index = 1)
         {
             return inputCurve.GetEndPoint(index);
         }

@@ -8,7 +8,6 @@ using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.DB.IFC;
-using Autodesk.Revit.DB.Analytical;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Events;
 using Autodesk.Revit.UI.Selection;
@@ -16,7 +15,6 @@ using Autodesk.Revit.UI.Selection;
 
 namespace RevitTCPServerPlugin
 {
-    [Regeneration(RegenerationOption.Manual)]
     public partial class RevitTCPServerPlugin : IExternalApplication
     {
         #region Methods

@@ -14,7 +14,6 @@ using log4net;
 using Autodesk.Revit.UI.Selection;
 using System.Drawing;
 using System.Net.NetworkInformation;
-using GCSFilter;
 
 namespace RevitTCPServerPlugin
 {

@@ -39,11 +39,10 @@ using log4net.Config;
 using log4net.Layout;
 
 using Autodesk.Revit.DB.Architecture;
-using System.Windows.Media.Media3D;
-using System.Windows.Media.Animation;
 using System.Drawing;
 
 using AutomationCondition = System.Windows.Automation.Condition;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {

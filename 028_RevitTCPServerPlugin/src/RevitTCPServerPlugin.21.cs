@@ -1,7 +1,6 @@
 using System;
 using System.Drawing.Imaging;
 using System.Windows;
-using System.Windows.Controls.Primitives;
 
 using System.Collections.Generic;
 
@@ -10,7 +9,6 @@ using Autodesk.Revit.DB;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.ApplicationServices;
 
-using TCP_Revit;
 using System.Windows.Interop;
 using System.Linq;
 using System.Security.Cryptography;

@@ -14,6 +14,7 @@ using Autodesk.Revit.Attributes;
 using System.Runtime.InteropServices;
 using System.IO;
 using System.Drawing;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 namespace RevitTCPServerPlugin
 {
@@ -627,7 +628,7 @@ namespace RevitTCPServerPlugin
             List<Level> levelList = new List<Level>();
             List<Level> levels = RevitTCPServerPlugin.GetElements<Level>(app, doc);
             List<ViewPlan> viewPlans = new List<ViewPlan>();
-            FilteredElementCollector viewPlanCollector = new FilteredElementCollector(document);
+            FilteredElementCollector viewPlanCollector = new FilteredElementCollector(doc);
             ICollection<Element> viewPlanElements = viewPlanCollector.OfClass(typeof(ViewPlan)).ToElements();
             foreach (Element element in viewPlanElements)
             {

@@ -11,8 +11,8 @@ using System.Resources;
 using System.Runtime.InteropServices;
 using System.Drawing;
 using Autodesk.Revit.DB.Structure;
-using Autodesk.Revit.DB.Analysis;
 using System.Xml.Serialization;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 namespace RevitTCPServerPlugin
 {
     public partial class RevitTCPServerPlugin : IExternalApplication

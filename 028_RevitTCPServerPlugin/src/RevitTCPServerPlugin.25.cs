@@ -15,8 +15,6 @@ using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Events;
 using System.Windows.Media;
 using log4net;
-using RevitServerFunctions;
-using Brushes = System.Windows.Media.Brushes;
 using Size = System.Windows.Size;
 using Autodesk.Revit.DB.Plumbing;
 using Autodesk.Revit.DB.Electrical;
@@ -31,7 +29,6 @@ namespace RevitTCPServerPlugin
     /// <summary>
     /// The main class. implements interface IExternalApplication
     /// </summary>
-    [Regeneration(RegenerationOption.Manual)]
     public partial class RevitTCPServerPlugin : IExternalApplication
     {
         /// <summary>

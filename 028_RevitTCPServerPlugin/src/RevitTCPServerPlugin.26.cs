@@ -14,12 +14,12 @@ using Transaction = Autodesk.Revit.DB.Transaction;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.UI.Events;
 using System.Drawing;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 #endregion
 
 namespace RevitTCPServerPlugin
 {
-    [Autodesk.Revit.Attributes.RegenerationAttribute(Autodesk.Revit.Attributes.RegenerationOption.Manual)]
     public partial class RevitTCPServerPlugin : IExternalApplication
     {
         public static void AlignWithExistingRow(UIApplication app, TextNote textNoteToMove, ref Curve elongatedLine, bool adjustInnerAlignment, bool isHorizontalAlignment, ref List<TextNote> existingRow, double distance)

@@ -6,7 +6,6 @@ using Autodesk.Revit;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.DB.Structure;
-using Autodesk.Revit.DB.Analysis;
 using System.Xml.Serialization;
 using System.Net.Sockets;
 using Autodesk.Revit.Attributes;

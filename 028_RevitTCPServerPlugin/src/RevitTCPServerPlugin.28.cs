@@ -8,6 +8,7 @@ using System.Text;
 using System.Globalization;
 using System.Drawing.Imaging;
 using log4net;
+using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
 
 
 namespace RevitTCPServerPlugin {

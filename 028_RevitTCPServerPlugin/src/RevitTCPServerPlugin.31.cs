@@ -10,7 +10,6 @@ using Autodesk.Revit.UI;
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB.Electrical;
 using System.Linq;
-using static Autodesk.Revit.DB.SpecTypeId;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.UI.Events;
 using log4net;

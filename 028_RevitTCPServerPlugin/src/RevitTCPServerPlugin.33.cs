@@ -24,7 +24,6 @@ using Application = Autodesk.Revit.Creation.Application;
 using Parameter = Autodesk.Revit.DB.Parameter;
 using View = Autodesk.Revit.DB.View;
 using System.Diagnostics.Tracing;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.ApplicationServices;
 using static System.Windows.Forms.VisualStyles.VisualStyleElement;
 using System.Collections.Concurrent;

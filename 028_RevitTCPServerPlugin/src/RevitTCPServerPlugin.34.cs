@@ -12,7 +12,6 @@ using Autodesk.Revit.DB.ExtensibleStorage;
 using Autodesk.Revit.DB.IFC;
 using Autodesk.Revit.UI;
 using RevitTCPServerPlugin;
-using static RevitCommandServerSOCKET.Utils;
 
 namespace RevitTCPServerPlugin {
     public partial class RevitTCPServerPlugin : IExternalApplication {

@@ -19,7 +19,6 @@ using log4net.Filter;
 using Autodesk.Revit.Exceptions;
 using log4net.Repository.Hierarchy;
 using System.Reflection;
-using System.Windows.Controls;
 using System.Windows.Media;
 using View = Autodesk.Revit.DB.View;
 
@@ -144,7 +143,8 @@ namespace RevitTCPServerPlugin
         {
             Union,
             Addition,
-            Subtraction
+            Subtraction,
+            AndFilter
         }
 
         /// <summary>

@@ -17,27 +17,6 @@ using Autodesk.Revit.DB.Plumbing;
 using Autodesk.Revit.DB.ExtensibleStorage;
 using Autodesk.Revit.DB.Architecture;
 using System.Collections.Generic;
-using RevitObjects.Filter;
-using RevitObjects.Sub;
-using RevitObjects.Request;
-using RevitObjects.Parameter;
-using RevitObjects.Connector;
-using RevitObjects.Response;
-using RevitObjects.SetParamResult;
-using RevitObjects.Wall;
-using RevitObjects.Floor;
-using RevitObjects.Level;
-using RevitObjects.Level3D;
-using RevitObjects.Roof;
-using RevitObjects.View;
-using RevitObjects.Room;
-using RevitObjects.Slab;
-using RevitObjects.Line;
-using RevitObjects.CADMappingObjects;
-using RevitObjects.BuiltInParameter;
-using RevitObjects.BIMObjectAggregations;
-using RevitObjects.Generic;
-using RevitObjects.ModelObjects;
 
 namespace RevitTCPServerPlugin
 {

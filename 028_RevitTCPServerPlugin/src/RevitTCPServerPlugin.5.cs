@@ -14,10 +14,8 @@ using Autodesk.Revit.DB.Events;
 using System.Windows;
 using Autodesk.Revit.DB.Electrical;
 using Autodesk.Revit.DB.Mechanical;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.DB.Plumbing;
 
-using RevitTcpServerPlugin.RevitServices;
 using Autodesk.Revit.DB.Architecture;
 
 namespace RevitTCPServerPlugin

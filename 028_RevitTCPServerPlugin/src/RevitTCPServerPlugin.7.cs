@@ -18,7 +18,6 @@ using Autodesk.Revit.Exceptions;
 using ArgumentException = Autodesk.Revit.Exceptions.ArgumentException;
 using Autodesk.Revit.ApplicationServices;
 using System.Net.Sockets;
-using System.Windows.Automation.Peers;
 
 namespace RevitTCPServerPlugin
 {

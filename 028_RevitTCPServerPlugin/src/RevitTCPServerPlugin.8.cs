@@ -7,7 +7,6 @@ using System.Windows.Input;
 using System.Collections.Concurrent;
 
 using Autodesk.Revit.DB;
-using Autodesk.Revit.DB.Analysis;
 using Autodesk.Revit.DB.Architecture;
 using Autodesk.Revit.DB.ExtensibleStorage;
 using Autodesk.Revit.Attributes;
@@ -16,9 +15,7 @@ using Autodesk.Revit.UI.Events;
 using Autodesk.Revit.UI.Selection;
 using Autodesk.Revit.ApplicationServices;
 
-using RES = RevitTCPServerPlugin.Resources;
 
-using Brarimex.UI;
 using Microsoft.Win32;
 using log4net;
 

@@ -15,7 +15,6 @@ using Autodesk.Revit.DB.Architecture;
 using Autodesk.Revit.DB.Structure;
 using Autodesk.Revit.Exceptions;
 using Autodesk.Revit.DB.IFC;
-using ExceptionHandlingSnippets;
 using Autodesk.Revit.Creation;
 using System.Net.Sockets;
 

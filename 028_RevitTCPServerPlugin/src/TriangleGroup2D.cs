@@ -6,7 +6,6 @@ using Autodesk.Revit.DB;
 using Autodesk.Revit.ApplicationServices;
 using Autodesk.Revit.Attributes;
 using System.IO.Pipes;
-using RevitTCPServerPlugin.Properties;
 
 namespace RevitTCPServerPlugin
 {

@@ -7,9 +7,7 @@ using Autodesk.Revit.DB;
 using Autodesk.Revit.ApplicationServices;
 using Autodesk.Revit.Attributes;
 using Autodesk.Revit.DB.Structure;
-using Autodesk.Revit.DB.Analysis;
 
-using Autodesk.Revit.DB.Structure.StructuralSections;
 
 using Autodesk.Revit.DB.ExtensibleStorage;
 using Autodesk.Revit.Exceptions;

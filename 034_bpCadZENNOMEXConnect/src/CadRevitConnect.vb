@@ -8,7 +8,7 @@ Public Class CadRevitConnect
     Private Const RevitPort As Integer = 3000
     Private CadStream As NetworkStream
     Private DrawingPath As String
-    Dim bppost As bp_Runtime.bp_Post
+    Dim WithEvents bppost As New bp_Runtime.bp_Post
     Public Sub ConnectToRevit()
         Try
             Dim add As Net.IPAddress = Net.IPAddress.Parse(IpPort)
@@ -92,7 +92,7 @@ Public Class CadRevitConnect
     Public Sub StartRevit(ByVal ZeichnungPath As String)
         Dim RevitPath As String = GetRegisteredApplication("rvt")
         ' Keeps the text before the first "/", which drops switches after the executable.
-        RevitPath = RevitPath.Split("/"c).First()
+        RevitPath = RevitPath.Split("/"c).First().Trim()
         DrawingPath = ZeichnungPath
         ' Starts the viewer only when no process named "Revit" exists. A running instance is not
         ' asked to open the drawing.
@@ -121,7 +121,7 @@ Public Class CadRevitConnect
 
     End Function
 
-    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean)
+    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean) Handles bppost.PostReceive
 
         Try
             ' Tag items are separated by character 158: item 0 is the command, item 1 its

@@ -1,4 +1,3 @@
-Imports System.Drawing
 ''' <summary>
 ''' Links the host to one viewer process over two local TCP connections: an outbound one for XML
 ''' commands and an inbound, accepted one for replies and events. Each instance is told apart by
@@ -21,7 +20,7 @@ Public Class CadZENNOMEXConnect
     Dim ZENNOMEXStreamReceive As Net.Sockets.NetworkStream
     Property MessageLog As String
     Dim TcpServerZENNOMEX As Net.Sockets.TcpListener
-    Dim bppost As bp_Runtime.bp_Post
+    Dim WithEvents bppost As bp_Runtime.bp_Post
     Dim MyPort As Integer
     Dim DummyForm As ContainerForm
     Dim FallBack As Boolean
@@ -85,6 +84,16 @@ Public Class CadZENNOMEXConnect
     Private RequestPending As Boolean
     Dim ReceiveBufferBuffer() As Byte
 
+    Public Sub New()
+        PendingRequests = New List(Of PendigRequest)
+        PendingResults = New List(Of RequestInfo)
+        Results = New List(Of RequestInfo)
+        CurrentViewerState = New ViewerState
+        ReDim ReceiveBufferBuffer(1024)
+        LocalAddr = System.Net.IPAddress.Parse(IpPort)
+        DummyForm = New ContainerForm
+        bppost = New bp_Runtime.bp_Post
+    End Sub
 
     Function GetPort() As Integer
         Return MyPort
@@ -821,7 +830,7 @@ Public Class CadZENNOMEXConnect
         ByRef sDB_IDList As String,
         ByRef vTag As Object,
         ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea,
-        ByRef bSendBack As Boolean)
+        ByRef bSendBack As Boolean) Handles bppost.PostReceive
         Try
             ' The first item is the command and the second is its argument. A missing argument or
             ' a non-numeric value throws and the message is ignored.
