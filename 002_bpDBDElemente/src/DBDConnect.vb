@@ -1482,7 +1482,7 @@ End Property
             ' swallowed, and the count reached so far is returned.
             If Not CtlgPos Is Nothing Then
                 CtlgPos.DBD_Logout()    'Logout des Catalogs - sonst weitere Versorgung nicht möglich
-                Runtime.InteropServices.Marshal.ReleaseComObject(CtlgPos)
+                If Runtime.InteropServices.Marshal.IsComObject(CtlgPos) Then Runtime.InteropServices.Marshal.ReleaseComObject(CtlgPos)
                 CtlgPos = Nothing
             End If
         End Try

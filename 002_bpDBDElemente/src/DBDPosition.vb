@@ -506,6 +506,7 @@ Public Class DBDPosition
       For Each parStlbBauIdent As DBDStlbBauIdent In stlbIdentsOhneTextergaenzung
         parSTLBBauIdents.Add(parStlbBauIdent)
       Next
+      setStlbIdent = True
     End If
 
   End Function

@@ -16,7 +16,7 @@ Public Class ClassAdeApi
 
     ' Your Software needs to apply for a Software-ID within the ausschreiben.de-Network:
     ' Ihre Software muss eine Software-ID auf "ausschreiben.de" abfragen:
-    Private Const mAdeApiUrl As String = "https://api.ausschreiben.de"
+    Private ReadOnly mAdeApiUrl As String = Settings.Default.AdeApiUrl
     Private Const mAdeApiVersion As String = "v2"
     Private Const mSoftwareId As String = "<YOUR-SOFTWARE-ID>"
 
@@ -368,7 +368,7 @@ Public Class ClassAdeApi
         Else
             Dim cThisDLL As String = "AVA"
             ' Created on first use and reused until ReleaseBpPost; send errors are ignored.
-            If bppost Is Nothing Then bppost = New bp_Runtime.bp_PostClass()
+            If bppost Is Nothing Then bppost = New bp_Runtime.bp_Post()
             Try
                 bppost.PostSend(0, "bp_AdeApi", 0, 0, cThisDLL, 0, 0, 0, False, Nothing, Nothing, vTag, 0, False, False)
             Catch ex As Exception

@@ -12,4 +12,18 @@ Friend NotInheritable Class Settings
             Return defaultInstance
         End Get
     End Property
+
+    ''' <summary>
+    ''' Address of the portal's API; the host's configuration file may set another
+    ''' (section Qualevia.AldeTra.Allgemein.bp_AdeApi.Settings).
+    ''' </summary>
+    <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+     Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),
+     Global.System.Configuration.DefaultSettingValueAttribute("https://api.ausschreiben.de")>
+    Public ReadOnly Property AdeApiUrl() As String
+        Get
+            Return CType(Me("AdeApiUrl"), String)
+        End Get
+    End Property
 End Class

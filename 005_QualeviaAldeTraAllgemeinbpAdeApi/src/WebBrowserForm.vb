@@ -55,8 +55,10 @@ Friend Class WebBrowserForm
         ' Only this constructor sets the handler; with the other one, WebBrowser_Navigating does
         ' nothing.
         mNavigationCallbackHandler = navigationCallbackHandler
-        AddHandler WebBrowser.CoreWebView2.NavigationStarting, AddressOf WebBrowser_Navigating
-        WebBrowser.CoreWebView2.Navigate(startupUri.AbsoluteUri)
+        ' CoreWebView2 exists only after its initialisation; the control's own event and Source
+        ' serve before that.
+        AddHandler WebBrowser.NavigationStarting, AddressOf WebBrowser_Navigating
+        WebBrowser.Source = startupUri
 
     End Sub
 

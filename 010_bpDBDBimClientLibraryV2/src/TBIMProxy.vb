@@ -12,7 +12,6 @@ Imports bp_DBDBimClientLibraryV2.TBPBIMGetData
 ''' COM entry point. Every member forwards to a TBIMProxyFriend that is created on first use.
 ''' </summary>
 <ComClass(TBIMProxy.ClassId, TBIMProxy.InterfaceId, TBIMProxy.EventsId)>
-<Guid(ClassId)>
 Public Class TBIMProxy : Implements IDisposable
 
     Public Const ClassId As String = "6D0CD076-148E-43F5-8C5A-D0D6FBF4248A"

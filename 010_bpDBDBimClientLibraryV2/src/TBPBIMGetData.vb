@@ -5,7 +5,6 @@ Imports System.Runtime.InteropServices
 ''' delegate assigned inside this library.
 ''' </summary>
 <ComClass(TBPBIMGetData.ClassId, TBPBIMGetData.InterfaceId, TBPBIMGetData.EventsId)>
-<Guid(ClassId)>
 Public Class TBPBIMGetData
 
     Public Const ClassId As String = "A4E02AF7-963F-4512-89A7-11EBDDFF5C7E"

@@ -4,7 +4,6 @@ Imports System.Runtime.InteropServices
 ''' COM object holding the options for a BIM key update and the results it reports back.
 ''' </summary>
 <ComClass(TBPBIMUpdateBIMKeyData.ClassId, TBPBIMUpdateBIMKeyData.InterfaceId, TBPBIMUpdateBIMKeyData.EventsId)>
-<Guid(ClassId)>
 Public Class TBPBIMUpdateBIMKeyData
 
     Public Const ClassId As String = "dddb97dc-a27c-481d-af79-56922451d9ca"

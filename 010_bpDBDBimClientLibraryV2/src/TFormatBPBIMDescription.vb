@@ -7,7 +7,6 @@ Imports System.Windows.Forms
 ''' public method uses the description it is given, otherwise the one passed to the constructor.
 ''' </summary>
 <ComClass(TFormatBPBIMDescription.ClassId, TFormatBPBIMDescription.InterfaceId, TFormatBPBIMDescription.EventsId)>
-<Guid(ClassId)>
 Public Class TFormatBPBIMDescription
 
     Public Const ClassId As String = "22ec7909-3208-4ed7-bff5-12d2eba377f3"

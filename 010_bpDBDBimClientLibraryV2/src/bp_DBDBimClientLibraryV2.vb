@@ -658,6 +658,7 @@ Public Class TBPBIMElementWorkItemPricing
     CaptionShort = AData.CaptionShort
     Quantity = AData.Quantity
     QuantityUnit = AData.QuantityUnit
+    TimeValue = AData.TimeValue
     ' Reading Taxonomies creates the backing list before Add, so this test always passes.
     If Not IsNothing(Taxonomies) Then
       For Each Item In AData.Taxonomies

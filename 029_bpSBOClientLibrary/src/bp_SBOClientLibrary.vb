@@ -194,7 +194,7 @@ Public Class TSetDataGuiData
   Private ReadOnly Property Post() As bp_Runtime.bp_Post
     Get
       If IsNothing(_Post) Then
-        _Post = New bp_Runtime.bp_PostClass
+        _Post = New bp_Runtime.bp_Post
       End If
       Return _Post
     End Get
@@ -238,7 +238,7 @@ Public Class TSetDataGuiData
                            False)
         ' The COM reference is released after each send and the field cleared. The Post property
         ' then creates a new object on the next call rather than handing out a released one.
-        Marshal.ReleaseComObject(_Post)
+        If Marshal.IsComObject(_Post) Then Marshal.ReleaseComObject(_Post)
         _Post = Nothing
       End If
 

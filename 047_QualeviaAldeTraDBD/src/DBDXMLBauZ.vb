@@ -895,9 +895,9 @@ Imports System.Xml
         locResponse.LoadXml(parResponse.ToString)
         locDocElem = locResponse.DocumentElement
 
-        parStatus = dbduiFunctions.checkNothing(locDocElem.Attributes.Item("Status"), False)
-        parMessage = dbduiFunctions.checkNothing(locDocElem.Attributes.Item("Message"), False)
-        parUserAbort = dbduiFunctions.checkNothing(locDocElem.Attributes.Item("UserAbort"), False)
+        parStatus = dbduiFunctions.checkNothing(locDocElem.Attributes("Status"), False)
+        parMessage = dbduiFunctions.checkNothing(locDocElem.Attributes("Message"), False)
+        parUserAbort = dbduiFunctions.checkNothing(locDocElem.Attributes("UserAbort"), False)
 
     End Sub
 

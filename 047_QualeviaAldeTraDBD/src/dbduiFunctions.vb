@@ -24,12 +24,16 @@ Public Module dbduiFunctions
   ''' themselves.
   ''' </summary>
   <DllImport("dbdui.redirect.dll")> _
-  Friend Function GetProductList(ByRef ProductList As Object, ByRef ProductType As Object) As Byte
+  Friend Function GetProductList(<MarshalAs(UnmanagedType.LPStr)> ByRef ProductList As String, <MarshalAs(UnmanagedType.LPStr)> ByRef ProductType As String) As Byte
   End Function
 
 
+  ''' <summary>
+  ''' The texts travel as strings: VARIANT marshalling of Object arguments is not to be had under
+  ''' Mono, so the library (here its stand-in, stubs/dbdui.redirect) takes and returns char*.
+  ''' </summary>
   <DllImport("dbdui.redirect.dll")> _
-  Friend Function ProcessXML(ByRef ProductGUID As Object, ByRef Request As Object, ByRef requestData As Object, ByRef response As Object, ByRef responseData As Object) As Byte
+  Friend Function ProcessXML(<MarshalAs(UnmanagedType.LPStr)> ByRef ProductGUID As String, <MarshalAs(UnmanagedType.LPStr)> ByRef Request As String, <MarshalAs(UnmanagedType.LPStr)> ByRef requestData As String, <MarshalAs(UnmanagedType.LPStr)> ByRef response As String, <MarshalAs(UnmanagedType.LPStr)> ByRef responseData As String) As Byte
   End Function
 
   <DllImport("dbdui.redirect.dll")> _

@@ -11,7 +11,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class BIMGetCurrentBIMKeyResult
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -85,7 +85,7 @@ Namespace BIMServiceDienst
      System.Xml.Serialization.XmlIncludeAttribute(GetType(BIMAPIInformation)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(BIMAPIWarning)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(BIMAPIError)),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public MustInherit Class BIMAPIMessage
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -160,7 +160,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class LOIFeatureDescription
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -226,7 +226,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class LOIElementDescription
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -313,7 +313,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class BIMGetLOIDetailsResult
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -365,7 +365,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class BIMPresetGuiLOIKeyResult
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -417,7 +417,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class BIMGetCurrentLOIKeyResult
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged
@@ -469,7 +469,7 @@ Namespace BIMServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/BIMService/V1")>  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/BIMService/V1")>  _
     Partial Public Class BIMEndSessionResult
         Inherits Object
         Implements System.ComponentModel.INotifyPropertyChanged

@@ -1,6 +1,6 @@
 Imports bp_DBDBimClientLibraryV2
 Imports System.Runtime.InteropServices
-Imports bp_BELNOROBimClientLibraryV2.BIMServiceDienst
+Imports bp_DBDBimClientLibraryV2.BIMServiceDienst
 
 
 Namespace Global.bp_BELNOROBimClientLibraryV2

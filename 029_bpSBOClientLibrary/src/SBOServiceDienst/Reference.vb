@@ -16,7 +16,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOUnitPrice
         Inherits Object
@@ -92,7 +92,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(SBOPricePartWage)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(SBOPricePartMaterial)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(SBOPricePartEquipment)),  _
@@ -135,7 +135,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOPricePartWage
         Inherits SBOPricePart
@@ -145,7 +145,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOPricePartMaterial
         Inherits SBOPricePart
@@ -155,7 +155,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOPricePartEquipment
         Inherits SBOPricePart
@@ -165,7 +165,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOPricePartOther
         Inherits SBOPricePart
@@ -175,7 +175,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOBatchComputeResult
         Inherits Object
@@ -269,7 +269,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOSetDataGuiResult
         Inherits Object
@@ -316,7 +316,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOGroupDescription
         Inherits Object
@@ -380,7 +380,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOHomeGuiResult
         Inherits Object
@@ -423,7 +423,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOGetDataResult
         Inherits Object
@@ -509,7 +509,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOInitializeGuiResult
         Inherits Object
@@ -543,7 +543,7 @@ Namespace SBOServiceDienst
      System.SerializableAttribute(),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.DesignerCategoryAttribute("code"),  _
-     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://weltetro.de/SBOService/V2"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://fdata.de/SBOService/V2"),  _
      System.Runtime.InteropServices.ComVisibleAttribute(False)>  _
     Public Class SBOEndSessionResult
         Inherits Object

@@ -9,7 +9,7 @@ Imports System.Diagnostics
 Imports System.ServiceModel
 Imports System.Xml.Serialization
 
-Namespace Global.bp_BELNOROBimClientLibraryV2.BIMServiceDienst
+Namespace BIMServiceDienst
     
     '''<remarks/>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.9037.0"),  _
