@@ -381,6 +381,9 @@ Public Class clsBPNetUserVerwBasisFkt
                 myStr += "WHERE UserId = " & myId & " "
                 myStr += "AND BenutzerGrpId = " & myGrpId
                 Dim myList As List(Of Hashtable) = BPDBEngine.SetUpSELECT(DbName, myStr)
+                If myList.Count > 0 Then
+                    myReturn = True
+                End If
             End If
 
         Catch ex As Exception
@@ -512,7 +515,7 @@ Public Class clsBPNetUserVerwBasisFkt
 
             'Wenn der Username geändert wurde, dann prüfen ob der neue Name nicht vergeben ist
             If myOldUserName <> parBenutzername Then
-                If CInt(ExistGroup(parBenutzername, DbName)) <> 0 Then
+                If CInt(ExistUser(parBenutzername, DbName)) <> 0 OrElse CInt(ExistGroup(parBenutzername, DbName)) <> 0 Then
                     Return myReturn
                 End If
             End If
@@ -647,7 +650,7 @@ Public Class clsBPNetUserVerwBasisFkt
         myBPCrypt = CreateObject("bp_crypto.cCrypt")
         myHexPW = myBPCrypt.Encryption(2, myBPCrypt.CALG_RC2, parPassword, parUserName.ToUpper)
 
-        Marshal.ReleaseComObject(myBPCrypt)
+        If Marshal.IsComObject(myBPCrypt) Then Marshal.ReleaseComObject(myBPCrypt)
         myBPCrypt = Nothing
 
         'Die RDO-Klasse übergibt den Hash-Schlüssel als String getrennt mit Komma
@@ -669,7 +672,7 @@ Public Class clsBPNetUserVerwBasisFkt
 
         myPW = myBPCrypt.Decryption(2, myBPCrypt.CALG_RC2, myPW, parUserName.ToUpper)
 
-        Marshal.ReleaseComObject(myBPCrypt)
+        If Marshal.IsComObject(myBPCrypt) Then Marshal.ReleaseComObject(myBPCrypt)
         myBPCrypt = Nothing
 
         Return myPW

@@ -8,4 +8,11 @@ Public Enum EnumMatchTyp
     mtTeil
     Whole
     mtAnfang
+    ''' <summary>
+    ''' The names the callers use for the same three kinds: a part of the field, the whole field.
+    ''' </summary>
+    TeilDesFeldes = mtTeil
+    Enthaelt = mtTeil
+    freierText = mtTeil
+    equal = Whole
 End Enum

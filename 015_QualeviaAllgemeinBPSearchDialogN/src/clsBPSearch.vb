@@ -770,7 +770,7 @@ Public Class clsBPSearch
                                             End If
                                     End Select
                                 End If
-                                If rowIdxFound > 0 Then Exit For
+                                If rowIdxFound >= 0 Then Exit For
                             End If
                         Next
                     Else '_VorwaertsSuche = False --> Rückwärtssuche
@@ -807,12 +807,12 @@ Public Class clsBPSearch
                                             End If
                                     End Select
                                 End If
-                                If rowIdxFound > 0 Then Exit For
+                                If rowIdxFound >= 0 Then Exit For
                             End If
                         Next
                     End If
 
-                    If rowIdxFound > 0 Then
+                    If rowIdxFound >= 0 Then
                         foundInfoInstance = New FoundInfo
                         ' Rows that can be hit must carry UserData, because its ToString is
                         ' reported.

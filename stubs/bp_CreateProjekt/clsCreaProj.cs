@@ -19,6 +19,11 @@ namespace bp_CreateProjekt
         /// Creates a project in the structure; its id, or 0 when none was created.
         /// </summary>
         int CreateProjekt(int lStrukFilterID);
+
+        /// <summary>
+        /// The call parameters of the project created last, for the caller to hand on.
+        /// </summary>
+        string OutAufrufparameter { get; }
     }
 
     [ClassInterface(ClassInterfaceType.None)]
@@ -29,5 +34,7 @@ namespace bp_CreateProjekt
         public bool bSetBerechtigungenInDic => false;
 
         public int CreateProjekt(int lStrukFilterID) => 0;
+
+        public string OutAufrufparameter => "";
     }
 }

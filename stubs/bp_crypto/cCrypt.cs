@@ -17,7 +17,7 @@ namespace bp_crypto
         /// </summary>
         public int CALG_RC2 => 0x6602;
 
-        private static readonly Encoding Bytes = Encoding.GetEncoding(28591);
+        private static readonly Encoding Bytes = Encoding.GetEncoding(1252);
 
         public string Encryption(int nProvider, int nAlgorithm, string sText, string sPassword)
         {
