@@ -100,14 +100,14 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
                 ' Repeat until the count reaches zero so the runtime wrapper drops every reference
                 ' to the server object. Any other .NET variable holding the same wrapper cannot be
                 ' used after this.
-                lCnt = Marshal.ReleaseComObject(_BimCurrentProjectData)
+                lCnt = If(Marshal.IsComObject(_BimCurrentProjectData), Marshal.ReleaseComObject(_BimCurrentProjectData), 0)
             Loop Until (lCnt <= 0)
             _BimCurrentProjectData = Nothing
         End If
 
         If Not IsNothing(_BimTopologies) Then
             Do
-                lCnt = Marshal.ReleaseComObject(_BimTopologies)
+                lCnt = If(Marshal.IsComObject(_BimTopologies), Marshal.ReleaseComObject(_BimTopologies), 0)
             Loop Until (lCnt <= 0)
             _BimTopologies = Nothing
         End If
@@ -135,7 +135,7 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
             Dim lCnt As Integer
 
             Do
-                lCnt = Marshal.ReleaseComObject(_BimAppl)
+                lCnt = If(Marshal.IsComObject(_BimAppl), Marshal.ReleaseComObject(_BimAppl), 0)
             Loop Until (lCnt <= 0)
             _BimAppl = Nothing
         End If
@@ -146,7 +146,7 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
         If Not IsNothing(_BimAppServer) Then
             Dim lCnt As Integer
             Do
-                lCnt = Marshal.ReleaseComObject(_BimAppServer)
+                lCnt = If(Marshal.IsComObject(_BimAppServer), Marshal.ReleaseComObject(_BimAppServer), 0)
             Loop Until (lCnt <= 0)
             _BimAppServer = Nothing
         End If
@@ -563,7 +563,7 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
         Try
             ' Create the bim application server object
             BimAppServer.ProjectBaseDirectory = GetAvaProjectDirectory()
-            DoDeleteModelProject = BimAppServer.DeleteModelProject(aPjNr) <> 0
+            DoDeleteModelProject = BimAppServer.DeleteModelProject(aPjNr) = 0
         Finally
             ' Free the application server object
             FreeBimAppServer()

@@ -82,7 +82,17 @@ Imports bp_BimDataServer
         End Set
     End Property
 
-    Public WriteOnly Property CadGuid() As String
+    ''' <summary>
+    ''' The CAD element's GUID in the standard form that the server filters take, from its IFC GUID.
+    ''' </summary>
+    <XmlIgnore()> Public Property CadGuid() As String
+        Get
+            If CadElementKey <> "" Then
+                Return IfcGuid.IfcGuid.FromIfcGUID(CadElementKey).ToString
+            Else
+                Return String.Empty
+            End If
+        End Get
         Set(ByVal value As String)
 
         End Set
@@ -251,7 +261,7 @@ Imports bp_BimDataServer
             L_XmlSerializer = New XmlSerializer(L_Result.GetType)
             Try
 
-                File.WriteAllText("c:\QuantityStatement.XML", AXmlData)
+                File.WriteAllText(Path.Combine(Path.GetTempPath(), "QuantityStatement.XML"), AXmlData)
 
                 Try
                     L_Result = L_XmlSerializer.Deserialize(L_XmlStreamReader)

@@ -47,8 +47,9 @@ namespace bp_Runtime
             if (window == null) AllgmeterInit();
             window.Text = sFormCaption;
             label.Text = sBeschriftung;
-            bar.Minimum = Math.Min(lMinVal, lMaxVal);
-            bar.Maximum = Math.Max(lMinVal, lMaxVal);
+            // The bar shows no negative values: an empty range (0 to -1) is an empty bar.
+            bar.Minimum = Math.Max(0, Math.Min(lMinVal, lMaxVal));
+            bar.Maximum = Math.Max(bar.Minimum, Math.Max(lMinVal, lMaxVal));
             bar.Value = bar.Minimum;
             cancel.Visible = bShowCancel != 0;
             Show();
