@@ -58,12 +58,12 @@ Public Class ClassSiradosMDIImport
 
             Dim str As New StreamReader(filename, System.Text.Encoding.Default)
             ' The whole file is read once only to choose the encoding: with the RTF format line
-            ' the system ANSI code page is used, otherwise code page 850. The file is then
-            ' reopened from the start.
+            ' the ANSI code page of the German Windows (1252; Mono's Encoding.Default is UTF-8) is
+            ' used, otherwise code page 850. The file is then reopened from the start.
             Dim ZInhalt As String = str.ReadToEnd
             str.Close()
             If ZInhalt.Contains("[FORMAT]a;RTF;Format[END]") Then
-                str = New StreamReader(filename, System.Text.Encoding.Default)
+                str = New StreamReader(filename, System.Text.Encoding.GetEncoding(1252))
             Else
                 str = New StreamReader(filename, System.Text.Encoding.GetEncoding(850))
             End If

@@ -13,15 +13,15 @@ Public Class clsMassen
         End If
 
         Dim sOrderBy As String = "IdVon"
-        Dim collMassenTabMASHead As List(Of Allgemein.DB.SingleDBObj) = Allgemein.DB.BPDBEngine.GetObjectResultList(parDBName, GetType(cBPMassenTabMasHead), whereIdVonListHeadUnterKS, sOrderBy, Nothing, Nothing)
+        Dim collMassenTabMASHead As List(Of Allgemein.DB.SingleDBObj) = Allgemein.DB.BPDBEngine.GetObjectResultList(parDBName, GetType(cBaseTabMasHead), whereIdVonListHeadUnterKS, sOrderBy, Nothing, Nothing)
 
         sOrderBy = "IdVon, MasZl"
-        Dim collMassenTabMassen As List(Of Allgemein.DB.SingleDBObj) = Allgemein.DB.BPDBEngine.GetObjectResultList(parDBName, GetType(cBPMassenTabMassen), whereIdVonListHeadUnterKS, sOrderBy, Nothing, Nothing)
+        Dim collMassenTabMassen As List(Of Allgemein.DB.SingleDBObj) = Allgemein.DB.BPDBEngine.GetObjectResultList(parDBName, GetType(cBaseTabMassen), whereIdVonListHeadUnterKS, sOrderBy, Nothing, Nothing)
 
-        For Each objMassenTabMASHead As cBPMassenTabMasHead In collMassenTabMASHead
+        For Each objMassenTabMASHead As cBaseTabMasHead In collMassenTabMASHead
             Dim objNt1raw As New clsMassenansatz
             objNt1raw.BPMassenTabMasHead = objMassenTabMASHead
-            For Each objMassenTabMassen As cBPMassenTabMassen In collMassenTabMassen
+            For Each objMassenTabMassen As cBaseTabMassen In collMassenTabMassen
                 ' Lines are matched to a head by IdVon alone.
                 If objMassenTabMassen.IdVon = objMassenTabMASHead.IdVon Then
                     objNt1raw.CollOfBPMassenTabMassen.Add(objMassenTabMassen)
@@ -35,7 +35,7 @@ Public Class clsMassen
     Public Shared Function MassenKonvertierung(sDBName As String) As Integer
         If Allgemein.DB.BPDBEngine.GETDBMode <> Allgemein.DB.LocalDBType.BP3DB Then Return 0
 
-        Dim newBPMassenObject As New cBPMassenTabMassen
+        Dim newBPMassenObject As New cBaseTabMassen
         newBPMassenObject.FullDatabaseName = sDBName
         newBPMassenObject.IdMas = -1
         newBPMassenObject.Laden_NoMsg()
@@ -386,7 +386,7 @@ Ende:
                " AND IdVon = " & parIdVon.ToString
         Dim lAffectedMassen As List(Of Hashtable) = Allgemein.DB.BPDBEngine.SetUpSELECT(parFullDatabaseName, sSQL)
         Dim iMax As Integer = 0
-        Dim lstMassenIDs(iMax) As Integer
+        Dim lstMassenIDs() As Integer = {}
         For Each objHash As Hashtable In lAffectedMassen
             ReDim Preserve lstMassenIDs(iMax)
             lstMassenIDs(iMax) = CInt(objHash("IdMas".ToUpper))
@@ -503,21 +503,21 @@ Ende:
             sOrderZiel = "MasZl"
 
             ' Collection Massen holen + kopieren - Anfang
-            collMassen_1_Quelle = Allgemein.DB.BPDBEngine.GetObjectResultColl(parQuelleFullDatabaseName, GetType(cBPMassenTabMassen), sWhereQuelle, sOrderQuelle, Nothing, Nothing)
-            Dim collMassen_2_ZielExistent As Collection = Allgemein.DB.BPDBEngine.GetObjectResultColl(parZielFullDatabaseName, GetType(cBPMassenTabMassen), sWhereZiel, sOrderZiel, Nothing, Nothing)
+            collMassen_1_Quelle = Allgemein.DB.BPDBEngine.GetObjectResultColl(parQuelleFullDatabaseName, GetType(cBaseTabMassen), sWhereQuelle, sOrderQuelle, Nothing, Nothing)
+            Dim collMassen_2_ZielExistent As Collection = Allgemein.DB.BPDBEngine.GetObjectResultColl(parZielFullDatabaseName, GetType(cBaseTabMassen), sWhereZiel, sOrderZiel, Nothing, Nothing)
             Dim collMassen_3_udendKopien As New Collection
             iOffset = 1 ' Kopierte Zeilen starten mit laufender Zeile 1, wenn im Ziel noch keine Zeilen vorhanden sind
             If collMassen_2_ZielExistent.Count > 0 Then
                 ' The target collection is ordered by MasZl, so its last item holds the highest
                 ' line number. Copies continue after it; e.g. a last MasZl of 7 gives 8, 9 and so
                 ' on.
-                iOffset = DirectCast(collMassen_2_ZielExistent(collMassen_2_ZielExistent.Count), cBPMassenTabMassen).MasZl + 1
+                iOffset = DirectCast(collMassen_2_ZielExistent(collMassen_2_ZielExistent.Count), cBaseTabMassen).MasZl + 1
             End If
             ' Runs before any copy is written and returns at once unless the engine is in BP3DB
             ' mode.
             MassenKonvertierung(parZielFullDatabaseName)
-            For Each objMASSEN_1Quelle As cBPMassenTabMassen In collMassen_1_Quelle
-                Dim objMASSEN_3ZielKopie As cBPMassenTabMassen = objMASSEN_1Quelle.Clone
+            For Each objMASSEN_1Quelle As cBaseTabMassen In collMassen_1_Quelle
+                Dim objMASSEN_3ZielKopie As cBaseTabMassen = objMASSEN_1Quelle.Clone
 
                 objMASSEN_3ZielKopie.FullDatabaseName = parZielFullDatabaseName
                 objMASSEN_3ZielKopie.IdMas = 0
@@ -603,16 +603,16 @@ Ende:
             sWhereQuelleHead = "TabMasHead.KennVon = '" & SqlWert(parQuelleKennVon) & "' AND TabMasHead.IdVon = " & parQuelleIDVon
             Dim sWhereZielHead As String = ""
             sWhereZielHead = "TabMasHead.KennVon = '" & SqlWert(parZielKennVon) & "' AND TabMasHead.IdVon = " & parZielIDVon
-            Dim collMassenHead_1_quelle As Collection = Allgemein.DB.BPDBEngine.GetObjectResultColl(parQuelleFullDatabaseName, GetType(cBPMassenTabMasHead), sWhereQuelleHead, "", Nothing, Nothing)
-            Dim collMassenHead_2_ZielExistent As Collection = Allgemein.DB.BPDBEngine.GetObjectResultColl(parZielFullDatabaseName, GetType(cBPMassenTabMasHead), sWhereZielHead, "", Nothing, Nothing)
+            Dim collMassenHead_1_quelle As Collection = Allgemein.DB.BPDBEngine.GetObjectResultColl(parQuelleFullDatabaseName, GetType(cBaseTabMasHead), sWhereQuelleHead, "", Nothing, Nothing)
+            Dim collMassenHead_2_ZielExistent As Collection = Allgemein.DB.BPDBEngine.GetObjectResultColl(parZielFullDatabaseName, GetType(cBaseTabMasHead), sWhereZielHead, "", Nothing, Nothing)
             If collMassenHead_1_quelle.Count > 0 Then
-                For Each objMassenHead_1_quelle As cBPMassenTabMasHead In collMassenHead_1_quelle
-                    Dim objMassenHead_2_ToCopy As cBPMassenTabMasHead = Nothing
+                For Each objMassenHead_1_quelle As cBaseTabMasHead In collMassenHead_1_quelle
+                    Dim objMassenHead_2_ToCopy As cBaseTabMasHead = Nothing
                     ' An existing target head is reused (the first one) and only re-pointed.
                     ' Otherwise the source head is cloned, and IdMasHead 0 makes it a new record.
                     If collMassenHead_2_ZielExistent.Count > 0 Then
                         ' Head vorhanden im Ziel, vorhandenen nehmen
-                        objMassenHead_2_ToCopy = DirectCast(collMassenHead_2_ZielExistent(1), cBPMassenTabMasHead)
+                        objMassenHead_2_ToCopy = DirectCast(collMassenHead_2_ZielExistent(1), cBaseTabMasHead)
                     Else
                         objMassenHead_2_ToCopy = objMassenHead_1_quelle.Clone()
                         objMassenHead_2_ToCopy.IdMasHead = 0

@@ -2,9 +2,9 @@ Public Class clsMassenansatz
     ''' <summary>
     ''' Nothing means no header record.
     ''' </summary>
-    Public Property BPMassenTabMasHead As cBPMassenTabMasHead = Nothing
+    Public Property BPMassenTabMasHead As cBaseTabMasHead = Nothing
     ''' <summary>
     ''' Never Nothing; callers fill this list but cannot replace it.
     ''' </summary>
-    Public ReadOnly Property CollOfBPMassenTabMassen As New List(Of cBPMassenTabMassen)
+    Public ReadOnly Property CollOfBPMassenTabMassen As New List(Of cBaseTabMassen)
 End Class

@@ -1,4 +1,4 @@
-Module modEvaluate
+Public Module modEvaluate
     Const NumConst As Short = 3
     Const NumOps As Short = 29
     Const NumLogic As Short = 2
@@ -867,18 +867,6 @@ Das_War_Nix:
     End Function
 
     ''' <summary>
-    ''' The default compare is Text, which ignores case. If Replace fails, X stays unchanged.
-    ''' </summary>
-    Private Sub Ersetz(ByRef X As String, ByRef Ist As String, ByRef Soll As String,
-                                                 Optional ByRef nSuchArt As CompareMethod = CompareMethod.Text)
-
-        On Error Resume Next
-        Dim sTemp As String
-        sTemp = Replace(X, Ist, Soll, , , nSuchArt)
-        X = sTemp
-    End Sub
-
-    ''' <summary>
     ''' Counts non-overlapping matches, so "aaaa" with "aa" gives 2. An empty search text, DBNull,
     ''' or a value that cannot be converted to text gives 0.
     ''' </summary>
@@ -897,74 +885,6 @@ Das_War_Nix:
             p = InStr((p + Len(Suchtext)), Text, Suchtext)
         Loop
         Zaehle = Haeufigkeit
-    End Function
-
-    ''' <summary>
-    ''' Finds the last sSuch in sGanzString, leaving lStartRechts characters uncut on the right. It
-    ''' returns the text after that match, or the text before it when bReturnLeftPart is set. For a
-    ''' one-character sSuch, lStartRechts is advanced past the match so a repeated call finds the
-    ''' next one to the left. For example, "a,b,c" with "," returns "c" and sets 2, then returns "b"
-    ''' and sets 4.
-    ''' </summary>
-    Private Function ParseStringRueck(ByRef lStartRechts As Integer, ByVal sGanzString As String, ByVal sSuch As String, ByRef bLeerIfNixDa As Boolean, Optional ByRef bReturnLeftPart As Boolean = False) As String
-        Dim lSPos As Integer, lSPosLetztes As Integer, sGanzStringBis As String
-
-        If Len(sGanzString) < lStartRechts Then
-
-            lStartRechts = 0
-            ParseStringRueck = ""
-
-            Exit Function
-        End If
-
-        sGanzStringBis = Left(sGanzString, Len(sGanzString) - lStartRechts)
-
-
-        If Len(sGanzStringBis) < Len(sSuch) Then
-
-            lStartRechts = 0
-            ParseStringRueck = ""
-
-            Exit Function
-        End If
-
-        lSPos = 0
-        lSPosLetztes = 0
-
-        Do
-
-            lSPosLetztes = lSPos
-            lSPos = InStr((lSPosLetztes + 1), sGanzStringBis, sSuch, vbBinaryCompare)
-
-        Loop While lSPos
-
-
-        If lSPosLetztes = 0 Then
-
-            ' With no match, bLeerIfNixDa decides between an empty result and the whole searched
-            ' part. lStartRechts is reset to 0.
-            If bLeerIfNixDa = True Then
-                ParseStringRueck = ""
-            Else
-                ParseStringRueck = sGanzStringBis
-
-            End If
-
-            lStartRechts = 0
-            Exit Function
-        End If
-
-        If bReturnLeftPart = False Then
-
-            ParseStringRueck = Mid(sGanzStringBis, (lSPosLetztes + Len(sSuch)))
-
-        Else
-
-            ParseStringRueck = Mid(sGanzStringBis, 1, lSPosLetztes - Len(sSuch))
-        End If
-
-        lStartRechts = Len(sGanzString) - lSPosLetztes + Len(sSuch)
-
     End Function
 
 End Module

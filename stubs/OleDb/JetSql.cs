@@ -1,7 +1,7 @@
 // Stand-in for the Jet SQL dialect of the Jet OLE DB provider, on SQLite: the translation of the Jet
 // SQL that the suite sends, and the Jet column types. Covered (only what the suite's SQL uses):
 // - "..." text literals, #m/d/yyyy hh:nn:ss# and #hh:nn:ss# date literals, True (-1) and False (0);
-// - * and ? wildcards in the pattern after LIKE, DELETE * FROM, "?" parameters;
+// - * and ? wildcards in the pattern after LIKE, DELETE * FROM and DELETE table.* FROM, "?" parameters;
 // - SELECT ... INTO table (the table is made from the columns of the SELECT) and Jet's IN 'file' after
 //   a table name (the file is attached to the connection);
 // - CREATE TABLE without fields, ALTER TABLE ... ADD field type [NOT NULL] [DEFAULT x],
@@ -81,6 +81,13 @@ namespace OleDbStandIn
                 {
                     output.Add(token);
                     i = next;
+                }
+                else if (upper == "DELETE" && NextIs(tokens, i, t => t != "*", out next) && NextIs(tokens, next, t => t == ".", out int dot)
+                    && NextIs(tokens, dot, t => t == "*", out int star))
+                {
+                    // DELETE table.* FROM table
+                    output.Add(token);
+                    i = star;
                 }
                 else
                 {
