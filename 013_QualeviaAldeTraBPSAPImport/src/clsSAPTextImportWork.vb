@@ -195,8 +195,8 @@ Friend Class clsSAPTextImportWork
         End Set
     End Property
     ''' <summary>
-    ''' Creates the project if ProNr is not found. An existing project is saved only when the first
-    ''' 40 characters of ProBez after Laden differ from ProjektBezeichnung.
+    ''' Creates the project if ProNr is not found. An existing project takes ProjektBezeichnung as its
+    ''' ProBez, and is saved, only when the first 40 characters of its stored ProBez differ from it.
     ''' </summary>
     Public Function makeProject() As Boolean
         Dim tmpProjekt As New cBaseProjekt()
@@ -215,6 +215,7 @@ Friend Class clsSAPTextImportWork
         If tmpProjekt.Exist() > 0 Then
             tmpProjekt.Laden()
             If Left$(tmpProjekt.ProBez, 40) <> Me.ProjektBezeichnung Then
+                tmpProjekt.ProBez = Me.ProjektBezeichnung
                 tmpProjekt.Speichern()
             End If
         Else

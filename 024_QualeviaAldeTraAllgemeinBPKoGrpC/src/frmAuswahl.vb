@@ -1,4 +1,4 @@
-Imports BPCoreLib
+Imports Qualevia.Allgemein.Base
 
 ''' <summary>
 ''' Selection dialog for cost-group heads or detail lines. Results are read from RetID, RetIDs and

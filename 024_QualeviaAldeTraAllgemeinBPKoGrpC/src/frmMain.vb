@@ -1072,9 +1072,9 @@ Public Class frmMain
                         ' cut to 60 characters. The stored description is always capped at 255.
                         If (Len(.Item(parEditRow, .Cols("Bezeichnung").Index).ToString) > 60 And _
                         (Not Me.KoKostenGrpHead.VonKunde)) Then
-                            .Item(parEditRow, .Cols("Bezeichnung").Index) = Left(.Item(parEditRow, .Cols("Bezeichnung").Index).ToString, 60)
+                            .Item(parEditRow, .Cols("Bezeichnung").Index) = Strings.Left(.Item(parEditRow, .Cols("Bezeichnung").Index).ToString, 60)
                         End If
-                        myKoKostenGrpDetail.Bezeichnung = Left(.Item(parEditRow, .Cols("Bezeichnung").Index).ToString, 255)
+                        myKoKostenGrpDetail.Bezeichnung = Strings.Left(.Item(parEditRow, .Cols("Bezeichnung").Index).ToString, 255)
 
                         If (Not IsNumeric(.Item(parEditRow, .Cols("MWSt").Index).ToString)) Then
                             .Item(parEditRow, .Cols("MWSt").Index) = ""

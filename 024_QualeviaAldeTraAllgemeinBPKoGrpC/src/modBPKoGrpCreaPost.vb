@@ -15,7 +15,7 @@ Module modBPKoGrpCreaPost
             bpPost.PostSend(0, "bpkogrpcrea", , 0, "kostenplanung", , 0, , , , , "kgdeleted")
             ' Frees the COM object now rather than at garbage collection; bpPost must not be used
             ' after this.
-            Runtime.InteropServices.Marshal.ReleaseComObject(bpPost)
+            If Runtime.InteropServices.Marshal.IsComObject(bpPost) Then Runtime.InteropServices.Marshal.ReleaseComObject(bpPost)
             bpPost = Nothing
         End If
 
@@ -30,7 +30,7 @@ Module modBPKoGrpCreaPost
 
         If Not bpPost Is Nothing Then
             bpPost.PostSend(0, "bpkogrpcrea", , 0, "kostenplanung", , 0, , , , , "kgnew")
-            Runtime.InteropServices.Marshal.ReleaseComObject(bpPost)
+            If Runtime.InteropServices.Marshal.IsComObject(bpPost) Then Runtime.InteropServices.Marshal.ReleaseComObject(bpPost)
             bpPost = Nothing
         End If
 

@@ -3,8 +3,8 @@ Public Class frmSplitSummen
     Private colSPLITNUMMER As Integer = 1
     Private colBEZ As Integer = 2
     Private colWERTLV As Integer = 3
-    Private colWERTRP As Integer = 4
-    Private colWERTLA As Integer = 5
+    Private colWERTLA As Integer = 4
+    Private colWERTRP As Integer = 5
     Private colDATUM As Integer = 6
 
     Private lngfProjektID As Long
@@ -162,7 +162,7 @@ Public Class frmSplitSummen
                 .TextMatrix(lngRow, colWERTLA) = Format(objBase.WertLA, strFormat)
                 .TextMatrix(lngRow, colDATUM) = Format(objBase.Aktualisierung, "dd.MM.yyyy HH:mm:ss")
                 If objBase.Stufe = 1 Then
-                    .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpFontBold, lngRow, colSPLITNUMMER, lngRow, colWERTLA) = True
+                    .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpFontBold, lngRow, colSPLITNUMMER, lngRow, colWERTRP) = True
                 End If
                 ' Rows marked as subtotal become tree nodes, so each split can be folded like a
                 ' heading.

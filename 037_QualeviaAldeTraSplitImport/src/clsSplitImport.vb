@@ -1,6 +1,6 @@
 Imports Qualevia.Allgemein
 Imports Qualevia.AldeTra
-Imports Qualevia.AldeTra.SplitImport.FunktionenNET
+Imports Qualevia.Allgemein.Base.FunktionenNET
 
 ''' <summary>
 ''' Imports a cost-group catalogue from an Excel sheet and builds a project's split hierarchy of
@@ -176,6 +176,8 @@ Public Class clsSplitImport
             frmImp.Dispose()
             frmImp = Nothing
 
+            ' Each run gets a progress window of its own; the last run disposed of its window.
+            frmProg = New frmProgress
             frmProg.Show()
 
             ' An empty file path skips the import, and the splitting is then built from the
@@ -264,7 +266,7 @@ Public Class clsSplitImport
                     ' Excel process does not stay open.
                     If xlsApp IsNot Nothing Then
                         xlsApp.Quit()
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(xlsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
                     End If
                     xlsApp = Nothing
                 End Try
@@ -373,6 +375,8 @@ Public Class clsSplitImport
             frmImp.Dispose()
             frmImp = Nothing
 
+            ' Each run gets a progress window of its own; the last run disposed of its window.
+            frmProg = New frmProgress
             frmProg.Show()
 
             If mvarExcelDatei <> "" Then
@@ -442,7 +446,7 @@ Public Class clsSplitImport
                 Finally
                     If xlsApp IsNot Nothing Then
                         xlsApp.Quit()
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(xlsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
                     End If
                     xlsApp = Nothing
                 End Try
@@ -492,11 +496,12 @@ Public Class clsSplitImport
     ''' </summary>
     Private Sub erstelleSplitHierarchieRekursiv(parNode As TreeNode, parLevel As Integer, parAnz As Integer, sSeparator As String)
 
-        ' Static locals live per instance and survive across recursion levels and later calls.
-        ' iCount counts every node saved so far for the progress bar, and iProId is looked up
-        ' only once.
+        ' Static locals live per instance and survive across recursion levels. iCount counts
+        ' every node saved so far for the progress bar, and iProId is looked up once per run: the
+        ' top call of a run (the root, level 0) starts both afresh.
         Static iCount As Integer = 0
         Static iProId As Integer = 0
+        If parLevel = 0 Then iCount = 0 : iProId = 0
 
         Dim iLevel As Integer
 

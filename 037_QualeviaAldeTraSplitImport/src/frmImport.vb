@@ -82,7 +82,7 @@ Public Class frmImport
 
             ' Releases the COM reference after closing, so no Excel instance stays tied to this
             ' form.
-            Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApplikation)
+            If Runtime.InteropServices.Marshal.IsComObject(ExcelApplikation) Then Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApplikation)
 
             ExcelApplikation = Nothing
         End Try

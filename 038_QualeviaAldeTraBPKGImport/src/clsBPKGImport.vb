@@ -321,7 +321,7 @@ Public Class clsBPKGImport
                 ' Quits Excel so no Excel process is left running after the import.
                 If xlApp IsNot Nothing Then
                     xlApp.Quit()
-                    ReleaseComObject(xlApp)
+                    If IsComObject(xlApp) Then ReleaseComObject(xlApp)
                 End If
                 xlApp = Nothing
             End Try

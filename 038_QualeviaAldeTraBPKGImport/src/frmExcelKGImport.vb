@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 Imports Qualevia.Allgemein
-Imports Qualevia.AldeTra.BaseClass
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 ''' <summary>
 ''' Dialog that collects Excel import settings; the caller reads bOk after the form is hidden to
@@ -77,7 +77,7 @@ Public Class frmExcelKGImport
             End If
             ' Runs after the kill or Quit, so the COM reference is released whether or not the
             ' process is still alive.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcelStart)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oExcelStart) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcelStart)
             oExcelStart = Nothing
         End Try
     End Sub

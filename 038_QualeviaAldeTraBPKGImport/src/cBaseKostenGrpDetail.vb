@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports Qualevia.Allgemein.DB
+Namespace Global.Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 <IsSingleDBObj()> _
 Public Class cBaseKostenGrpDetail
@@ -57,3 +58,4 @@ Public Class cBaseKostenGrpDetail
     <IsDBField(LenText:=50)> Public Property ParentDINNummer() As String
     <IsDBField(LenText:=40)> Public Property KostenGrpDetail_GUID As String
 End Class
+End Namespace

@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Qualevia.Allgemein.DB
+Namespace Global.Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 ''' <summary>
 ''' Holds one cost-group scheme head and its detail positions, both as a keyed collection and as a
@@ -126,7 +127,7 @@ Public Class cKoKostenGrpHead
     ''' Without a separator, nesting is worked out from number prefixes after trailing zeros are
     ''' stripped. For example "300" becomes "3", so "310" (cleaned "31") nests under it.
     ''' </summary>
-    Friend Sub fillTree()
+    Public Sub fillTree()
 
         ' ablegen um das compilerwarning wann immer möglich zu unterdrücken
         ' Als Local um nicht in den globalen Scope aufzunehmen
@@ -455,7 +456,7 @@ Public Class cKoKostenGrpHead
     ''' <summary>
     ''' Collects all descendants in depth-first order, excluding parNodeParent itself.
     ''' </summary>
-    Friend Sub getAllChildsKostenGrpDetailRekursiv(ByVal parNodeParent As TreeNode, ByVal parKeysCollection As Collection)
+    Public Sub getAllChildsKostenGrpDetailRekursiv(ByVal parNodeParent As TreeNode, ByVal parKeysCollection As Collection)
         For Each locTN As TreeNode In parNodeParent.Nodes
             Dim kgdItem As cKoKostenGrpDetail = CType(locTN.Tag, cKoKostenGrpDetail)
             parKeysCollection.Add(kgdItem, locTN.Name)
@@ -812,3 +813,4 @@ Public Class cKoKostenGrpHead
     End Function
 
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports Qualevia.Allgemein.DB
+Namespace Global.Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 ''' <summary>
 ''' Cost-group catalogue head. It shares DPOOL.BP3DB and the SYSTEM path with
@@ -68,3 +69,4 @@ Public Class cBaseKostenGrpHead
         End Set
     End Property
 End Class
+End Namespace

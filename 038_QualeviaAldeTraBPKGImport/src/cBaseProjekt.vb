@@ -1,4 +1,5 @@
 Imports Qualevia.Allgemein.DB
+Namespace Global.Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 ''' <summary>
 ''' Maps one row of the Projekt table in PROJEKT.BP3DB. Every property tagged IsDBField is a column,
@@ -800,3 +801,4 @@ Public Class cBaseProjekt
     End Property
 
 End Class
+End Namespace
