@@ -12,11 +12,6 @@ Partial Public Class frmProjTree
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
 
 
-    ''' <summary>
-    ''' whatKindOfTree is compared with this value to tell the units-with-projects tree from the
-    ''' flat list.
-    ''' </summary>
-    Private Const TREE_STRUKTUREN_MIT_PROJEKTEN As Integer = 100
 
 #End Region
 

@@ -213,6 +213,14 @@ Partial Public Class frmCreateProjekt
         mvarOutProjektID = Axbp_Projekt1.lProjID
     End Sub
 
+    ''' <summary>
+    ''' Sets the project control to a new, empty project; "NEU" marks it as not saved yet.
+    ''' </summary>
+    Private Sub projektNeu()
+        Me.Axbp_Projekt1.Tag = "NEU"
+        Me.Axbp_Projekt1.lNeu()
+    End Sub
+
     Private Sub LoadSetting_FRMStartLocationSize()
         Dim sIniSect As String
         Dim sIniEintrag As String

@@ -1,5 +1,5 @@
 Imports bpLib = BPCoreLib.ModCoreFunctions
-Imports bpLibLicense = BPCoreLib.modLicenseServerNET
+Imports bpLibLicense = Qualevia.Allgemein.Base.modLicenseServerNET
 Imports bpMsgBox = Qualevia.Allgemein.MsgBox.bpMsgBoxClass
 Imports bpAllgemein = Qualevia.Allgemein.Allgemein
 Imports bpAllgFct = Qualevia.Allgemein.Allgemein.Functions

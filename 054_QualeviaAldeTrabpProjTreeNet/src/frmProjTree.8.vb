@@ -8,11 +8,6 @@ Imports BPSearchDialogNET.cBpSearchDialog
 Partial Public Class frmProjTree
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
-    ''' <summary>
-    ''' Possible values of whatKindOfTree. They are distinct, so at most one branch in cmdOK_Click
-    ''' runs.
-    ''' </summary>
-    Const TREE_STRUKTUREN_MIT_PROJEKTEN As Int32 = 100
 
     'Mit OK
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click

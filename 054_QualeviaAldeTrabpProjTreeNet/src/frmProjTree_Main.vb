@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports Qualevia.AldeTra.BPCoreLibNET
 Imports bp_CreateProjekt
 Imports Qualevia.Allgemein
@@ -7,15 +7,6 @@ Imports Qualevia.Allgemein.BPSearchDialogNET
 Partial Public Class frmProjTree
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
-    ''' <summary>
-    ''' Tree mode in which opening a project loads its orders.
-    ''' </summary>
-    Private Const TREE_PROJEKTE_MIT_AUFTRAG As Integer = 600
-
-    ''' <summary>
-    ''' Tree mode in which opening a project loads its orders and their payments.
-    ''' </summary>
-    Private Const TREE_PROJEKTE_MIT_AUFTRAG_ZAHLUNG As Integer = 700
 
 
     ''' <summary>

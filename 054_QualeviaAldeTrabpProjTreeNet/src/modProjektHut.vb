@@ -3,7 +3,7 @@ Imports Qualevia.Allgemein.DB
 Imports System.Collections.Generic
 Imports System.Windows.Forms
 
-Module modProjektHut
+Public Module modProjektHut
     Public bComeFromHut As Boolean = False
     Public lHutStrukturId As Integer = 0
 

@@ -710,13 +710,6 @@ Public Module modUserVerwLoginNET
                         ' they match only when Typ is stored in upper case.
                         sKey = CStr(objItem("TYP")) & CStr(objItem("KUERZEL")).ToUpper
                         With dicUserBerecht
-                            If .Contains(sKey) Then
-                                .Remove(sKey)
-                            End If
-                            .Add(sKey,
-                            CStr(IIf(objItem("LESEN"), "-1", "+0")) &
-                            CStr(IIf(objItem("SCHREIBEN"), "-1", "+0")) &
-                            CStr(IIf(objItem("BESITZER"), "-1", "+0")))
                             If Not .Contains(sKey) Then
                                 .Add(sKey,
                                 CStr(IIf(objItem("LESEN"), "-1", "+0")) &
