@@ -16,7 +16,7 @@ Partial Public Class EleDetailGrid
 
 
             Rows.Count = 1
-            BechFlexLoadSCHEMA("ElementKatalogDetailGrid", "")
+            SolteVikLoadSCHEMA("ElementKatalogDetailGrid", "")
             Tree.Column = 1
 
             '' Drag & Drop settings

@@ -247,7 +247,7 @@ Public Class EleTreeGrid
                 HITEXT = False
                 If eleTyp <> "" And eleText <> "" Then
                     If Element.Typ = eleTyp And Element.Typ <> bpEleKat.ClassElementTyp.Position And Element.Typ <> bpEleKat.ClassElementTyp.Ueberschrift _
-                        And (InStr(UCase(Element.Kurztext), UCase(eleText)) > 0 Or Left(UCase(Element.Nummer), Len(eleText)) = UCase(eleText)) Then
+                        And (InStr(UCase(Element.Kurztext), UCase(eleText)) > 0 Or ModBpIniNET.Left(UCase(Element.Nummer), Len(eleText)) = UCase(eleText)) Then
                         HITEXT = True
                     End If
 
@@ -255,7 +255,7 @@ Public Class EleTreeGrid
                     If eleTyp <> "" AndAlso (Element.Typ = eleTyp) Then
                         HITEXT = True
                     ElseIf eleText <> "" And Element.Typ <> bpEleKat.ClassElementTyp.Position And Element.Typ <> bpEleKat.ClassElementTyp.Ueberschrift _
-                        And (InStr(UCase(Element.Kurztext), UCase(eleText)) > 0 Or Left(UCase(Element.Nummer), Len(eleText)) = UCase(eleText)) Then
+                        And (InStr(UCase(Element.Kurztext), UCase(eleText)) > 0 Or ModBpIniNET.Left(UCase(Element.Nummer), Len(eleText)) = UCase(eleText)) Then
                         HITEXT = True
                     End If
                 End If
@@ -266,7 +266,7 @@ Public Class EleTreeGrid
                     ' one container.
                     Me.FillRowData(CType(Element, bpEleKat.ClassInnerBasis).Containers.First, Me.Rows.Count - 1, 1)
 
-                    For Each Container In CType(Element, bpEleKat.ClassInnerBasis).Children
+                    For Each Container As bpEleKat.ClassContainer In CType(Element, bpEleKat.ClassInnerBasis).Children
                         Me.FillGridRow(Container, Element, 2, True)
                     Next
                 End If

@@ -3,7 +3,7 @@ Imports C1.Win.C1FlexGrid
 
 ' Klasse, welche die Oberfläche für einen Katalog darstellt
 Public Class ElementKatalogGrid
-    Inherits Qualevia.AldeTra.Allgemein.SolteVik.BechFlex
+    Inherits Qualevia.AldeTra.Allgemein.SolteVik.SolteVik
 
     ' Variablen, welche die Default-Werte wie z.B. die Mehrwertssteuer aufnehmen
     Protected _Settings As ClassSettings

@@ -239,8 +239,8 @@ Partial Class FormCopyWindow
         'EleTreeGrid1
         '
         Me.EleTreeGrid1.AllowEditing = False
-        Me.EleTreeGrid1.BechFLEXconfigDB = Nothing
-        Me.EleTreeGrid1.BechFLEXsaveProfileChanges = True
+        Me.EleTreeGrid1.SolteVikconfigDB = Nothing
+        Me.EleTreeGrid1.SolteViksaveProfileChanges = True
         Me.EleTreeGrid1.ColumnInfo = "0,0,0,0,0,85,Columns:"
         Me.EleTreeGrid1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.EleTreeGrid1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

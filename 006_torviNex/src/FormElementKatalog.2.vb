@@ -129,7 +129,7 @@ Partial Public Class FormElementKatalog
     End Sub
 
     Private Sub take_it()
-        If bppost Is Nothing Then bppost = New bp_Runtime.bp_PostClass
+        If bppost Is Nothing Then bppost = New bp_Runtime.bp_Post
         Try
             If BechFlexTree.Selection.IsValid = False Then Exit Sub
             If TypeOf (BechFlexTree.GetElement(BechFlexTree.Selection.r1)).Item Is ClassInnerElement = False Then Exit Sub
@@ -165,6 +165,9 @@ Partial Public Class FormElementKatalog
 
         BechFlexTree.Settings = _Settings
         BechFlexDetail.Settings = _Settings
+        If clsClip Is Nothing Then clsClip = New bp_Runtime.bp_Clip
+        BechFlexTree.clsClip = clsClip
+        BechFlexDetail.clsClip = clsClip
 
         BechFlexDetail.Cols(BechFlexDetail.GetCol("Einheit")).Editor = _C1ComboDimension
         _Dimensionen = New ClassElementKatalog_DB_Dimensionen

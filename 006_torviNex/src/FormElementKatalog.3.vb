@@ -30,22 +30,22 @@ Partial Public Class FormElementKatalog
                     LabelStamm.Text = ""
                     LabelStammSelektion.Text = ""
 
-                    LabelStamm.Text = GarlevikFlexDetail.SelectedElement.StammLB + "_" + GarlevikFlexDetail.SelectedElement.StammTextquelle
-                    LabelStammSelektion.Text = CStr(GarlevikFlexDetail.SelectedElement.StammSelektionsNr)
+                    LabelStamm.Text = BechFlexDetail.SelectedElement.StammLB + "_" + BechFlexDetail.SelectedElement.StammTextquelle
+                    LabelStammSelektion.Text = CStr(BechFlexDetail.SelectedElement.StammSelektionsNr)
 
 
                     ' Encoding.Default is the system ANSI code page. MemToDoc receives the text as
                     ' bytes in that encoding.
                     Dim enc As System.Text.Encoding = System.Text.Encoding.Default
-                    Dim sLangtext As String = GarlevikFlexDetail.SelectedElement.Langtext
+                    Dim sLangtext As String = BechFlexDetail.SelectedElement.Langtext
                     If Len(sLangtext) > 0 Then
                         '-----------------------------------
                         'Daten anzeigen
                         Axbp_HE1.MemToDoc(enc.GetBytes(sLangtext))
                         Dim Text As New ClassElementKatalog_DB_Texte
-                        Text.SetDBName(GarlevikFlexDetail.SelectedElement.StammLB + "_" + GarlevikFlexDetail.SelectedElement.StammTextquelle)
+                        Text.SetDBName(BechFlexDetail.SelectedElement.StammLB + "_" + BechFlexDetail.SelectedElement.StammTextquelle)
                         Axbp_HE1.sStammTextDatabase = Text.FullDatabaseName
-                        Axbp_HE1.sStammID = GarlevikFlexDetail.SelectedElement.StammID
+                        Axbp_HE1.sStammID = BechFlexDetail.SelectedElement.StammID
                     End If
                 Catch
                 End Try
@@ -55,12 +55,12 @@ Partial Public Class FormElementKatalog
     End Sub
     Private Sub fillSubDetails()
         Dim selind As Integer = 0
-        If Not GarlevikFlexDetail.SelectedElement Is Nothing Then
+        If Not BechFlexDetail.SelectedElement Is Nothing Then
 
 
             ' Positions are tested first. The ElseIf makes sure a position never gets the
             ' sub-detail page, even if it would also match ClassInnerElement.
-            If TypeOf GarlevikFlexDetail.SelectedElement.Item Is ClassInnerPosition Then
+            If TypeOf BechFlexDetail.SelectedElement.Item Is ClassInnerPosition Then
                 ' Inserting or removing tab pages shifts the selection, so the index is saved here
                 ' and restored afterwards.
                 selind = TabControlDetail.SelectedIndex
@@ -73,7 +73,7 @@ Partial Public Class FormElementKatalog
                     TabControlDetail.TabPages.Remove(TabPageSubDetail)
                 End If
                 TabPagePositionLangtext.ImageKey = "POSITION"
-                TabPagePositionLangtext.Text = GarlevikFlexDetail.SelectedElement.Nummer
+                TabPagePositionLangtext.Text = BechFlexDetail.SelectedElement.Nummer
                 TabControlDetail.SelectedIndex = selind
                 ' The flag is set only when the restored page is the long-text page. fillHE does
                 ' nothing without it.
@@ -82,7 +82,7 @@ Partial Public Class FormElementKatalog
                 End If
                 fillHE()
 
-            ElseIf TypeOf GarlevikFlexDetail.SelectedElement.Item Is ClassInnerElement Then
+            ElseIf TypeOf BechFlexDetail.SelectedElement.Item Is ClassInnerElement Then
                 selind = TabControlDetail.SelectedIndex
                 If Not TabControlDetail.TabPages.Contains(TabPageSubDetail) Then
                     TabControlDetail.TabPages.Insert(1, TabPageSubDetail)
@@ -91,19 +91,19 @@ Partial Public Class FormElementKatalog
                     TabControlDetail.TabPages.Remove(TabPagePositionLangtext)
                 End If
                 Try
-                    TabPageSubDetail.ImageKey = GarlevikFlexDetail.SelectedElement.Typ
-                    TabPageSubDetail.Text = GarlevikFlexDetail.SelectedElement.Nummer
+                    TabPageSubDetail.ImageKey = BechFlexDetail.SelectedElement.Typ
+                    TabPageSubDetail.Text = BechFlexDetail.SelectedElement.Nummer
                 Catch
                 End Try
                 Try
 
                     TextBoxPreishinweisSub.DataBindings.Clear()
-                    TextBoxPreishinweisSub.DataBindings.Add(GetRtfOrNot(GarlevikFlexTree.SelectedElement.PreisHinweis), GarlevikFlexDetail.SelectedElement, "PreisHinweis")
+                    TextBoxPreishinweisSub.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.PreisHinweis), BechFlexDetail.SelectedElement, "PreisHinweis")
                     RichTextBoxHinweistextSub.DataBindings.Clear()
-                    RichTextBoxHinweistextSub.DataBindings.Add(GetRtfOrNot(GarlevikFlexTree.SelectedElement.Hinweistext), GarlevikFlexDetail.SelectedElement, "Hinweistext")
+                    RichTextBoxHinweistextSub.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.Hinweistext), BechFlexDetail.SelectedElement, "Hinweistext")
 
                     RichTextBoxKomplexbeschreibungSub.DataBindings.Clear()
-                    RichTextBoxKomplexbeschreibungSub.DataBindings.Add(GetRtfOrNot(GarlevikFlexTree.SelectedElement.KomplexBeschreibung), GarlevikFlexDetail.SelectedElement, "KomplexBeschreibung")
+                    RichTextBoxKomplexbeschreibungSub.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.KomplexBeschreibung), BechFlexDetail.SelectedElement, "KomplexBeschreibung")
                 Catch
                 End Try
                 TabControlDetail.SelectedIndex = selind
@@ -136,7 +136,7 @@ Partial Public Class FormElementKatalog
                 ' Positions have no detail page of their own. The tree moves to the parent element
                 ' instead.
                 If Ei.Typ = ClassElementTyp.Position Then
-                    GarlevikFlexTree.SelectParentElement()
+                    BechFlexTree.SelectParentElement()
                     Exit Sub
                 Else
                     TabPageDetailElement.ImageKey = Ei.Typ & "selected"
@@ -154,16 +154,16 @@ Partial Public Class FormElementKatalog
 
                     Try
                         TextBoxPreishinweis.DataBindings.Clear()
-                        TextBoxPreishinweis.DataBindings.Add(GetRtfOrNot(GarlevikFlexTree.SelectedElement.PreisHinweis), GarlevikFlexTree.SelectedElement, "PreisHinweis")
+                        TextBoxPreishinweis.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.PreisHinweis), BechFlexTree.SelectedElement, "PreisHinweis")
                         RichTextBoxHinweistext.DataBindings.Clear()
-                        RichTextBoxHinweistext.DataBindings.Add(GetRtfOrNot(GarlevikFlexTree.SelectedElement.Hinweistext), GarlevikFlexTree.SelectedElement, "Hinweistext")
+                        RichTextBoxHinweistext.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.Hinweistext), BechFlexTree.SelectedElement, "Hinweistext")
 
                         RichTextBoxKomplexbeschreibung.DataBindings.Clear()
-                        RichTextBoxKomplexbeschreibung.DataBindings.Add(GetRtfOrNot(GarlevikFlexTree.SelectedElement.KomplexBeschreibung), GarlevikFlexTree.SelectedElement, "KomplexBeschreibung")
+                        RichTextBoxKomplexbeschreibung.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.KomplexBeschreibung), BechFlexTree.SelectedElement, "KomplexBeschreibung")
 
 
                         TextBoxSkizzenPfad.DataBindings.Clear()
-                        TextBoxSkizzenPfad.DataBindings.Add("Text", GarlevikFlexTree.SelectedElement, "Datei1")
+                        TextBoxSkizzenPfad.DataBindings.Add("Text", BechFlexTree.SelectedElement, "Datei1")
                         PictureBox1.DataBindings.Clear()
                         ' The picture follows the sketch path through the text box, so the text
                         ' box binding must be set up before this one.
@@ -171,13 +171,13 @@ Partial Public Class FormElementKatalog
                     Catch
                     End Try
 
-                    GarlevikFlexDetail.FillElement(Ei)
+                    BechFlexDetail.FillElement(Ei)
                     ' The detail grid is treated as having one header row. The first data row is
                     ' selected only when one exists, and redraw is suspended to avoid flicker.
-                    If GarlevikFlexDetail.Rows.Count > 1 Then
-                        GarlevikFlexDetail.Redraw = False
-                        GarlevikFlexDetail.Rows(1).Selected = True
-                        GarlevikFlexDetail.Redraw = True
+                    If BechFlexDetail.Rows.Count > 1 Then
+                        BechFlexDetail.Redraw = False
+                        BechFlexDetail.Rows(1).Selected = True
+                        BechFlexDetail.Redraw = True
                     End If
                 End If
             End If
@@ -207,44 +207,44 @@ Partial Public Class FormElementKatalog
         'TreeView verschieben
         Select Case 1 - TabControlAnsicht.SelectedIndex
             Case 0
-                TabControlAnsicht.TabPages(0).Controls.Remove(GarlevikFlexTree)
-                SplitContainerHorizontal.Panel1.Controls.Add(GarlevikFlexTree)
-                GarlevikFlexTree.Top = 0
+                TabControlAnsicht.TabPages(0).Controls.Remove(BechFlexTree)
+                SplitContainerHorizontal.Panel1.Controls.Add(BechFlexTree)
+                BechFlexTree.Top = 0
                 ' Details are loaded only when the detail grid holds just its header row, so a
                 ' filled detail view is kept.
-                If GarlevikFlexDetail.Rows.Count = 1 Then
-                    fillDetails(CStr(GarlevikFlexTree.Rows(GarlevikFlexTree.Row)(GarlevikFlexTree.GUIDCol)))
+                If BechFlexDetail.Rows.Count = 1 Then
+                    fillDetails(CStr(BechFlexTree.Rows(BechFlexTree.Row)(BechFlexTree.GUIDCol)))
 
                 End If
             Case Else
-                SplitContainerHorizontal.Panel1.Controls.Remove(GarlevikFlexTree)
-                TabControlAnsicht.TabPages(0).Controls.Add(GarlevikFlexTree)
-                GarlevikFlexTree.Top = SplitContainerHorizontal.Top
+                SplitContainerHorizontal.Panel1.Controls.Remove(BechFlexTree)
+                TabControlAnsicht.TabPages(0).Controls.Add(BechFlexTree)
+                BechFlexTree.Top = SplitContainerHorizontal.Top
         End Select
         If TabControlAnsicht.SelectedIndex = 0 Then
-            GarlevikFlexTree.Width = 1109
+            BechFlexTree.Width = 1109
         Else
-            GarlevikFlexTree.Width = 430
+            BechFlexTree.Width = 430
 
         End If
 
     End Sub
 
 
-    Private Sub GarlevikFlexTree_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles GarlevikFlexTree.DoubleClick
+    Private Sub BechFlexTree_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BechFlexTree.DoubleClick
         'Detailansicht füllen
         If TabControlAnsicht.SelectedIndex = 0 Then
-            If Not GarlevikFlexTree.SelectedElement Is Nothing Then
+            If Not BechFlexTree.SelectedElement Is Nothing Then
                 ' Only elements that are not positions open the detail view.
-                If TypeOf GarlevikFlexTree.SelectedElement.Item Is ClassInnerElement And Not TypeOf GarlevikFlexTree.SelectedElement.Item Is ClassInnerPosition Then
-                    fillDetails(CType(GarlevikFlexTree.Rows(GarlevikFlexTree.Row)(GarlevikFlexTree.GUIDCol), String))
+                If TypeOf BechFlexTree.SelectedElement.Item Is ClassInnerElement And Not TypeOf BechFlexTree.SelectedElement.Item Is ClassInnerPosition Then
+                    fillDetails(CType(BechFlexTree.Rows(BechFlexTree.Row)(BechFlexTree.GUIDCol), String))
                     TabControlAnsicht.SelectedIndex = 1
                 End If
             End If
         End If
         'Neu
-        If GarlevikFlexTree.Rows(GarlevikFlexTree.Row).IsNode And GarlevikFlexTree.Rows(GarlevikFlexTree.Row).Visible Then
-            GarlevikFlexTree.Rows(GarlevikFlexTree.Row).Node.Collapsed = Not GarlevikFlexTree.Rows(GarlevikFlexTree.Row).Node.Collapsed
+        If BechFlexTree.Rows(BechFlexTree.Row).IsNode And BechFlexTree.Rows(BechFlexTree.Row).Visible Then
+            BechFlexTree.Rows(BechFlexTree.Row).Node.Collapsed = Not BechFlexTree.Rows(BechFlexTree.Row).Node.Collapsed
         End If
 
     End Sub
@@ -284,9 +284,9 @@ Partial Public Class FormElementKatalog
 Private Sub TakeClipPos(Optional ByVal targetRow As Integer = -2)
     ' This can be called off the UI thread. The call is then re-posted with BeginInvoke and
     ' returns at once, before anything is pasted.
-    If GarlevikFlexDetail.InvokeRequired Then
+    If BechFlexDetail.InvokeRequired Then
         Dim d As New delegateTakeClipPos(AddressOf TakeClipPos)
-        GarlevikFlexDetail.BeginInvoke(d, New Object() {targetRow})
+        BechFlexDetail.BeginInvoke(d, New Object() {targetRow})
     Else
             Dim IDListe As String() = Split(clsClip.sIDList, Chr(158))
             Dim myElementCopyList As New List(Of ClassContainer)
@@ -385,15 +385,15 @@ Private Sub TakeClipPos(Optional ByVal targetRow As Integer = -2)
             End If
             ' This is also called when the file is missing or no ID qualifies, and it then pastes
             ' an empty list.
-            GarlevikFlexDetail.PasteElements(New ClassCopyList(myElementCopyList, 0, Nothing), False, targetRow)
+            BechFlexDetail.PasteElements(New ClassCopyList(myElementCopyList, 0, Nothing), False, targetRow)
         End If
     End Sub
 
-    Private Sub clsStamm_Takedata(ByRef OLE_Bereich As enumCLIP_StorageArea)
+    Private Sub clsStamm_Takedata(ByRef OLE_Bereich As enumCLIP_StorageArea) Handles bpstamm.TakeData
 
         Try
             If OLE_Bereich = enumCLIP_StorageArea.BothDBs Then
-                If clsClip Is Nothing Then : clsClip = New bp_Runtime.bp_ClipClass : End If
+                If clsClip Is Nothing Then : clsClip = New bp_Runtime.bp_Clip : End If
                 '-----------------------------------
                 'Laden des Strings von der Zwischenablage
                 If clsClip.GetData(enumCLIP_StorageArea.BothDBs) = "LBS" Then
@@ -406,7 +406,7 @@ Private Sub TakeClipPos(Optional ByVal targetRow As Integer = -2)
 
     End Sub
 
-Private Sub clsPost_PostReceive(ByRef eSenderType As enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As enumCLIP_StorageArea, ByRef bSendBack As Boolean)
+Private Sub clsPost_PostReceive(ByRef eSenderType As enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As enumCLIP_StorageArea, ByRef bSendBack As Boolean) Handles bppost.PostReceive
 
 
     ' Parameters arrive as key=value pairs separated by Chr(158), the same separator TakeClipPos
@@ -465,9 +465,9 @@ Private Sub clsPost_PostReceive(ByRef eSenderType As enumPOST_SenderType, ByRef 
           Case "modus"
             Select Case aValue(1)
               Case "ersetzen"
-                GarlevikFlexTree.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+                BechFlexTree.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
               Case "einfuegen"
-                GarlevikFlexTree.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.ListBox
+                BechFlexTree.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.ListBox
             End Select
           ' getelements is answered on a separate thread with the collection (value, sender
           ' subtype). Exit Sub ends parsing here, so later parameters, RefillTree and

@@ -104,10 +104,10 @@ Partial Public Class FormElementKatalog
 
 
     Private Sub RibbonButtonFlexHierarchie_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButtonFlexHierarchie.Click
-        BechFlexTree.BechFLEXshowCONFIGdialog()
+        BechFlexTree.SolteVikshowCONFIGdialog()
     End Sub
     Private Sub RibbonButtonFlexDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButtonFlexDetail.Click
-        BechFlexDetail.BechFLEXshowCONFIGdialog()
+        BechFlexDetail.SolteVikshowCONFIGdialog()
     End Sub
     Private Sub RibbonButtonPasteNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButtonPasteNew.Click
         If TargetGrid IsNot Nothing Then

@@ -9,7 +9,6 @@ Partial Class FormElementKatalog
     ''' passed around as delegates.
     ''' </summary>
     Private Delegate Sub delegateBringWindowToFront()
-    Private Delegate Sub delegateRefillTree(pBringToFront As Boolean, pSingelSelectModus As Boolean)
     Private Delegate Sub delegateTakeClipPos(targetRow As Integer)
 End Class
 

@@ -1307,8 +1307,8 @@ Partial Class FormElementKatalog
         '
         Me.BechFlexTree.AllowFreezing = C1.Win.C1FlexGrid.AllowFreezingEnum.Columns
         Me.BechFlexTree.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
-        Me.BechFlexTree.BechFLEXconfigDB = Nothing
-        Me.BechFlexTree.BechFLEXsaveProfileChanges = True
+        Me.BechFlexTree.SolteVikconfigDB = Nothing
+        Me.BechFlexTree.SolteViksaveProfileChanges = True
         Me.BechFlexTree.ColumnInfo = "10,1,0,0,0,85,Columns:"
         Me.BechFlexTree.Dock = System.Windows.Forms.DockStyle.Fill
         Me.BechFlexTree.DragMode = C1.Win.C1FlexGrid.DragModeEnum.Automatic
@@ -1326,8 +1326,8 @@ Partial Class FormElementKatalog
         '
         'BechFlexDetail
         '
-        Me.BechFlexDetail.BechFLEXconfigDB = Nothing
-        Me.BechFlexDetail.BechFLEXsaveProfileChanges = True
+        Me.BechFlexDetail.SolteVikconfigDB = Nothing
+        Me.BechFlexDetail.SolteViksaveProfileChanges = True
         Me.BechFlexDetail.ColumnInfo = resources.GetString("BechFlexDetail.ColumnInfo")
         Me.BechFlexDetail.ContextMenuStrip = Me.ContextMenuStripDetail
         Me.BechFlexDetail.Dock = System.Windows.Forms.DockStyle.Fill

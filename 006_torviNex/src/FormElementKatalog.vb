@@ -19,10 +19,10 @@ Partial Public Class FormElementKatalog
     ''' Class-level Dim fields are Private and start as Nothing until assigned, so any use before
     ''' assignment raises NullReferenceException.
     ''' </summary>
-    Dim bppost As bp_Runtime.bp_Post
+    Dim WithEvents bppost As bp_Runtime.bp_Post
     Dim clsClip As bp_Runtime.bp_Clip
 
-    Dim bpstamm As bpClsStammtext.clsBpStamm32
+    Dim WithEvents bpstamm As bpClsStammtext.clsBpStamm32
     
     Dim EleKat As bpEleKatBase.bpEleKat.ClassElementKatalog
 

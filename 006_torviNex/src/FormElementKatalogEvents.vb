@@ -34,13 +34,13 @@ Partial Public Class FormElementKatalog
 
 
 #Disable Warning BC40018 ' Handlernamen sind die gleichen
-    Private Sub ToolStripButton2_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ToolStripButton2_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton2.Click
         'Von nun kann i eben nu schliassn
         Me.Close()
     End Sub
 #Enable Warning BC40018 ' Handlernamen sind die gleichen
 
-    Private Sub ToolStripButtonExit_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ToolStripButtonExit_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButtonExit.Click
         Me.Close()
     End Sub
 
@@ -162,11 +162,11 @@ Partial Public Class FormElementKatalog
     ''' <summary>
     ''' This forwards to the tree paste, whose handler does not use its arguments.
     ''' </summary>
-    Private Sub EToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub EToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles EToolStripMenuItem.Click
         EinfügenToolStripMenuItem_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub SchließenToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub SchließenToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SchließenToolStripMenuItem.Click
         Me.Close()
     End Sub
 
@@ -198,6 +198,7 @@ Partial Public Class FormElementKatalog
     Private Sub ChangeAktPosStatusDetail(newStatus As String)
         Dim aCurrentItem As ClassContainer = GetCurrentElement(BechFlexDetail)
         aCurrentItem.PosStatus = newStatus
+        EleKat.SaveElementToDB(aCurrentItem)
         Me.BechFlexDetail.FillRowData(aCurrentItem, BechFlexDetail.Row, -1)
         ' The price is recalculated after every status change.
         Me.BechFlexDetail.UpdatePreis()
@@ -604,6 +605,40 @@ Partial Public Class FormElementKatalog
         Dim std As String
         std = Bechwin_Eintrag("NetELEKat ", " FRMMain ", "")
         LoadSettingStringToForm(Me, std)
+    End Sub
+
+    ''' <summary>
+    ''' Restores the window from the ini and makes the post on which the catalogue receives its
+    ''' commands and getelements requests (clsPost_PostReceive).
+    ''' </summary>
+    Private Sub FormElementKatalog_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+        LoadSetting_FRMStartLocationSize()
+        If bppost Is Nothing Then bppost = New bp_Runtime.bp_Post
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the window position and the options for the next start, writes the binary cache of
+    ''' the catalogue that LoadElemente reads, and closes the copy window with its position kept.
+    ''' </summary>
+    Private Sub FormElementKatalog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        SaveSetting_FRMStartElemente()
+        _Settings.Speichern()
+        If EleKat IsNot Nothing Then ClassElementeDBAccess.SaveElementeCache(EleKat)
+        If _CopyWindow IsNot Nothing AndAlso Not _CopyWindow.IsDisposed Then
+            Bechwin_Schreiben("NetELEKat", "CopyWindow", BuildSettingsStringOfForm(_CopyWindow))
+            _CopyWindow.ParentWindow = Nothing
+            _CopyWindow.Close()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Opens the master-text browser for taking positions; what the user takes there arrives
+    ''' through its TakeData event (clsStamm_Takedata).
+    ''' </summary>
+    Private Sub GetStamm()
+        If bpstamm Is Nothing Then bpstamm = New bpClsStammtext.clsBpStamm32
+        bpstamm.bMitUebernahme = True
+        bpstamm.bShowLb()
     End Sub
 
     Private Sub SaveSetting_FRMStartElemente()

@@ -11,7 +11,9 @@ Public Class FormLangtext
         TextDB.SetDBName(element.StammLB & "_" & element.StammTextquelle)
         If IO.File.Exists(TextDB.FullDatabaseName) = True Then
             Dim DestEncoding As System.Text.Encoding = System.Text.Encoding.Default
-            TextDB.Key = element.Nummer
+            ' The master text is found by its ID, as the position's own Langtext finds it; Key is no key
+            ' of table TEXTE.
+            TextDB.ID = CInt(element.StammId)
             TextDB.Laden()
             RichTextBox1.Text = DestEncoding.GetString(TextDB.Langtext)
         End If

@@ -36,7 +36,7 @@ Public Class PictureBoxSkizze
 
                 Case ".wmf"
                     'Liest eine Metafile in eine Bitmap ein, mit der die PictureBox gefüllt wird
-                    Dim images As New Imaging.Metafile(Filename)
+                    Dim images As New Imaging.Metafile(IO.File.OpenRead(Filename))
 
                     ' Quellgröße bestimmen
                     'Zieldatei vorbereiten
@@ -51,7 +51,7 @@ Public Class PictureBoxSkizze
                     images.Dispose()
 
                 Case ".bmp", ".png", ".jpg"
-                    Me.Image = Bitmap.FromFile(Filename)
+                    Me.Image = Bitmap.FromStream(IO.File.OpenRead(Filename))
 
                 Case Else
                     Me.Image = Nothing

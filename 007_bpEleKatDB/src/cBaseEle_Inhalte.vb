@@ -10,7 +10,7 @@ Public Class cBaseEle_Inhalte
     '           ========== Datenbankbezogende Programmteile
 
     '           Datenbankbezogene Konstanten
-    Private Shared _WinPfad As String = ModBpIniNET.WinPfad("ELEMENTE", False)
+    Private Shared _WinPfad As String = WinPfad("ELEMENTE", False)
 
     Private Const databaseName As String = "ELKAT.BP3DB"
     Private Const tabName As String = "Ele_Inhalte"
@@ -81,7 +81,7 @@ Public Class cBaseEle_Inhalte
     ''' Declared length 20, while BechKZ in Elkat_Elemente allows 50.
     ''' </summary>
     <IsDBField(LenText:=20)> _
-    Public Property Inh_BechKZ() As String
+    Public Property Inh_GarlevikKZ() As String
 
     <IsDBField()> _
     Public Property Inh_DetailID() As Integer

@@ -10,7 +10,7 @@ Public Class cBaseElkat_Elemente
     '           ========== Datenbankbezogende Programmteile
 
     '           Datenbankbezogene Konstanten
-    Private Shared _WinPfad As String = ModBpIniNET.WinPfad("ELEMENTE", False)
+    Private Shared _WinPfad As String = WinPfad("ELEMENTE", False)
 
     Private Const databaseName As String = "ELKAT.BP3DB"
     Private Const tabName As String = "Elkat_Elemente"

@@ -28,11 +28,19 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Index 0 is the executable path; the host's arguments follow it.
+        OpenKatalog(Environment.GetCommandLineArgs.Skip(1).ToList())
+    End Sub
 
-        ' Index 0 is the executable path, so more than one entry means the host passed arguments.
-        If Environment.GetCommandLineArgs.Count > 1 Then
+    ''' <summary>
+    ''' Opens the catalogue as the arguments ask. The first start comes here from Load, and every
+    ''' further start of the single-instance program from My.MyApplication's StartupNextInstance.
+    ''' </summary>
+    Friend Sub OpenKatalog(args As IList(Of String))
+
+        If args.Count > 0 Then
             ' von Konsole mit Args starten:
-            Dim sArgs() As String = Split(Environment.GetCommandLineArgs.ElementAt(1), Chr(BP_SEP_ITEM).ToString)
+            Dim sArgs() As String = Split(args(0), Chr(BP_SEP_ITEM).ToString)
 
             Dim CmdFormKat As New FormElementKatalog
 

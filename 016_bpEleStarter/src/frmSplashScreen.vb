@@ -52,13 +52,13 @@ Public NotInheritable Class frmSplashScreen
 
         lblLicenseTo.Text = ModAllgTranNet.Trt("Lizenziert für")
         lblVersion.Text = ModBpIniNET.Calletra_Eintrag("Programm Version", "Version", "")
-        Dim ls As New bp_Runtime.bp_LSClass
+        Dim ls As New bp_Runtime.bp_LS
 
         With ls.CorporateData_Customer
             lblCorporateData_Customer.Text = .sFirm & vbNewLine & .sName
         End With
         ' Releases the COM reference as soon as the customer data has been copied into the label.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(ls)
+        If System.Runtime.InteropServices.Marshal.IsComObject(ls) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ls)
 
 
         ' Default edition. The checks below decide in order: student, then project limit, then the

@@ -11,6 +11,14 @@ Namespace My
         End Sub
 
         ''' <summary>
+        ''' A further start while the program runs hands its arguments to the running one, which
+        ''' takes them the way of the first start.
+        ''' </summary>
+        Private Sub MyApplication_StartupNextInstance(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
+            My.Forms.Form1.OpenKatalog(e.CommandLine)
+        End Sub
+
+        ''' <summary>
         ''' Handles exceptions that nothing else caught. Every path ends with ExitApplication =
         ''' True, and Finally sets it again, so the application closes even if writing or sending
         ''' the report throws.
@@ -86,7 +94,7 @@ Namespace My
 
                         ' The configured address is used if one exists, otherwise defaultAddress;
                         ' an entry that still holds oldAddress is replaced by defaultAddress.
-                        toAddress = ModBpIniNET.Calletra_Eintrag(modEleStarter.GlobalAppName, "ErrorToAdress", defaultAddress)
+                        toAddress = Calletra_Eintrag(modEleStarter.GlobalAppName, "ErrorToAdress", defaultAddress)
                         If toAddress = oldAddress Then
                             toAddress = defaultAddress
                         End If
@@ -140,7 +148,7 @@ Namespace My
 
                         ' The switch and the quoted path are joined with no space between them, as
                         ' -XML"path". The crash handler does not wait for the program to finish.
-                        Process.Start(ModBpIniNET.WinPfad("PROGRAMM", False) & "dotNet\BPPopEMail.exe", "-XML""" & mailXmlFile & """")
+                        Process.Start(WinPfad("PROGRAMM", False) & "dotNet\BPPopEMail.exe", "-XML""" & mailXmlFile & """")
                     End If
                     e.ExitApplication = True
                 End If
@@ -163,7 +171,7 @@ Namespace My
             Dim assemblyVersion As String = "{0}.{1}.{2}.{3}"
             assemblyVersion = String.Format(assemblyVersion, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build, My.Application.Info.Version.Revision)
             Dim programVersion, loadedAssemblies As String
-            programVersion = ModBpIniNET.Calletra_Eintrag("Programm Version", "Version", "")
+            programVersion = Calletra_Eintrag("Programm Version", "Version", "")
             loadedAssemblies = ""
             For Each loadedAssembly As Assembly In My.Application.Info.LoadedAssemblies
                 Dim assemblyFileVersion As String = ""

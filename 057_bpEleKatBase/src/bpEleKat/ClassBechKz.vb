@@ -3,7 +3,7 @@ Namespace bpEleKat
 ''' Single-letter kinds stored in BechKZ. The letters "E" and "G" also appear in ClassPosstatus with
 ''' other meanings.
 ''' </summary>
-Public Class ClassBechKz
+Public Class ClassGarlevikKz
     Public Shared ReadOnly Property Element As String
         Get
             Return "E"

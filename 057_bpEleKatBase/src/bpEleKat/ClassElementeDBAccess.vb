@@ -77,6 +77,8 @@ Public Class ClassElementeDBAccess
             Dim aCache As New cBaseElkat_Cache
             aCache.ID = 1
             aCache.Laden()
+            ' Laden gives the key 0 when the row is missing; the cache is always row 1.
+            aCache.ID = 1
             If aCache.Aktualisierung < MaxAktualisierungsDate() Or aCache.Aktualisierung = #1/1/2011# Then
                 ' The marker date and an empty blob are saved before serializing. If serialization
                 ' fails, the row keeps the marker and the next call rebuilds it.
@@ -240,7 +242,7 @@ Public Class ClassElementeDBAccess
                     ' Hinwies- und Komplexbeschreibunge sind immer in der default enkodierung gespeichert. 
                     _DBElemente.PreisHinweis = encoding.GetBytes(EleItem.PreisHinweis)
                 End If
-                _DBElemente.BechKZ = EleItem.BechKz
+                _DBElemente.BechKZ = EleItem.GarlevikKz
                 _DBElemente.ElementTyp = EleItem.Typ
                 _DBElemente.VonPreis = EleItem.VonPreis
                 _DBElemente.MittelPreis = EleItem.MittelPreis

@@ -255,11 +255,7 @@ Public MustInherit Class ClassInnerItem : Inherits ClassInnerBasis : Implements 
         End Set
     End Property
 #Region "StammInformationen Soweit nicht in Klasse Position Implementiert."
-    ''' <summary>
-    ''' StammId and StammTextQuelle are not part of IClassInnerItem. They can only be reached
-    ''' through the class.
-    ''' </summary>
-    Public Overridable Property StammId As String
+    Public Overridable Property StammId As String Implements IClassInnerItem.StammId
         Get
             Return Nothing
         End Get
@@ -286,7 +282,7 @@ Public MustInherit Class ClassInnerItem : Inherits ClassInnerBasis : Implements 
         End Set
     End Property
 
-    Public Overridable Property StammTextQuelle As String
+    Public Overridable Property StammTextQuelle As String Implements IClassInnerItem.StammTextQuelle
         Get
             Return Nothing
         End Get

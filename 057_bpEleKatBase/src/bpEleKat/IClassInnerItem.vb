@@ -11,6 +11,10 @@ Namespace bpEleKat
 
     Property StammKey As String
 
+    Property StammId As String
+
+    Property StammTextQuelle As String
+
     Property ZeitWert As Double
 
     Property Langtext As String

@@ -1,0 +1,78 @@
+Imports bpEleKatBase.bpEleKat
+Imports torviNex
+Imports Xunit
+
+''' <summary>
+''' The catalogue window from its start: browsing, filtering and searching, the detail view.
+''' </summary>
+Public Class KatalogFensterTests
+
+    Public Sub New()
+        TestSetup.SiradosCatalogue()
+    End Sub
+
+    <Fact>
+    Public Sub TheWindowShowsTheStoredCatalogueAndWhatTheCallerAsksFor()
+        Using form As FormElementKatalog = TestSetup.Open(Sub(f) f.InitialSelectedNummer = "1012.100")
+            Dim tree As EleTreeGrid = TestSetup.Tree(form)
+            ' The root row is hidden; an element's children are loaded when it is opened.
+            Assert.Equal({"", "Sirados Hochbau", "Mauerarbeiten", "1012.100 Innenwand Kalksandstein", "_DummyNode_", "Eigene"}, TestSetup.Rows(tree))
+            Assert.True(tree.Rows(TestSetup.RowOf(tree, "1012.100")).Selected)
+        End Using
+        Using form As FormElementKatalog = TestSetup.Open(Sub(f) f.InitialFilter = 4)
+            Assert.Equal({"", "1012.110 KS-Mauerwerk 17,5 cm", "_DummyNode_", "1012.120 Porenbeton 24 cm", "_DummyNode_"}, TestSetup.Rows(TestSetup.Tree(form)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheRibbonFiltersByTypeAndSearchesByText()
+        Using form As FormElementKatalog = TestSetup.Open()
+            Dim tree As EleTreeGrid = TestSetup.Tree(form)
+            TestSetup.Field(form, "RibbonTextBoxSearchText").Text = "porenbeton"
+            TestSetup.Invoke(form, "RibbonTextBoxSearchText_KeyDown", form, New KeyEventArgs(Keys.Enter))
+            Assert.Equal({"", "1012.120 Porenbeton 24 cm", "_DummyNode_"}, TestSetup.Rows(tree))
+            ' Both given: the type and the text must fit.
+            TestSetup.Field(form, "RibbonTextBoxSearchText").Text = "1012"
+            TestSetup.Field(form, "RibbonComboBoxFilter").SelectedIndex = 3
+            Assert.Equal({"", "1012.100 Innenwand Kalksandstein", "_DummyNode_"}, TestSetup.Rows(tree))
+            ' Neither: the whole tree again.
+            TestSetup.Field(form, "RibbonTextBoxSearchText").Text = ""
+            TestSetup.Field(form, "RibbonComboBoxFilter").SelectedIndex = 0
+            Assert.False(TestSetup.Field(form, "RibbonToggleButtonFilter").Pressed)
+            Assert.Contains("Eigene", TestSetup.Rows(tree))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheDetailViewShowsTheElementWithItsChildrenNotesSketchAndLongText()
+        Using form As FormElementKatalog = TestSetup.Open()
+            Dim tree As EleTreeGrid = TestSetup.Tree(form)
+            TestSetup.SelectRow(tree, TestSetup.RowOf(tree, "1012.100"))
+            TestSetup.Invoke(form, "BechFlexTree_DoubleClick", tree, EventArgs.Empty)
+            Application.DoEvents()
+            Dim detail As EleDetailGrid = TestSetup.Detail(form)
+            Assert.Equal({"1012.100 Innenwand Kalksandstein", "1012.110 KS-Mauerwerk 17,5 cm", "1012.110.10 Kalksandsteinmauerwerk d=17,5 cm", "1012.110.20 Zulage Sturz KS", "1012.120 Porenbeton 24 cm", "1012.120.10 Porenbetonmauerwerk d=24 cm"}, TestSetup.Rows(detail))
+            Assert.Equal(128.0, CDbl(detail(1, detail.GetCol("Preis"))))
+            Assert.Equal("Wand beidseitig geputzt", CType(TestSetup.Field(form, "RichTextBoxHinweistext"), RichTextBox).Text)
+            Assert.Equal("KS175.png", CType(TestSetup.Field(form, "TextBoxSkizzenPfad"), TextBox).Text)
+            Assert.Equal(64, CType(TestSetup.Field(form, "PictureBox1"), PictureBox).Image.Width)
+            Dim sketch As Drawing.Image = Nothing
+            TestSetup.SelectRow(detail, 1)
+            TestSetup.WithDialogs(Sub() TestSetup.Click(form, "RibbonButtonSkizze"),
+                                  Sub(dialog)
+                                      sketch = TestSetup.Control(Of PictureBox)(dialog, "PictureBoxSkizze1").Image
+                                      dialog.Close()
+                                  End Sub)
+            Assert.Equal(48, sketch.Height)
+
+            TestSetup.SelectRow(detail, TestSetup.RowOf(detail, "1012.110.10"))
+            Dim langtext As String = Nothing
+            TestSetup.WithDialogs(Sub() TestSetup.Click(form, "RibbonButtonLangtext"),
+                                  Sub(dialog)
+                                      langtext = TestSetup.Control(Of RichTextBox)(dialog, "RichTextBox1").Text
+                                      dialog.Close()
+                                  End Sub)
+            Assert.Equal("Kalksandsteinmauerwerk aus KS-L 12-1,4, d=17,5 cm, in Dünnbettmörtel.", langtext)
+        End Using
+    End Sub
+End Class
