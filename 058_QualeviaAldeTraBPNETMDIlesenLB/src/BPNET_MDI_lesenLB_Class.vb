@@ -611,11 +611,12 @@ Public Class ClassLBImport
             End If
         End If
 
-        ' The long text is stored as UTF-8 bytes, and LangtextKZ is set to -1 only when there is
-        ' text. A Nothing or empty Langtext leaves both fields unset.
+        ' The long text is stored as bytes in the system ANSI code page, as the catalogue and the
+        ' text editor read them, and LangtextKZ is set to -1 only when there is text. A Nothing or
+        ' empty Langtext leaves both fields unset.
         If locPOS.Langtext IsNot Nothing Then
             If locPOS.Langtext <> "" Then
-                Dim u8enc As New UTF8Encoding()
+                Dim u8enc As Encoding = Encoding.Default
                 Dim bytes As Byte() = u8enc.GetBytes(locPOS.Langtext)
                 smydata.Langtext = bytes
                 smydata.LangtextKZ = -1
@@ -694,7 +695,7 @@ Public Class ClassLBImport
                 If loctexte.NoUpdate <> True Then
                     loctexte.Dimension = Neu_loctexte.Dimension
                     loctexte.Kurztext = Neu_loctexte.Kurztext
-                    loctexte.DinNrNeu06 = Neu_loctexte.DinNrNeu
+                    loctexte.DinNrNeu06 = Neu_loctexte.DinNrNeu06
                     loctexte.Din18 = Neu_loctexte.Din18
                     loctexte.Zeit = Neu_loctexte.Zeit
                     loctexte.SiraDosId = Neu_loctexte.SiraDosId
@@ -702,6 +703,8 @@ Public Class ClassLBImport
                     loctexte.Langtext = Neu_loctexte.Langtext
                     loctexte.Stichwort = Neu_loctexte.Stichwort
                     loctexte.Speichern()
+                    ' The prices that saveRecord_LB collects next belong to the updated row.
+                    Neu_loctexte.ID = loctexte.ID
                 End If
             Next
         End If
@@ -877,8 +880,9 @@ Public Class ClassLBImport
             'Hinweis-/langtext speichern
             If clssWorkVar.HinweisText IsNot Nothing Then
                 If clssWorkVar.HinweisText <> "" Then
-                    ' Like the position long text, the catalogue note is stored as UTF-8 bytes.
-                    Dim u8enc As New UTF8Encoding()
+                    ' Like the position long text, the catalogue note is stored as bytes in the
+                    ' system ANSI code page, as the catalogue and the text editor read them.
+                    Dim u8enc As Encoding = Encoding.Default
                     Dim bytes As Byte() = u8enc.GetBytes(clssWorkVar.HinweisText)
                     locLBInfo.Hinweistext = bytes
                 End If
@@ -916,7 +920,7 @@ Public Class ClassLBImport
 
                 If clssWorkVar.HinweisText IsNot Nothing Then
                     If clssWorkVar.HinweisText <> "" Then
-                        Dim u8enc As New UTF8Encoding()
+                        Dim u8enc As Encoding = Encoding.Default
                         Dim bytes As Byte() = u8enc.GetBytes(clssWorkVar.HinweisText)
                         locLBInfo.Hinweistext = bytes
                     End If

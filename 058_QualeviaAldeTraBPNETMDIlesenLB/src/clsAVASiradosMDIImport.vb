@@ -61,12 +61,13 @@ Public Class ClassSiradosMDIImport
       myWorkVar.VonMittelBisPreisVorhanden = False
 
       Dim str As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(850))
-      Dim strD As New System.IO.StreamReader(filename, System.Text.Encoding.Default)
+      Dim strD As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(1252))
       Dim myWF As New ClassWorkingFunctions
       Dim sText As String
       With Me
         Dim myStreamReader As System.IO.StreamReader
-        ' bASCII selects code page 850. Otherwise the system default code page is used.
+        ' bASCII selects code page 850. Otherwise the ANSI code page of the German Windows (1252;
+        ' Mono's Encoding.Default is UTF-8) is used.
         If bASCII Then
           myStreamReader = str
         Else
@@ -208,7 +209,7 @@ Public Class ClassSiradosMDIImport
                 Dim zeile2 = Split(zeile1(1), ";", 2)
                 mySiradosHeader.WAEHRUNG = zeile2(0)
               ElseIf tag.Typ = "[STICHWORT]" Then
-                mySiradosHeader.FORMAT = zeile1(1)
+                myTextSR.Stichwort = zeile1(1)
               End If
             End If
 

@@ -35,7 +35,7 @@ Public Class frmMain
         End If
 
         With cVaris
-            .VonSkizzenPfad = lblPfad1.Text
+            .VonSkizzenPfad = lblPfad.Text
             .SkizzenKopieren = chkSkizzenKopieren.Checked
             .SkizzenDateiPfad = Calletra_Eintrag("Datei Verzeichnisse", "LBSKIZZE", "") & "\"
 
