@@ -1,4 +1,4 @@
-Module modPrIndexNET
+Public Module modPrIndexNET
 
     Function DateToQuartYear(ByVal vDate As Object, Optional ByVal bYear2stellig As Boolean = False) As String
         Dim s1 As String = ""
@@ -113,7 +113,7 @@ Module modPrIndexNET
         If InStr(sLabel, "  ") = 0 And InStr(sLabel, "/") > 0 Then
             n = 0
             sQuartal = UParseString(n, sLabel, "/")
-            sJahr = ParseStringRueck(0, sLabel, "/")
+            sJahr = ParseStringRueck(0, sLabel, "/", False)
             dIdxWert = LeseIndex(0, sJahr, sQuartal)
         ElseIf IsDate(sLabel) Then
             sJahr = Str(Year(sLabel))
@@ -121,11 +121,11 @@ Module modPrIndexNET
             sQuartal = DateToQuarter(startMonth)
             dIdxWert = LeseIndex(startMonth, sJahr, sQuartal)
         Else
-            Datum = ParseStringRueck(nPosition, sLabel, "  ")
-            dIdxWert = Val(ParseStringRueck(nPosition, sLabel, " "))
+            Datum = ParseStringRueck(nPosition, sLabel, "  ", False)
+            dIdxWert = Val(ParseStringRueck(nPosition, sLabel, " ", False))
             n = 0
             sQuartal = UParseString(n, Datum, "/")
-            sJahr = ParseStringRueck(0, Datum, "/")
+            sJahr = ParseStringRueck(0, Datum, "/", False)
         End If
         ' An empty quarter or year returns 0 with Date(0), but Idx is still filled.
         If sQuartal = "" Or sJahr = "" Then
@@ -501,7 +501,7 @@ Module modPrIndexNET
             MsgBox(Trt("Fehler") + " " + Trt("beim") + " " + Trt("Auswerten") + " " + Trt("Preisindex") + vbCrLf + ex.Message + vbCrLf + ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, "getIndexPreisBezugsdatum")
         Finally
             ' The COM object is released on every path, including after an error.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(idx)
+            If System.Runtime.InteropServices.Marshal.IsComObject(idx) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(idx)
             idx = Nothing
         End Try
         ' Returns "" on cancel, on a zero index, or after an error.
@@ -552,7 +552,7 @@ Module modPrIndexNET
 
             Call MsgBox(Trt("Fehler") + " " + Trt("bei") + " " + Trt("Preisauswahl"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, "PreisWahl")
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(preise)
+            If System.Runtime.InteropServices.Marshal.IsComObject(preise) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(preise)
             preise = Nothing
         End Try
 

@@ -8,6 +8,7 @@ namespace AxbpHE
 {
     using System;
     using System.ComponentModel;
+    using System.Runtime.CompilerServices;
     using System.Text;
     using System.Windows.Forms;
 
@@ -39,6 +40,7 @@ namespace AxbpHE
         private bool asked;
         private bool refused;
         private bool edited;
+        private HighEditTextControl textControl;
 
         public event EventHandler Change;
         public event __bp_HE_ErweiterteBearbeitungEventHandler ErweiterteBearbeitung;
@@ -93,6 +95,43 @@ namespace AxbpHE
 
         public string sStammID { get; set; } = "";
 
+        /// <summary>
+        /// The name the loaded document goes by, and whether data fields are filled in on insert.
+        /// </summary>
+        public string sDateiname { get; set; } = "";
+
+        public bool bInsertDaten { get; set; }
+
+        /// <summary>
+        /// Whether the loaded document carries no width of its own (no \paperw in its RTF).
+        /// </summary>
+        public bool bKeineBreitenInfo { get; private set; } = true;
+
+        /// <summary>
+        /// Whether the document changed since it was loaded or this was reset.
+        /// </summary>
+        public bool Changed
+        {
+            get => Modified;
+            set => Modified = value;
+        }
+
+        /// <summary>
+        /// Sets the width of the text, as nHeBreite.
+        /// </summary>
+        public void SetTextBreite(int nBreite)
+        {
+            nHeBreite = nBreite;
+        }
+
+        /// <summary>
+        /// The text part of the editor: selection, text and the document's text fields.
+        /// </summary>
+        public HighEditTextControl GetTextControl()
+        {
+            return textControl ?? (textControl = new HighEditTextControl(this));
+        }
+
         public void InitNewDoc()
         {
             Load(() => Clear());
@@ -105,6 +144,7 @@ namespace AxbpHE
         public bool MemToDoc(object bMem, bool bAnhaengen = false)
         {
             string document = bMem is byte[] bytes ? WindowsCodePage.GetString(bytes) : Convert.ToString(bMem);
+            bKeineBreitenInfo = document.IndexOf("\\paperw", StringComparison.Ordinal) < 0;
             Load(() =>
             {
                 if (!bAnhaengen) Clear();
@@ -123,6 +163,16 @@ namespace AxbpHE
             bMem = WindowsCodePage.GetBytes(Rtf);
             return true;
         }
+
+        /// <summary>
+        /// The document's plain text.
+        /// </summary>
+        public string sPlainText => Text;
+
+        /// <summary>
+        /// The document as RTF.
+        /// </summary>
+        public string sGetRtfText => Rtf;
 
         private void Load(Action load)
         {
@@ -178,5 +228,50 @@ namespace AxbpHE
         void ISupportInitialize.EndInit()
         {
         }
+    }
+
+    /// <summary>
+    /// The text part of Axbp_HE. A RichTextBox document has no text fields, so FieldNext finds none.
+    /// </summary>
+    public class HighEditTextControl
+    {
+        private readonly RichTextBox box;
+        private readonly System.Collections.Generic.Dictionary<int, int> fieldEditAttr = new System.Collections.Generic.Dictionary<int, int>();
+
+        public HighEditTextControl(RichTextBox box)
+        {
+            this.box = box;
+        }
+
+        /// <summary>
+        /// The id of the text field after the one given (0: from the start), or 0 when there is none.
+        /// </summary>
+        public int FieldNext(int nFieldId, int nType)
+        {
+            return 0;
+        }
+
+        public int FieldCurrent { get; set; }
+
+        [IndexerName("FieldEditAttr")]
+        public int this[int nFieldId]
+        {
+            get => fieldEditAttr.TryGetValue(nFieldId, out int attr) ? attr : 0;
+            set => fieldEditAttr[nFieldId] = value;
+        }
+
+        public int SelStart
+        {
+            get => box.SelectionStart;
+            set => box.SelectionStart = value;
+        }
+
+        public int SelLength
+        {
+            get => box.SelectionLength;
+            set => box.SelectionLength = value;
+        }
+
+        public string Text => box.Text;
     }
 }

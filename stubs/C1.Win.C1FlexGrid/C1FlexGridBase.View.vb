@@ -347,6 +347,22 @@ Namespace C1.Win.C1FlexGrid
             Return -1
         End Function
 
+        ''' <summary>The row under the mouse, -1 where there is none.</summary>
+        Public ReadOnly Property MouseRow As Integer
+            Get
+                Dim pt As Point = PointToClient(Control.MousePosition)
+                Return HitTest(pt.X, pt.Y).Row
+            End Get
+        End Property
+
+        ''' <summary>The column under the mouse, -1 where there is none.</summary>
+        Public ReadOnly Property MouseCol As Integer
+            Get
+                Dim pt As Point = PointToClient(Control.MousePosition)
+                Return HitTest(pt.X, pt.Y).Column
+            End Get
+        End Property
+
         Public Function HitTest(x As Integer, y As Integer) As HitTestInfo
             EnsureLayout()
             Dim pt As New Point(x, y)
@@ -376,6 +392,11 @@ Namespace C1.Win.C1FlexGrid
 
         Public Function HitTest(pt As Point) As HitTestInfo
             Return HitTest(pt.X, pt.Y)
+        End Function
+
+        ''' <summary>The cell under the mouse.</summary>
+        Public Function HitTest() As HitTestInfo
+            Return HitTest(PointToClient(Control.MousePosition))
         End Function
 
         ''' <summary>Outline level of a row for drawing: its own for nodes, one below its node for data rows.</summary>
