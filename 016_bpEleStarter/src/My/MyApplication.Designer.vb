@@ -18,7 +18,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateSplashScreen()
-            Me.SplashScreen = Global.bpEleStarter.frmSplashScreen
+            Me.SplashScreen = New Global.Qualevia.Allgemein.Base.frmSplashScreen
         End Sub
     End Class
 End Namespace
