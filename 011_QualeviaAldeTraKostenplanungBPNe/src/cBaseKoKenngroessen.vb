@@ -16,7 +16,7 @@ Public Class cBaseKoKenngroessen
 
         ' Unlike the other mappings, this reads the system path on every construction, so each new
         ' instance picks up the current setting.
-        mvarFullDatabaseName = Qualevia.BPNetKPLBase.ModBpIniNET.WinPfad("SYSTEM", False) & databaseName
+        mvarFullDatabaseName = Qualevia.Allgemein.Base.ModBpIniNET.WinPfad("SYSTEM", False) & databaseName
     End Sub
 
     Public Overrides Property FullDatabaseName() As String

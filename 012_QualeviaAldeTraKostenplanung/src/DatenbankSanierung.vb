@@ -44,7 +44,7 @@ Public Class cKoPSPHeader
         MyBase.Laden()
 
         mDB = Me.FullDatabaseName
-        mSQL = "PSPD_HeaderID = " & CStr(ID)
+        mSQL = "PSPD_HeaderID = " & CStr(PSPH_ID)
         mOrder = "PSPD_Nr"
 
         KoPSPDetailCol.Clear()
@@ -68,14 +68,14 @@ Public Class cKoPSPHeader
     End Sub
 
     ''' <summary>
-    ''' Does nothing for a header with ID 0. Details are deleted first, then Laden reloads so
+    ''' Does nothing for a header with PSPH_ID 0. Details are deleted first, then Laden reloads so
     ''' the collection and tree reflect the emptied table before the header itself is removed.
     ''' </summary>
     Public Sub LoeschenMitDetails()
         Dim mSQL As String = ""
 
-        If ID > 0 Then
-            mSQL = "DELETE FROM PSPDetail WHERE PSP_HeaderID = " & CStr(ID)
+        If PSPH_ID > 0 Then
+            mSQL = "DELETE FROM PSPDetail WHERE PSPD_HeaderID = " & CStr(PSPH_ID)
             Call Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(FullDatabaseName, mSQL)
             Call Me.Laden()
             Call Me.Loeschen()

@@ -116,7 +116,7 @@ Public Class FlexNumericEditor
         If Not _cancel Then
             _owner.TextMatrix(_row, _col) = Me.Text
             _owner.Focus()
-            frmStart.flexDetailAfterEdit(_row, _col)
+            frmStart.flexDetailAfterEdit(_row, _col, False, False)
         End If
 
         ' and hide editor under the grid to avoid re-triggering GotFocus

@@ -13,7 +13,7 @@ Imports bpClsStammtext
 Imports bp_Massen_Class
 
 Partial Public Class cKoBKBNet
-    Inherits Qualevia.Allgemein.cBaseBKBNet
+    Inherits cBaseBKBNet
 
 
 

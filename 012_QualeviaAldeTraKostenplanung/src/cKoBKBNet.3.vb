@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports BPCoreLib
 Imports C1.Win.C1FlexGrid
 Imports BPControlsNet
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 Partial Public Class cKoBKBNet
 	Inherits cBaseBKBNet
 

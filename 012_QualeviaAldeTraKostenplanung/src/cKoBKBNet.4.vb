@@ -5,12 +5,12 @@ Option Explicit On
 Imports BPCoreLib
 Imports DbDElemente
 Imports BPControlsNet
-Imports BPSearchDialogNET
+Imports Qualevia.Allgemein.BPSearchDialogNET
 
 Imports BPStrukturIdReturn.modStrukturIdReturnOld
 
 Imports System.Windows.Forms
-Imports BPSAPImport
+Imports Qualevia.AldeTra.BPSAPImport
 Imports BPSAPImport.modKoBKBNet
 Imports Bausoft.Baudatenbank
 

@@ -1,11 +1,11 @@
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 Imports VB = Microsoft.VisualBasic
 Imports System.Math
 Imports BPCoreLib
 Imports C1.Win.C1FlexGrid
-Imports BPMassen
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPMassen
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 
 
 Partial Public Class cKoBKBNet

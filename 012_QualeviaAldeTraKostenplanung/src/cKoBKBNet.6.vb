@@ -1,9 +1,9 @@
-Imports BPMassen
+Imports Qualevia.AldeTra.BPMassen
 Imports mdlBP7DB
-Imports BPSearchDialogNET
+Imports Qualevia.Allgemein.BPSearchDialogNET
 
 
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 Imports System.Runtime.CompilerServices
 Imports GaebToolBoxV330
 Imports System.Math
@@ -481,7 +481,7 @@ Partial Public Class cKoBKBNet
             " AND FRENRTyp = 'POSITION' " &
             "ORDER BY LfdNr"
 
-        Dim locKoArr As List(Of Hashtable) = Allgemein.DB.BPDBEngine.SetUpSELECT(locBKBNetDetail.FullDatabaseName, locSql)
+        Dim locKoArr As List(Of Hashtable) = Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(locBKBNetDetail.FullDatabaseName, locSql)
         For Each locRow As Hashtable In locKoArr
             Dim locKey As String = "D" & locRow("ID").ToString
             ' Rows with no counterpart in KoBKBNetDetailCol are left out.
@@ -592,10 +592,10 @@ Partial Public Class cKoBKBNet
 
     Public Sub NewCalcByColl(ByVal parKoBKBNetDetailColl As System.Collections.Hashtable, ByVal parSpalteToCalc As String,
                              Optional ByVal parSaveChangedOnly As Boolean = False)
-        Dim locConnection As System.Data.OleDb.OleDbConnection = Nothing
+        Dim locConnection As OleDbStandIn.OleDbConnection = Nothing
         ' One connection is obtained and used for every entry in the collection. It is
         ' requested even when the collection is Nothing.
-        locConnection = Allgemein.DB.BPDBEngine.getConnection(DBNameOfDetail, 0)
+        locConnection = Qualevia.Allgemein.DB.BPDBEngine.getConnection(DBNameOfDetail, 0)
         If parKoBKBNetDetailColl IsNot Nothing Then
             Application.DoEvents()
             For Each locKoBKBNetDetailEntry As System.Collections.DictionaryEntry In parKoBKBNetDetailColl

@@ -5,11 +5,11 @@ Imports BPEleKalkBase
 Imports DetailArt = Qualevia.Allgemein.ModBpIni.DetailArt
 Imports System.Windows.Forms
 Imports Qualevia.Allgemein
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports Qualevia.Allgemein.DB
 Imports Qualevia.Allgemein.ModBpIni
 Imports System.Collections.Generic
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 Partial Public Class cKoBKBNet
     Inherits cBaseBKBNet
@@ -485,6 +485,13 @@ Partial Public Class cKoBKBNet
 
     End Function
 
+    ''' <summary>
+    ''' True when the entry already has new positions (FRENR of type POSITION) as direct children.
+    ''' </summary>
+    Public Function bHasChildrenfromPosNeu(ByVal parParentDetail As cKoBKBNetDetail) As Boolean
+        Return bHasChildrenOfKennung(parParentDetail, "FRENR", "POSITION")
+    End Function
+
     Public Function bHasChildren(ByVal parParentDetail As cKoBKBNetDetail) As Boolean
 
         Dim bReturn As Boolean = False
@@ -845,7 +852,7 @@ Partial Public Class cKoBKBNet
     ''' <param name="parSpalteToCalc"></param>
     ''' <param name="conn"></param>
     ''' <remarks></remarks>
-    Public Sub NewCalc(ByVal parKoBKBNetDetail As cKoBKBNetDetail, parSpalteToCalc As String, Optional ByVal conn As System.Data.OleDb.OleDbConnection = Nothing, Optional parSaveChangedOnly As Boolean = False)
+    Public Sub NewCalc(ByVal parKoBKBNetDetail As cKoBKBNetDetail, parSpalteToCalc As String, Optional ByVal conn As OleDbStandIn.OleDbConnection = Nothing, Optional parSaveChangedOnly As Boolean = False)
 
         ' While bNoNewCalc is set, no recalculation runs at all.
         If bNoNewCalc = True Then

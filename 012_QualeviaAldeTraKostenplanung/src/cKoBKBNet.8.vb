@@ -35,7 +35,7 @@ Partial Public Class cKoBKBNet
     '
     Private Sub NewCalcByTreeRekursiv(ByVal parNode As TreeNode, _
                                       ByVal parSpalteToCalc As String, _
-                                      Optional ByVal conn As OleDb.OleDbConnection = Nothing, _
+                                      Optional ByVal conn As OleDbStandIn.OleDbConnection = Nothing, _
                                       Optional ByVal parSaveChangedOnly As Boolean = False)
         '
         Dim tmpGPBudgetErrechnet As Boolean

@@ -1,8 +1,8 @@
 Imports Qualevia.Allgemein.DB
 Imports BPNET_MDI
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 Imports BPControlsNet
-Imports BPSAPImport
+Imports Qualevia.AldeTra.BPSAPImport
 
 
 Partial Public Class cKoBKBNet
@@ -25,6 +25,34 @@ Partial Public Class cKoBKBNet
 
     Public bNoNewCalc As Boolean = False
     Public nKPL_EDIT_yes1_no2 As Integer = 0
+
+    ''' <summary>
+    ''' With PosNeuFlag set, cost groups inserted from a catalogue keep the catalogue's VAT rate;
+    ''' otherwise they get PosNeuMwSt, the rate of the estimate, as every other new entry does.
+    ''' </summary>
+    Public PosNeuFlag As Boolean = False
+
+    Public ReadOnly Property PosNeuMwSt() As Double
+        Get
+            Return MWStLosBauFre
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The rights type and the project number under which rights on the estimate file
+    ''' &lt;ProNr&gt;.BP3KS are kept, as IsReadOnly checks them.
+    ''' </summary>
+    Public ReadOnly Property ObjType_DB() As String
+        Get
+            Return "KS"
+        End Get
+    End Property
+
+    Public ReadOnly Property ProNr() As String
+        Get
+            Return KoProjektParent.ProNr
+        End Get
+    End Property
 
     Public ReadOnly Property HasAnyFarbmerker() As Boolean
         Get

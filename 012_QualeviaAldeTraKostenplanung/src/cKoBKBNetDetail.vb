@@ -1524,12 +1524,12 @@ ENDE:
                             tmpTextQuelleHistory = Me.TextQuelleHistory.Trim
                             If tmpTextQuelleHistory <> "" Then
                                 Dim SerializerNV As System.Xml.Serialization.XmlSerializer
-                                SerializerNV = New System.Xml.Serialization.XmlSerializer(GetType(Qualevia.AldeTra.Kostenplanung.cTextQuellenHistory))
+                                SerializerNV = New System.Xml.Serialization.XmlSerializer(GetType(Qualevia.AldeTra.Kostenplanung.BPNetKPL.cTextQuellenHistory))
                                 Dim context As XmlParserContext = New XmlParserContext(Nothing, Nothing, Nothing, XmlSpace.None)
                                 Dim readerNV As New XmlTextReader(tmpTextQuelleHistory, XmlNodeType.Document, context)
                                 ' Any DOCTYPE in the stored XML is rejected.
                                 readerNV.DtdProcessing = DtdProcessing.Prohibit
-                                Dim myTQCol As cTextQuellenHistory = CType(SerializerNV.Deserialize(readerNV), Qualevia.AldeTra.Kostenplanung.cTextQuellenHistory)
+                                Dim myTQCol As cTextQuellenHistory = CType(SerializerNV.Deserialize(readerNV), Qualevia.AldeTra.Kostenplanung.BPNetKPL.cTextQuellenHistory)
                                 If Not myTQCol.Items Is Nothing Then
                                     For Each tmpTQ As Object In myTQCol.Items
                                         _Return.Add(tmpTQ)
@@ -1550,11 +1550,11 @@ ENDE:
                             tmpTextQuelleHistory = Me.TextQuelleHistory.Trim
                             If tmpTextQuelleHistory <> "" Then
                                 Dim SerializerNV As System.Xml.Serialization.XmlSerializer
-                                SerializerNV = New System.Xml.Serialization.XmlSerializer(GetType(Qualevia.AldeTra.Kostenplanung.cTextQuellenHistory))
+                                SerializerNV = New System.Xml.Serialization.XmlSerializer(GetType(Qualevia.AldeTra.Kostenplanung.BPNetKPL.cTextQuellenHistory))
                                 Dim context As XmlParserContext = New XmlParserContext(Nothing, Nothing, Nothing, XmlSpace.None)
                                 Dim readerNV As New XmlTextReader(tmpTextQuelleHistory, XmlNodeType.Document, context)
                                 readerNV.DtdProcessing = DtdProcessing.Prohibit
-                                Dim myTQCol As cTextQuellenHistory = CType(SerializerNV.Deserialize(readerNV), Qualevia.AldeTra.Kostenplanung.cTextQuellenHistory)
+                                Dim myTQCol As cTextQuellenHistory = CType(SerializerNV.Deserialize(readerNV), Qualevia.AldeTra.Kostenplanung.BPNetKPL.cTextQuellenHistory)
                                 If Not myTQCol.Items Is Nothing Then
                                     For Each tmpTQ As Object In myTQCol.Items
                                         _Return.Add(tmpTQ)
@@ -1576,9 +1576,9 @@ ENDE:
         Dim colTQ As Microsoft.VisualBasic.Collection
         colTQ = parCollectionOfcTextQuelleXXX
         Dim SerializerNV As System.Xml.Serialization.XmlSerializer
-        SerializerNV = New System.Xml.Serialization.XmlSerializer(GetType(Qualevia.AldeTra.Kostenplanung.cTextQuellenHistory))
+        SerializerNV = New System.Xml.Serialization.XmlSerializer(GetType(Qualevia.AldeTra.Kostenplanung.BPNetKPL.cTextQuellenHistory))
 
-        Dim myTQCol As New Qualevia.AldeTra.Kostenplanung.cTextQuellenHistory
+        Dim myTQCol As New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cTextQuellenHistory
         For Each tmpTQ As Object In colTQ
             myTQCol.AddTQ(tmpTQ)
         Next

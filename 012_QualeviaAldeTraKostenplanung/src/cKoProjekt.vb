@@ -2,7 +2,7 @@ Imports Qualevia.Allgemein.DB
 Imports Qualevia.AldeTra.BPMassen
 
 Public Class cKoProjekt
-    Inherits Qualevia.AldeTra.BPMassen.cBaseProjekt
+    Inherits Qualevia.AldeTra.Allgemein.BPKoGrpCrea.cBaseProjekt
 
     '20.08.2010 KG Kostenplanung Vergleich
     Private mvarLadenTyp As String = "" 'local copy  z.B. bVergl = -1, wenn es nicht leer ist, werden nur die angezeigt bzw. nur das eine Va, wenn es eine ID ist

@@ -2,7 +2,7 @@ Imports C1.Win.C1FlexGrid
 Imports BPGemeinsameFunktionenNET
 Imports System.Windows.Forms
 Imports System.Drawing
-Imports BPNetKPL
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 
 Partial Public Class frmAnsichtLB_DIN
     Inherits System.Windows.Forms.Form

@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 
 Imports BPNET_MDIEinlesen.AllgUtils
 Imports BPNET_MDIEinlesen.Exp
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 Imports BPNET_MDIEinlesen.ModAllgTranNet
 Imports BPNET_MDIEinlesen.DBImportErsteller
 

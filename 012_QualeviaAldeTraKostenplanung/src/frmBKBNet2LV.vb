@@ -266,7 +266,7 @@ Public Class frmBKBNet2LV
                         bpMaxKeyNumber = bpMassenansatzCol.Item(0).CollOfBPMassenTabMassen.Count + 1
                     End If
 
-                    Dim bpMasenHead As New cBPMassenTabMasHead
+                    Dim bpMasenHead As New cBaseTabMasHead
                     bpMasenHead.FullDatabaseName = bpFullDatabaseName
                     bpMasenHead.Aktualisierung = Date.Now()
                     bpMasenHead.IdVon = bpIdVon
@@ -278,7 +278,7 @@ Public Class frmBKBNet2LV
                     bpMasenHead.Faktor = 1.0
                     bpMasenHead.Speichern()
 
-                    Dim bpMassen As New cBPMassenTabMassen
+                    Dim bpMassen As New cBaseTabMassen
                     bpMassen.FullDatabaseName = bpFullDatabaseName
                     bpMassen.Aktualisierung = Date.Now()
                     bpMassen.IdVon = bpIdVon
@@ -408,7 +408,7 @@ Public Class frmBKBNet2LV
                         bpMaxKeyNumber = bpMassenansatzCol.Item(0).CollOfBPMassenTabMassen.Count + 1
                     End If
 
-                    Dim bpMasenHead As New cBPMassenTabMasHead
+                    Dim bpMasenHead As New cBaseTabMasHead
                     bpMasenHead.FullDatabaseName = bpFullDatabaseName
                     bpMasenHead.Aktualisierung = Date.Now()
                     bpMasenHead.IdVon = bpIdVon
@@ -420,7 +420,7 @@ Public Class frmBKBNet2LV
                     bpMasenHead.Faktor = 1.0
                     bpMasenHead.Speichern()
 
-                    Dim bpMassen As New cBPMassenTabMassen
+                    Dim bpMassen As New cBaseTabMassen
                     bpMassen.FullDatabaseName = bpFullDatabaseName
                     bpMassen.Aktualisierung = Date.Now()
                     bpMassen.IdVon = bpIdVon
@@ -505,7 +505,7 @@ Public Class frmBKBNet2LV
                         End If
                         bpKommentar = """ELEMENT" & bpEpFaktorMsg & ": " & bpKommentar
 
-                        Dim bpMasenHead As cBPMassenTabMasHead
+                        Dim bpMasenHead As cBaseTabMasHead
                         Dim bpMaxKeyNumber As Integer = 1
                         Dim bpZlsumMassenLosBaut As Double = 0.0
                         If bpMassenansatzCol Is Nothing = True Then
@@ -530,7 +530,7 @@ Public Class frmBKBNet2LV
                             End If
 
                         End If
-                        bpMasenHead = New cBPMassenTabMasHead
+                        bpMasenHead = New cBaseTabMasHead
                         bpMasenHead.FullDatabaseName = bpFullDatabaseName
                         bpMasenHead.Aktualisierung = Date.Now()
                         bpMasenHead.IdVon = bpIdVon
@@ -542,7 +542,7 @@ Public Class frmBKBNet2LV
                         bpMasenHead.Faktor = 1.0
                         bpMasenHead.Speichern()
 
-                        Dim bpMassen As New cBPMassenTabMassen
+                        Dim bpMassen As New cBaseTabMassen
                         bpMassen.FullDatabaseName = bpFullDatabaseName
                         bpMassen.Aktualisierung = Date.Now()
                         bpMassen.IdVon = bpIdVon
@@ -1322,7 +1322,7 @@ Public Class frmBKBNet2LV
                     ' ID. Otherwise GetDetailByNumber or Find(...).Item(0) fails here.
                     Dim zuEntfernenderBtItem As cKoKostenGrpDetail = dINBtItems.GetDetailByNumber(sBT)
                     Dim rettbcBtItemColl As New Collection
-                    Dim rettbcToRemove As TreeNode = dINBtItems.TvDetailTree.Nodes.Find(key:="D" & zuEntfernenderBtItem.ID, searchAllChildren:=True).Item(0)
+                    Dim rettbcToRemove As TreeNode = dINBtItems.TvDetailTree.Nodes.Find(key:="D" & zuEntfernenderBtItem.ID, searchAllChildren:=True)(0)
                     ' Each KG reached by getAllChildsKostenGrpDetailRekursiv from a selected KG's
                     ' node is taken out of both lists. So a KG that lies below another selected KG
                     ' gets no LV of its own.
@@ -1412,7 +1412,7 @@ Public Class frmBKBNet2LV
             sAktion = "Zl.1400"
 
             Dim c1bp_Post As bp_Runtime.bp_Post
-            c1bp_Post = New bp_Runtime.bp_PostClass
+            c1bp_Post = New bp_Runtime.bp_Post
             c1bp_Post.PostSend(bp_Runtime.enumPOST_SenderType.bp_Post_SenderType_nicht_MODUL,
                          "KOSNET",
                          0,
@@ -1442,7 +1442,7 @@ Public Class frmBKBNet2LV
             Process.Start(processStartInfo)
         Else
             sAktion = "Zl.1500"
-            Dim c1bp_Post As bp_Runtime.bp_Post = New bp_Runtime.bp_PostClass
+            Dim c1bp_Post As bp_Runtime.bp_Post = New bp_Runtime.bp_Post
             c1bp_Post.PostSend(bp_Runtime.enumPOST_SenderType.bp_Post_SenderType_nicht_MODUL,
                                      "KOSNET",
                                      0,
@@ -2221,5 +2221,11 @@ err_LVErstellen:
             btnLVAuswahl.Enabled = True
         End If
 
+    End Sub
+
+    Private Sub erstelleLV(ByVal parKoBKBNet As cKoBKBNet, ByVal parLVNr As String, ByVal parLVBez As String, ByVal parLose As String, ByVal parBTs As String,
+                           ByVal parLBs As String, ByVal parAvaStarten As Boolean, ByVal parMehrereLVs As Boolean)
+        ' Declared so that its callers compile; the jobs of [P012C] write it.
+        Throw New NotImplementedException("[P012C] erstelleLV")
     End Sub
 End Class

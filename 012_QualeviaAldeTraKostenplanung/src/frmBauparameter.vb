@@ -761,4 +761,13 @@ Public Class frmBauparameter
         End If
     End Sub
 
+    Private Sub MassenCall()
+        ' Declared so that its callers compile; the jobs of [P012C] write it.
+        Throw New NotImplementedException("[P012C] MassenCall")
+    End Sub
+
+    Private Sub MassenDestroy()
+        clsMassen = Nothing
+    End Sub
+
 End Class

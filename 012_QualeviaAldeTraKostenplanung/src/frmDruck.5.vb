@@ -453,7 +453,6 @@ Partial Public Class frmDruck
         End If
     End Sub
 
-    Public Property Waehrung As String
 
     Private Sub btnWaehrungAuswahl_Click(sender As Object, e As EventArgs) Handles btnWaehrungAuswahl.Click
         Dim locWaehrungCol As Collection

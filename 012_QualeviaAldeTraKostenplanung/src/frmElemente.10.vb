@@ -5,13 +5,13 @@ Imports BPTextLib
 Imports BPCoreLib
 Imports BPMassenFuncs4NET
 Imports BPStrukturIdReturnModulNET
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 Imports BPGPArray
 Imports BPKoGrpCrea.modVonAtlantis
-Imports BPNetKPL
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 
 Imports BPAVA_GAEBTools
-Imports BPSAPImport
+Imports Qualevia.AldeTra.BPSAPImport
 
 Imports vbAccelerator.Components.DataGrid
 Imports BPDBD_Elemente
@@ -290,7 +290,7 @@ Aends:
     Private Sub frmStart_StammtextPositionenAdded() Handles Me.StammtextPositionenAdded
         ' Outside design mode, errors during the insert are skipped. In design mode they
         ' propagate.
-        If Not BPMassenFuncs4NET.modDebug.IsDesignNET Then
+        If Not modDebug.IsDesignNET Then
             On Error Resume Next
         End If
         Call AddStammtextPositionen()
@@ -377,7 +377,7 @@ Aends:
                             ' column configured in the INI.
                             idCL = "POSID IN (" + idListe + ") AND SpaltenNummer = " + varPreisSpalte.ToString + " "
                             ORDERBY = "POSID"
-                            preisCol = Qualevia.Allgemein.DB.BPDBEngine.GetObjectResultColl(objdb, GetType(cBasePreise), idCL, ORDERBY, Nothing, Nothing)
+                            preisCol = Qualevia.Allgemein.DB.BPDBEngine.GetObjectResultColl(objdb, GetType(bpEleKatDB.cBasePreise), idCL, ORDERBY, Nothing, Nothing)
 
                             Dim detailParent As cKoBKBNetDetail
                             detailParent = detKoBKBNet
@@ -387,7 +387,7 @@ Aends:
                                 Dim preis As Decimal = 0
                                 ' The first price row with this POSID wins. A text without a
                                 ' row for the configured column is inserted with price 0.
-                                For Each pr As cBasePreise In preisCol
+                                For Each pr As bpEleKatDB.cBasePreise In preisCol
                                     If pr.POSID = met.ID Then
                                         preis = pr.Preis
                                         Exit For

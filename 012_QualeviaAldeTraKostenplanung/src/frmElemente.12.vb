@@ -16,8 +16,6 @@ Imports Qualevia.AldeTra.Kostenplanung.cKarteIiDetailBase
 Partial Public Class frmElemente
     Inherits System.Windows.Forms.Form
 
-    Public Property IsReadOnlyDBD As Boolean
-
     Private Sub mnuPositionErsetzenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPositionErsetzenToolStripMenuItem.Click
         Dim nr As String
         ' Answering yes clears IsReadOnlyDBD for this form, so later edits are not asked about
@@ -147,7 +145,7 @@ Partial Public Class frmElemente
                 If clsClip.sModul = "ELEMENTENET" Then
                     ' The element tag is sent to the element starter, and the COM object is
                     ' released right after the call.
-                    Dim oPost As bp_Runtime.bp_Post = New bp_Runtime.bp_PostClass
+                    Dim oPost As bp_Runtime.bp_Post = New bp_Runtime.bp_Post
                     '' Qualevia Flag, das daraufhinweist, daß ein Stamm ersetzt werden soll
                     _ELEMENTErsetzenMode = False
                     '' alle Stammpositionen werden aus der Datenbank geladen, für alle Elements Positionen korrigieren

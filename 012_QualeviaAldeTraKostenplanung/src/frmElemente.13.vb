@@ -7,20 +7,6 @@ Imports BPCoreLib
 Partial Public Class frmElemente
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents C1FlexRootElementDetail As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Friend WithEvents TabControlTexte As TabControl
-    Friend WithEvents panelELETexteW As Panel
-    Friend WithEvents panelELETexteU As Panel
-    Friend WithEvents panelELEPosition As Panel
-    Friend WithEvents chkShowTextQuellenHistoryXML As CheckBox
-    Friend WithEvents txtTextQuellenHistory As TextBox
-
-#Region "Aufrufe"
-    Private clsMassen As bradaVel.bp_Massen
-
-
-#End Region
-
 #Region "Delegates"
     Private Delegate Sub TakeEleKatNETElementsDetail(ByVal parXML As String, ByVal parStrElementeQuelle As String)
     Private Delegate Sub SetFocusDelegate()
@@ -34,9 +20,6 @@ Partial Public Class frmElemente
     Private Delegate Sub StammtextPositionenAddedEventHandler()
 #End Region
 
-#Region "Variablen"
-    Private bMassenClosed As Boolean
-#End Region
 
 
 #Region "Massendefinition"
@@ -278,5 +261,23 @@ Partial Public Class frmElemente
 
 #End Region
 
+
+#Region "Left to [P012C]"
+
+    ' Declared so that their callers compile; the jobs of [P012C] write them.
+
+    Private Sub StammtexteCreate()
+        Throw New NotImplementedException("[P012C] StammtexteCreate")
+    End Sub
+
+    Private Sub MassenCall()
+        Throw New NotImplementedException("[P012C] MassenCall")
+    End Sub
+
+#End Region
+
+    Private Sub StammtexteDestroy()
+        clsStammtexte = Nothing
+    End Sub
 
 End Class

@@ -1,7 +1,7 @@
 Imports BPBaseClassesNet
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
-Imports BPNETKPL
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
@@ -37,10 +37,10 @@ Partial Public Class frmElemente
                         'nichts machen
                     Else
                         With C1FlexRootElementDetail
-                            ' The query matches at most the one row whose index is
-                            ' chc_aktflexzeile. Its result is never Nothing, so an empty result
-                            ' just skips the loop.
-                            Dim row_collection = From locRow In .Rows Where locRow.Index = chc_aktflexzeile Select CType(locRow, Row)
+                            ' The query matches at most the one row whose index is the
+                            ' current row. Its result is never Nothing, so an empty result just
+                            ' skips the loop.
+                            Dim row_collection = From locRow In DirectCast(C1FlexRootElementDetail, C1FlexGridBase).Rows Where locRow.Index = .Row Select CType(locRow, Row)
                             If row_collection IsNot Nothing Then
                                 Dim locRow As Row
                                 'Markierung der akt. Zeile aufheben
@@ -540,19 +540,17 @@ Partial Public Class frmElemente
     ''' </summary>
     Private Sub init_ImageListTabPagePics()
         ImageListTabPagePics.Images.Clear()
-        With My.Resources.Resources
-            ImageListTabPagePics.Images.Add("flex_elenrfein_rot", .flex_elenrfein_rot)
-            ImageListTabPagePics.Images.Add("flex_elenrgrob_rot", .flex_elenrgrob_rot)
-            ImageListTabPagePics.Images.Add("flex_elenrmak_rot", .flex_elenrmak_rot)
-            ImageListTabPagePics.Images.Add("flex_elenrgeb_rot", .flex_elenrgeb_rot)
+        ImageListTabPagePics.Images.Add("flex_elenrfein_rot", My.Resources.flex_elenrfein_rot)
+        ImageListTabPagePics.Images.Add("flex_elenrgrob_rot", My.Resources.flex_elenrgrob_rot)
+        ImageListTabPagePics.Images.Add("flex_elenrmak_rot", My.Resources.flex_elenrmak_rot)
+        ImageListTabPagePics.Images.Add("flex_elenrgeb_rot", My.Resources.flex_elenrgeb_rot)
 
-            ImageListTabPagePics.Images.Add("flex_elenrfein_blau", .flex_elenrfein_blau)
-            ImageListTabPagePics.Images.Add("flex_elenrgrob_blau", .flex_elenrgrob_blau)
-            ImageListTabPagePics.Images.Add("flex_elenrmak_blau", .flex_elenrmak_blau)
-            ImageListTabPagePics.Images.Add("flex_elenrgeb_blau", .flex_elenrgeb_blau)
+        ImageListTabPagePics.Images.Add("flex_elenrfein_blau", My.Resources.flex_elenrfein_blau)
+        ImageListTabPagePics.Images.Add("flex_elenrgrob_blau", My.Resources.flex_elenrgrob_blau)
+        ImageListTabPagePics.Images.Add("flex_elenrmak_blau", My.Resources.flex_elenrmak_blau)
+        ImageListTabPagePics.Images.Add("flex_elenrgeb_blau", My.Resources.flex_elenrgeb_blau)
 
-            ImageListTabPagePics.Images.Add("flex_elenrpos", .flex_elenrpos)
-        End With
+        ImageListTabPagePics.Images.Add("flex_elenrpos", My.Resources.flex_elenrpos)
     End Sub
 
     ''' <summary>

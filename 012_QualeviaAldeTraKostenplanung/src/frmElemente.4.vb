@@ -53,7 +53,7 @@ Partial Public Class frmElemente
         If editableNrUndBezeichnung Then TSBEdit.Checked = True
         LoadSettings_FRMElemente()
 
-        If clsClip Is Nothing Then clsClip = New bp_Runtime.bp_ClipClass()
+        If clsClip Is Nothing Then clsClip = New bp_Runtime.bp_Clip()
 
         If bIstEntwicklungNET() Then
             chkShowTextQuellenHistoryXML.Visible = True

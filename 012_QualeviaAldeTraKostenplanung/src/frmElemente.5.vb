@@ -1,5 +1,5 @@
 Imports BPCoreLib
-Imports BPSearchDialogNET
+Imports Qualevia.Allgemein.BPSearchDialogNET
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 Imports System.Math

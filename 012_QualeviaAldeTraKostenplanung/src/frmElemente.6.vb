@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.Runtime.CompilerServices
-Imports BPMassen
-Imports BPNETKPL
+Imports Qualevia.AldeTra.BPMassen
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 Imports BPVariablen
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic

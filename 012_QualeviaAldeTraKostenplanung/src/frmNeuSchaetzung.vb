@@ -58,12 +58,6 @@ Public Class frmNeuSchaetzung
             txtMWSt.Focus()
             Exit Sub
         End If
-        ' Whenever GetMWSTSatz returns a numeric rate for InProNr, it replaces the typed value,
-        ' and the range check below applies to that rate.
-        Dim MWSt As String = GetMWSTSatz(InProNr).ToString
-        If IsNumeric(MWSt) Then
-            txtMWSt.Text = MWSt
-        End If
         ' Double.Parse and IsNumeric both use the current culture, so the default "19,00" reads as
         ' 19 only where the comma is the decimal separator.
         MWStLosBauFre = Double.Parse(txtMWSt.Text)
@@ -95,6 +89,11 @@ Public Class frmNeuSchaetzung
     End Function
 
     Private Sub frmNeuSchaetzung_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' The project's rate is offered; the user may type another one.
+        Dim MWSt As String = GetMWSTSatz(InProNr).ToString
+        If IsNumeric(MWSt) Then
+            txtMWSt.Text = MWSt
+        End If
         If TransForm(Me, Nothing) Then
             fill_cobSchaetzungsphase()
         End If

@@ -1,6 +1,6 @@
 Imports bpDBDElemente
 Imports System.IO.File
-Imports BPNetKPL
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 
 Public Class frmOptionen
     ''' <summary>
@@ -197,7 +197,7 @@ Public Class frmOptionen
         Dim i As Integer
 
         Try
-            strPathAVAINI = BPNetKPL.FunktionenNET.WindowspfadNET
+            strPathAVAINI = FunktionenNET.WindowspfadNET
             ' A trailing backslash is ensured so that the file name can be appended directly.
             If strPathAVAINI.EndsWith("\") = False Then
                 strPathAVAINI = strPathAVAINI & "\"
@@ -250,8 +250,8 @@ Public Class frmOptionen
             Next
             objStreamWriter.Close()
             i = 0
-            Call BPNetKPL.FunktionenNET.UFileCopySimple(strTempFilePath, strPathAVAINI, i, True)
-            Call BPNetKPL.FunktionenNET.UnserKillNET(strTempFilePath, False, False, True)
+            Call FunktionenNET.UFileCopySimple(strTempFilePath, strPathAVAINI, i, True)
+            Call FunktionenNET.UnserKillNET(strTempFilePath, False, False, True)
         Catch ex As Exception
             MsgBox(ModAllgTranNet.Trt("Der Variablenblock der Letzten Arbeiten konnte in der AldeTra.ini nicht bearbeitet werden.") & vbCrLf & ModAllgTranNet.Trt("Setzten Sie sich mit Ihrem Systemadministrator in Verbinduing."), MsgBoxStyle.SystemModal, ModAllgTranNet.Trt("Letzte Arbeiten"))
         End Try

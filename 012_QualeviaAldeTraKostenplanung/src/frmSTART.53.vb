@@ -1,4 +1,4 @@
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 Imports BPNET_MDIEinlesen.NETMDIEinlesen
 
 Partial Public Class frmStart

@@ -87,7 +87,7 @@ Public NotInheritable Class frmSplashScreen
         ocorp = Nothing
         ' The customer data has already been copied into the label, so the COM object can be
         ' released here.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oBplcs)
+        If System.Runtime.InteropServices.Marshal.IsComObject(oBplcs) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oBplcs)
 
         Me.lblEdition.Text = ModAllgTranNet.Trt("Professional-Edition")
 

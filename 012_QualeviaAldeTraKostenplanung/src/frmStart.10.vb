@@ -1,7 +1,7 @@
 Imports C1.Util.Win
 Imports Microsoft.VisualBasic.ApplicationServices
 Imports System.Globalization.CultureInfo
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports System.Deployment.Application
 
 Imports GaebToolBoxV330
@@ -9,13 +9,13 @@ Imports BPControlsNet.cControlChecker
 Imports BPControlsNet.cControlCheckerNew
 Imports AVA.Appl.Classes
 Imports AVAEvents.AVAEvents
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 Imports BPKoGrpCreaVB
 Imports BPNet_AVA
 Imports bpEleKatBase.cSecModule.cSecModes
 Imports bpEleKatBase.cSecModuleBase.cSecActions
 Imports BPSearchDialogBase
-Imports BPSAPImport
+Imports Qualevia.AldeTra.BPSAPImport
 Imports bpSAPClasses
 Imports BPSAPImportBase
 Imports AVA.Appl.Classes.cSharedClasses
@@ -62,6 +62,9 @@ Partial Public Class frmStart
         Static EPFaktorKZCol As Integer
         Static EPZuschlagCol As Integer
         Static wingmarkerCol As Integer
+        Static glngLfdNr As Long
+        Static bFlexPrzVonGP, bFlexPrzVonGPSchaetz, bFlexMWSt, bFlexMWStBetragNeu As Boolean
+        Static bFlexEPproBRI, bFlexEPproBGF, bFlexEPproWF, bFlexEPproHNF As Boolean
 
         Dim cboFlex As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 

@@ -144,7 +144,7 @@ Partial Public Class frmStart
         Dim oNodeNew As TreeNode
         Dim oKo As cKoBKBNet
         Dim oKoNeu As cKoBKBNet
-        Dim colKO As ColKoBKBNet
+        Dim colKO As Collection
         Dim s254 As String
 
         oNodeNew = e.Node
@@ -310,7 +310,7 @@ Partial Public Class frmStart
 
         For Each sItem As String In sConstSTRUKTURID
             If InStr(sItem, "BKBNETBEZ", CompareMethod.Binary) = 0 Then
-                Replace(sItem, " ", "")
+                sItem = Replace(sItem, " ", "")
             End If
             If sItem.StartsWith("#") Then
                 Dim sZahl As String = sItem.Substring("#".Length)
@@ -540,7 +540,7 @@ Partial Public Class frmStart
         projektNeu()
     End Sub
 
-    Private Sub Axbp_Projekt1_ProjektSaved(ByVal sender As System.Object, ByVal e As Axbp_Pro.__bp_Projekt_ProjektSavedEvent)
+    Private Sub Axbp_Projekt1_ProjektSaved(ByVal sender As System.Object, ByVal e As Axbp_Pro.__bp_Projekt_ProjektSavedEvent) Handles Axbp_Projekt1.ProjektSaved
         '20160812, entsperre auch das Projekt
         Dim sProNr As String
 
@@ -555,7 +555,7 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub Axbp_Projekt1_ElementRenamed(ByVal sender As System.Object, ByVal e As Axbp_Pro.__bp_Projekt_ElementRenamedEvent)
+    Private Sub Axbp_Projekt1_ElementRenamed(ByVal sender As System.Object, ByVal e As Axbp_Pro.__bp_Projekt_ElementRenamedEvent) Handles Axbp_Projekt1.ElementRenamed
         Dim sTyp As String, sAltKuerzel As String, sNeuKuerzel As String
         sTyp = e.sTyp
         sAltKuerzel = e.sKuerzelAlt
@@ -577,11 +577,11 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub Axbp_Projekt1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Axbp_Projekt1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Axbp_Projekt1.GotFocus
 
     End Sub
 
-    Private Sub Axbp_Projekt1_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Axbp_Projekt1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Axbp_Projekt1.Leave
         '20171109
         'Projekt unbedingt speichern, was ich im projektSpeichern(...) abgefangen habe
         Dim nRet As Integer
@@ -589,11 +589,11 @@ Partial Public Class frmStart
         projektSpeichern(True, nRet, False, False)
     End Sub
 
-    Private Sub Axbp_Projekt1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Axbp_Projekt1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Axbp_Projekt1.LostFocus
 
     End Sub
 
-    Private Sub Axbp_Projekt1_ProjektNrUpdate(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Axbp_Projekt1_ProjektNrUpdate(ByVal sender As Object, ByVal e As EventArgs) Handles Axbp_Projekt1.ProjektNrUpdate
         Dim iProID As Long
         Dim sProjNum As String
         Dim sProjBez As String

@@ -1,13 +1,13 @@
 Imports C1.Win.C1FlexGrid.Classic
 Imports C1.Win.C1FlexGrid
-Imports BPMassen
+Imports Qualevia.AldeTra.BPMassen
 Imports BpBaudatenNET
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 Imports GAEBTOOLBOXV330
 Imports BPApplStart
 Imports C1.Win.C1Theming
-Imports BPSAPImport
-Imports BPNetKPL
+Imports Qualevia.AldeTra.BPSAPImport
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 Imports BPDokumente
 
 Partial Public Class frmStart

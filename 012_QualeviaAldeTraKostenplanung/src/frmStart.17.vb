@@ -376,7 +376,7 @@ Partial Public Class frmStart
                         ' MasSumme is the take-off total.
                         Dim tmpAlleOutMassen As List(Of clsMassenansatz) = GetMassen(tmpIDTxt, tmpIDKoID, tmpIDKennung, tmpIDID.ToString)
                         Dim tmpMassen As clsMassenansatz = Nothing
-                        Dim tmpBPMassenTabMasHead As cBPMassenTabMasHead = Nothing
+                        Dim tmpBPMassenTabMasHead As cBaseTabMasHead = Nothing
 
                         If tmpAlleOutMassen.Count > 0 Then
                             tmpMassen = tmpAlleOutMassen(0)
@@ -414,7 +414,7 @@ Partial Public Class frmStart
                                         tmpBPMassenTabMasHead = tmpMassen.BPMassenTabMasHead
                                         tmpBPMassenTabMasHead.MasSumme = tmpMengeGerundet
                                         tmpBPMassenTabMasHead.Speichern()
-                                        Dim tmpBPMassenTabMassen As New cBPMassenTabMassen
+                                        Dim tmpBPMassenTabMassen As New cBaseTabMassen
                                         tmpBPMassenTabMassen.FullDatabaseName = tmpDetailActual.FullDatabaseName
                                         tmpBPMassenTabMassen.Aktualisierung = Date.Now
                                         tmpBPMassenTabMassen.IdVon = tmpDetailActual.ID

@@ -2,7 +2,7 @@ Imports C1.Win.C1FlexGrid.Classic
 Imports C1.Win.C1FlexGrid
 Imports cs = C1.Win.C1FlexGrid.Classic.CellPropertySettings
 
-Imports BPMassen
+Imports Qualevia.AldeTra.BPMassen
 Imports BPControlsNet
 Imports System.Runtime.InteropServices
 Imports Microsoft.Win32

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports C1.Win.C1Ribbon
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 Partial Public Class frmStart
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
@@ -89,7 +89,7 @@ Partial Public Class frmStart
                     .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpPicture, e.OldRange.r1, .ColIndex("FIXEDCOL"), e.OldRange.r1, .ColIndex("FIXEDCOL")) = Nothing
                 Else
                     Dim iColFIXEDCOL As Integer = .ColumnCollection("FIXEDCOL").Index
-                    For Each oRow As C1.Win.C1FlexGrid.Row In C1FlexGridClassicDetail.Rows
+                    For Each oRow As C1.Win.C1FlexGrid.Row In DirectCast(C1FlexGridClassicDetail, C1.Win.C1FlexGrid.C1FlexGridBase).Rows
                         .SetCellImage(oRow.Index, iColFIXEDCOL, Nothing)
                     Next
                 End If

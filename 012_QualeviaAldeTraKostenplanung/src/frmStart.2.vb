@@ -1,6 +1,6 @@
 #Region "Imports"
 
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports BpGlobalFunc.clsGlobalContext_Data_Access
 Imports Qualevia.AldeTra.Kostenplanung.CKostenBerechnung
 Imports Qualevia.AldeTra.Kostenplanung.ModKostenblatt
@@ -351,7 +351,7 @@ Public Partial Class frmStart
     ''' The handler runs on a new thread, with the ByRef arguments packed into a Collection. Changes
     ''' made by MassenChangePos therefore never flow back to the caller.
     ''' </summary>
-    Private Sub clsMassen_MassenChangePos(ByRef lId As Integer, ByRef sPosNr As String, ByRef bVorwaerts As Boolean, ByRef bRueckwaerts As Boolean)
+    Private Sub clsMassen_MassenChangePos(ByRef lId As Integer, ByRef sPosNr As String, ByRef bVorwaerts As Boolean, ByRef bRueckwaerts As Boolean) Handles clsMassen.MassenChangePos
         Dim t As Thread
 
         t = New Thread(AddressOf MassenChangePos2)
@@ -378,12 +378,12 @@ Public Partial Class frmStart
         MassenChangePos(lId, sPosNr, bVorwaerts, bRueckwaerts)
     End Sub
 
-    Private Sub clsMassen_MassenClosed()
+    Private Sub clsMassen_MassenClosed() Handles clsMassen.MassenClosed
         bMassenClosed = True
 
     End Sub
 
-    Private Sub clsMassen_MassenFocusBack(ByRef lHWND_MassenFenster As Integer)
+    Private Sub clsMassen_MassenFocusBack(ByRef lHWND_MassenFenster As Integer) Handles clsMassen.MassenFocusBack
 
         Dim t As Thread
 
@@ -394,7 +394,7 @@ Public Partial Class frmStart
     End Sub
 
 
-    Private Sub clsMassen_MassenSaved(ByRef dMassenSumme As Double, ByRef bMitMassen As Boolean)
+    Private Sub clsMassen_MassenSaved(ByRef dMassenSumme As Double, ByRef bMitMassen As Boolean) Handles clsMassen.MassenSaved
         Try
             With C1FlexGridClassicDetail
 

@@ -1,7 +1,7 @@
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports System.Drawing.Printing
 Imports BPCoreLibNET.core
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 Imports BPSearchDialog
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
@@ -31,7 +31,7 @@ Partial Public Class frmStart
                 If whereStr <> "" Then whereStr &= " AND "
                 whereStr &= "[SpaltenNummer] = " & CStr(parPreisSpalte)
                 Dim strSQLSelect As String = "SELECT Preis, Datum FROM Preise INNER JOIN [TEXTE] ON [TEXTE].ID = Preise.POSID WHERE " & whereStr
-                Dim bpDT As List(Of Hashtable) = Allgemein.DB.BPDBEngine.SetUpSELECT(lbDB, strSQLSelect)
+                Dim bpDT As List(Of Hashtable) = Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(lbDB, strSQLSelect)
                 ' No match or several matches both count as no price. The result stays zero and
                 ' parOutDatumStr is left as the caller passed it.
                 If bpDT.Count = 1 Then

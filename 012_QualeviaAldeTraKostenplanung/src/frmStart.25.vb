@@ -371,7 +371,7 @@ Partial Public Class frmStart
         End If
     End Sub
     ' FlexNumericEditor-Ereignisse
-    Private Sub _FlexNumericEditor_Leave(sender As Object, e As EventArgs)
+    Private Sub _FlexNumericEditor_Leave(sender As Object, e As EventArgs) Handles _FlexNumericEditor.Leave
         ' Search timer resumes when the numeric editor loses focus.
         clsSearchInFlexC.StartTimer()
     End Sub

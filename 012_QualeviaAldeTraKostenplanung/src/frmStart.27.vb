@@ -240,7 +240,7 @@ Partial Public Class frmStart
                                 Dim coll As Collection = Nothing
 
                                 If (IsNothing(clsClip)) Then
-                                    clsClip = New bp_Runtime.bp_ClipClass()
+                                    clsClip = New bp_Runtime.bp_Clip()
                                 End If
                                 Dim aaaClsClip As bp_Runtime.bp_Clip = clsClip
                                 aaaClsClip.GetData(bp_Runtime.enumCLIP_StorageArea.bp_Clip_AllProjects)

@@ -969,7 +969,7 @@ Partial Public Class frmStart
         'AVA-Items, Artikel etc.
         If clsClip Is Nothing Then
             ' The clip object is created on first use and kept in clsClip for later drags.
-            clsClip = New bp_Runtime.bp_ClipClass
+            clsClip = New bp_Runtime.bp_Clip
         End If
         If Not clsClip Is Nothing Then
 

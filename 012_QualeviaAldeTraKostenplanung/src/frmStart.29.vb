@@ -2,7 +2,7 @@ Imports BPAddOnsNet
 Imports bp_Global_NET_Funktionen.ModBpGlobalFunctions
 Imports bp_Global_NET_Funktionen.ModBpIniNET
 Imports BP3Config
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 Imports BPStrukturIdReturn.ModStrukturbaum
 Imports bp_Vorgaenge_NET.ModBpVorgaenge
 Imports BP3CallLog2

@@ -1,5 +1,5 @@
 Imports BpLvPosCls
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 Imports Microsoft.Win32
 Imports VB = Microsoft.VisualBasic
 Imports service = BauPreisService

@@ -177,7 +177,7 @@ Partial Public Class frmStart
     ''' The blocks below are independent checks, so one message can trigger several of them. Only
     ''' the element-details branch leaves early.
     ''' </summary>
-    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean)
+    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean) Handles clsPost.PostReceive
 
         If eSenderType = bp_Runtime.enumPOST_SenderType.Dokument Then
             If sSenderSubType = "LV" Then
@@ -221,7 +221,7 @@ Partial Public Class frmStart
             If sSenderSubType = "bpkogrpcrea" Then
                 If eReceiverType = enumPOST_ReceiverType.Modul Then
                     If sReceiverSubType = "kostenplanung" Then
-                        If (vTag.ToString <> "kgdeleted") Or (vTag.ToString <> "kgnew") Then
+                        If (vTag.ToString = "kgdeleted") Or (vTag.ToString = "kgnew") Then
                             Dim oThread As New System.Threading.Thread(AddressOf fill_MainMenu2)
                             Dim collLokal As New Collection
                             ' The menu item is passed as item 1 because the thread start takes a
@@ -666,7 +666,7 @@ Partial Public Class frmStart
         Bechwin_Schreiben(GlobalAppName, "C1FlexGridClassicDetailFrozenCols", C1FlexGridClassicDetail.FrozenCols.ToString)
     End Sub
 
-    Private Sub frmStart_Activated(sender As Object, e As EventArgs)
+    Private Sub frmStart_Activated(sender As Object, e As EventArgs) Handles Me.Activated
 
         ' The first activation after loading only marks the first user action and does not bring
         ' the window to the front.

@@ -383,7 +383,7 @@ Partial Public Class frmStart
                 If kplDragAndDrop IsNot Nothing Then
                     ' Only the first payload entry is read, and Items is zero-based, unlike the
                     ' Collection.
-                    kplDragAndDropITem = CType(kplDragAndDrop.Items.Item(0), cKPLDragAndDrop)
+                    kplDragAndDropITem = CType(kplDragAndDrop.Items(0), cKPLDragAndDrop)
                     If kplDragAndDropITem IsNot Nothing Then
 
                         ' prüfen ob grobelemente schon in projekt

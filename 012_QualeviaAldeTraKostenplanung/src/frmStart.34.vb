@@ -7,7 +7,7 @@ Imports C1.C1Excel
 Imports C1.Win
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports System.Runtime.InteropServices
 Imports VB = Microsoft.VisualBasic
 Imports System.Security.Permissions

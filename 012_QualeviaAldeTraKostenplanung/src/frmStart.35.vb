@@ -1,9 +1,9 @@
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 
 Imports System.Windows.Forms
 Imports System.IO.Path
 Imports Qualevia.Allgemein.DB
-Imports BPSAPImport
+Imports Qualevia.AldeTra.BPSAPImport
 
 Partial Public Class frmStart
     Inherits C1.Win.C1Ribbon.C1RibbonForm

@@ -3,18 +3,18 @@ Option Explicit On
 
 Imports BPMassen.BPMassenModul
 Imports BPMassen.BPMassenCls
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 Imports bp_AVA_ProKos
 Imports bpClsStammtext
 Imports BPCoreLib
-Imports BPSearchDialogNET
+Imports Qualevia.Allgemein.BPSearchDialogNET
 Imports bpDBDElemente
 Imports bpEleKatBase
-Imports BPMassen
+Imports Qualevia.AldeTra.BPMassen
 Imports bpOpen
 Imports BPClasses
-Imports BPNetKPL
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 Imports BPNETMDIEinlesen
 
 

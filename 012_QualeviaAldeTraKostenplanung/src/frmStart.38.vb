@@ -729,7 +729,7 @@ Partial Public Class frmStart
 
         If bOkPressed = True Then
 
-            objKoAVA = New bp_AVA_ProKos.cls_AVA_ProKosClass
+            objKoAVA = New bp_AVA_ProKos.cls_AVA_ProKos
             If objKoAVA Is Nothing Then
                 MsgBox(ModAllgTranNet.Trt("Keine Daten vorhanden!"), vbCritical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, "bp_AVA_ProKos.dll")
                 Exit Sub

@@ -2,8 +2,8 @@ Imports System.ComponentModel
 Imports System.IO
 Imports System.Data.SqlTypes
 Imports System.Runtime.InteropServices.ComTypes
-Imports BPStrukturIdReturn
-Imports BPSearchDialogNET
+Imports Qualevia.AldeTra.BPStrukturIdReturn
+Imports Qualevia.Allgemein.BPSearchDialogNET
 Imports C1.C1Excel
 Imports C1.Win.C1Ribbon
 Imports C1.Win.C1FlexGrid
@@ -19,11 +19,11 @@ Imports BpKostengruppenSucheCREANET
 
 Imports C1.C1Excel.XFont
 
-Imports Interop.bp_dXML
+Imports bp_dXML
 Imports LadeBauphasen
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
-Imports BenutzerverwaltungNetLib.ModUserVerwLoginNET
+Imports Qualevia.AldeTra.BPStrukturIdReturn.modUserVerwLoginNET
 
 Imports BPSAPImportNET.ClsFilterNET
 
@@ -123,7 +123,7 @@ Partial Public Class frmStart
                         ' rights menu handlers.
                         Dim sTyp As String = "KS"
                         Dim sKey As String = KoProjektAktuell.ProNr & ".BP3KS"
-                        SetBerechtigungen(BenutzerverwaltungNetLib.ModUserVerwLoginNET.lLoggedInUserId, sTyp, sKey, True, True, True, False)
+                        SetBerechtigungen(Qualevia.AldeTra.BPStrukturIdReturn.modUserVerwLoginNET.lLoggedInUserId, sTyp, sKey, True, True, True, False)
                         SetBerechtigungenInDic(sTyp, sKey, True, True, True, Nothing)
                         VererbeBerechtigung(sTyp, sKey)
                     End If
@@ -369,7 +369,7 @@ Partial Public Class frmStart
                     If Not KoProjektAktuell Is Nothing AndAlso Not KoProjektAktuell.KoBKBNetAktuell Is Nothing Then
                         Dim sTyp As String = "KS"
                         Dim sKey As String = KoProjektAktuell.ProNr & ".BP3KS"
-                        SetBerechtigungen(BenutzerverwaltungNetLib.ModUserVerwLoginNET.lLoggedInUserId, sTyp, sKey, True, True, True, False)
+                        SetBerechtigungen(Qualevia.AldeTra.BPStrukturIdReturn.modUserVerwLoginNET.lLoggedInUserId, sTyp, sKey, True, True, True, False)
                         SetBerechtigungenInDic(sTyp, sKey, True, True, True, Nothing)
                         VererbeBerechtigung(sTyp, sKey)
                     End If

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports C1.C1Excel
 Imports System.IO
 Imports System.Xml.XPath
-Imports System.Data.OleDb
+Imports OleDbStandIn
 Imports System.Runtime.InteropServices
 Imports BPBaselib
 Imports BauplanBase

@@ -1,4 +1,4 @@
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 

@@ -1,15 +1,15 @@
-Imports System.Data.OleDb
+Imports OleDbStandIn
 
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 Imports C1.Win.C1Ribbon
 
-Imports BPMassen
-Imports BPSearchDialogNET
-Imports BPStrukturIdReturn
+Imports Qualevia.AldeTra.BPMassen
+Imports Qualevia.Allgemein.BPSearchDialogNET
+Imports Qualevia.AldeTra.BPStrukturIdReturn
 Imports GaebToolBoxV330
 
-Imports BPKoGrpCrea
+Imports Qualevia.AldeTra.Allgemein.BPKoGrpCrea
 
 Partial Public Class frmStart
     Inherits C1.Win.C1Ribbon.C1RibbonForm
@@ -213,7 +213,7 @@ Partial Public Class frmStart
     ''' Before the details window switches to another element, unsaved changes of the old one are
     ''' copied into its grid row.
     ''' </summary>
-    Private Sub frmElementDetails_BeforeElementChanged(sender As Object, parOldElementRoot As cKoBKBNetDetail, parNewElementRoot As cKoBKBNetDetail)
+    Private Sub frmElementDetails_BeforeElementChanged(sender As Object, parOldElementRoot As cKoBKBNetDetail, parNewElementRoot As cKoBKBNetDetail) Handles frmElementDetails.BeforeElementChanged
         '== Elementdaten aktualisieren, falls geändert
         Dim oFlex As C1FlexGridClassic = C1FlexGridClassicDetail
         If frmElementDetails.IsDirty AndAlso parOldElementRoot Is Nothing = False Then
@@ -251,7 +251,7 @@ Partial Public Class frmStart
 
     End Sub
 
-    Private Sub frmElementDetails_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub frmElementDetails_FormClosed(sender As Object, e As FormClosedEventArgs) Handles frmElementDetails.FormClosed
         ' Drops the field so this form no longer refers to the closed window.
         Me.frmElementDetails = Nothing
     End Sub
@@ -259,7 +259,7 @@ Partial Public Class frmStart
     ''' Moves the grid to the nearest ELENR row before or after the current one. The selection stays
     ''' put if there is no such row or the direction is neither "PREVIOUS" nor "NEXT".
     ''' </summary>
-    Private Sub frmElementDetails_MoveToPrevNextElementInSchaetzung(sender As Object, parDirection As String)
+    Private Sub frmElementDetails_MoveToPrevNextElementInSchaetzung(sender As Object, parDirection As String) Handles frmElementDetails.MoveToPrevNextElementInSchaetzung
         Dim row As Integer = C1FlexGridClassicDetail.Row
         Dim rowNew As Integer = row
         With C1FlexGridClassicDetail
@@ -296,7 +296,7 @@ Partial Public Class frmStart
     ''' <summary>
     ''' Same write-back as on element change, triggered by the window's save button.
     ''' </summary>
-    Private Sub frmElementDetails_SaveButtonClicked(sender As Object, parElementRoot As cKoBKBNetDetail)
+    Private Sub frmElementDetails_SaveButtonClicked(sender As Object, parElementRoot As cKoBKBNetDetail) Handles frmElementDetails.SaveButtonClicked
         Dim oFlex As C1FlexGridClassic = C1FlexGridClassicDetail
         '== Elementdaten aktualisieren, falls geändert
         If frmElementDetails.IsDirty AndAlso parElementRoot Is Nothing = False Then
@@ -363,7 +363,7 @@ Partial Public Class frmStart
         End If
     End Sub
 #Region "Von ELE kopiert/umgestellt wegen Selectedindexchanged -> Beforerowcolchanged (R2773 06.11.2013)"
-    Private Sub frmElementDetails_EventDoDBDKostenelemente(sender As Object, parDBDElement As cKoBKBNetDetail)
+    Private Sub frmElementDetails_EventDoDBDKostenelemente(sender As Object, parDBDElement As cKoBKBNetDetail) Handles frmElementDetails.EventDoDBDKostenelemente
         If bIsKostenschaetzungView Then '[03.09.2014]
             If KoProjektAktuell Is Nothing = False AndAlso KoProjektAktuell.KoBKBNetAktuell Is Nothing = False _
                 AndAlso KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell Is Nothing = False Then
@@ -411,7 +411,7 @@ Partial Public Class frmStart
     End Sub
 
 #End Region
-    Private Sub globFrmPosLangform_EventDoSTLBBau(sender As Object, parBKBNetDetailToSTLBBau As cKoBKBNetDetail)
+    Private Sub globFrmPosLangform_EventDoSTLBBau(sender As Object, parBKBNetDetailToSTLBBau As cKoBKBNetDetail) Handles globFrmPosLangform.EventDoSTLBBau
         If bIsKostenschaetzungView Then '[03.09.2014]
             If KoProjektAktuell Is Nothing = False AndAlso KoProjektAktuell.KoBKBNetAktuell Is Nothing = False _
                AndAlso KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell Is Nothing = False Then
@@ -431,7 +431,7 @@ Partial Public Class frmStart
             End If
         End If '[03.09.2014]
     End Sub
-    Private Sub globFrmPosLangform_EventDoSTLB(sender As Object, parBKBNetDetailToSTLB As cKoBKBNetDetail)
+    Private Sub globFrmPosLangform_EventDoSTLB(sender As Object, parBKBNetDetailToSTLB As cKoBKBNetDetail) Handles globFrmPosLangform.EventDoSTLB
         If bIsKostenschaetzungView Then '[03.09.2014]
             If KoProjektAktuell Is Nothing = False AndAlso KoProjektAktuell.KoBKBNetAktuell Is Nothing = False _
                AndAlso KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell Is Nothing = False Then
@@ -456,7 +456,7 @@ Partial Public Class frmStart
     ''' <summary>
     ''' Same as the element navigation, but it looks for FRENR rows of type POSITION.
     ''' </summary>
-    Private Sub globFrmPosLangform_MoveToPrevNextPositionInSchaetzung(sender As Object, parDirection As String)
+    Private Sub globFrmPosLangform_MoveToPrevNextPositionInSchaetzung(sender As Object, parDirection As String) Handles globFrmPosLangform.MoveToPrevNextPositionInSchaetzung
         Dim row As Integer = C1FlexGridClassicDetail.Row
         Dim rowNew As Integer = row
         With C1FlexGridClassicDetail
@@ -485,7 +485,7 @@ Partial Public Class frmStart
         End With
     End Sub
 #Region "Von der Detailmaske kopiert wegen selectedindexchanged -> beforerowcolchanged (R2773 06.11.2013)"
-    Private Sub globFrmPosLangform_RABIBeforeNewFill(sender As Object, parOldKoBKBNetDetail As cKoBKBNetDetail, parNewKoBKBNetDetail As cKoBKBNetDetail)
+    Private Sub globFrmPosLangform_RABIBeforeNewFill(sender As Object, parOldKoBKBNetDetail As cKoBKBNetDetail, parNewKoBKBNetDetail As cKoBKBNetDetail) Handles globFrmPosLangform.RABIBeforeNewFill
         Dim oFlex As C1FlexGridClassic = C1FlexGridClassicDetail
         If globFrmPosLangform.SomethingChanged AndAlso parOldKoBKBNetDetail Is Nothing = False Then
             If MsgBox(Trt("Sollen die Änderungen an der Position gespeichert werden?"), MsgBoxStyle.YesNo + MsgBoxStyle.SystemModal, Trt("Änderungen übernehmen")) = MsgBoxResult.Yes Then
@@ -519,7 +519,7 @@ Partial Public Class frmStart
     End Sub
 
 #End Region
-    Private Sub globFrmPosLangform_RABIFormClosed(sender As Object)
+    Private Sub globFrmPosLangform_RABIFormClosed(sender As Object) Handles globFrmPosLangform.RABIFormClosed
         globFrmPosLangform = Nothing
     End Sub
 #Region "Von der Detailmaske kopiert wegen selectedindexchanged -> beforerowcolchanged (R2773 06.11.2013)"
@@ -527,7 +527,7 @@ Partial Public Class frmStart
     ''' Unlike RABIBeforeNewFill, this does not read the window's controls. It saves and shows
     ''' whatever the object already holds.
     ''' </summary>
-    Private Sub globFrmPosLangform_SaveButtonClickedModeUpdate(sender As Object, parBKBNetDetailPositionToUpd As cKoBKBNetDetail, parCloseForm As Boolean)
+    Private Sub globFrmPosLangform_SaveButtonClickedModeUpdate(sender As Object, parBKBNetDetailPositionToUpd As cKoBKBNetDetail, parCloseForm As Boolean) Handles globFrmPosLangform.SaveButtonClickedModeUpdate
         Dim oFlex As C1FlexGridClassic = C1FlexGridClassicDetail
         If globFrmPosLangform.SomethingChanged AndAlso parBKBNetDetailPositionToUpd Is Nothing = False Then
             Dim Row As Integer = oFlex.FindRow("D" & parBKBNetDetailPositionToUpd.ID) 'xxxNET: Kritisch(Räume): Hier als Zeilensuchkriterium bzw. FindRow(0 & ID) -> 0 muss immer stimmen.

@@ -7,9 +7,9 @@ Partial Public Class frmStart
 
     'TreeView-Element-Verwaltung für die Behandlung des Neu-Sortierens der SelectedNode-Properties im Focus-Zustand
 
-    Private Sub frmStart_Shown(sender As Object, e As EventArgs)
+    Private Sub frmStart_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         changeStyle(bShowClassicStyle)
-        Me.SetTopMost(VbTriState.vbFalse)
+        Me.SetTopMost(TriState.False)
         If locFirstUserAction Then
 
             ' Falls zum Programmstart einer Aktion ausgeführt werden soll (Aufruf via Startmenü-Direktaufruf)
@@ -50,7 +50,7 @@ Partial Public Class frmStart
                     Case 1300 ' Bauelemente: Kostenplanung neu erstellen
                         If bIsProjektView() Then
                             If tvProjekte.SelectedNode.Name.Substring(1) = _StartmenueDirektaufrufPRJID.ToString() Then
-                                neuKostenschaetzung(BauLeistungsBuch.cKoKostenGrpHead.NachElemente, "", "", False, False, True, True, False, False)
+                                neuKostenschaetzung(Qualevia.AldeTra.Allgemein.BPKoGrpCrea.cKoKostenGrpHead.NachElemente, "", "", False, False, True, True, False, False)
                             ElseIf bIstEntwicklungNET() Then
                                 MsgBox("Der STARTMENÜDIREKTAUFRUF ('Erstellen einer Kostenplanung mit Bauelementen') ist fehlgeschlagen!!", MsgBoxStyle.SystemModal, "bIstEntwicklung")
                                 MsgBox("Aufruf war folgender:" & vbNewLine & System.Environment.CommandLine, MsgBoxStyle.SystemModal, "bIstEntwicklung")
@@ -188,7 +188,7 @@ Partial Public Class frmStart
     ''' <summary>
     ''' Once cleared, the GotFocus handlers stop retargeting the dialog until a new one is assigned.
     ''' </summary>
-    Private Sub _SearchDialog_EndSearch()
+    Private Sub _SearchDialog_EndSearch() Handles _SearchDialog.EndSearch
         ' Ende gesucht
         _SearchDialog = Nothing
     End Sub
@@ -198,7 +198,7 @@ Partial Public Class frmStart
     ''' Replace-all changes cells only in the grid named C1FlexGridClassicDetail. For any other grid
     ''' nothing is replaced and no count is shown.
     ''' </summary>
-    Private Sub _SearchDialog_PressedAlleErsetzen(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo())
+    Private Sub _SearchDialog_PressedAlleErsetzen(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo()) Handles _SearchDialog.PressedAlleErsetzen
 
         ' PressedAlleErsetzen
         If parNewRowDataBzwNodeNameBzwRowIdx Is Nothing OrElse parNewRowDataBzwNodeNameBzwRowIdx.Length < 1 Then
@@ -272,7 +272,7 @@ Partial Public Class frmStart
     ''' Counts hits, not distinct rows. Two hits in row 5 select one row but report 2. Earlier
     ''' selections are not cleared, so marked rows add up.
     ''' </summary>
-    Private Sub _SearchDialog_PressedAlleMarkieren(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo())
+    Private Sub _SearchDialog_PressedAlleMarkieren(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo()) Handles _SearchDialog.PressedAlleMarkieren
 
         ' PressedAlleMarkieren
         If parNewRowDataBzwNodeNameBzwRowIdx Is Nothing OrElse parNewRowDataBzwNodeNameBzwRowIdx.Length < 1 Then
@@ -315,7 +315,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub _SearchDialog_PressedErsetzen(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo)
+    Private Sub _SearchDialog_PressedErsetzen(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo) Handles _SearchDialog.PressedErsetzen
 
         ' PressedErsetzen
         If Not (_SearchDialog Is Nothing) Then
@@ -410,7 +410,7 @@ Partial Public Class frmStart
         End If
     End Sub
 
-    Private Sub _SearchDialog_PressedSuchen(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo, ByVal parNoMsg As Boolean)
+    Private Sub _SearchDialog_PressedSuchen(ByVal parNewRowDataBzwNodeNameBzwRowIdx As Qualevia.Allgemein.BPSearchDialogNET.FoundInfo, ByVal parNoMsg As Boolean) Handles _SearchDialog.PressedSuchen
 
         ' PressedSuchen
 

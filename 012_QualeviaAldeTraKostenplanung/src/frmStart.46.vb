@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDbStandIn
 
 Imports bp_Databasewrapper.BPEnumTypes
 Imports bp_Databasewrapper.clsDatabasewrapper
@@ -15,12 +15,12 @@ Imports System.Dynamic
 
 Imports System.Text
 
-Imports BPNET_MDIEinlesen
+Imports Qualevia.Allgemein.BPNET_MDIEinlesen
 Imports ModAllgTranNet
 Imports bpDBDElemente
 Imports System.Threading
 Imports System.Security.Cryptography
-Imports BPNetKPL
+Imports Qualevia.AldeTra.Kostenplanung.BPNetKPL
 Imports bpEleKatBase
 Imports bpClsStammtext
 Imports bp_dXML
@@ -34,11 +34,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class frmStart
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
-    ''' <summary>
-    ''' These are the Win32 index of the window style for Get/SetWindowLong and the style bit that
-    ''' makes a window ignore mouse and keyboard input.
-    ''' </summary>
-    Private Const GWL_STYLE As Integer = -16
 
 
     Private Sub SetNativeEnabled(enabled As Boolean)

@@ -44,7 +44,7 @@ Imports BPControlsNet
 #End Region
 
 Partial Public Class frmStart
-    Inherits C1Ribbon.C1RibbonForm
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
 
 #Region "Felder"
 

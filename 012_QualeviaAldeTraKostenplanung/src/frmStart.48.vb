@@ -364,7 +364,7 @@ Partial Public Class frmStart
             RibbonToggleButtonAnsichtBlack.Pressed = True
         End If
     End Sub
-    Private Sub frmStart_VisualStyleChanged(sender As Object, e As EventArgs)
+    Private Sub frmStart_VisualStyleChanged(sender As Object, e As EventArgs) Handles Me.VisualStyleChanged
         setVisualStyleInINI()
     End Sub
 

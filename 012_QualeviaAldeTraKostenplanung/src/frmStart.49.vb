@@ -5,7 +5,7 @@ Imports System.Math
 Imports vb = Microsoft.VisualBasic
 Imports BPCoreLib
 
-Imports BPMassen
+Imports Qualevia.AldeTra.BPMassen
 Imports DbDocNET
 
 Imports STU = BPCoreLib.ModStringUtDNET
@@ -412,9 +412,8 @@ Partial Public Class frmStart
                                 With ProZiel.KoBKBNetAktuell    ' aktuelle Einstellung wird fortgeführt.
 
                                     .Laden()
-                                    ' Contents are copied into the current group head of the
-                                    ' freshly created estimate.
-                                    ProQuell.copyKostenschaetzung(KoBKBNet, .KoGrpHeadNETAktuell, False, True, True)
+                                    ' Contents are copied into the freshly created estimate.
+                                    ProQuell.copyKostenschaetzung(KoBKBNet, ProZiel.KoBKBNetAktuell, False, True, True)
 
                                 End With
 
@@ -528,7 +527,7 @@ Partial Public Class frmStart
 
         ' A new COM helper is created for each click and released right after GoToWeb, so no COM
         ' reference is held until finalization.
-        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_MiscClass
+        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_Misc
 
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Software_Service, Nothing)
 
@@ -546,7 +545,7 @@ Partial Public Class frmStart
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub RibbonButtonProduktInformationHelp_Click(sender As Object, e As EventArgs) Handles RibbonButtonProduktInformationHelp.Click
-        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_MiscClass
+        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_Misc
 
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Produktinformation, Nothing)
 
@@ -564,7 +563,7 @@ Partial Public Class frmStart
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub RibbonButtonKontakteHelp_Click(sender As Object, e As EventArgs) Handles RibbonButtonKontakteHelp.Click
-        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_MiscClass
+        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_Misc
 
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Kontakt, Nothing)
 
@@ -582,7 +581,7 @@ Partial Public Class frmStart
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub RibbonButtonSchulungHelp_Click(sender As Object, e As EventArgs) Handles RibbonButtonSchulungHelp.Click
-        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_MiscClass
+        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_Misc
 
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Schulung, Nothing)
 
@@ -600,7 +599,7 @@ Partial Public Class frmStart
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub RibbonButtonOnlineBestellungHelp_Click(sender As Object, e As EventArgs) Handles RibbonButtonOnlineBestellungHelp.Click
-        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_MiscClass
+        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_Misc
 
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Onlinebestellung, Nothing)
 
@@ -612,7 +611,7 @@ Partial Public Class frmStart
     End Sub
 
     Private Sub RibbonButtonQualeviaHomepageHelp_Click(sender As Object, e As EventArgs) Handles RibbonButtonQualeviaHomepageHelp.Click
-        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_MiscClass
+        Dim bp_Misc As bp_Runtime.bp_Misc = New bp_Runtime.bp_Misc
 
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.BP_Internet, Nothing)
 

@@ -434,7 +434,7 @@ Partial Public Class frmStart
 
     Private Sub RibbonButtonStartmenueModuleHome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButtonStartmenueModuleHome.Click
 
-        Dim clsPost As bp_Runtime.bp_Post = New bp_Runtime.bp_PostClass()
+        Dim clsPost As bp_Runtime.bp_Post = New bp_Runtime.bp_Post()
 
         Dim bPostCouldNOTBeSend As Boolean = False
 

@@ -149,9 +149,7 @@ Partial Class frmStart
     Private Delegate Sub MassenChangePosDelegate(ByVal parId As Integer, ByVal parPosNr As String, ByVal parVorwaerts As Boolean, ByVal parRueckwaerts As Boolean)
     Private Delegate Sub MyDelSetNodeText(ByVal params As Object)
     Private Delegate Sub SetFocusDelegate()
-    Private Delegate Sub StammtextPositionenAddedEventHandler()
+    Public Delegate Sub StammtextPositionenAddedEventHandler()
     Private Delegate Sub TakeAVAPositions()
-    Private Delegate Sub TakeEleKatNETElements(ByVal parXML As String, ByVal parStrElementeQuelle As String)
-    Private Delegate Sub fill_MainMenuInvoke(ByVal parParentMenu As System.Windows.Forms.ToolStripMenuItem)
     Private Delegate Sub fill_tvProjekteUndPosInvoke(ByVal parProID As Integer, ByVal parFremdProg As Boolean)
 End Class

@@ -1,4 +1,4 @@
-Imports NDP = BPNetKPL
+Imports NDP = Qualevia.AldeTra.Kostenplanung.BPNetKPL
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.VisualBasic
 Imports System.Threading
@@ -26,7 +26,7 @@ Partial Public Class frmStart
     ''' Each of these library objects is Nothing until it is created. Every use needs either an
     ''' earlier creation or a Nothing check.
     ''' </summary>
-    Private clsMassen As bradaVel.bp_Massen
+    Private WithEvents clsMassen As bradaVel.bp_Massen
     Private clsBaudaten As bp_GetBaudaten.clsGetBaudaten
     Private clsStammtexte As bpClsStammtext.clsBpStamm32
 
@@ -54,7 +54,7 @@ Partial Public Class frmStart
     ''' object that was replaced no longer reach this form.
     ''' </summary>
     Private WithEvents glob_bpDBDElemente As bpDBDElemente.DBDConnect
-    Private clsPost As bp_Runtime.bp_Post
+    Private WithEvents clsPost As bp_Runtime.bp_Post
     ''' <summary>
     ''' The same WithEvents rule applies here. Handlers are wired to whichever form instance this
     ''' field holds, and assigning Nothing detaches them.

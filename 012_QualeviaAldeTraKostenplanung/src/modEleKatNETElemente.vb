@@ -2010,4 +2010,25 @@ Module modEleKatNETElemente
 
 #End Region
 
+#Region "Left to [P012C]"
+
+    ' Declared so that their callers compile; the jobs of [P012C] write them.
+
+    Private Function buildSubElementsOfCostElement(parElementKatalog As ClassElementKatalog, parGX_CostElement As GX_CostElement, parParentItem As ClassInnerItem,
+                                                   ByRef parListOfAllCostElemente As List(Of GX_CostElement), ByRef parListOfBoQItem As List(Of GX_Item),
+                                                   parINELENumberFormatStr As String, parINPosNumberFormatStr As String) As Boolean
+        Throw New NotImplementedException("[P012C] buildSubElementsOfCostElement")
+    End Function
+
+    Private Function processBoQ(parGX_BoQ As GX_BoQ,
+                                ByRef parBoQInfoNumberOfUnitPriceComplements As Integer,
+                                ByRef parListBoQInfoPreisanteile As List(Of GX_LblUpComp),
+                                ByRef parListBoQInfoGliederung As List(Of GX_BoQBkdn),
+                                ByRef parListBoQInfoKataloge As List(Of GX_Ctlg),
+                                ByRef parListBoQPositionen As List(Of GX_Item)) As Boolean
+        Throw New NotImplementedException("[P012C] processBoQ")
+    End Function
+
+#End Region
+
 End Module

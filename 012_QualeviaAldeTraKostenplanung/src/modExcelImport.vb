@@ -177,7 +177,7 @@ Module modExcelImport
 
 
                             Dim strBKBNetBez As String = ""
-                            strBKBNetBez = tmpKoProjekt.GetStandardBezForBKBNet(Date.Now) & " " & Trt("aus") & "  EXCEL"
+                            strBKBNetBez = tmpKoProjekt.GetStandardBezForBKBNet(Date.Now, False) & " " & Trt("aus") & "  EXCEL"
 
                             ' The new estimate is expected to become KoBKBNetAktuell, which the
                             ' next line relies on.

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 Imports Qualevia.AldeTra.Kostenplanung.modAllgTranNET
-Imports Qualevia.AldeTra.Kostenplanung.ModBpIniNET
+Imports Qualevia.Allgemein.Base.ModBpIniNET
 
 
 Module modKoFunc
@@ -98,6 +98,13 @@ Module modKoFunc
 #Region "Globals"
 
     Public WhichLicenseWasBooked As String = ""
+
+    ''' <summary>
+    ''' The licensed features that the program asks the licence server for, by application ID.
+    ''' </summary>
+    Public Enum LcsFeature
+        Kostenschaetzung = 33
+    End Enum
 
     Enum ProgTyp
         ptIsELE_KPL_Combi = 0
@@ -767,7 +774,7 @@ Module modKoFunc
             whereBkbNetVGL = " AND (([BKBNet].[bVergl] = 0) OR ([BKBNet].[bVergl] IS NULL))"
         End If
 
-        sql = sql & "WHERE ([Projekt].[Archiviert] = 0 OR [Projekt].[Archiviert] IS NULL) " & ArchivierteProjekteNichtAnzeigen & whereProSeit & whereBkbNetVGL
+        sql = sql & "WHERE ([Projekt].[Archiviert] = 0 OR [Projekt].[Archiviert] IS NULL) " & ArchivierteProjekteNichtAnzeigen & whereProSeit & whereProID & whereBkbNetID & whereBkbNetVGL
         sql = sql & " ORDER BY [Projekt].[ProNr], [BKBNet].[LfdNr]"
 
         Dim tmpIniBereich As String = "Projekt"

@@ -37,6 +37,9 @@ Namespace C1.Win.C1FlexGrid
         Private _headerCol As Integer = -1
         Private _headerDown As Point
         Private _headerDragging As Boolean
+        ' The cell under the mouse, for MouseEnterCell and MouseLeaveCell.
+        Private _hoverRow As Integer = -1
+        Private _hoverCol As Integer = -1
 
         Private Const TreeButtonSize As Integer = 9
         Private Const CheckBoxSize As Integer = 13
@@ -764,6 +767,13 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+            Dim hover As HitTestInfo = HitTest(e.X, e.Y)
+            If hover.Row <> _hoverRow OrElse hover.Column <> _hoverCol Then
+                LeaveHoverCell()
+                _hoverRow = hover.Row
+                _hoverCol = hover.Column
+                If _hoverRow >= 0 AndAlso _hoverCol >= 0 Then RaiseEvent MouseEnterCell(Me, New RowColEventArgs(_hoverRow, _hoverCol))
+            End If
             If _resizeCol >= 0 Then
                 _cols(_resizeCol).Width = Math.Max(0, _resizeStartWidth + e.X - _resizeStartX)
             ElseIf _headerCol >= 0 Then
@@ -816,9 +826,24 @@ Namespace C1.Win.C1FlexGrid
             MyBase.OnMouseUp(e)
         End Sub
 
+        Protected Overrides Sub OnMouseLeave(e As EventArgs)
+            LeaveHoverCell()
+            MyBase.OnMouseLeave(e)
+        End Sub
+
+        Private Sub LeaveHoverCell()
+            If _hoverRow >= 0 AndAlso _hoverCol >= 0 Then RaiseEvent MouseLeaveCell(Me, New RowColEventArgs(_hoverRow, _hoverCol))
+            _hoverRow = -1
+            _hoverCol = -1
+        End Sub
+
         Protected Overrides Sub OnDoubleClick(e As EventArgs)
-            MyBase.OnDoubleClick(e)
             Dim pt As Point = PointToClient(MousePosition)
+            ' A handler of BeforeDoubleClick may cancel the double click and the edit it starts.
+            Dim before As New BeforeMouseDownEventArgs(New MouseEventArgs(MouseButtons.Left, 2, pt.X, pt.Y, 0))
+            RaiseEvent BeforeDoubleClick(Me, before)
+            If before.Cancel Then Return
+            MyBase.OnDoubleClick(e)
             Dim ht As HitTestInfo = HitTest(pt.X, pt.Y)
             If ht.Type = HitTestTypeEnum.Cell AndAlso _editor Is Nothing Then StartEditing(ht.Row, ht.Column)
         End Sub

@@ -71,6 +71,9 @@ Namespace C1.Win.C1FlexGrid
         Public Event CellChanged As RowColEventHandler
         Public Event CellButtonClick As RowColEventHandler
         Public Event BeforeMouseDown As BeforeMouseDownEventHandler
+        Public Event BeforeDoubleClick As BeforeMouseDownEventHandler
+        Public Event MouseEnterCell As RowColEventHandler
+        Public Event MouseLeaveCell As RowColEventHandler
         Public Event BeforeCollapse As RowColEventHandler
         Public Event AfterCollapse As RowColEventHandler
         Public Event AfterResizeColumn As RowColEventHandler

@@ -95,6 +95,11 @@ Namespace C1.Win.C1FlexGrid
         Private ReadOnly _col As Integer
         Private ReadOnly _type As HitTestTypeEnum
 
+        ' No cell: row and column -1.
+        Public Sub New()
+            Me.New(-1, -1, HitTestTypeEnum.None)
+        End Sub
+
         Friend Sub New(row As Integer, col As Integer, type As HitTestTypeEnum)
             _row = row
             _col = col

@@ -345,7 +345,22 @@ Namespace C1.Win.C1Ribbon
     Public Class C1RibbonForm
         Inherits Form
 
+        Private _visualStyle As VisualStyle
+
+        ' Raised when VisualStyle takes another value.
+        Public Event VisualStyleChanged As EventHandler
+
         Public Property VisualStyle As VisualStyle
+            Get
+                Return _visualStyle
+            End Get
+            Set(value As VisualStyle)
+                If value <> _visualStyle Then
+                    _visualStyle = value
+                    RaiseEvent VisualStyleChanged(Me, EventArgs.Empty)
+                End If
+            End Set
+        End Property
         Public Property VisualStyleHolder As VisualStyle
 
         ''' <summary>The colour of the form's working area.</summary>

@@ -18,7 +18,23 @@ namespace bp_AVA_ProKos
         /// </summary>
         public string sLVIds_withKommas { get; set; } = "";
 
-        public bool Make_ProKos_Kostenstand(string sProNr, object vNachLBOderDin, object vBrutto, ref int lVersionId, string sMitLosBTNrs = "", bool bMitLosBTNr = false, bool bMitSchaetzGP = false)
+        public bool Make_ProKos_Kostenstand(string sProNr, object vNachLBOderDin, object vBrutto, ref int lVersionId, string sMitLosBTNrs = "", bool bMitLosBTNr = false, bool bMitSchaetzGP = false, int nAnzeige = 0)
+        {
+            return false;
+        }
+
+        /// <summary>
+        /// The project picker of the cost state: gives the version picked, here none ("").
+        /// </summary>
+        public string Show_Auswahl(ref string sProNr, ref string sProName, ref bool bFromAuswahl, string sDatum, bool bMitLVs = true, bool bMitSchaetzungen = true)
+        {
+            return "";
+        }
+
+        /// <summary>
+        /// Shows the cost state of a version; there is none to show here.
+        /// </summary>
+        public bool Show_ProKos_Kostenstand(string sProNr, string sProName, int lVersionId, string sDatum, int nAnzeige = 0, bool bMitLosBTNr = false, bool bMitSchaetzGP = false)
         {
             return false;
         }
