@@ -327,10 +327,10 @@ Partial Public Class cRosaTool_bas
     Private Sub FixDocumentInfosFromRtfSize()
         For Each DocInfo As PartialDocumentInfo In PartialDocuments
             Dim Docinfo1 As PartialDocumentInfo = DocInfo
-            ' A partial document takes the start page of the first size info that has the same
-            ' DocNumber and whose RunningLine equals its StartRecord. Without a match, StartPage
-            ' stays unchanged.
-            Dim SizeInfos = From SizeInfo As ClassRtfSizeInfo In Me._RtfSizeInfo Where SizeInfo.DocNumber = Docinfo1.DocNumber And SizeInfo.RunningLine = Docinfo1.StartRecord
+            ' A partial document takes the start page of the first size info of the same document
+            ' whose record (DataInfo) equals its StartRecord. Without a match, StartPage stays
+            ' unchanged.
+            Dim SizeInfos = From SizeInfo As ClassRtfSizeInfo In Me._RtfSizeInfo Where SizeInfo.MultiDocNumber = Docinfo1.DocNumber And SizeInfo.DataInfo = Docinfo1.StartRecord
             If SizeInfos IsNot Nothing Then
                 If SizeInfos.Count > 0 Then
                     DocInfo.StartPage = SizeInfos.First.StartPage

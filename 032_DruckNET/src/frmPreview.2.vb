@@ -68,6 +68,32 @@ Partial Public Class frmPreview
         _bSettingsRestored = False
     End Sub
 
+    ''' <summary>
+    ''' Restores the window and the options from the ini, joins the host's messages and the preview's
+    ''' events, and builds the print job of the command line; when that fails, the program ends.
+    ''' </summary>
+    Private Sub frmPreview_Load(sender As Object, e As EventArgs) Handles Me.Load
+        AddHandler Application.ThreadException, AddressOf ThreadExceptionHandler
+        ComeFromCrash = GetCommandOhnePRG().EndsWith(";C")
+        LoadSetting_FRMStartLocationSize()
+        fill_RibbonQat()
+        AcrobatReaderNachPDFStartenToolStripMenuItem.Checked = CBool(Val(Calletra_Eintrag("DRUCKOPT", "STARTACROBAT", "0")))
+        TextToolStripMenuItem.Checked = CBool(Val(Calletra_Eintrag("DRUCKOPT", "STARTRTF", "0")))
+        XLSDateiNachAusgabeAnzeigenToolStripMenuItem.Checked = CBool(Val(Calletra_Eintrag("DRUCKOPT", "STARTXLS", "0")))
+        _ForceRestart = CBool(Val(Calletra_Eintrag("DRUCKOPT", "RestartAfterChange", "0")))
+        RibbonCheckBoxRestartDruck.Checked = _ForceRestart
+        clsPost = New bp_Runtime.bp_Post
+        AddHandler C1Preview.ToolBars.File.Save.Click, AddressOf SaveButton_Click
+        AddHandler CType(C1Preview.PreviewThumbnailView.Parent.Parent, TabControl).SelectedIndexChanged, AddressOf TabControl_SelectedIndexChanged
+        AddHandler C1Preview.PreviewOutlineView.AfterSelect, AddressOf C1Preview_PreviewOutlineView_AfterSelect
+        If Not bp_RT.StartDruck(GetCommandOhnePRG()) Then
+            Me.Close()
+            Exit Sub
+        End If
+        _RtfSizeInfo = bp_RT.RtfSizeInfo
+        bp_M.AllgMeterEnd()
+    End Sub
+
     '--- Save Setting to INI =======================================
     Private Sub SaveSetting_FRMStartLocationSize()
         Dim sFRMStringSize As String

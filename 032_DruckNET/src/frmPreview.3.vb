@@ -270,10 +270,9 @@ Partial Public Class frmPreview
 
         sfd.Filter = "RTF Files (*.rtf)|*.rtf"
 
-        ' Replace compares case-sensitively, so only an upper-case ".PDF" changes, e.g. "LV.PDF"
-        ' becomes "LV.RTF" while "lv.pdf" stays as it is; every occurrence in the name is
-        ' replaced.
-        sfd.FileName = Replace(Me._PDFName, ".PDF", ".RTF")
+        ' ".PDF" in any case is replaced, e.g. "LV.PDF" becomes "LV.RTF" and "lv.pdf" "lv.RTF";
+        ' every occurrence in the name is replaced.
+        sfd.FileName = Replace(Me._PDFName, ".PDF", ".RTF", Compare:=CompareMethod.Text)
 
         If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
 
@@ -312,8 +311,8 @@ Partial Public Class frmPreview
         sfd.Filter = "HTML Files (*.htm)|*.htm"
 
         If Me._PDFName <> "" Then
-            ' As in the RTF export, only an upper-case ".PDF" in the name is replaced.
-            sfd.FileName = Replace(Me._PDFName, ".PDF", ".HTM")
+            ' As in the RTF export, ".PDF" in any case in the name is replaced.
+            sfd.FileName = Replace(Me._PDFName, ".PDF", ".HTM", Compare:=CompareMethod.Text)
         End If
 
         If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -381,7 +380,7 @@ Partial Public Class frmPreview
         C1Preview.ToolBars.File.Print.PerformClick()
     End Sub
 
-    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean)
+    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean) Handles clsPost.PostReceive
 
         Dim myThread As System.Threading.Thread, colParams As Collection, myInt As Integer
 

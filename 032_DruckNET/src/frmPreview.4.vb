@@ -234,11 +234,11 @@ Partial Class frmPreview
                     End If
                     If Result Then Return Rtf.DataInfo
                 Next Rtf
-                ' -1 means no block is under the pointer. MouseMove treats any negative value as
-                ' none.
-                Return (-1)
             End If
         End If
+        ' -1 means no block is under the pointer, also when no block lies on the page. MouseMove
+        ' treats any negative value as none.
+        Return (-1)
     End Function
 
     Private Function FindRenderObject(frags As RenderFragmentCollection, pt As PointF, dpix As Decimal, dpiy As Decimal) As RenderObject

@@ -46,9 +46,9 @@ Partial Public Class frmPreview
     ''' </summary>
     Private bp_RT As New cRosaTool_bas
     ''' <summary>
-    ''' Dim at class level declares a private field, and it stays Nothing until assigned.
+    ''' The messenger to the host, created in Load; the host's answers arrive in clsPost_PostReceive.
     ''' </summary>
-    Dim clsPost As bp_Runtime.bp_Post
+    Dim WithEvents clsPost As bp_Runtime.bp_Post
     ''' <summary>
     ''' Starts as an empty string rather than Nothing, so comparisons and length checks work before
     ''' a PDF name is set.

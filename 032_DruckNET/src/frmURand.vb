@@ -8,7 +8,7 @@ Friend Class frmURand
 	Private Sub cmdEnde_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEnde.Click
 		
 		m_bOK = 0
-		Me.Hide()
+		Me.DialogResult = DialogResult.Cancel
 		
 	End Sub
 	
@@ -16,10 +16,11 @@ Friend Class frmURand
 		
 		m_sUrand = txtWert.Text
         m_sOrand = txtWertOben.Text
-        ' -1 means confirmed, 0 cancelled; Hide keeps the form alive so the caller can still read
-        ' URand, ORand and URand_OK.
+        ' -1 means confirmed, 0 cancelled. The dialog ends without being disposed, so the caller can
+        ' still read URand, ORand and URand_OK; ending it by its DialogResult (not by hiding it) gives
+        ' the preview back its input under Mono too.
         m_bOK = -1
-		Me.Hide()
+		Me.DialogResult = DialogResult.OK
 		
 	End Sub
 	

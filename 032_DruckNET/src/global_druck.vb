@@ -41,28 +41,54 @@ Module global_druck
     ''' 1440 twips per inch divided by 25.4 mm per inch is about 56.69.
     ''' </summary>
     Public Const TWIPS_IN_MM As Double = 56.7
-    Enum DataTypeEnum
-        dbBoolean = 1
-        dbByte = 2
-        dbInteger = 3
-        dbLong = 4
-        dbCurrency = 5
-        dbSingle = 6
-        dbDouble = 7
-        dbDate = 8
-        dbBinary = 9
-        dbText = 10
-        dbLongBinary = 11
-        dbMemo = 12
-        dbGUID = 15
-        dbBigInt = 16
-        dbVarBinary = 17
-        dbChar = 18
-        dbNumeric = 19
-        dbDecimal = 20
-        dbFloat = 21
-        dbTime = 22
-        dbTimeStamp = 23
+    ''' <summary>
+    ''' The field types of the layout rows (DATDRUCK.BP3DB, Elemente.Typ) under the names the header
+    ''' and body printing use for them: the FELD_ codes above.
+    ''' </summary>
+    Enum cFTyp As Short
+        StatischRein = FELD_TEXT
+        StatischDyn = FELD_DATA
+        Trenner = FELD_BILD
+        Rahm = FELD_RECT
+        SchlNr = FELD_DIN
+        SysSteu = FELD_KONST
+        Bild = FELD_WMF
+    End Enum
+
+    Enum FeldTypen As Short
+        FixedText = FELD_TEXT
+        Tag = FELD_DATA
+        Barcode = FELD_DIN
+        Graphic = FELD_KONST
+    End Enum
+
+    ''' <summary>
+    ''' The data types of the layout rows (Elemente.DataType), those of DataTypeEnum.
+    ''' </summary>
+    Enum cFDT As Short
+        Bool = DataTypeEnum.dbBoolean
+        Vnum = DataTypeEnum.dbDate
+        Dat = DataTypeEnum.dbText
+        Anmerk = DataTypeEnum.dbMemo
+    End Enum
+
+    ''' <summary>
+    ''' Elemente.Shape of a type-8 field, Elemente.FillStyle of a rectangle and Elemente.Align of a
+    ''' text field.
+    ''' </summary>
+    Enum Shapes As Short
+        Rectangle = 1
+        HLine = 3
+        Line = 4
+    End Enum
+
+    Enum cFillStyle As Short
+        Solid = 0
+        Transparent = 1
+    End Enum
+
+    Enum cAlign As Short
+        Left = 0
     End Enum
 
     ''' <summary>
@@ -136,7 +162,7 @@ Module global_druck
 
         ' Any existing file is removed first. An error shows a message box and Resume Next
         ' continues with the following statement.
-        If UexistNet(sDatei) Then UnserKillNET(sDatei)
+        If UexistNet(sDatei, False, False) Then UnserKillNET(sDatei)
 
         Dim fs As New FileStream(sDatei, FileMode.Create)
         Dim bw As New BinaryWriter(fs)

@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 
@@ -30,8 +31,12 @@ namespace C1.C1Preview
             return format;
         }
 
+        /// <summary>The page being drawn, whose number and count fill the [PageNo] and [PageCount] tags.</summary>
+        [ThreadStatic] private static C1Page _page;
+
         public static void DrawPage(C1Page page, ICanvas canvas)
         {
+            _page = page;
             C1PrintDocument doc = page.Document;
             UnitTypeEnum unit = doc.DefaultUnit;
             float ox = (float)page.Settings.LeftPt, oy = (float)page.Settings.TopPt;
@@ -79,6 +84,9 @@ namespace C1.C1Preview
             string text = obj.PlainText;
             if (text != null)
             {
+                if (_page != null)
+                    text = text.Replace("[PageNo]", _page.Number.ToString(CultureInfo.InvariantCulture))
+                               .Replace("[PageCount]", _page.Count.ToString(CultureInfo.InvariantCulture));
                 // the lines whose top lies in this fragment
                 double lineHeight = Layout.LineHeight(obj.Style);
                 List<string> lines = Layout.Lines(text, obj.Style, rect.Width);

@@ -197,6 +197,8 @@ namespace C1.C1Preview
         internal double BodyBottom { get; set; }
         /// <summary>The number shown for the page (one-based, after numbering changes).</summary>
         internal int Number { get; set; }
+        /// <summary>The number of pages of the document or multi-document that the page is shown in.</summary>
+        internal int Count { get; set; }
     }
 
     public class C1PageCollection : IEnumerable<C1Page>

@@ -37,7 +37,11 @@ namespace C1.C1Preview.Export
             {
                 try
                 {
-                    Process.Start(new ProcessStartInfo(fileName) { UseShellExecute = true });
+                    // Mono opens no document by shell execution; on Unix the desktop's opener does.
+                    if (Environment.OSVersion.Platform == PlatformID.Unix)
+                        Process.Start("xdg-open", "\"" + fileName + "\"");
+                    else
+                        Process.Start(new ProcessStartInfo(fileName) { UseShellExecute = true });
                 }
                 catch (Exception)
                 {

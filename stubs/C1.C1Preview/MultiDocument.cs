@@ -152,6 +152,7 @@ namespace C1.C1Preview
                 view.AddOutlines(multi.Outlines, null);
             }
             else return null;
+            foreach (C1Page page in view.Pages) page.Count = view.Pages.Count;
             return view;
         }
 

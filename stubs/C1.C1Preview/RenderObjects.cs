@@ -191,6 +191,19 @@ namespace C1.C1Preview
         public RenderImage(Image image) { Image = image; }
 
         public Image Image { get; set; }
+
+        /// <summary>Once the image is laid out on a page, the document draws its own copy, so that
+        /// the caller may dispose the image it handed in.</summary>
+        internal void KeepImage()
+        {
+            if (Image != null && !_kept)
+            {
+                Image = new Bitmap(Image);
+                _kept = true;
+            }
+        }
+
+        private bool _kept;
     }
 
     /// <summary>A rectangle drawn with a line, filled when a fill colour is given.</summary>
@@ -254,6 +267,7 @@ namespace C1.C1Preview
             Bounds = bounds;
             ContentOffset = contentOffset;
             Children = new RenderFragmentCollection();
+            (obj as RenderImage)?.KeepImage();
         }
 
         public RenderObject RenderObject { get; private set; }

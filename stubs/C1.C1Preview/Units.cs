@@ -106,6 +106,12 @@ namespace C1.C1Preview
         {
             return _isAuto ? "auto" : _value.ToString(CultureInfo.InvariantCulture) + " " + _units;
         }
+
+        /// <summary>The text of ToString, so that Val reads the number of a length.</summary>
+        public static implicit operator string(Unit unit)
+        {
+            return unit.ToString();
+        }
     }
 
     public struct SizeD
