@@ -258,7 +258,7 @@ Public Class clsBimQtyUpdater
                 Meter.AllgmeterEnd()
                 ' Releases the meter's COM reference right away instead of waiting for garbage
                 ' collection.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(Meter)
+                If System.Runtime.InteropServices.Marshal.IsComObject(Meter) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Meter)
                 Meter = Nothing
                 Cursor.Current = System.Windows.Forms.Cursors.Default
             End Try
@@ -288,9 +288,7 @@ Public Class clsBimQtyUpdater
             bRet = bRet Or IsValidBimQtyItem(rec)
         Next
 
-        If bRet Then
-            AQtyEstimation = QtyEstimation
-        End If
+        AQtyEstimation = If(bRet, QtyEstimation, Nothing)
 
         ExistsBimQtyData = Not IsNothing(AQtyEstimation)
     End Function
@@ -504,8 +502,8 @@ Public Class clsBimQtyUpdater
     End Function
 
     ''' <summary>
-    ''' Elements are separated by the text CStr(158) produces, and empty elements are skipped. For
-    ''' example, "12|A1|3.5" &amp; CStr(158) &amp; "14|B2|0" gives two references.
+    ''' Elements are separated by Chr(158), and empty elements are skipped. For example,
+    ''' "12|A1|3.5" &amp; Chr(158) &amp; "14|B2|0" gives two references.
     ''' </summary>
     Private Function DoActualQtyEstimationsForForeignReferences(AForeignReferences As String) As Boolean
         Dim references As New Collection
@@ -513,7 +511,7 @@ Public Class clsBimQtyUpdater
         ' References are packed and grouped in AForeignReferences.
         ' Each element of the list contains in order the ID, the estimation adress
         ' and the referenced value, separated by a '|'
-        For Each reference In Split(AForeignReferences & CStr(158), CStr(158))
+        For Each reference In Split(AForeignReferences & Chr(158), Chr(158))
             If reference <> "" Then
                 ' The element text is the Collection key, so a repeated element is added only
                 ' once. Collection keys ignore case.

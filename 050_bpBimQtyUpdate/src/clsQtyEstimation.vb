@@ -135,7 +135,7 @@ Public Class clsQtyEstimation
     Protected ReadOnly Property EvalEngine() As clsEvaluationEngine
         Get
             If (IsNothing(_CalcEngine)) Then
-                _CalcEngine = New bp_CalcEngine.clsEvaluationEngine
+                _CalcEngine = New clsEvaluationEngine
                 ' Without this delegate the engine cannot resolve § or @ addresses.
                 _CalcEngine.OnGetExternalObject = AddressOf DoOnGetExternalObject
             End If
