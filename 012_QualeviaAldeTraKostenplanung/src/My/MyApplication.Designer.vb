@@ -22,7 +22,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateSplashScreen()
-            Me.SplashScreen = Global.Qualevia.AldeTra.Kostenplanung.frmSplashScreen
+            Me.SplashScreen = New Global.Qualevia.Allgemein.Base.frmSplashScreen
         End Sub
     End Class
 End Namespace
