@@ -553,7 +553,7 @@ Friend Class ClassDocument
         ' Must run before saving. It also clears the image cache, so a later save does not shrink
         ' the same images again.
         ReplaceImagesWithLowResolution()
-        _TextControl.Save(_DocumentInfo.FileName, SaveType)
+        _TextControl.Save(sSaveName, SaveType)
         If _DocumentNew And Runmode.IsBrief Then
             If Closing Then
                 _ParentForm.Post("SAVEDIALOG_EXIT")
@@ -622,6 +622,7 @@ Friend Class ClassDocument
             _TextControl.Invoke(d, sXML)
         Else
             _DocumentInfo = ClassDocumentInfo.FromXML(sXML)
+            _DocumentInfo.TextControl = _TextControl
             ApplyDocumentInfo()
         End If
     End Sub

@@ -5,7 +5,7 @@ Imports System.Text
 ''' Settings of one open editor document. Most members only hold values. RTFText reads and
 ''' writes the linked text control, and DefaultTextBreite reads and writes DefaultSettings.
 ''' </summary>
-Friend Class ClassDocumentInfo
+Public Class ClassDocumentInfo
 
     Private _FormCaption As String = ""
     Private _FileName As String = ""
@@ -35,7 +35,7 @@ Friend Class ClassDocumentInfo
     Private _DefaultSettings As New ClassDefaultDocumentSettings()
     Private _TxTextControl As TXTextControl.TextControl
     Private _FieldsFilled As Boolean = False
-    Public Property DefaultSettings() As ClassDefaultDocumentSettings
+    Friend Property DefaultSettings() As ClassDefaultDocumentSettings
 
         Get
             Return _DefaultSettings
@@ -47,6 +47,7 @@ Friend Class ClassDocumentInfo
         End Set
     End Property
 
+    <Xml.Serialization.XmlIgnore>
     Public Property TextControl() As TXTextControl.TextControl
         Get
             Return _TxTextControl
@@ -433,7 +434,7 @@ Friend Class ClassDocumentInfo
     ''' The run mode cannot be changed later. It decides which DefaultTextBreite entry of
     ''' DefaultSettings this document uses.
     ''' </summary>
-    Public Sub New(TextControl As TXTextControl.TextControl, RunMode As ClassEditorRunMode)
+    Friend Sub New(TextControl As TXTextControl.TextControl, RunMode As ClassEditorRunMode)
 
         MyBase.New()
 
@@ -442,5 +443,14 @@ Friend Class ClassDocumentInfo
         ' constructor.
         _NotDisableDataFieldSettings = True
         _RunMode = RunMode
+    End Sub
+
+    ''' <summary>
+    ''' The document info that a host builds, or that FromXML reads from its XML: with no text
+    ''' control yet, and with the run mode that its own values give.
+    ''' </summary>
+    Public Sub New()
+        Me.New(Nothing, New ClassEditorRunMode)
+        _RunMode.DocumentInfo = Me
     End Sub
 End Class

@@ -60,10 +60,10 @@ Class ClassEditorRunMode
     End Function
 
     ''' <summary>
-    ''' OpenXML matches the ".docx" template that GetVorlageName builds.
+    ''' WordprocessingML (DOCX) matches the ".docx" template that GetVorlageName builds.
     ''' </summary>
-    Public Function GetVorlageType() As TXTextControl.StringStreamType
-        Return TXTextControl.StringStreamType.OpenXMLFormat
+    Public Function GetVorlageType() As TXTextControl.StreamType
+        Return TXTextControl.StreamType.WordprocessingML
 
     End Function
 End Class

@@ -50,7 +50,7 @@ Friend Class ClassHeaderFooterImage
 
         ' Runs after the Try block, so the COM object is released whenever it was created,
         ' even after an exception.
-        If BechKopfSL IsNot Nothing Then
+        If BechKopfSL IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(BechKopfSL) Then
             Runtime.InteropServices.Marshal.ReleaseComObject(BechKopfSL)
             BechKopfSL = Nothing
         End If

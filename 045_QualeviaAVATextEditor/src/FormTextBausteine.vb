@@ -26,7 +26,7 @@ Partial Friend Class FormTextBausteine
         TextBaustein.Speichern()
         ' An empty or Nothing key is not greater than "", so no other snippet is touched.
         If TextBaustein.Tastenkennung > "" Then
-            For Each txt As cBaseTextbausteine In Data.Select(Function(x) x).Where(Function(x) x.Tastenkennung = TextBaustein.Tastenkennung And x.id <> TextBaustein.ID)
+            For Each txt As cBaseTextbausteine In Data.Cast(Of cBaseTextbausteine)().Where(Function(x) x.Tastenkennung = TextBaustein.Tastenkennung And x.id <> TextBaustein.ID)
                 txt.Tastenkennung = ""
                 txt.Speichern()
             Next

@@ -162,7 +162,7 @@ Partial Class FormTextEditor
         If Not Exists Then
             If Not bp.FunktionenNET.File_IsExist(
                 bp.ModBpIniNET.WinPfad("SYSTEM") &
-                    "UserDictionaryDE.txd") Then
+                    "UserDictionaryDE.txd", False) Then
                 ' Hinzufügen eines neuen Benutzer-Dictionary  
                 Try
                     _UserDictionary = New TXTextControl.Proofing.UserDictionary()
@@ -213,7 +213,7 @@ Partial Class FormTextEditor
     ''' </summary>
     Sub Post(ByVal vTag As String)
         If _ReceiverName = "" Then Exit Sub
-        If bppost Is Nothing Then bppost = New bp_Runtime.bp_PostClass
+        If bppost Is Nothing Then bppost = New bp_Runtime.bp_Post
         Try
             bppost.PostSend _
              (bp_Runtime.enumPOST_SenderType.AllgTextNetStarter, _
@@ -257,6 +257,34 @@ Partial Class FormTextEditor
         Me._TextControl.ViewMode = TXTextControl.ViewMode.Web
         Call ModAllgTranNet.TransForm(Me, C1Ribbon1)
         Me.fill_RibbonQat()
+        ' From now on the host's messages (INIT) and the address manager's replies arrive.
+        If bppost Is Nothing Then bppost = New bp_Runtime.bp_Post
+    End Sub
+
+    ''' <summary>
+    ''' A close by the host (CloseForm) ends the editor as it is. A close by the user asks about
+    ''' unsaved changes first: Yes saves, Cancel keeps the editor open. A new letter is saved by the
+    ''' host (SAVEDIALOG_EXIT), so the editor is only hidden until the host closes it. An editor that
+    ''' really closes keeps its window and [HighEdit] settings in the ini and tells the host CLOSED.
+    ''' </summary>
+    Private Sub FormTextEditor_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not _CloseForm AndAlso _Document.DocumentChanged AndAlso _Document.DocumentDirty Then
+            Select Case MessageBox.Show("Save changes to " & Convert.ToString(_Document.DocumentInfo.FileName) & "?", "Question", MessageBoxButtons.YesNoCancel)
+                Case DialogResult.Yes
+                    If _Document.Save(True) Then
+                        e.Cancel = True
+                        Me.Hide()
+                        Exit Sub
+                    End If
+                Case DialogResult.Cancel
+                    e.Cancel = True
+                    Exit Sub
+            End Select
+        End If
+        SaveSetting_FRMStartElemente()
+        SaveIniSettings()
+        FinishDocument()
+        bppost = Nothing
     End Sub
 
     ''' <summary>
@@ -371,7 +399,7 @@ Partial Class FormTextEditor
     ''' Only messages for this document's GUID, or those addressed to AllgTextNetStarter (compared
     ''' case-insensitively), are handled. Only those set bSendBack.
     ''' </summary>
-    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean)
+    Private Sub clsPost_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean) Handles bppost.PostReceive
 
         Dim MustShowEditor As Boolean = False
 

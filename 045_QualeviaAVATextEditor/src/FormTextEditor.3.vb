@@ -217,7 +217,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
         ' No separator after the word means it runs to the end of the text.
         If _intTest = -1 Then _intTest = curText.Length
         Me._TextControl.Selection.Length = _intTest - Start
-        Me._TextControl.Selection.Load(Text, StringStreamType.PlainText)
+        Me._TextControl.Selection.Load(Text, StringStreamType.RichTextFormat)
     End Sub
 
     Private Sub ReplaceCurrentWordWithTextBaustein()
@@ -238,7 +238,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
             InsertTextBaustein()
             Exit Sub
         End If
-        Me._TextControl.Selection.Load(_Replace, StringStreamType.PlainText)
+        Me._TextControl.Selection.Load(_Replace, StringStreamType.RichTextFormat)
     End Sub
 #End Region
 
@@ -346,7 +346,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
         Dim answer As String = "IF_RUNNING"
         Dim test As Boolean = False
 
-        If bppost Is Nothing Then bppost = New bp_PostClass()
+        If bppost Is Nothing Then bppost = New bp_Post()
 
         Try
             bppost.PostSend(enumPOST_SenderType.ClassPost, "ADDRESSWRAPPER", 0, enumPOST_ReceiverType.Client, "ADRESSEN", 0, enumPOST_MessageType.Request, 0, False, Me.Document.GUID, Nothing, answer, enumCLIP_StorageArea.Status, test, True)
@@ -645,7 +645,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
 #Region "StylesSelection"
 
     Private Sub ImportStyles()
-        Dim _Type As Integer = FormStylesSelection.WindowType.ImportStyles
+        Dim _Type As Integer = FormStylesSelection.WindowType.Import
         Dim _Form As New FormStylesSelection(_Type, Me._TextControl, Me.TextControlVorlage)
         If _Form.ShowDialog = DialogResult.OK Then
             Dim _ReturnList As List(Of FormStylesSelection.SelectedStyle) = _Form.GetSelectedStyles()

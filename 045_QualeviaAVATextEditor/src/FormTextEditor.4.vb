@@ -2,12 +2,12 @@ Imports BPCoreLib.Extensions.Strings.TXTextControl
 Imports bpBase.ClassCommandUtilities
 Imports bpBase.Classes.ClassCommand
 Imports bpTextEditor.bpTextEditor.modTextEditor
-Imports bpTextEditor.ClassTextEditor
+Imports Qualevia.AVA.TextEditor.ClassTextEditor
 Imports bpTextEditor.ClassTXVorlagen
 Imports C1.Win.C1Ribbon
 Imports C1.Win.C1Themes
 Imports System.Drawing.Printing
-Imports bpTextEditor.FormStylesSelection.SelectedStyle
+Imports Qualevia.AVA.TextEditor.FormStylesSelection.SelectedStyle
 Imports System.Reflection
 Imports System.Net.Mail
 Imports BPCoreLib.Extensions
@@ -29,7 +29,7 @@ Partial Class FormTextEditor
     ''' lists are refreshed only when the dialog returns OK.
     ''' </summary>
     Private Sub ExportStyles()
-        Dim x = New FormStylesSelection(FormStylesSelection.WindowType.AllStylesExport, _TextControl, TextControlVorlage)
+        Dim x = New FormStylesSelection(FormStylesSelection.WindowType.Export, _TextControl, TextControlVorlage)
         Dim res = x.ShowDialog()
 
         If res = DialogResult.OK Then

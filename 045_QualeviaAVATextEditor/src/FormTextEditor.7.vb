@@ -570,7 +570,7 @@ Partial Class FormTextEditor
 
     Private Function CreateStyleItem(ByVal FS As TXTextControl.FormattingStyle, ByVal type As Integer) As C1.Win.C1Ribbon.RibbonGalleryItem
         Dim res As New C1.Win.C1Ribbon.RibbonGalleryItem
-        res.LargeImage = CType(PaintStyle(FS, type), Image)
+        res.LargeImage = CType(PaintStyle(FS, type), System.Drawing.Image)
         res.Text = FS.Name
         res.ToolTip = FS.Name
         ' the name of the style gets used by function mainseltab to change the style

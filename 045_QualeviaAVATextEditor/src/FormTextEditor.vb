@@ -19,7 +19,7 @@ Partial Friend Class FormTextEditor
 	''' <summary>
 	''' Starts as Nothing until it is assigned, so any use before then must check for Nothing.
 	''' </summary>
-	Private bppost As bp_Runtime.bp_Post
+	Private WithEvents bppost As bp_Runtime.bp_Post
 
 #Region "Member"
     ''' <summary>

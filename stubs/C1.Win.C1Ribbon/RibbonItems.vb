@@ -293,7 +293,7 @@ Namespace C1.Win.C1Ribbon
 
         Public Event SelectedIndexChanged As EventHandler
         Public Property DropDownStyle As RibbonComboBoxStyle
-        Public Property Label As String
+        Public Property Label As String = ""
         Public Property LabelWidth As Integer
         Public Property TextAreaWidth As Integer
         Public Property MaxDropDownItems As Integer = 8
@@ -388,7 +388,7 @@ Namespace C1.Win.C1Ribbon
         Private _committed As String = ""
         Private _syncing As Boolean
 
-        Public Property Label As String
+        Public Property Label As String = ""
         Public Property LabelWidth As Integer
         Public Property TextAreaWidth As Integer
         Public Property MaxLength As Integer = 32767

@@ -78,11 +78,8 @@ Public Class TextField
             Finally
                 Updating = False
             End Try
+            ' The other fields behind it were moved by the body's tracking of the change.
             Body.ResetTracking()
-            Dim shift As Integer = value.Length - _Length
-            For Each other As TextField In Body.Fields
-                If other IsNot Me AndAlso other.Start > _Start Then other.Place(other.Start + shift, other.Length)
-            Next
             _Length = value.Length
         End Set
     End Property

@@ -16,7 +16,8 @@ Public Class Selection
     Friend Sub New(ByVal body As TextBody)
         Me.Body = body
         _Start = body.Box.SelectionStart
-        _Length = body.Box.SelectionLength
+        ' The selected text's length: Mono's SelectionLength counts a selected line end twice.
+        _Length = body.Box.SelectedText.Length
     End Sub
 
     Public Sub New(ByVal start As Integer, ByVal length As Integer)

@@ -70,8 +70,9 @@ Public Class ImageCollection
         End Get
     End Property
 
-    Private Const Filters As String = "Windows Bitmap (*.bmp)|*.bmp|Graphics Interchange Format (*.gif)|*.gif|JPEG (*.jpg;*.jpeg)|*.jpg;*.jpeg|" &
-        "Portable Network Graphics (*.png)|*.png|Tagged Image File Format (*.tif;*.tiff)|*.tif;*.tiff|Windows Metafile (*.wmf)|*.wmf|Enhanced Metafile (*.emf)|*.emf"
+    ''' <remarks>The descriptions name no patterns: the callers count the "*.ext" patterns of the string as filter indexes.</remarks>
+    Private Const Filters As String = "Windows Bitmap|*.bmp|Graphics Interchange Format|*.gif|JPEG|*.jpg;*.jpeg|" &
+        "Portable Network Graphics|*.png|Tagged Image File Format|*.tif;*.tiff|Windows Metafile|*.wmf|Enhanced Metafile|*.emf"
 
     ''' <summary>Adds the image at a text position; -1 is the input position.</summary>
     Public Function Add(ByVal image As Image, ByVal textPosition As Integer) As Boolean

@@ -375,12 +375,17 @@ Public Class TextControl
 
     ''' <summary>Finds a text from a position; returns its position, or -1.</summary>
     Public Overloads Function Find(ByVal text As String, ByVal start As Integer, ByVal findOptions As FindOptions) As Integer
-        Dim options As RichTextBoxFinds = RichTextBoxFinds.None
-        If (findOptions And FindOptions.MatchCase) <> 0 Then options = options Or RichTextBoxFinds.MatchCase
-        If (findOptions And FindOptions.MatchWholeWord) <> 0 Then options = options Or RichTextBoxFinds.WholeWord
+        Dim comparison As StringComparison = If((findOptions And FindOptions.MatchCase) <> 0, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
         If start >= TextLength Then Return -1
         Dim keep As Integer = SelectionStart, keepLength As Integer = SelectionLength
-        Dim found As Integer = MyBase.Find(text, Math.Max(0, start), options)
+        ' Searched in the text itself: the RichTextBox's own Find of Mono misses line breaks.
+        Dim content As String = Me.Text
+        Dim found As Integer = content.IndexOf(text, Math.Max(0, start), comparison)
+        While found >= 0 AndAlso (findOptions And FindOptions.MatchWholeWord) <> 0 AndAlso
+              ((found > 0 AndAlso Char.IsLetterOrDigit(content(found - 1))) OrElse (found + text.Length < content.Length AndAlso Char.IsLetterOrDigit(content(found + text.Length))))
+            found = content.IndexOf(text, found + 1, comparison)
+        End While
+        If found >= 0 Then Me.Select(found, text.Length)
         If (findOptions And FindOptions.NoHighlight) <> 0 OrElse found < 0 Then Me.Select(keep, keepLength)
         If found < 0 AndAlso (findOptions And FindOptions.NoMessageBox) = 0 Then MessageBox.Show("""" & text & """ ?", Name)
         Return found
@@ -447,6 +452,19 @@ Public Class TextControl
         Return DialogResult.Cancel
     End Function
 
+    Public Function SectionFormatDialog(ByVal startTab As Integer) As DialogResult
+        Return DialogResult.Cancel
+    End Function
+
+    Public Function LanguageDialog() As DialogResult
+        Return DialogResult.Cancel
+    End Function
+
+    ''' <summary>Pastes the clipboard in the format given: as Text, its plain text without formatting.</summary>
+    Public Overloads Sub Paste(ByVal clipboardFormat As ClipboardFormat)
+        If Clipboard.ContainsText() Then State.Active.Box.SelectedText = Clipboard.GetText()
+    End Sub
+
 #End Region
 
 #Region "Events"
@@ -466,8 +484,10 @@ Public Class TextControl
         End If
         Dim field As TextField = TextFields.GetItem()
         If field IsNot _LastField Then
-            If _LastField IsNot Nothing Then RaiseEvent TextFieldLeft(Me, New TextFieldEventArgs(_LastField))
+            ' Taken before the events, so that a handler that moves the selection does not leave the field again.
+            Dim leftField As TextField = _LastField
             _LastField = field
+            If leftField IsNot Nothing Then RaiseEvent TextFieldLeft(Me, New TextFieldEventArgs(leftField))
             If field IsNot Nothing Then RaiseEvent TextFieldEntered(Me, New TextFieldEventArgs(field))
         End If
     End Sub

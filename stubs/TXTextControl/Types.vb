@@ -30,6 +30,10 @@ Public Enum BinaryStreamType
     InternalUnicodeFormat = 128
 End Enum
 
+Public Enum ClipboardFormat
+    Text = 1
+End Enum
+
 Public Enum AppendSettings
     None = 0
     StartWithNewParagraph = 1

@@ -526,7 +526,7 @@ __attribute__((constructor)) static void set_tmp(void)
 /* Every caller hands in a 255-character buffer (Windows asks for MAX_PATH, 260). */
 #define TEMP_NAME_ROOM 255
 
-/* Makes "<path>/<first 3 of prefix><hex>.TMP"; with uUnique 0 it finds a free number and creates the
+/* Makes "<path>/<first 3 of prefix><hex>.tmp", as Windows names it; with uUnique 0 it finds a free number and creates the
  * empty file. Returns the number, 0 on failure. An empty path means the temp folder. */
 unsigned int GetTempFileNameA(const char *lpPathName, const char *lpPrefixString, unsigned int uUnique,
                               char *lpTempFileName)
@@ -544,7 +544,7 @@ unsigned int GetTempFileNameA(const char *lpPathName, const char *lpPrefixString
     number = uUnique ? uUnique & 0xFFFF : (unsigned int)(time(NULL) ^ getpid()) & 0xFFFF;
     for (tries = 0; tries < 0x10000; tries++) {
         if (number == 0) number = 1;
-        snprintf(name, sizeof name, "%s%s%s%X.TMP", folder,
+        snprintf(name, sizeof name, "%s%s%s%X.tmp", folder,
                  folder[0] && folder[strlen(folder) - 1] == '/' ? "" : "/", prefix, number);
         if (strlen(name) >= TEMP_NAME_ROOM) { free(folder); return 0; }
         if (uUnique) break;
