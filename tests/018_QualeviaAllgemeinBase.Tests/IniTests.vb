@@ -22,6 +22,12 @@ Public Class IniTests
     End Sub
 
     <Fact>
+    Public Sub UmlautsInSectionsKeysAndValuesAreWrittenAndReadBack()
+        Bechwin_Schreiben("Startmenü", "Näme", "Büro")
+        Assert.Equal("Büro", Calletra_Eintrag("Startmenü", "Näme", ""))
+    End Sub
+
+    <Fact>
     Public Sub WinPfadGivesTheFolderOfTheDefaultIniEndingInASeparator()
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/AldeTra/Projekt"
         Assert.Equal(folder & "\", WinPfad("PROJEKT"))
