@@ -551,7 +551,7 @@ Public Class FlexSheetReadWrite
     End Sub
 
     Private Sub DoSetValues(sheet As XLSheet, fixedCells As Boolean)
-        Dim Meter As bp_Runtime.bp_Meter = New bp_MeterClass()
+        Dim Meter As bp_Runtime.bp_Meter = New bp_Meter()
         Try
             Meter.AllgmeterInit()
             ' The maximum counts every cell but one row and one column. For example, 10 columns
@@ -643,7 +643,7 @@ Public Class FlexSheetReadWrite
             ' This runs on success and failure alike: the meter is ended and its COM reference
             ' released.
             Meter.AllgmeterEnd()
-            Runtime.InteropServices.Marshal.ReleaseComObject(Meter)
+            If Runtime.InteropServices.Marshal.IsComObject(Meter) Then Runtime.InteropServices.Marshal.ReleaseComObject(Meter)
             Meter = Nothing
         End Try
     End Sub

@@ -1,4 +1,3 @@
-Imports bp_FlexCalcGrid.FlexCalcGrid
 Imports C1.Win.C1FlexGrid
 Imports System.Windows.Forms
 Imports System.Drawing
@@ -100,7 +99,7 @@ Public Class clsFlexCalcGridProps
             oMeter.AllgmeterEnd()
             ' bp_Meter is released as a COM object in Finally, so the progress window is closed
             ' and freed even when measuring throws.
-            Runtime.InteropServices.Marshal.ReleaseComObject(oMeter)
+            If Runtime.InteropServices.Marshal.IsComObject(oMeter) Then Runtime.InteropServices.Marshal.ReleaseComObject(oMeter)
             oMeter = Nothing
             Cursor.Current = Cursors.Default
         End Try

@@ -63,8 +63,8 @@ Public Class clsEPSCalc
         GC.SuppressFinalize(Me) ' Finalize() wird durch SuppressFinalize() aufgerufen, damit der Garbage Collector verhindert, dass der Aufruf ausgeführt wird Finalize(). 
     End Sub
     ''' <summary>
-    ''' Blocks the caller until the worker finishes, pumping messages with DoEvents. Sleep(1) keeps
-    ''' the loop from spinning at full CPU. Returns nAction as it stands after the form is gone.
+    ''' Shows the window modally on the caller's thread and returns nAction as it stands after the
+    ''' form is gone.
     ''' </summary>
     Public Function Show() As Integer
         ' Parameters must be assigned before Show.
@@ -72,28 +72,12 @@ Public Class clsEPSCalc
             Throw New NullReferenceException
         End If
 
-        ' Besser dass jemand Anderer das Teil in ein BackgroundWorker verpackt
-        ' dann ist es zumindestens  asynchron
-        Dim MBW As New BackgroundWorker
-        Try
-            AddHandler MBW.DoWork, AddressOf MyWorker
-            MBW.RunWorkerAsync()
-            Do
-                Thread.Sleep(1)
-                Application.DoEvents()
-            Loop While MBW.IsBusy
-        Catch ex As Exception
-        Finally
-            MBW.Dispose()
-            MBW = Nothing
-        End Try
+        ' The window runs on the caller's thread. On a worker thread, while the caller pumps
+        ' messages with DoEvents, two threads read the X events at once, and libX11 crashes (Mono).
+        DoShowForm()
 
         Return _EPSCalcParam.nAction
     End Function
-
-    Private Sub MyWorker(ByVal sender As Object, ByVal e As DoWorkEventArgs)
-        DoShowForm()
-    End Sub
 
     ''' <summary>
     ''' With bDontShowGrid the grid is exported directly and the column layout is not saved.

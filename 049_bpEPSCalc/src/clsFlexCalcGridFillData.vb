@@ -6,7 +6,6 @@ Imports Qualevia.Allgemein.DB
 Imports bp_Runtime
 Imports C1.Win.C1FlexGrid
 Imports C1.C1Excel
-Imports bp_FlexCalcGrid.FlexCalcGrid
 Imports bp_FlexCalcGrid
 
 
@@ -159,7 +158,7 @@ Public Class clsFlexCalcGridFillData
     AFlexCalcGrid.BeginUpdate()
 
     Dim bp_Meter As bp_Meter
-    bp_Meter = New bp_MeterClass
+    bp_Meter = New bp_Runtime.bp_Meter
     bp_Meter.AllgmeterInit()
     bp_Meter.AllgmeterStart(AFlexCalcGrid.Handle, Trt("Aufbereitung der Berechnungsregeln"), Trt("Bitte warten"), 0, _Records.Count - 1, -1)
     bp_Meter.Show()
@@ -295,7 +294,7 @@ Public Class clsFlexCalcGridFillData
       bp_Meter.AllgmeterEnd()
       ' The meter is a COM object, so ReleaseComObject frees it at once rather than at
       ' finalisation.
-      System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Meter)
+      If System.Runtime.InteropServices.Marshal.IsComObject(bp_Meter) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Meter)
       bp_Meter = Nothing
       Cursor.Current = Cursors.Default
 

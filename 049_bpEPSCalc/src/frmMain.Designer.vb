@@ -556,8 +556,8 @@ Partial Class frmMain
     Me._Flex.AllowDragging = C1.Win.C1FlexGrid.AllowDraggingEnum.None
     Me._Flex.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
     Me._Flex.AutoCoordinates = False
-    Me._Flex.GarlevikFLEXconfigDB = Nothing
-    Me._Flex.GarlevikFLEXsaveProfileChanges = True
+    Me._Flex.SolteVikconfigDB = Nothing
+    Me._Flex.SolteViksaveProfileChanges = True
     Me._Flex.BorderStyle = CType(1, C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum)
     Me._Flex.ColumnInfo = "10,1,0,0,0,95,Columns:"
     Me._Flex.DataContext = Nothing

@@ -444,7 +444,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub EditGridProperties()
-        _Flex.GarlevikFLEXshowCONFIGdialog()
+        _Flex.SolteVikshowCONFIGdialog()
     End Sub
 
     Private Sub EditGridColumnProperties()

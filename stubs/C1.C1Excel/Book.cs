@@ -221,6 +221,13 @@ namespace C1.C1Excel
             get { EnsureCount(index + 1); return _cols[index]; }
         }
 
+        public XLColumn Add()
+        {
+            var col = new XLColumn();
+            _cols.Add(col);
+            return col;
+        }
+
         internal void EnsureCount(int count)
         {
             while (_cols.Count < count) _cols.Add(new XLColumn());

@@ -52,8 +52,9 @@ namespace C1.C1Excel
                 defaultFont.FontName = _book.DefaultFont.Name;
                 defaultFont.FontHeightInPoints = _book.DefaultFont.SizeInPoints;
 
+                // the sheets first and then the names, so that a formula can use both
                 foreach (XLSheet sheet in _book.Sheets)
-                    WriteSheet(sheet);
+                    _wb.CreateSheet(sheet.Name);
                 foreach (XLNamedRange range in _book.NamedRanges)
                 {
                     IName name = _wb.CreateName();
@@ -69,6 +70,8 @@ namespace C1.C1Excel
                     }
                     name.RefersToFormula = string.Join(",", parts);
                 }
+                for (int i = 0; i < _book.Sheets.Count; i++)
+                    WriteSheet(_book.Sheets[i], _wb.GetSheetAt(i));
                 // formulas get their values now, so a reader that does not calculate sees them too
                 IFormulaEvaluator evaluator = _wb.GetCreationHelper().CreateFormulaEvaluator();
                 foreach (ICell cell in _formulaCells)
@@ -84,9 +87,8 @@ namespace C1.C1Excel
                 }
             }
 
-            private void WriteSheet(XLSheet sheet)
+            private void WriteSheet(XLSheet sheet, ISheet s)
             {
-                ISheet s = _wb.CreateSheet(sheet.Name);
                 s.DefaultRowHeight = (short)Math.Max(1, sheet.DefaultRowHeight);
                 s.DefaultColumnWidth = Math.Max(1, (int)Math.Round(C1XLBook.TwipsToPixels(sheet.DefaultColumnWidth) / PixelsPerChar));
 
@@ -128,7 +130,11 @@ namespace C1.C1Excel
                     if (xl.Style == null || string.IsNullOrEmpty(xl.Style.Format)) cell.CellStyle = DateStyle();
                 }
                 else if (value is bool) cell.SetCellValue((bool)value);
-                else if (value is string) cell.SetCellValue((string)value);
+                else if (value is string)
+                {
+                    // an empty text is an empty cell, as in Excel
+                    if (((string)value).Length > 0) cell.SetCellValue((string)value);
+                }
                 else if (value is IConvertible && value != null && !(value is char) && !(value is DBNull))
                     cell.SetCellValue(Convert.ToDouble(value, CultureInfo.InvariantCulture));
                 else if (value != null && !(value is DBNull)) cell.SetCellValue(value.ToString());
