@@ -29,6 +29,8 @@ Friend Module EditorTestumgebung
             host.Post = Nothing
         Next
         Gastgeber.Alle.Clear()
+        ' Mono's file dialogs refuse every file while the user's desktop folder is missing.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         File.WriteAllText(Path.Combine(folder, "AldeTra.INI"), DefaultIni.Replace(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c), folder))
         Environment.SetEnvironmentVariable("ALDETRA_INI_DIR", folder)
