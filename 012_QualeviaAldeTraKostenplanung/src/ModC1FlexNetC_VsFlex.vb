@@ -56,7 +56,7 @@ Public Module ModC1FlexNetC_VsFlex
             ProgDebugOut("ModC1FlexNetC_VsFlex - C1FlexSchnelldruck - Marke0400")
             If myObj IsNot Nothing Then
                 ProgDebugOut("ModC1FlexNetC_VsFlex - C1FlexSchnelldruck - Marke0500")
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(myObj)
+                If System.Runtime.InteropServices.Marshal.IsComObject(myObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myObj)
                 myObj = Nothing
             End If
         End If
@@ -93,7 +93,7 @@ Public Module ModC1FlexNetC_VsFlex
         If myObj IsNot Nothing Then
             ' ReleaseComObject frees the COM reference now instead of at the next garbage
             ' collection.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(myObj)
+            If System.Runtime.InteropServices.Marshal.IsComObject(myObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myObj)
             myObj = Nothing
         End If
 
@@ -371,7 +371,7 @@ Public Module ModC1FlexNetC_VsFlex
                 VSFlex = Nothing
             End If
             If myObj IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(myObj)
+                If System.Runtime.InteropServices.Marshal.IsComObject(myObj) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myObj)
                 myObj = Nothing
             End If
         End Try

@@ -95,7 +95,7 @@ Public Class clsAMADEUSImport
                                 lgLen = Math.Max(lgLen, kpNrLen)
                                 positionListe.Add(kpsiProjKoPos)
                                 Dim hwvMWSt As String = ""
-                                For Each kpsiProjKoPosHwvo As Object In kpsiProjKoPos.Handwerkervertrag
+                                For Each kpsiProjKoPosHwvo As Object In If(kpsiProjKoPos.Handwerkervertrag, New KostenpositionenIdentifikationProjektKostenpositionHandwerkervertrag() {})
                                     If kpsiProjKoPosHwvo.GetType.Equals(GetType(KostenpositionenIdentifikationProjektKostenpositionHandwerkervertrag)) Then
                                         kpsiProjKoPosHwv = CType(kpsiProjKoPosHwvo, KostenpositionenIdentifikationProjektKostenpositionHandwerkervertrag)
                                         ' Only the first contract's VAT rate is used. A position

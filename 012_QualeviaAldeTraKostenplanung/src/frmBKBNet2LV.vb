@@ -1431,7 +1431,7 @@ Public Class frmBKBNet2LV
             If Not c1bp_Post Is Nothing Then
                 ' The COM object is released right after the send instead of waiting for the
                 ' garbage collector.
-                Runtime.InteropServices.Marshal.ReleaseComObject(c1bp_Post)
+                If Runtime.InteropServices.Marshal.IsComObject(c1bp_Post) Then Runtime.InteropServices.Marshal.ReleaseComObject(c1bp_Post)
                 c1bp_Post = Nothing
             End If
             Dim sAvaExeName As String = WinPfad("PROGRAMM", False) & "ava.exe"
@@ -1459,7 +1459,7 @@ Public Class frmBKBNet2LV
                                      False,
                                      False)
             If Not c1bp_Post Is Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(c1bp_Post)
+                If Runtime.InteropServices.Marshal.IsComObject(c1bp_Post) Then Runtime.InteropServices.Marshal.ReleaseComObject(c1bp_Post)
                 c1bp_Post = Nothing
             End If
         End If
@@ -2223,9 +2223,292 @@ err_LVErstellen:
 
     End Sub
 
+    ''' <summary>
+    ''' Writes what the chosen lots, parts, KGs and LBs leave of the estimate as the bill of
+    ''' quantities parLVNr of the project for AVA: its head (LVHeader of the project file, with
+    ''' the OZ mask of GetOZMaske) and its rows in the LV file &lt;LV&gt;&lt;ProNr&gt;__&lt;LVNr&gt;.BP3LV,
+    ''' which starts as a copy of STRUKTUREN\LVSTRUK.BP3LV. Each position goes under its titles:
+    ''' lot and part (only with the spatial structure, and only where the estimate has more than
+    ''' one), its KG or (from the positions) LB, and with subtitles the digits of the KG number
+    ''' after the third. Positions count from 1 in steps of 1 within their title; equal positions
+    ''' of one title are joined when asked. A KG with its own estimated value but no position gets
+    ''' one lump-sum position unless only positions are wanted. With chkMassenAnlegen the quantity
+    ''' and the origin of each position go into its takeoff. An LV number the project already has
+    ''' is left alone. With parAvaStarten the AVA program is started on the project; parMehrereLVs
+    ''' keeps the progress bar for the next LV of the run.
+    ''' </summary>
     Private Sub erstelleLV(ByVal parKoBKBNet As cKoBKBNet, ByVal parLVNr As String, ByVal parLVBez As String, ByVal parLose As String, ByVal parBTs As String,
                            ByVal parLBs As String, ByVal parAvaStarten As Boolean, ByVal parMehrereLVs As Boolean)
-        ' Declared so that its callers compile; the jobs of [P012C] write it.
-        Throw New NotImplementedException("[P012C] erstelleLV")
+        Dim oProjekt As cKoProjekt = parKoBKBNet.KoProjektParent
+        Dim sLVNr As String = parLVNr.Trim
+
+        Dim oLVHeader As New cBaseLVHeader
+        oLVHeader.ProjektID = oProjekt.ID
+        oLVHeader.LVNr = sLVNr
+        If oLVHeader.Exist() > 0 Then
+            MsgBox(Trt("Das LV ist bereits vorhanden und wird nicht überschrieben") & ": " & sLVNr, MsgBoxStyle.Information, Trt("LV erstellen"))
+            Exit Sub
+        End If
+
+        ' The choices of the dialog: "ALLE" (or nothing) means every one.
+        Dim auswahl = Function(parText As String) As List(Of String)
+                          Dim liste As New List(Of String)
+                          If parText Is Nothing OrElse parText.Trim = "" OrElse parText.Trim = Trt("ALLE") Then Return Nothing
+                          For Each sNr As String In parText.Split(","c)
+                              If sNr.Trim <> "" Then liste.Add(sNr.Trim)
+                          Next
+                          Return liste
+                      End Function
+        Dim listLose As List(Of String) = auswahl(parLose)
+        Dim listBTs As List(Of String) = auswahl(parBTs)
+        Dim listKGs As List(Of String) = auswahl(txtKGs.Text)
+        Dim listLBs As List(Of String) = auswahl(parLBs)
+
+        Dim bMitRaum As Boolean = Not chkOhneRaeumlicheGliederung.Checked
+        Dim bLBAusPosition As Boolean = chkPositionsLBNrAlsHiererchie.Checked OrElse parKoBKBNet.IsSchaetzungNachELEMENTE
+        Dim bDummyPos As Boolean = Not chkErstelleKeineDummyPos.Checked AndAlso Not bLBAusPosition
+
+        ' The KG row (DINNR) that a detail belongs to: the detail itself or its nearest KG above.
+        Dim kgVon = Function(parDetail As cKoBKBNetDetail) As cKoBKBNetDetail
+                        Dim kg As cKoBKBNetDetail = parDetail
+                        Do While kg IsNot Nothing AndAlso kg.Kennung <> "DINNR"
+                            kg = parKoBKBNet.GetParent(kg)
+                        Loop
+                        Return kg
+                    End Function
+        Dim imKG = Function(parDetail As cKoBKBNetDetail) As Boolean
+                       If listKGs Is Nothing Then Return True
+                       Dim kg As cKoBKBNetDetail = kgVon(parDetail)
+                       Do While kg IsNot Nothing
+                           If kg.Kennung = "DINNR" AndAlso listKGs.Contains(kg.Nr) Then Return True
+                           kg = parKoBKBNet.GetParent(kg)
+                       Loop
+                       Return False
+                   End Function
+
+        ' 1. The positions of the choice, and the KGs that get a lump-sum position.
+        Dim listDetails As New List(Of cKoBKBNetDetail)
+        Dim kgMitPositionen As New List(Of Integer)
+        For Each kobkbnetDetail As cKoBKBNetDetail In lvPositionenCollection
+            Dim bIstPosition As Boolean = kobkbnetDetail.DetailIsPOSITION OrElse kobkbnetDetail.DetailIsSUBELE_POSITION
+            Dim bIstDummy As Boolean = bDummyPos AndAlso kobkbnetDetail.Kennung = "DINNR" AndAlso Not kobkbnetDetail.GPSchaetzErrechnet AndAlso kobkbnetDetail.GPSchaetz <> 0
+            If Not (bIstPosition OrElse bIstDummy) Then Continue For
+            Dim sLosNr As String = ""
+            Dim sBTNr As String = ""
+            kobkbnetDetail.GetLosNr_BTNr(sLosNr, sBTNr)
+            If listLose IsNot Nothing AndAlso Not listLose.Contains(sLosNr) Then Continue For
+            If listBTs IsNot Nothing AndAlso Not listBTs.Contains(sBTNr) Then Continue For
+            If Not imKG(kobkbnetDetail) Then Continue For
+            If listLBs IsNot Nothing AndAlso Not listLBs.Contains(getLBNr(kobkbnetDetail)) Then Continue For
+            listDetails.Add(kobkbnetDetail)
+            If bIstPosition AndAlso kgVon(kobkbnetDetail) IsNot Nothing Then kgMitPositionen.Add(kgVon(kobkbnetDetail).ID)
+        Next
+        listDetails.RemoveAll(Function(d) d.Kennung = "DINNR" AndAlso kgMitPositionen.Contains(d.ID))
+        If listDetails.Count = 0 Then
+            MsgBox(Trt("Keine Positionen für das LV gefunden") & ": " & sLVNr, MsgBoxStyle.Information, Trt("LV erstellen"))
+            Exit Sub
+        End If
+
+        ' 2. The hierarchy: lots and parts of the positions (when kept), their KGs or positions.
+        Dim collMaske As New Collection
+        Dim addMaske = Sub(parDetail As cKoBKBNetDetail)
+                           If parDetail IsNot Nothing AndAlso Not collMaske.Contains("D" & parDetail.ID) Then collMaske.Add(parDetail, "D" & parDetail.ID)
+                       End Sub
+        Dim bLosWeg As Boolean = Not bMitRaum
+        Dim bBTWeg As Boolean = Not bMitRaum
+        Dim iHier1Len, iHier2Len, iHier3Len, iHier4Len As Integer
+        Dim sHier1Bez, sHier2Bez, sHier3Bez, sHier4Bez As String
+        Dim nHierLos, nHierBT, nHierLB, nHierUT As Integer
+        Dim sMaske As String = ""
+        For iDurchlauf As Integer = 1 To 2
+            collMaske.Clear()
+            For Each oDetail As cKoBKBNetDetail In listDetails
+                Dim oParent As cKoBKBNetDetail = parKoBKBNet.GetParent(oDetail)
+                Do While oParent IsNot Nothing
+                    If (oParent.DetailIsLOS AndAlso Not bLosWeg) OrElse (oParent.DetailIsBAUTEIL AndAlso Not bBTWeg) Then addMaske(oParent)
+                    oParent = parKoBKBNet.GetParent(oParent)
+                Loop
+                ' The KG titles take their width from the KGs, the LB titles from the positions'
+                ' LB numbers (and the positions' numbers then give the width of the position part).
+                If bLBAusPosition Then addMaske(oDetail) Else addMaske(kgVon(oDetail))
+            Next
+            iHier1Len = 0 : iHier2Len = 0 : iHier3Len = 0 : iHier4Len = 0
+            sHier1Bez = "" : sHier2Bez = "" : sHier3Bez = "" : sHier4Bez = ""
+            nHierLos = 0 : nHierBT = 0 : nHierLB = 0 : nHierUT = 0
+            Dim bLosEinsparen As Boolean = False
+            Dim bBTEinsparen As Boolean = False
+            sMaske = GetOZMaske(iHier1Len, sHier1Bez, iHier2Len, sHier2Bez, iHier3Len, sHier3Bez, iHier4Len, sHier4Bez,
+                                nHierLos, nHierBT, nHierLB, nHierUT, collMaske, Not bLBAusPosition, chkMitUTs.Checked,
+                                bLosEinsparen, bBTEinsparen, False, "", 1, 1, parKoBKBNet.NachLBoderDIN)
+            ' A single lot or part needs no title of its own; then the mask is made again without it.
+            If (bLosEinsparen AndAlso Not bLosWeg) OrElse (bBTEinsparen AndAlso Not bBTWeg) Then
+                bLosWeg = bLosWeg OrElse bLosEinsparen
+                bBTWeg = bBTWeg OrElse bBTEinsparen
+            Else
+                Exit For
+            End If
+        Next
+        Dim iPosLen As Integer = sMaske.Length - sMaske.TrimEnd("P"c).Length
+        Dim levelLen As Integer() = {0, iHier1Len, iHier2Len, iHier3Len, iHier4Len}
+
+        ' 3. The head of the LV.
+        oLVHeader.LVBezeichnung = FunktionenNET.String_Left(parLVBez.Trim, 60)
+        oLVHeader.HierKz = CShort(sMaske.TrimEnd("P"c).Distinct().Count())
+        oLVHeader.Hier1Len = CShort(iHier1Len) : oLVHeader.Hier1Bez = sHier1Bez
+        oLVHeader.Hier2Len = CShort(iHier2Len) : oLVHeader.Hier2Bez = sHier2Bez
+        oLVHeader.Hier3Len = CShort(iHier3Len) : oLVHeader.Hier3Bez = sHier3Bez
+        oLVHeader.Hier4Len = CShort(iHier4Len) : oLVHeader.Hier4Bez = sHier4Bez
+        oLVHeader.OZMaske = sMaske
+        oLVHeader.nHierLos = CShort(nHierLos) : oLVHeader.nHierBt = CShort(nHierBT)
+        oLVHeader.nHierLb = CShort(nHierLB) : oLVHeader.nHierUt = CShort(nHierUT)
+        oLVHeader.PFillLen = CShort(iPosLen)
+        oLVHeader.Startwert = 1
+        oLVHeader.Schrittweite = 1
+        oLVHeader.Mwst = parKoBKBNet.MWStLosBauFre
+        If oLVHeader.Mwst = 0 Then oLVHeader.Mwst = GetMWSTSatz(oProjekt.ProNr)
+        oLVHeader.Waehrung = parKoBKBNet.Waehrung
+        oLVHeader.Initialisierung = Date.Now
+        oLVHeader.Aktualisierung = Date.Now
+        oLVHeader.Speichern()
+
+        Dim sLVDB As String = WinPfad("LV", False) & oProjekt.ProNr & "__" & sLVNr & ".BP3LV"
+        DateiVorhandenOrStruktur(sLVDB, "LVSTRUK.BP3LV")
+
+        ' 4. The rows: the titles as the positions need them, then the positions.
+        Dim lbHead As New cKoKostenGrpHead With {.Name = "LB"}
+        lbHead.Laden()
+        Dim titel As New Dictionary(Of String, cBaseLV)
+        Dim zaehler As New Dictionary(Of Integer, Integer)
+        Dim gleiche As New Dictionary(Of String, cBaseLV)
+        Dim lfdNr As Integer = 0
+        Dim fmt = Function(parNr As String, parLen As Integer) As String
+                      Return If(parNr, "").Trim.PadLeft(parLen, "0"c)
+                  End Function
+
+        ProgressBar1.Maximum = listDetails.Count
+        ProgressBar1.Value = 0
+        ProgressBar1.Visible = True
+        For Each oDetail As cKoBKBNetDetail In listDetails
+            ProgressBar1.Value += 1
+
+            ' The numbers and texts of the titles of this position, level by level.
+            Dim stufenNr(4) As String
+            Dim stufenBez(4) As String
+            Dim sLosNr As String = "", sBTNr As String = ""
+            oDetail.GetLosNr_BTNr(sLosNr, sBTNr)
+            If nHierLos > 0 Then stufenNr(nHierLos) = sLosNr : stufenBez(nHierLos) = ""
+            If nHierBT > 0 Then stufenNr(nHierBT) = sBTNr : stufenBez(nHierBT) = ""
+            Dim oParent As cKoBKBNetDetail = parKoBKBNet.GetParent(oDetail)
+            Do While oParent IsNot Nothing
+                If nHierLos > 0 AndAlso oParent.DetailIsLOS AndAlso stufenBez(nHierLos) = "" Then stufenBez(nHierLos) = oParent.Bezeichnung
+                If nHierBT > 0 AndAlso oParent.DetailIsBAUTEIL AndAlso stufenBez(nHierBT) = "" Then stufenBez(nHierBT) = oParent.Bezeichnung
+                oParent = parKoBKBNet.GetParent(oParent)
+            Loop
+            Dim oKG As cKoBKBNetDetail = kgVon(oDetail)
+            If nHierLB > 0 Then
+                If bLBAusPosition Then
+                    stufenNr(nHierLB) = getLBNr(oDetail)
+                    stufenBez(nHierLB) = getLBBez(oDetail, stufenNr(nHierLB), lbHead)
+                ElseIf oKG IsNot Nothing Then
+                    stufenNr(nHierLB) = oKG.Nr
+                    stufenBez(nHierLB) = oKG.Bezeichnung
+                    ' With subtitles, the digits after the third are the subtitle of the LB title.
+                    If nHierUT > 0 AndAlso oKG.Nr.Length > 3 Then
+                        stufenNr(nHierLB) = oKG.Nr.Substring(0, 3)
+                        stufenBez(nHierLB) = getOrigBezByNr(stufenNr(nHierLB))
+                        stufenNr(nHierUT) = New String(oKG.Nr.Substring(3).Where(Function(c) Char.IsLetterOrDigit(c)).ToArray())
+                        stufenBez(nHierUT) = oKG.Bezeichnung
+                    End If
+                End If
+            End If
+
+            Dim oParentLV As cBaseLV = Nothing
+            Dim sOZ As String = ""
+            Dim sOZForm As String = ""
+            Dim hierIDs(5) As Integer
+            Dim hierNr(5) As String
+            For iStufe As Integer = 1 To 4
+                If levelLen(iStufe) = 0 OrElse stufenNr(iStufe) Is Nothing OrElse stufenNr(iStufe) = "" Then Continue For
+                Dim sStufe As String = fmt(stufenNr(iStufe), levelLen(iStufe))
+                sOZ &= sStufe
+                sOZForm &= sStufe & "."
+                Dim oTitel As cBaseLV = Nothing
+                If Not titel.TryGetValue(sOZ, oTitel) Then
+                    lfdNr += 1
+                    oTitel = New cBaseLV With {.FullDatabaseName = sLVDB, .PosNr = sOZ, .PosNrForm = sOZForm.TrimEnd("."c), .LfdNr = lfdNr,
+                                               .sHierStufe = iStufe.ToString, .Kurztext = FunktionenNET.String_Left(If(stufenBez(iStufe), ""), 255),
+                                               .ParentId = If(oParentLV Is Nothing, 0, oParentLV.ID), .Aktualisierung = Date.Now}
+                    oTitel.Speichern()
+                    titel.Add(sOZ, oTitel)
+                End If
+                hierIDs(iStufe) = oTitel.ID
+                hierNr(iStufe) = sStufe
+                oParentLV = oTitel
+            Next
+
+            ' The position: quantity and price as the estimate reckons them.
+            Dim dMenge As Double
+            Dim decEP As Decimal
+            Dim sKurztext As String = oDetail.Bezeichnung
+            Dim sDimension As String = oDetail.Dimension
+            If oDetail.Kennung = "DINNR" Then
+                dMenge = 1
+                decEP = oDetail.GPSchaetzNetto
+                sDimension = "psch"
+            ElseIf oDetail.DetailIsSUBELE_POSITION Then
+                Dim rootEpFaktor As Double = 1.0
+                Dim oAbove As cKoBKBNetDetail = parKoBKBNet.GetParent(oDetail)
+                Do While oAbove IsNot Nothing AndAlso oAbove.Kennung = "ELENR"
+                    If oAbove.DetailIsROOTELEMENT Then rootEpFaktor = oAbove.EPFaktor
+                    oAbove = parKoBKBNet.GetParent(oAbove)
+                Loop
+                dMenge = oDetail.ELEMenge
+                decEP = CDec(oDetail.EPNetto * rootEpFaktor)
+            Else
+                dMenge = oDetail.Menge
+                decEP = oDetail.EPZuschlagNetto
+            End If
+
+            Dim iParentID As Integer = If(oParentLV Is Nothing, 0, oParentLV.ID)
+            Dim sGleich As String = iParentID & "|" & sKurztext & "|" & sDimension & "|" & decEP.ToString & "|" & oDetail.TextQuelle
+            Dim oPos As cBaseLV = Nothing
+            If chkGleichePositionenZusammenfassen.Checked AndAlso gleiche.TryGetValue(sGleich, oPos) Then
+                oPos.LVMenge += dMenge
+            Else
+                Dim iPosNr As Integer = 0
+                zaehler.TryGetValue(iParentID, iPosNr)
+                iPosNr = If(iPosNr = 0, CInt(oLVHeader.Startwert), iPosNr + oLVHeader.Schrittweite)
+                zaehler(iParentID) = iPosNr
+                Dim sPosNr As String = fmt(iPosNr.ToString, iPosLen)
+                lfdNr += 1
+                oPos = New cBaseLV With {.FullDatabaseName = sLVDB, .PosNr = sOZ & sPosNr, .PosNrForm = sOZForm & sPosNr, .LfdNr = lfdNr,
+                                         .sHierStufe = "P", .PosKZ = "", .ParentId = iParentID,
+                                         .Kurztext = FunktionenNET.String_Left(If(sKurztext, ""), 255), .Langtext = oDetail.Langtext,
+                                         .Dimension = sDimension, .LVMenge = dMenge, .Preis = decEP,
+                                         .Din = If(oKG Is Nothing, "", oKG.Nr), .QuellLB = getLBNr(oDetail), .TextQuelle = oDetail.TextQuelle,
+                                         .SchaetzGP = CDbl(oDetail.GPSchaetzNetto), .Aktualisierung = Date.Now}
+                oPos.Hier1ID = hierIDs(1) : oPos.Hier2ID = hierIDs(2) : oPos.Hier3ID = hierIDs(3) : oPos.Hier4ID = hierIDs(4)
+                oPos.HierNr1 = hierNr(1) : oPos.HierNr2 = hierNr(2) : oPos.HierNr3 = hierNr(3) : oPos.HierNr4 = hierNr(4)
+                gleiche(sGleich) = oPos
+            End If
+            oPos.GP = CDec(Math.Round(oPos.LVMenge * oPos.Preis, 2))
+            oPos.Speichern()
+
+            ' The takeoff: where the quantity comes from, then the quantity itself.
+            writeKommentarToAufmassOfPosition(chkMassenAnlegen.Checked, oDetail, sLVDB, oPos.ID, oProjekt.ID, oLVHeader.ID)
+            writePosMengeToAufmassOfPosition(chkMassenAnlegen.Checked, oDetail, sLVDB, oPos.ID, oProjekt.ID, oLVHeader.ID)
+        Next
+        ProgressBar1.Visible = parMehrereLVs
+
+        If parAvaStarten Then
+            ' AVA is an outside program; it opens the project with its new LV.
+            Dim sAvaExeName As String = WinPfad("PROGRAMM", False) & "ava.exe"
+            Dim sCommandLine As String = "1" & " " & oProjekt.ProNr
+            If IO.File.Exists(sAvaExeName) Then
+                Process.Start(New ProcessStartInfo(sAvaExeName, sCommandLine) With {.UseShellExecute = True})
+            Else
+                MsgBox(Trt("Programm nicht verfügbar!") & vbLf & sAvaExeName & " " & sCommandLine, MsgBoxStyle.Information, Trt("LV erstellen"))
+            End If
+        End If
     End Sub
 End Class

@@ -761,9 +761,36 @@ Public Class frmBauparameter
         End If
     End Sub
 
+    ''' <summary>
+    ''' Opens the quantity form on the current key figure, or moves the open one to it. The
+    ''' quantities of a key figure are kept in the estimate's file under "KSPARAM" and its ID; the
+    ''' form answers through the Massen* events, joined here.
+    ''' </summary>
     Private Sub MassenCall()
-        ' Declared so that its callers compile; the jobs of [P012C] write it.
-        Throw New NotImplementedException("[P012C] MassenCall")
+        With C1FlexGridClassicParameter
+            If .Row < .FixedRows OrElse .RowData(.Row) Is Nothing Then Exit Sub
+            Dim oKenngroesse As cKoBKBNetKenngroessen = CType(KoProjektAktuell.KoBKBNetAktuell.KoBKBNetKenngroessenCol(CStr(.RowData(.Row))), cKoBKBNetKenngroessen)
+
+            If clsMassen Is Nothing Then
+                clsMassen = New bradaVel.bp_Massen
+                AddHandler clsMassen.MassenChangePos, AddressOf clsMassen_MassenChangePos
+                AddHandler clsMassen.MassenClosed, AddressOf clsMassen_MassenClosed
+                AddHandler clsMassen.MassenFocusBack, AddressOf clsMassen_MassenFocusBack
+                AddHandler clsMassen.MassenSaved, AddressOf clsMassen_MassenSaved
+            End If
+            clsMassen.HWND_ParentForm = Handle.ToInt32()
+            clsMassen.sCaption = ModAllgTranNet.Trt("Massenberechnung") & ": " & oKenngroesse.KoKenngroessenKuerzel & " " & oKenngroesse.Bezeichnung
+            clsMassen.sPosNr = oKenngroesse.KoKenngroessenKuerzel
+            clsMassen.sMasDim = oKenngroesse.Dimension
+
+            Dim sPfad As String = WinPfad("BKB", False)
+            Dim sDatei As String = KoProjektAktuell.ProNr & ".BP3KS"
+            Dim sKennVon As String = "KSPARAM"
+            Dim lIdVon As Integer = oKenngroesse.ID
+            Dim lLVIdInPro As Integer = KoProjektAktuell.KoBKBNetAktuell.ID
+            Dim lProId As Integer = KoProjektAktuell.ID
+            clsMassen.NewFill(sPfad, sDatei, sKennVon, lIdVon, lLVIdInPro, lProId)
+        End With
     End Sub
 
     Private Sub MassenDestroy()

@@ -784,7 +784,7 @@ Public Class frmDiagramme
             ' Else. The chart's COM reference is released, the grid is taken off the form and the
             ' cursor is restored.
             If bpChart IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(bpChart)
+                If Runtime.InteropServices.Marshal.IsComObject(bpChart) Then Runtime.InteropServices.Marshal.ReleaseComObject(bpChart)
                 bpChart = Nothing
             End If
             If bpflex IsNot Nothing Then

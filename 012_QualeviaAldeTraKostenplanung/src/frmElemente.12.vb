@@ -154,7 +154,7 @@ Partial Public Class frmElemente
                               "BPELESTARTER", 0, 0, 0, False, Nothing, Nothing, _
                               "getelements=" & clsClip.sTag, 0, False, False)
                         If oPost IsNot Nothing Then
-                            Marshal.ReleaseComObject(oPost)
+                            If Marshal.IsComObject(oPost) Then Marshal.ReleaseComObject(oPost)
                             oPost = Nothing
                         End If
                     End With
@@ -590,7 +590,7 @@ Partial Public Class frmElemente
             Const sStartID As String = "FIND LASTVERSION"
             Dim clsGetBaudaten As New bp_GetBaudaten.clsGetBaudatenClass
             clsGetBaudaten.StartSiradosBaudaten(sStartID)
-            Marshal.ReleaseComObject(clsGetBaudaten)
+            If Marshal.IsComObject(clsGetBaudaten) Then Marshal.ReleaseComObject(clsGetBaudaten)
             Return True
         Catch
             MsgBox("Sirados Baudaten / LIVE " & Trt("konnte nicht gestartet werden"), vbCritical, "bp_GetBaudaten.exe")

@@ -262,16 +262,57 @@ Partial Public Class frmElemente
 #End Region
 
 
-#Region "Left to [P012C]"
+#Region "Master texts and quantities"
 
-    ' Declared so that their callers compile; the jobs of [P012C] write them.
-
+    ''' <summary>
+    ''' Creates the master-text browser on first use and joins its events: a selection put into
+    ''' the clip table arrives through TakeData, the closing through Schliessen. It opens in the
+    ''' database last used.
+    ''' </summary>
     Private Sub StammtexteCreate()
-        Throw New NotImplementedException("[P012C] StammtexteCreate")
+        If clsStammtexte Is Nothing Then
+            clsStammtexte = New bpClsStammtext.clsBpStamm32
+            clsStammtexte.bMitUebernahme = True
+            AddHandler clsStammtexte.TakeData, AddressOf clsStammtexte_TakeData
+            AddHandler clsStammtexte.Schliessen, AddressOf clsStammtexte_Schliessen
+        End If
+        If clsClip Is Nothing Then clsClip = New bp_Runtime.bp_Clip()
+        If LastStammtextDB <> "" Then clsStammtexte.sLvDbName = LastStammtextDB
     End Sub
 
+    ''' <summary>
+    ''' Opens the quantity form for the factor of the current row of the element, or moves the open
+    ''' one to it. The factor's quantities are kept in the estimate's file under "KSELEFAKTOR" and
+    ''' the row's detail ID; the form answers through the Massen* events, joined here.
+    ''' </summary>
     Private Sub MassenCall()
-        Throw New NotImplementedException("[P012C] MassenCall")
+        If KoProjektAktuell Is Nothing OrElse KoProjektAktuell.KoBKBNetAktuell Is Nothing Then Exit Sub
+        With C1FlexRootElementDetail
+            If .Row < .FixedRows OrElse .get_RowData(.Row) Is Nothing Then Exit Sub
+            Dim sDetailKey As String = CStr(.get_RowData(.Row))
+            If Not KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailCol.Contains(sDetailKey) Then Exit Sub
+            Dim oDetail As cKoBKBNetDetail = CType(KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailCol(sDetailKey), cKoBKBNetDetail)
+
+            If clsMassen Is Nothing Then
+                clsMassen = New bradaVel.bp_Massen
+                AddHandler clsMassen.MassenChangePos, AddressOf clsMassen_MassenChangePos
+                AddHandler clsMassen.MassenClosed, AddressOf clsMassen_MassenClosed
+                AddHandler clsMassen.MassenFocusBack, AddressOf clsMassen_MassenFocusBack
+                AddHandler clsMassen.MassenSaved, AddressOf clsMassen_MassenSaved
+            End If
+            clsMassen.HWND_ParentForm = Handle.ToInt32()
+            clsMassen.sCaption = Trt("Faktorberechnung") & ": " & oDetail.Nr & " " & oDetail.Bezeichnung
+            clsMassen.sPosNr = oDetail.Nr
+            clsMassen.sWaehrung = KoProjektAktuell.KoBKBNetAktuell.Waehrung
+
+            Dim sPfad As String = WinPfad("BKB", False)
+            Dim sDatei As String = KoProjektAktuell.ProNr & ".BP3KS"
+            Dim sKennVon As String = "KSELEFAKTOR"
+            Dim lIdVon As Integer = oDetail.ID
+            Dim lLVIdInPro As Integer = KoProjektAktuell.KoBKBNetAktuell.ID
+            Dim lProId As Integer = KoProjektAktuell.ID
+            clsMassen.NewFill(sPfad, sDatei, sKennVon, lIdVon, lLVIdInPro, lProId)
+        End With
     End Sub
 
 #End Region

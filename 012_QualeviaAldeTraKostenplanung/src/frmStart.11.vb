@@ -233,10 +233,10 @@ Partial Public Class frmStart
 
                 .TextMatrix(myInsertionRow, .ColIndex("MWSTBETRAGNEU")) = myKoBKBNetDestCollectionDetail("GPSchaetz").ToString("#,###,###,##0.00")
                 .TextMatrix(myInsertionRow, .ColIndex("MWST")) = myKoBKBNetDestCollectionDetail.MWSt.ToString("#,###,###,##0.00")
-                .TextMatrix(myInsertionRow, .ColIndex("EPBRI")) = myKoBKBNetDestCollectionDetail.EPproBRI.ToString(MYNumberFormatEP)
-                .TextMatrix(myInsertionRow, .ColIndex("EPBGF")) = myKoBKBNetDestCollectionDetail.EPproBGF.ToString(MYNumberFormatEP)
-                .TextMatrix(myInsertionRow, .ColIndex("EPWF")) = myKoBKBNetDestCollectionDetail.EPproWF.ToString(MYNumberFormatEP)
-                .TextMatrix(myInsertionRow, .ColIndex("EPHNF")) = myKoBKBNetDestCollectionDetail.EPproHNF.ToString(MYNumberFormatEP)
+                .TextMatrix(myInsertionRow, .ColIndex("EPPROBRI")) = myKoBKBNetDestCollectionDetail.EPproBRI.ToString(MYNumberFormatEP)
+                .TextMatrix(myInsertionRow, .ColIndex("EPPROBGF")) = myKoBKBNetDestCollectionDetail.EPproBGF.ToString(MYNumberFormatEP)
+                .TextMatrix(myInsertionRow, .ColIndex("EPPROWF")) = myKoBKBNetDestCollectionDetail.EPproWF.ToString(MYNumberFormatEP)
+                .TextMatrix(myInsertionRow, .ColIndex("EPPROHNF")) = myKoBKBNetDestCollectionDetail.EPproHNF.ToString(MYNumberFormatEP)
 
                 .TextMatrix(myInsertionRow, .ColIndex("BEMERKUNG")) = myKoBKBNetDestCollectionDetail.Bemerkung
 

@@ -169,7 +169,7 @@ Public Partial Class frmStart
                                         End If
                                         ' On "No" the COM object is released before leaving, and
                                         ' the grid refresh below is skipped.
-                                        Marshal.ReleaseComObject(clsBaudaten)
+                                        If Marshal.IsComObject(clsBaudaten) Then Marshal.ReleaseComObject(clsBaudaten)
                                         Exit Sub
                                     End If
                                     'originaLBNr?
@@ -324,7 +324,7 @@ Public Partial Class frmStart
                     End If
 
                     If Not clsBaudaten Is Nothing Then
-                        Marshal.ReleaseComObject(clsBaudaten)
+                        If Marshal.IsComObject(clsBaudaten) Then Marshal.ReleaseComObject(clsBaudaten)
                     End If
                     Exit Sub
                 End If
@@ -332,7 +332,7 @@ Public Partial Class frmStart
         End If
 
         If Not clsBaudaten Is Nothing Then
-            Marshal.ReleaseComObject(clsBaudaten)
+            If Marshal.IsComObject(clsBaudaten) Then Marshal.ReleaseComObject(clsBaudaten)
         End If
         clsBaudaten = Nothing
     End Sub
@@ -464,7 +464,7 @@ Public Partial Class frmStart
 
     Private Sub BaudatenSirAdosdDestroy()
         If Not clsBaudaten Is Nothing Then
-            Marshal.ReleaseComObject(clsBaudaten)
+            If Marshal.IsComObject(clsBaudaten) Then Marshal.ReleaseComObject(clsBaudaten)
             clsBaudaten = Nothing
         End If
     End Sub

@@ -199,7 +199,7 @@ Partial Public Class frmStart
 
         Finally
             ' The COM object is released on every path so no instance is left behind.
-            If (Not IsNothing(bpmisc)) Then Marshal.ReleaseComObject(bpmisc)
+            If (Not IsNothing(bpmisc)) AndAlso Marshal.IsComObject(bpmisc) Then Marshal.ReleaseComObject(bpmisc)
             bpmisc = Nothing
         End Try
         Return lRet
@@ -445,7 +445,7 @@ Partial Public Class frmStart
             If (Not IsNothing(clsClip)) Then
                 Dim aaaClsClip As bp_Runtime.bp_Clip = clsClip
                 aaaClsClip.Clear(bp_Runtime.enumCLIP_DeleteArea.bp_Clip_AllProjects)
-                Marshal.ReleaseComObject(clsClip)
+                If Marshal.IsComObject(clsClip) Then Marshal.ReleaseComObject(clsClip)
                 clsClip = Nothing
             End If
         End Try
@@ -521,7 +521,7 @@ Partial Public Class frmStart
             Debug.Print(ex.Message)
         Finally
             If (Not IsNothing(bpmisc)) Then
-                Marshal.ReleaseComObject(bpmisc)
+                If Marshal.IsComObject(bpmisc) Then Marshal.ReleaseComObject(bpmisc)
             End If
             bpmisc = Nothing
         End Try
@@ -552,7 +552,7 @@ Partial Public Class frmStart
             Debug.Print(ex.Message)
         Finally
             If (Not IsNothing(bpmisc)) Then
-                Marshal.ReleaseComObject(bpmisc)
+                If Marshal.IsComObject(bpmisc) Then Marshal.ReleaseComObject(bpmisc)
             End If
             bpmisc = Nothing
         End Try

@@ -167,7 +167,7 @@ Partial Public Class frmStart
         If clsPostSend IsNot Nothing Then
             ' The COM object is released right after sending, so the reference is not held until
             ' garbage collection.
-            Marshal.ReleaseComObject(clsPostSend)
+            If Marshal.IsComObject(clsPostSend) Then Marshal.ReleaseComObject(clsPostSend)
             clsPostSend = Nothing
         End If
 

@@ -107,7 +107,7 @@ Partial Public Class frmStart
             Case Else
         End Select
         ' The COM helper is released explicitly instead of waiting for finalization.
-        If Not msg Is Nothing Then Marshal.ReleaseComObject(msg)
+        If Not msg Is Nothing AndAlso Marshal.IsComObject(msg) Then Marshal.ReleaseComObject(msg)
         msg = Nothing
     End Sub
 
@@ -455,7 +455,7 @@ einErr:
             End If
             Resume Next
         End If
-        If Not proKos Is Nothing Then Marshal.ReleaseComObject(proKos)
+        If Not proKos Is Nothing AndAlso Marshal.IsComObject(proKos) Then Marshal.ReleaseComObject(proKos)
         proKos = Nothing
     End Sub
 

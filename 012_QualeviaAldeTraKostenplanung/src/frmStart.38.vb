@@ -758,7 +758,7 @@ ErrHandler:
         ' The COM object is released on every path that reaches the end, including after handled
         ' errors.
         If Not objKoAVA Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(objKoAVA)
+            If System.Runtime.InteropServices.Marshal.IsComObject(objKoAVA) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objKoAVA)
         End If
         objKoAVA = Nothing
 

@@ -59,6 +59,8 @@ Partial Public Class frmStart
 
     Private Sub RibbonButtonKostenschaetzungAltImportIntSchnitt_Click(sender As Object, e As EventArgs) Handles RibbonButtonKostenschaetzungAltImportIntSchnitt.Click
 
+        mnuAusAlterKostenschaetzung_Click(sender, e)
+
     End Sub
 
     Private Sub RibbonButtonSAPImportEXtSchnitt_Click(sender As Object, e As EventArgs) Handles RibbonButtonSAPImportEXtSchnitt.Click
@@ -227,10 +229,10 @@ Partial Public Class frmStart
         End Select
 
         If strPfad <> "" Then
-            ' A missing executable is reported with its full path instead of failing in
-            ' Process.Start.
+            ' A missing executable is reported with its full path and the project it would get,
+            ' instead of failing in Process.Start.
             If System.IO.File.Exists(strPfad) = False Then
-                MsgBox(Trt("Programm nicht verfügbar!") & vbLf & strPfad, vb.MsgBoxStyle.Information Or vb.MsgBoxStyle.SystemModal, Trt(GlobalAppName))
+                MsgBox(Trt("Programm nicht verfügbar!") & vbLf & (strPfad & " " & strParameter).Trim, vb.MsgBoxStyle.Information Or vb.MsgBoxStyle.SystemModal, Trt(GlobalAppName))
             Else
                 Dim pSI As New System.Diagnostics.ProcessStartInfo(strPfad, strParameter)
                 ' The module is started through the shell as a separate process, and this form
@@ -532,7 +534,7 @@ Partial Public Class frmStart
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Software_Service, Nothing)
 
         If bp_Misc IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bp_Misc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
         End If
 
         bp_Misc = Nothing
@@ -550,7 +552,7 @@ Partial Public Class frmStart
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Produktinformation, Nothing)
 
         If bp_Misc IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bp_Misc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
         End If
         bp_Misc = Nothing
 
@@ -568,7 +570,7 @@ Partial Public Class frmStart
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Kontakt, Nothing)
 
         If bp_Misc IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bp_Misc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
         End If
 
         bp_Misc = Nothing
@@ -586,7 +588,7 @@ Partial Public Class frmStart
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Schulung, Nothing)
 
         If bp_Misc IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bp_Misc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
         End If
 
         bp_Misc = Nothing
@@ -604,7 +606,7 @@ Partial Public Class frmStart
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.Onlinebestellung, Nothing)
 
         If bp_Misc IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bp_Misc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
         End If
         bp_Misc = Nothing
 
@@ -616,7 +618,7 @@ Partial Public Class frmStart
         bp_Misc.GoToWeb(bp_Runtime.enumWWW_Contact.BP_Internet, Nothing)
 
         If bp_Misc IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bp_Misc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bp_Misc)
         End If
         bp_Misc = Nothing
 

@@ -390,7 +390,7 @@ Partial Public Class frmStart
     End Sub
 
     Private Sub RibbonButtonKalkulationAltImportIntSchnitt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButtonKalkulationAltImportIntSchnitt.Click
-
+        mnuAusAlterElementKalkulation_Click(sender, e)
     End Sub
 
     Private Sub RibbonButtonGrafischeDarstellungKostenplanungReports_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RibbonButtonGrafischeDarstellungKostenplanungReports.Click
@@ -457,7 +457,7 @@ Partial Public Class frmStart
         If clsPost IsNot Nothing Then
             ' The COM reference to the post object is released at once, so it is not held until
             ' garbage collection.
-            Runtime.InteropServices.Marshal.ReleaseComObject(clsPost)
+            If Runtime.InteropServices.Marshal.IsComObject(clsPost) Then Runtime.InteropServices.Marshal.ReleaseComObject(clsPost)
             clsPost = Nothing
             Me.Close()
         End If

@@ -100,8 +100,11 @@ Partial Public Class frmStart
         init_FlexBudgetPuffer()
         fill_FlexBudgetPuffer()
         Button1_Click(Me, EventArgs.Empty)
+        ' A call from the start menu opens on its project and, when it names one, its estimate.
+        If _StartmenueDirektaufrufPRJID > 0 Then waehleSchaetzung(_StartmenueDirektaufrufPRJID, _StartmenueDirektaufrufBKBNETID)
         fill_RibbonQat()
         init_mnuLASTFIVE()
+        fill_TSCBMoveTo()
         ' The grid's context items that the code looks up by name; the colour markers get their
         ' entries from the ribbon's menu.
         Dim popmnuFarbmerkerSetzen As New ToolStripMenuItem With {.Name = "popmnuFarbmerkerSetzen", .Text = Trt("Farbmerker setzen")}
@@ -139,36 +142,341 @@ Partial Public Class frmStart
 
     ' Declared so that their callers compile; the jobs of the two issues write them.
 
-    Private Sub C1FlexGridClassicDetail_DragDrop(sender As Object, e As DragEventArgs)
-        Throw New NotImplementedException("[P012B] C1FlexGridClassicDetail_DragDrop")
+    ''' <summary>
+    ''' Drops rows of this or another estimate (the KPLDragAndDrop payload of a drag or of a paste)
+    ''' on the row under the point: each row goes under the parent that getCorrectParent gives
+    ''' for it, moved within the estimate, copied from another; a row without a parent stays.
+    ''' </summary>
+    Private Sub C1FlexGridClassicDetail_DragDrop(sender As Object, e As DragEventArgs) Handles C1FlexGridClassicDetail.DragDrop
+        If e Is Nothing OrElse Not e.Data.GetDataPresent(DataFormats.StringFormat) Then Exit Sub
+        Dim astr As String = TryCast(e.Data.GetData(DataFormats.StringFormat), String)
+        If astr Is Nothing OrElse Not astr.Contains("<KPLDragAndDrop>") Then Exit Sub
+        If KoProjektAktuell Is Nothing OrElse KoProjektAktuell.KoBKBNetAktuell Is Nothing Then Exit Sub
+
+        Dim xs1 As New System.Xml.Serialization.XmlSerializer(GetType(clsKPLDragAndDrop))
+        Dim xtr1 As New System.Xml.XmlTextReader(astr, System.Xml.XmlNodeType.Document, New System.Xml.XmlParserContext(Nothing, Nothing, Nothing, System.Xml.XmlSpace.None))
+        xtr1.XmlResolver = Nothing
+        Dim oKPLDragAndDropCache As clsKPLDragAndDrop = CType(xs1.Deserialize(xtr1), clsKPLDragAndDrop)
+        If oKPLDragAndDropCache Is Nothing Then Exit Sub
+        Dim oKPLDragAndDrop As cKPLDragAndDrop = CType(oKPLDragAndDropCache.Items(0), cKPLDragAndDrop)
+        If oKPLDragAndDrop Is Nothing Then Exit Sub
+
+        ' The row under the drop point (screen coordinates, as DragOver reads them).
+        Dim pt As Point = C1FlexGridClassicDetail.PointToClient(New Point(e.X, e.Y))
+        Dim row As Integer = C1FlexGridClassicDetail.HitTest(pt.X, pt.Y).Row
+        If row < C1FlexGridClassicDetail.FixedRows OrElse row > C1FlexGridClassicDetail.Rows - 1 Then Exit Sub
+        Dim KoBKBNetZiel As cKoBKBNet = KoProjektAktuell.KoBKBNetAktuell
+        Dim KoBKBNetDetailZiel As cKoBKBNetDetail = CType(KoBKBNetZiel.KoBKBNetDetailCol(C1FlexGridClassicDetail.get_RowData(row)), cKoBKBNetDetail)
+        If KoBKBNetDetailZiel Is Nothing Then Exit Sub
+
+        ' The estimate that the rows come from is loaded when it is not the current one.
+        Dim KoBKBNetQuelle As cKoBKBNet = KoBKBNetZiel
+        If oKPLDragAndDrop.ProID <> KoProjektAktuell.ID OrElse oKPLDragAndDrop.KoID <> KoBKBNetZiel.ID Then
+            Dim KoProjektQuelle As New cKoProjekt
+            KoProjektQuelle.ID = oKPLDragAndDrop.ProID
+            KoProjektQuelle.Laden(oKPLDragAndDrop.KoID)
+            If KoProjektQuelle.ID > 0 AndAlso KoProjektQuelle.KoBKBNetCol IsNot Nothing AndAlso KoProjektQuelle.KoBKBNetCol.Count = 1 Then
+                KoBKBNetQuelle = CType(KoProjektQuelle.KoBKBNetCol.Item(1), cKoBKBNet)
+                KoBKBNetQuelle.Laden()
+            Else
+                Exit Sub
+            End If
+        End If
+        ' Rows of another estimate are copied, as DragOver offers them.
+        Dim bMove As Boolean = e.Effect = DragDropEffects.Move AndAlso KoBKBNetQuelle Is KoBKBNetZiel
+
+        Dim KoBKBNetDetailNeu As cKoBKBNetDetail = Nothing
+        StartCursorAnimation(False)
+        Try
+            For Each sDetailID As String In oKPLDragAndDrop.DetailIDList.Split(","c)
+                Dim KoBKBNetDetailQuelle As cKoBKBNetDetail = CType(KoBKBNetQuelle.KoBKBNetDetailCol("D" & sDetailID), cKoBKBNetDetail)
+                Dim KoBKBNetDetailParent As cKoBKBNetDetail = getCorrectParent(KoBKBNetDetailZiel, KoBKBNetDetailQuelle)
+                If KoBKBNetDetailParent Is Nothing Then Continue For
+                ' Dropped on its new parent the row goes after the parent's last child, dropped
+                ' beside a row it goes after that row.
+                Dim KoBKBNetDetailPrecessor As cKoBKBNetDetail = KoBKBNetDetailZiel
+                If KoBKBNetDetailParent.ID = KoBKBNetDetailZiel.ID Then
+                    KoBKBNetDetailPrecessor = KoBKBNetZiel.GetDetailWithMAXLfdNrOfParent(KoBKBNetDetailParent)
+                End If
+                Dim lPrecessorID As Integer = 0
+                Dim lSuccessorID As Integer = 0
+                If KoBKBNetDetailPrecessor IsNot Nothing Then
+                    lPrecessorID = KoBKBNetDetailPrecessor.ID
+                    Dim KoBKBNetDetailSuccessor As cKoBKBNetDetail = KoBKBNetZiel.GetNachbarNext(KoBKBNetDetailPrecessor)
+                    If KoBKBNetDetailSuccessor IsNot Nothing Then lSuccessorID = KoBKBNetDetailSuccessor.ID
+                End If
+                If bMove Then
+                    KoBKBNetZiel.moveAst(KoBKBNetDetailQuelle, KoBKBNetDetailParent, lPrecessorID, lSuccessorID)
+                    KoBKBNetDetailNeu = KoBKBNetDetailQuelle
+                Else
+                    KoBKBNetDetailNeu = KoBKBNetZiel.copyAst(KoBKBNetDetailQuelle, KoBKBNetDetailParent, lPrecessorID, lSuccessorID, False, True)
+                End If
+            Next
+            KoBKBNetZiel.NewCalcAll("GPBUDGET", False)
+            KoBKBNetZiel.NewCalcAll("GPSCHAETZ", False)
+        Finally
+            EndCursorAnimation()
+        End Try
+        ' Cut rows that have been moved are not pasted a second time.
+        If bMove Then MOVEorCOPY = ""
+        fillFlex(True, KoBKBNetDetailNeu, True)
+        RefreshFlex(True)
     End Sub
 
-    Private Sub btnProFilter_Click(sender As Object, e As EventArgs)
-        Throw New NotImplementedException("[P012B] btnProFilter_Click")
+    ''' <summary>
+    ''' The project filter dialog with the filter list of the combo and the structure filter; what
+    ''' it gives back is set and the project tree refilled.
+    ''' </summary>
+    Private Sub btnProFilter_Click(sender As Object, e As EventArgs) Handles btnProFilter.Click
+        Dim tmpString As String = ""
+        For Each objProNrText As Object In cmbProFilter.Items
+            tmpString &= objProNrText.ToString() & Chr(158)
+        Next
+        Dim dlgProjFilt As New frmProjektfilter(bProFilterIsOn, tmpString, cmbProFilter.SelectedIndex, _HutStrukturID)
+        dlgProjFilt.ShowDialog()
+        ' -1: cancelled; no filter at all: the window was closed.
+        If dlgProjFilt.ChoosenStrukturID < 0 OrElse dlgProjFilt.ChoosenFilter Is Nothing Then Exit Sub
+
+        _HutStrukturID = dlgProjFilt.ChoosenStrukturID
+        If _HutStrukturID > 0 Then
+            lblHutStrukturBez.Text = " " & Trt("Strukturwahl:") & " " & GetHutBezeichnung(_HutStrukturID)
+        End If
+        TabPageProjekte_Resize(Me, EventArgs.Empty)
+        ' The combo offers the stored list again, on the chosen filter; Enter applies it.
+        fill_cmbProFilter(dlgProjFilt.ChoosenFilter, True)
+        cmbProFilter_KeyUp(cmbProFilter, New KeyEventArgs(Keys.Enter))
     End Sub
 
-    Private Sub AusAMADEUSDatex_Click(sender As Object, e As EventArgs)
-        Throw New NotImplementedException("[P012C] AusAMADEUSDatex_Click")
+    ''' <summary>
+    ''' Picks the structure whose projects the tree shows (its top node "Projektorganisation"
+    ''' shows all), shows it above the tree and refills the tree.
+    ''' </summary>
+    Private Sub RibbonButtonStrukturfilterKPLStartBearbeiten2_Click(sender As Object, e As EventArgs) Handles RibbonButtonStrukturfilterKPLStartBearbeiten2.Click
+        Dim strukturIDReturn As New BPStrukturIdReturn.clsStrukturIdReturn
+        If _HutStrukturID > 0 Then strukturIDReturn.StrukturID = _HutStrukturID
+        strukturIDReturn.NoMessage = True
+        strukturIDReturn.Start_Struktur_Auswahl()
+        If Not strukturIDReturn.OK_Pressed Then Exit Sub
+        _HutStrukturID = strukturIDReturn.StrukturID
+        If GetHutBezeichnung(_HutStrukturID) = Trt("Projektorganisation") Then _HutStrukturID = 0
+        If _HutStrukturID > 0 Then
+            lblHutStrukturBez.Text = " " & Trt("Strukturwahl:") & " " & GetHutBezeichnung(_HutStrukturID)
+        End If
+        TabPageProjekte_Resize(Me, EventArgs.Empty)
+        mnuAktualisierenProjektbaum_Click(sender, e)
     End Sub
 
-    Private Sub mnuAusLVsInNeueSchaetzung_Click(sender As Object, e As EventArgs)
-        Throw New NotImplementedException("[P012C] mnuAusLVsInNeueSchaetzung_Click")
+    ''' <summary>
+    ''' Switches the structure filter off: the tree shows the projects of every structure again.
+    ''' </summary>
+    Private Sub btnDelStrukturfilter_Click(sender As Object, e As EventArgs) Handles btnDelStrukturfilter.Click
+        _HutStrukturID = 0
+        TabPageProjekte_Resize(Me, EventArgs.Empty)
+        mnuAktualisierenProjektbaum_Click(sender, e)
     End Sub
 
-    Private Sub mnuAusLVsInBestehendeSchaetzung_Click(sender As Object, e As EventArgs)
-        Throw New NotImplementedException("[P012C] mnuAusLVsInBestehendeSchaetzung_Click")
+    ''' <summary>
+    ''' Import from AMADEUS: each chosen XML file becomes an estimate of the project it names (the
+    ''' import creates the project when its number is new); the tree then shows the last estimate
+    ''' made, as mnuAusBKI_Click does.
+    ''' </summary>
+    Private Sub AusAMADEUSDatex_Click(sender As Object, e As EventArgs) Handles AusAMADEUSDatex.Click
+        Dim iNeueSchaetzung As Integer = 0
+        For Each sFileAMADEUS As String In clsAMADEUSImport.ShowAMADEUSProjektBrowser()
+            If IO.File.Exists(sFileAMADEUS) = False Then Continue For
+            Try
+                StartCursorAnimation(False)
+                Dim iSchaetzung As Integer = clsAMADEUSImport.CreateSchaetzungFromAMADEUSXMLStr(clsAMADEUSImport.GetAMADEUSXMLStr(sFileAMADEUS))
+                If iSchaetzung > 0 Then iNeueSchaetzung = iSchaetzung
+            Catch ex As Exception
+                EndCursorAnimation()
+                MsgBox(Trt("Fehler beim Erstellen einer Schätzung aus AMADEUS!") & vbCrLf & ex.Message, vbInformation Or vbSystemModal, Trt("AMADEUS Import"))
+            Finally
+                EndCursorAnimation()
+            End Try
+        Next
+
+        If iNeueSchaetzung > 0 Then
+            Dim oBKBNet As New cBaseBKBNet With {.ID = iNeueSchaetzung}
+            oBKBNet.Laden()
+            zeigeImportierteSchaetzung(oBKBNet.ProjektID, iNeueSchaetzung)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' A new estimate of the current project from the LVs of a project: the dialog of
+    ''' erstelleSchaetzungAusLVs offers the project's own LVs and lets the user choose others; the
+    ''' tree then shows the new estimate.
+    ''' </summary>
+    Private Sub mnuAusLVsInNeueSchaetzung_Click(sender As Object, e As EventArgs) Handles mnuAusLVsInNeueSchaetzung.Click
+        If KoProjektAktuell Is Nothing Then Exit Sub
+        Dim bAktivSetzen As Boolean = False
+        Dim bMitLos As Boolean = False
+        Dim bMitBT As Boolean = False
+        Dim iNeueSchaetzung As Integer = New clsBPNetKPL().erstelleSchaetzungAusLVs(KoProjektAktuell.ProNr, KoProjektAktuell.ProNr, "", "", bAktivSetzen, "", 0, "", False, "", True, bMitLos, bMitBT, False)
+        If iNeueSchaetzung > 0 Then
+            zeigeImportierteSchaetzung(KoProjektAktuell.ID, iNeueSchaetzung)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Takes the values of the LVs of a project into the current estimate (the dialog of
+    ''' importToSchaetzungAusLVs offers the project's own LVs) and shows the estimate again.
+    ''' </summary>
+    Private Sub mnuAusLVsInBestehendeSchaetzung_Click(sender As Object, e As EventArgs) Handles mnuAusLVsInBestehendeSchaetzung.Click
+        If KoProjektAktuell Is Nothing OrElse KoProjektAktuell.KoBKBNetAktuell Is Nothing Then Exit Sub
+        With KoProjektAktuell.KoBKBNetAktuell
+            If New clsBPNetKPL().importToSchaetzungAusLVs(KoProjektAktuell.ProNr, .NachLBoderDIN, .ID, KoProjektAktuell.ProNr, "", "", True) > 0 Then
+                .Laden()
+                mnuAktualisieren_Click(Nothing, Nothing)
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Import of an SAP work breakdown file (013): it makes or updates the project, its breakdown
+    ''' and its cost groups; the tree then shows the project.
+    ''' </summary>
     Private Sub SAPImportZenvivo()
-        Throw New NotImplementedException("[P012C] SAPImportZenvivo")
+        OFDialog.Title = Trt("Auswahl der SAP-Datei für den PSP-Import")
+        OFDialog.Multiselect = False
+        OFDialog.CheckPathExists = True
+        OFDialog.CheckFileExists = True
+        OFDialog.Filter = "SAP PSP Dateien (*.txt)|*.txt|Alle Dateien (*.*)|*.*"
+        OFDialog.FileName = ""
+        OFDialog.ShowDialog()
+        If OFDialog.FileName.Trim = "" Then Exit Sub
+
+        Dim oSAPImport As New clsSAPTextImport With {.SAP_Textdatei_PfadName = OFDialog.FileName.Trim}
+        Dim iProID As Integer = oSAPImport.Start_Import()
+        If iProID > 0 Then
+            zeigeImportierteSchaetzung(iProID, 0)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' Rebuilds the project tree after an import and selects the project parProID and, unless
+    ''' parBKBNetID is 0, its estimate parBKBNetID; the user gets the rights on the project's
+    ''' estimates, as after the other imports.
+    ''' </summary>
+    Private Sub zeigeImportierteSchaetzung(parProID As Integer, parBKBNetID As Integer)
+        fill_tvProjekte("")
+        waehleSchaetzung(parProID, 0)
+        If parBKBNetID <= 0 OrElse KoProjektAktuell Is Nothing OrElse KoProjektAktuell.ID <> parProID Then Exit Sub
+
+        Dim sTyp As String = "KS"
+        Dim sKey As String = KoProjektAktuell.ProNr & ".BP3KS"
+        SetBerechtigungen(lLoggedInUserId, sTyp, sKey, True, True, True, False)
+        SetBerechtigungenInDic(sTyp, sKey, True, True, True, Nothing)
+        VererbeBerechtigung(sTyp, sKey)
+        waehleSchaetzung(parProID, parBKBNetID)
+    End Sub
+
+    ''' <summary>
+    ''' Selects the project parProID in the tree and, unless parBKBNetID is 0, its estimate
+    ''' parBKBNetID.
+    ''' </summary>
+    Private Sub waehleSchaetzung(parProID As Integer, parBKBNetID As Integer)
+        Dim projektNodes As TreeNode() = tvProjekte.Nodes.Find("P" & parProID, False)
+        If projektNodes.Length = 0 Then Exit Sub
+        tvProjekte.SelectedNode = projektNodes(0)
+        If parBKBNetID <= 0 OrElse KoProjektAktuell Is Nothing Then Exit Sub
+
+        Dim oBKBNet As cKoBKBNet = Nothing
+        For Each oKoBKBNet As cKoBKBNet In KoProjektAktuell.KoBKBNetCol
+            If oKoBKBNet.ID = parBKBNetID Then oBKBNet = oKoBKBNet
+        Next
+        If oBKBNet Is Nothing Then Exit Sub
+
+        tvProjekte.SelectedNode.Collapse()
+        tvProjekte.SelectedNode.Expand()
+        Dim katalogNodes As TreeNode() = tvProjekte.SelectedNode.Nodes.Find("X" & oBKBNet.NachLBoderDIN, False)
+        If katalogNodes.Length = 0 Then Exit Sub
+        katalogNodes(0).Expand()
+        Dim schaetzungNodes As TreeNode() = katalogNodes(0).Nodes.Find("K" & parBKBNetID, False)
+        If schaetzungNodes.Length > 0 Then tvProjekte.SelectedNode = schaetzungNodes(0)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the quantity form on the current row of the estimate, or moves the open one to it.
+    ''' The quantities of a row are kept in the estimate's file under "KSDETAIL" and the row's
+    ''' detail ID; the form answers through the Massen* events of clsMassen.
+    ''' </summary>
     Private Sub MassenCall()
-        Throw New NotImplementedException("[P012C] MassenCall")
+        If KoProjektAktuell Is Nothing OrElse KoProjektAktuell.KoBKBNetAktuell Is Nothing Then Exit Sub
+        With C1FlexGridClassicDetail
+            If .Row < .FixedRows OrElse .RowData(.Row) Is Nothing Then Exit Sub
+            Dim sDetailKey As String = CStr(.RowData(.Row))
+            If Not KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailCol.Contains(sDetailKey) Then Exit Sub
+            Dim oDetail As cKoBKBNetDetail = CType(KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailCol(sDetailKey), cKoBKBNetDetail)
+
+            If clsMassen Is Nothing Then clsMassen = New bradaVel.bp_Massen
+            clsMassen.HWND_ParentForm = Handle.ToInt32()
+            clsMassen.sCaption = Trt("Massenberechnung") & ": " & oDetail.Nr & " " & oDetail.Bezeichnung
+            clsMassen.sPosNr = oDetail.Nr
+            clsMassen.sMasDim = oDetail.Dimension
+            clsMassen.cyEP = oDetail.EP
+            clsMassen.sWaehrung = KoProjektAktuell.KoBKBNetAktuell.Waehrung
+
+            Dim sPfad As String = WinPfad("BKB", False)
+            Dim sDatei As String = KoProjektAktuell.ProNr & ".BP3KS"
+            Dim sKennVon As String = "KSDETAIL"
+            Dim lIdVon As Integer = oDetail.ID
+            Dim lLVIdInPro As Integer = KoProjektAktuell.KoBKBNetAktuell.ID
+            Dim lProId As Integer = KoProjektAktuell.ID
+            clsMassen.NewFill(sPfad, sDatei, sKennVon, lIdVon, lLVIdInPro, lProId)
+        End With
     End Sub
 
+    ''' <summary>
+    ''' Creates the master-text browser on first use; it opens in the database last used.
+    ''' </summary>
     Private Sub StammtexteCreate()
-        Throw New NotImplementedException("[P012C] StammtexteCreate")
+        If clsStammtexte Is Nothing Then
+            clsStammtexte = New bpClsStammtext.clsBpStamm32
+            clsStammtexte.bMitUebernahme = True
+        End If
+        If LastStammtextDB <> "" Then clsStammtexte.sLvDbName = LastStammtextDB
+    End Sub
+
+    ''' <summary>
+    ''' Import of estimates of the former estimate module: the projects that have such estimates
+    ''' are offered, frmImportBKBAlt takes over the estimates of the chosen ones; the tree then
+    ''' shows the first chosen project.
+    ''' </summary>
+    Private Sub mnuAusAlterKostenschaetzung_Click(sender As Object, e As EventArgs) Handles mnuAusAlterKostenschaetzung.Click
+        Dim sProjektIDs As String = projektAuswahlBKBAlt("ALLE", True)
+        If sProjektIDs = "" Then Exit Sub
+        Dim frmImport As New frmImportBKBAlt With {.ProjektIDList = sProjektIDs}
+        frmImport.ShowDialog()
+        Dim iProID As Integer = 0
+        If frmImport.OkPressed AndAlso Integer.TryParse(sProjektIDs.Split(","c)(0).Trim, iProID) Then
+            zeigeImportierteSchaetzung(iProID, 0)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Import of element calculations of version 4.x: a project that has such calculations, then
+    ''' its calculations are chosen; each becomes an estimate after elements (ConvertEleKalk), and
+    ''' the tree shows the last one made.
+    ''' </summary>
+    Private Sub mnuAusAlterElementKalkulation_Click(sender As Object, e As EventArgs) Handles mnuAusAlterElementKalkulation.Click
+        Dim iProID As Integer = 0
+        If Not Integer.TryParse(projektAuswahlKalkulationAlt(False), iProID) OrElse iProID <= 0 Then Exit Sub
+        Dim sKalkIDs As String = kalkulationAltAuswahl(iProID, True)
+        If sKalkIDs = "" Then Exit Sub
+
+        Dim iNeueSchaetzung As Integer = 0
+        Dim frmFortschritt As New frmProgress2
+        frmFortschritt.Show()
+        For Each sKalkID As String In sKalkIDs.Split(","c)
+            Dim iKalkID As Integer = 0
+            If Not Integer.TryParse(sKalkID.Trim, iKalkID) OrElse frmFortschritt.Aborted Then Continue For
+            Dim oBKBNet As cKoBKBNet = Nothing
+            If ConvertEleKalk(iProID, iKalkID, oBKBNet, frmFortschritt) Then iNeueSchaetzung = oBKBNet.ID
+        Next
+        frmFortschritt.Close()
+        If iNeueSchaetzung > 0 Then zeigeImportierteSchaetzung(iProID, iNeueSchaetzung)
     End Sub
 
 #End Region

@@ -157,7 +157,7 @@ Module modACCESS_DB_Repair
 
             On Error Resume Next
             bpMeter.AllgmeterEnd()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(bpMeter)
+            If System.Runtime.InteropServices.Marshal.IsComObject(bpMeter) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bpMeter)
             bpMeter = Nothing
             Err.Clear()
 

@@ -2010,23 +2010,90 @@ Module modEleKatNETElemente
 
 #End Region
 
-#Region "Left to [P012C]"
+#Region "Sub-elements and bill of quantities"
 
-    ' Declared so that their callers compile; the jobs of [P012C] write them.
-
+    ''' <summary>
+    ''' Hangs the parts of a cost element under its catalogue item: the cost elements that its
+    ''' RefGroups refer to (by att_ID among all cost elements) or hold, and the positions they hold,
+    ''' each with its own parts in turn. A reference that names no cost element is skipped. Returns
+    ''' False when building failed.
+    ''' </summary>
     Private Function buildSubElementsOfCostElement(parElementKatalog As ClassElementKatalog, parGX_CostElement As GX_CostElement, parParentItem As ClassInnerItem,
                                                    ByRef parListOfAllCostElemente As List(Of GX_CostElement), ByRef parListOfBoQItem As List(Of GX_Item),
                                                    parINELENumberFormatStr As String, parINPosNumberFormatStr As String) As Boolean
-        Throw New NotImplementedException("[P012C] buildSubElementsOfCostElement")
+        Dim retOK As Boolean = True
+        Try
+            For Each curChildNode As G_Object In CType(parGX_CostElement, G_Object).Nodes
+                If TypeOf curChildNode Is GX_RefGroup Then
+                    For Each curRefGroupChildNode As G_Object In curChildNode.Nodes
+                        Dim subG_Object As G_Object = Nothing
+                        If TypeOf curRefGroupChildNode Is GX_CostElementRef Then
+                            Dim sAttIDRef As String = CType(curRefGroupChildNode, GX_CostElementRef).att_IDRef
+                            If Not sAttIDRef Is Nothing AndAlso sAttIDRef.Trim <> "" Then
+                                subG_Object = getSub_GX_CostElement(parListOfAllCostElemente, sAttIDRef.Trim)
+                            End If
+                        ElseIf TypeOf curRefGroupChildNode Is GX_CostElement OrElse TypeOf curRefGroupChildNode Is GX_Item Then
+                            subG_Object = curRefGroupChildNode
+                        End If
+                        If subG_Object Is Nothing Then Continue For
+
+                        Dim subInnerItem As ClassInnerItem = getInnerClassContainerByGX_Object(subG_Object, parListOfAllCostElemente, parINELENumberFormatStr, parINPosNumberFormatStr)
+                        If subInnerItem Is Nothing Then Continue For
+                        Dim addedClsCont As New ClassContainer With {.Item = subInnerItem}
+                        parElementKatalog.AddElementToKatalog(addedClsCont, parParentItem, Nothing)
+                        If TypeOf subG_Object Is GX_CostElement Then
+                            retOK = buildSubElementsOfCostElement(parElementKatalog, CType(subG_Object, GX_CostElement), addedClsCont.Item,
+                                                                  parListOfAllCostElemente, parListOfBoQItem, parINELENumberFormatStr, parINPosNumberFormatStr) AndAlso retOK
+                        End If
+                    Next
+                End If
+            Next
+        Catch ex As Exception
+            retOK = False
+        End Try
+        Return retOK
     End Function
 
+    ''' <summary>
+    ''' Collects from a bill of quantities, in document order through its info, body and
+    ''' categories: the unit price components (and their number), the breakdown levels, the
+    ''' catalogues and the positions of every item list. The lists are created on first use.
+    ''' </summary>
     Private Function processBoQ(parGX_BoQ As GX_BoQ,
                                 ByRef parBoQInfoNumberOfUnitPriceComplements As Integer,
                                 ByRef parListBoQInfoPreisanteile As List(Of GX_LblUpComp),
                                 ByRef parListBoQInfoGliederung As List(Of GX_BoQBkdn),
                                 ByRef parListBoQInfoKataloge As List(Of GX_Ctlg),
                                 ByRef parListBoQPositionen As List(Of GX_Item)) As Boolean
-        Throw New NotImplementedException("[P012C] processBoQ")
+        Dim retOK As Boolean = True
+        Try
+            ' Nodes still to visit; a node that is none of the collected kinds is replaced by its
+            ' children, so the walk keeps the document order.
+            Dim pendingNodes As New List(Of G_Object)(CType(parGX_BoQ, G_Object).Nodes)
+            Dim i As Integer = 0
+            While i < pendingNodes.Count
+                Dim curNode As G_Object = pendingNodes(i)
+                i += 1
+                If TypeOf curNode Is GX_LblUpComp Then
+                    If parListBoQInfoPreisanteile Is Nothing Then parListBoQInfoPreisanteile = New List(Of GX_LblUpComp)
+                    parListBoQInfoPreisanteile.Add(CType(curNode, GX_LblUpComp))
+                    parBoQInfoNumberOfUnitPriceComplements = parListBoQInfoPreisanteile.Count
+                ElseIf TypeOf curNode Is GX_BoQBkdn Then
+                    If parListBoQInfoGliederung Is Nothing Then parListBoQInfoGliederung = New List(Of GX_BoQBkdn)
+                    parListBoQInfoGliederung.Add(CType(curNode, GX_BoQBkdn))
+                ElseIf TypeOf curNode Is GX_Ctlg Then
+                    If parListBoQInfoKataloge Is Nothing Then parListBoQInfoKataloge = New List(Of GX_Ctlg)
+                    parListBoQInfoKataloge.Add(CType(curNode, GX_Ctlg))
+                ElseIf TypeOf curNode Is GX_Itemlist Then
+                    retOK = processItemlist(CType(curNode, GX_Itemlist), parListBoQPositionen) AndAlso retOK
+                ElseIf Not TypeOf curNode Is GX_Item Then
+                    pendingNodes.InsertRange(i, curNode.Nodes)
+                End If
+            End While
+        Catch ex As Exception
+            retOK = False
+        End Try
+        Return retOK
     End Function
 
 #End Region

@@ -398,7 +398,7 @@ Module modExcelImport
                 ' to False, so Quit raises no save prompt.
                 If Not myAppObj Is Nothing Then
                     myAppObj.Quit()
-                    Runtime.InteropServices.Marshal.ReleaseComObject(myAppObj)
+                    If Runtime.InteropServices.Marshal.IsComObject(myAppObj) Then Runtime.InteropServices.Marshal.ReleaseComObject(myAppObj)
                 End If
                 myAppObj = Nothing
             End Try

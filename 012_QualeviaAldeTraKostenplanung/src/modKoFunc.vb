@@ -243,7 +243,7 @@ Module modKoFunc
         Finally
             ' The COM object is released even when starting the exe fails.
             If objPost IsNot Nothing Then
-                Marshal.ReleaseComObject(objPost)
+                If Marshal.IsComObject(objPost) Then Marshal.ReleaseComObject(objPost)
                 objPost = Nothing
             End If
         End Try
@@ -930,7 +930,7 @@ Module modKoFunc
             bRet = False
         Finally
             If Not objPost Is Nothing Then
-                Marshal.ReleaseComObject(objPost)
+                If Marshal.IsComObject(objPost) Then Marshal.ReleaseComObject(objPost)
                 objPost = Nothing
             End If
         End Try

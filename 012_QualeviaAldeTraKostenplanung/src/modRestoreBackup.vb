@@ -41,7 +41,7 @@ Module modRestoreBackup
                     bak.Backup(8, sResult)
                     ' Releases the COM reference straight away instead of waiting for garbage
                     ' collection.
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(bak) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
                 End If
 
             End If
@@ -115,7 +115,7 @@ Module modRestoreBackup
                 Dim bak As Object = GetBackupApp()
                 If bak IsNot Nothing Then
                     bak.Backup(19, sBKBNetIDs)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(bak) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
                 End If
             End If
         End If
@@ -144,7 +144,7 @@ Module modRestoreBackup
                 Dim iMode As Short = 99
                 If bak IsNot Nothing Then
                     bak.Backup(iMode, sString)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
+                    If System.Runtime.InteropServices.Marshal.IsComObject(bak) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
                 End If
             End If
 
@@ -168,7 +168,7 @@ Module modRestoreBackup
         rest.KoplaMode = sMode
         rest.RestoreKOS()
         sRet2Return = rest.RestoreDateiname
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
+        If System.Runtime.InteropServices.Marshal.IsComObject(rest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
         Return sRet2Return
     End Function
 
@@ -184,7 +184,7 @@ Module modRestoreBackup
         rest.KoplaMode = sMode
         rest.RestoreKOB()
         sFP2Open = rest.RestoreDateiname
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
+        If System.Runtime.InteropServices.Marshal.IsComObject(rest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
         Return sFP2Open
         
     End Function
@@ -196,7 +196,7 @@ Module modRestoreBackup
         If rest Is Nothing Then Return sFP2Open
         rest.RestoreProjekt()
         sFP2Open = rest.RestoreDateiname
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
+        If System.Runtime.InteropServices.Marshal.IsComObject(rest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
         Return sFP2Open
     End Function
 
@@ -207,7 +207,7 @@ Module modRestoreBackup
         If rest Is Nothing Then Return sFP2Open
         ' RestoreEKT_NET returns the path that is handed back to the caller.
         sFP2Open = rest.RestoreEKT_NET
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
+        If System.Runtime.InteropServices.Marshal.IsComObject(rest) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(rest)
         ' The cached catalogue file is deleted after the restore, and only if it exists.
         Dim sCache As String = WinPfad("ELEMENTE", False) & "ELKAT_Net_Cache.BP3DB"
         If UexistNet(sCache, False, False) Then UnserKillNET(sCache, False, False, False)
@@ -220,7 +220,7 @@ Module modRestoreBackup
             Dim iMode As Short = 20
             If bak IsNot Nothing Then
                 bak.Backup(iMode, "0")
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
+                If System.Runtime.InteropServices.Marshal.IsComObject(bak) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(bak)
             End If
         End If
     End Sub

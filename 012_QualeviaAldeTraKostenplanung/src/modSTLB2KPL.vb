@@ -249,7 +249,7 @@ Module modSTLB2KPL
         If Not clsSTLB Is Nothing Then
             ' Releases the COM object and clears the reference, so the next call creates a new
             ' instance.
-            Runtime.InteropServices.Marshal.ReleaseComObject(clsSTLB)
+            If Runtime.InteropServices.Marshal.IsComObject(clsSTLB) Then Runtime.InteropServices.Marshal.ReleaseComObject(clsSTLB)
             clsSTLB = Nothing
         End If
     End Sub

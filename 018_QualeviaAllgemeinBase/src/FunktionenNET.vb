@@ -166,6 +166,9 @@ Public Module FunktionenNET
             If sparPathTotal.Trim().Length > 2 Then
                 sparDir = sparPathTotal.Trim().Substring(2)
             End If
+        Else
+            ' A path without a drive (a network path or one of this machine) keeps its folders.
+            sparDir = sparPathTotal.Trim()
         End If
 
         If sparFile <> "" Then

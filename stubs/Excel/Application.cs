@@ -288,7 +288,8 @@ namespace Excel
 
         public Range EntireRow => new Range(application, worksheet, firstRow, 0, lastRow, worksheet.LastColumn);
 
-        public int OutlineLevel => Sheet.GetRow(firstRow)?.OutlineLevel ?? 0;
+        /// <summary>The row's outline level as the spreadsheet program counts it: 1 for a row in no group.</summary>
+        public int OutlineLevel => (Sheet.GetRow(firstRow)?.OutlineLevel ?? 0) + 1;
 
         public bool Hidden => Sheet.GetRow(firstRow)?.ZeroHeight ?? false;
 

@@ -3,7 +3,8 @@
 // - "..." text literals, #m/d/yyyy hh:nn:ss# and #hh:nn:ss# date literals, True (-1) and False (0);
 // - * and ? wildcards in the pattern after LIKE, DELETE * FROM and DELETE table.* FROM, "?" parameters;
 // - SELECT ... INTO table (the table is made from the columns of the SELECT) and Jet's IN 'file' after
-//   a table name (the file is attached to the connection);
+//   a table name (the file is attached to the connection); INSERT INTO table SELECT ... without a field
+//   list fills the fields named as the SELECT's columns;
 // - CREATE TABLE without fields, ALTER TABLE ... ADD field type [NOT NULL] [DEFAULT x],
 //   ADD field AUTOINCREMENT (COUNTER), CREATE [UNIQUE] INDEX ... ON table (fields) [WITH PRIMARY];
 //   ALTER TABLE ... DROP COLUMN and DROP TABLE are SQLite's own.
@@ -29,6 +30,8 @@ namespace OleDbStandIn
             /// <summary>For SELECT ... INTO: the new table, and the SELECT without its INTO part.</summary>
             public string IntoTable;
             public string SelectSql;
+            /// <summary>For INSERT INTO table SELECT ... without a field list: the table (the SELECT is in SelectSql).</summary>
+            public string InsertTable;
         }
 
         /// <summary>SQLite has no table without columns: CREATE TABLE without fields gets this one, which the first added field replaces.</summary>
@@ -107,8 +110,33 @@ namespace OleDbStandIn
             else
             {
                 statement.Sql = string.Concat(output);
+                int insert, intoWord, table, select;
+                if (NextIs(output, -1, t => t.ToUpperInvariant() == "INSERT", out insert) && NextIs(output, insert, t => t.ToUpperInvariant() == "INTO", out intoWord)
+                    && NextIs(output, intoWord, t => true, out table) && NextIs(output, table, t => t.ToUpperInvariant() == "SELECT", out select))
+                {
+                    statement.InsertTable = output[table];
+                    statement.SelectSql = string.Concat(output.GetRange(select, output.Count - select));
+                }
             }
             return statement;
+        }
+
+        /// <summary>
+        /// Jet fills the fields of the same names as the SELECT's columns when an INSERT INTO ... SELECT
+        /// names no fields: the statement gets that field list (probe: the SELECT alone).
+        /// </summary>
+        internal static void NameInsertColumns(Statement statement, SqliteCommand probe)
+        {
+            List<string> columns = new List<string>();
+            using (probe)
+            using (SqliteDataReader reader = probe.ExecuteReader(CommandBehavior.SchemaOnly))
+            {
+                for (int i = 0; i < reader.FieldCount; i++)
+                {
+                    columns.Add("[" + reader.GetName(i) + "]");
+                }
+            }
+            statement.Sql = "INSERT INTO " + statement.InsertTable + " (" + string.Join(", ", columns) + ") " + statement.SelectSql;
         }
 
         /// <summary>Creates the table of a SELECT ... INTO with the names and types of the SELECT's columns (probe: the SELECT alone).</summary>

@@ -87,6 +87,10 @@ namespace OleDbStandIn
             {
                 JetSql.CreateIntoTable(sqlite, statement, Translated(sqlite, statement.SelectSql, statement.ParameterCount));
             }
+            else if (statement.InsertTable != null)
+            {
+                JetSql.NameInsertColumns(statement, Translated(sqlite, statement.SelectSql, statement.ParameterCount));
+            }
             using (SqliteCommand command = Translated(sqlite, statement.Sql, statement.ParameterCount))
             {
                 return command.ExecuteNonQuery();

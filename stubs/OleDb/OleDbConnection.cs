@@ -139,6 +139,11 @@ namespace OleDbStandIn
         internal string Attach(string file)
         {
             file = FilePath(file);
+            if (file == DataSource)
+            {
+                // The connection's own file: SQLite locks a file that one connection attaches twice.
+                return "main";
+            }
             string alias;
             if (!attached.TryGetValue(file, out alias))
             {

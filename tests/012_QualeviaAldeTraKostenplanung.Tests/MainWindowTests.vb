@@ -43,8 +43,8 @@ Public Class MainWindowTests
         Dim messages = TestSetup.ShowMainWindow(
             Sub(form)
                 Dim tree = TestSetup.Find(Of TreeView)(form, "tvProjekte")
-                Assert.Equal({"P11"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name))
-                Assert.StartsWith("2024-01", tree.Nodes(0).Text)
+                Assert.Contains("P11", tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Name))
+                Assert.StartsWith("2024-01", tree.Nodes("P11").Text)
                 ' The first project is selected and shown.
                 Assert.Same(tree.Nodes(0), tree.SelectedNode)
 

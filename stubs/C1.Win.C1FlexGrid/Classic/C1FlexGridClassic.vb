@@ -82,9 +82,14 @@ Namespace C1.Win.C1FlexGrid.Classic
 #End Region
 
 #Region "Cells"
-        ''' <summary>The text of a cell as shown; setting it stores the value.</summary>
+        ''' <summary>
+        ''' The text of a cell as shown; setting it stores the value. A column that the grid does not
+        ''' hold (ColIndex of a key not yet added: -1) shows no text, as forms read it while they are
+        ''' laid out before their columns exist.
+        ''' </summary>
         Public Property TextMatrix(row As Integer, col As Integer) As String
             Get
+                If col = -1 Then Return ""
                 Return GetDataDisplay(row, col)
             End Get
             Set(value As String)

@@ -1,0 +1,73 @@
+Imports Xunit
+
+''' <summary>
+''' Quantities: the quantity form (the stand-in of bradaVel's bp_Massen) on a row of the estimate,
+''' and quantities that go along when an estimate is copied.
+''' </summary>
+Public Class QuantityTests
+
+    ''' <summary>
+    ''' The ribbon's Massenberechnung opens the quantity form on the current position; the sum that
+    ''' the form saves becomes the position's quantity and, with its unit price, its estimated value.
+    ''' </summary>
+    <Fact>
+    Public Sub MassenberechnungTakesTheSavedSumIntoThePosition()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(310, "Q-31", 3100)
+        Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 10, 50D)
+
+        MitSchaetzung(310, 3100,
+            Sub(form, grid)
+                grid.Row = GridZeile(grid, wand)
+                Klick(form, "RibbonButtonMassenberechnungSchätzungInhalt")
+
+                Dim massen = DirectCast(Feld(form, "clsMassen"), bradaVel.bp_Massen)
+                Assert.True(massen.bFrmOpen)
+                Assert.Equal({"KSDETAIL", CObj(wand.ID), 3100, 310}, {massen.sKennVon, massen.lIdVon, massen.lLVIdInPro, massen.lProId})
+                Assert.Equal("Q-31.BP3KS", massen.sDBDatei)
+
+                ' The user enters quantities in the form and saves: 12.5 m2.
+                massen.dMasSum = 12.5
+                massen.bMitMas = True
+                massen.Save(False)
+                Assert.Equal("12.500", grid.TextMatrix(grid.Row, grid.ColIndex("MENGE")).Replace(",", "."))
+            End Sub)
+
+        Dim saved As New cKoBKBNetDetail With {.ID = wand.ID}
+        CType(saved, Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseBKBNetDetail).FullDatabaseName = kg.FullDatabaseName
+        saved.Laden()
+        Assert.True(saved.MengeKZ)
+        Assert.Equal(12.5, saved.Menge)
+        Assert.Equal(625D, saved.GPSchaetz)
+    End Sub
+
+    ''' <summary>
+    ''' A copy of the estimate (Kopieren of the active estimate) takes the quantity takeoff of a
+    ''' position along to the position's copy.
+    ''' </summary>
+    <Fact>
+    Public Sub CopiedEstimateKeepsTheQuantitiesOfItsPositions()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(320, "Q-32", 3200)
+        Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 7.5, 50D)
+        wand.MengeKZ = True
+        wand.Speichern()
+        TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMasHead (KennVon, IdVon, Rundung, MasSumme) VALUES (?, ?, ?, ?)", "KSDETAIL", wand.ID, "3", 7.5)
+        TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMassen (KennVon, IdVon, MasZl, MasAdr, ZlSum, ZlFaktor, RechenText) VALUES (?, ?, ?, ?, ?, ?, ?)",
+                          "KSDETAIL", wand.ID, 1, "1", 7.5, 1, "2,5 * 3")
+
+        MitSchaetzung(320, 3200,
+            Sub(form, grid)
+                MitDialog(Of frmNeuSchaetzung)(
+                    Sub(dialog)
+                        TestSetup.Find(Of Windows.Forms.TextBox)(dialog, "txtWaehrung").Text = "EUR"
+                        TestSetup.Find(Of Windows.Forms.Button)(dialog, "btnOk").PerformClick()
+                    End Sub,
+                    Sub() Klick(form, "mnuKopiereAktSchaetzung"))
+            End Sub)
+
+        Dim kopie = Lies(kg.FullDatabaseName, "SELECT ID FROM BKBNetDetail WHERE KoID <> 3200 AND Bezeichnung = 'Mauerwerk'")
+        Assert.Single(kopie)
+        Dim zeilen = Lies(kg.FullDatabaseName, "SELECT RechenText, ZlSum FROM TabMassen WHERE KennVon = 'KSDETAIL' AND IdVon = " & CInt(kopie(0)("ID")))
+        Assert.Equal("2,5 * 3", CStr(Assert.Single(zeilen)("RECHENTEXT")))
+        Assert.Equal(7.5, CDbl(zeilen(0)("ZLSUM")))
+    End Sub
+End Class
