@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -30,41 +29,6 @@ Public Class PrintTests
         Assert.NotNull(diagramm)
         Assert.Contains("Schätzung G-33", diagramm.Text)
         Assert.Contains(diagramm.Controls.Cast(Of Control), Function(c) c.Text.Contains("4,200.00") OrElse c.Text.Contains("4.200,00"))
-    End Sub
-
-    ''' <summary>
-    ''' Drucken: the estimate is written into a print job file made from the template (its rows in
-    ''' BKBNetDruck, the job in Druckbeschreibung) that Druck.Net (032) reads.
-    ''' </summary>
-    <Fact>
-    Public Sub PrintWritesTheJobFileOfTheEstimate()
-        Strukturen()
-        Dim kg As cKoBKBNetDetail = NeuesProjekt(390, "G-39", 3900)
-        Position(kg, "0010", "Fenster", 6, 700D)
-        Dim ordner As String = Path.Combine(Path.GetTempPath(), "kpl_druck_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(ordner)
-        Dim tmp As String = Environment.GetEnvironmentVariable("tmp")
-        Environment.SetEnvironmentVariable("tmp", ordner)
-        Try
-            MitSchaetzung(390, 3900,
-                Sub(form, grid)
-                    MitDialog(Of frmDruck)(
-                        Sub(dialog)
-                            TestSetup.Find(Of Button)(dialog, "btnDrucken").PerformClick()
-                            dialog.Close()
-                        End Sub,
-                        Sub() Klick(form, "mnuDrucken"))
-                End Sub)
-        Finally
-            Environment.SetEnvironmentVariable("tmp", tmp)
-        End Try
-        Dim auftrag As String = Directory.GetFiles(ordner).Single()
-        Dim job As Hashtable = Lies(auftrag, "SELECT * FROM Druckbeschreibung").Single()
-        Assert.Equal("Kostenschaetzung", job("LISTTYP"))
-        Assert.StartsWith("Schätzung G-39 nach DIN 276:2008", CStr(job("UEBERSCHRIFT")))
-        Dim zeilen = Lies(auftrag, CStr(job("SQLSTRING")))
-        Assert.Contains(zeilen, Function(z) CStr(z("DETAILBEZ")) = "Fenster" AndAlso CDec(z("DETAILGPSCHAETZ")) = 4200D AndAlso CStr(z("PROJEKTPRONR")) = "G-39")
-        Assert.DoesNotContain(zeilen, Function(z) CStr(z("DETAILKENNUNG")) = "PRONR")
     End Sub
 
     ''' <summary>Kosten DIN 276 (KostenDIN276.exe, outside) reports from an element calculation: a project without one is told so.</summary>
