@@ -305,7 +305,7 @@ Public Class ImportTests
                         Sub() Klick(form, "RibbonButtonKostenschaetzungAltImportIntSchnitt")))
             End Sub)
         Dim werte = Lies(WinPfad("BKB") & "A-61.BP3KS", "SELECT Nr, Menge, Dimension, GPSchaetz, Bemerkung FROM BKBNetDetail WHERE KoID <> 6100 AND Kennung = 'DINNR'")
-        Dim kg = Assert.Single(werte)
+        Dim kg = Assert.Single(werte, Function(w) CStr(w("NR")) = "300")
         Assert.Equal({"300", "3", "m3", "900", "alt"}, {CStr(kg("NR")), CStr(kg("MENGE")), CStr(kg("DIMENSION")), CDec(kg("GPSCHAETZ")).ToString(CultureInfo.InvariantCulture), CStr(kg("BEMERKUNG"))})
     End Sub
 

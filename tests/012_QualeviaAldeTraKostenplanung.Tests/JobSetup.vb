@@ -82,28 +82,14 @@ Friend Module JobSetup
     ''' its command line names) and hands it to the action once it is shown.
     ''' </summary>
     Friend Function MitAufruf(code As Integer, proID As Integer, bkbnetID As Integer, action As Action(Of frmStart)) As List(Of String)
-        Dim failure As Exception = Nothing
-        Dim messages = TestSetup.Run(
-            Sub()
-                Dim form As New frmStart
+        Return TestSetup.ShowMainWindow(action,
+            Sub(form)
                 For Each aufruf In {("_StartmenueDirektaufrufKonstante", code), ("_StartmenueDirektaufrufPRJID", proID), ("_StartmenueDirektaufrufBKBNETID", bkbnetID)}
                     GetType(frmStart).GetField(aufruf.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, aufruf.Item2)
                 Next
                 ' Windows activates the window before it is shown (Mono without a window manager does not).
                 AddHandler form.Load, Sub() GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {EventArgs.Empty})
-                AddHandler form.Shown, Sub()
-                                           Try
-                                               action(form)
-                                           Catch ex As Exception
-                                               failure = ex
-                                           Finally
-                                               form.Close()
-                                           End Try
-                                       End Sub
-                Application.Run(form)
             End Sub)
-        If failure IsNot Nothing Then Throw New Exception("The main window failed", failure)
-        Return messages
     End Function
 
     ''' <summary>The grid row of the estimate's row detail.</summary>

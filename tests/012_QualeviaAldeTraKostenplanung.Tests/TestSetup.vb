@@ -107,25 +107,32 @@ Friend Module TestSetup
 
     ''' <summary>
     ''' Opens the main window as the program does after the start, hands it to the action once it is
-    ''' shown and closes it; gives the messages shown meanwhile.
+    ''' shown and closes it; gives the messages shown meanwhile. prepare sees the window before it loads.
     ''' </summary>
-    Friend Function ShowMainWindow(action As Action(Of frmStart)) As List(Of String)
+    Friend Function ShowMainWindow(action As Action(Of frmStart), Optional prepare As Action(Of frmStart) = Nothing) As List(Of String)
         Dim failure As Exception = Nothing
-        Dim messages = Run(Sub()
-                               Dim form As New frmStart
-                               AddHandler form.Shown, Sub()
-                                                          Try
-                                                              action(form)
-                                                          Catch ex As Exception
-                                                              failure = ex
-                                                          Finally
-                                                              form.Close()
-                                                          End Try
-                                                      End Sub
-                               Application.Run(form)
-                           End Sub)
+        Dim messages = Run(Sub() failure = OpenMainWindow(action, prepare))
         If failure IsNot Nothing Then Throw New Exception("The main window failed", failure)
         Return messages
+    End Function
+
+    ''' <summary>Runs the main window until the action, called once it is shown, has ended; gives the action's failure.</summary>
+    Friend Function OpenMainWindow(action As Action(Of frmStart), Optional prepare As Action(Of frmStart) = Nothing) As Exception
+        Dim failure As Exception = Nothing
+        Dim form As New frmStart
+        If prepare IsNot Nothing Then prepare(form)
+        AddHandler form.Shown, Sub()
+                                   Try
+                                       action(form)
+                                   Catch ex As Exception
+                                       failure = ex
+                                   Finally
+                                       form.Close()
+                                   End Try
+                               End Sub
+        Application.Run(form)
+        If Not form.IsDisposed Then form.Dispose()
+        Return failure
     End Function
 
     Friend Function Find(Of T As Control)(form As Form, name As String) As T

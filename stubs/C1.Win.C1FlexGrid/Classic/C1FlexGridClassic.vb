@@ -141,6 +141,12 @@ Namespace C1.Win.C1FlexGrid.Classic
                 Return Nothing
             End Get
             Set(value As Object)
+                ' Callers also format the grid from a thread of their own; GDI+ under Mono (libgdiplus)
+                ' is not safe for that, so the change is made on the grid's thread.
+                If InvokeRequired Then
+                    Invoke(New MethodInvoker(Sub() Cell(setting, row1, col1, row2, col2) = value))
+                    Return
+                End If
                 If row2 < 0 Then row2 = row1
                 If col2 < 0 Then col2 = col1
                 Dim wasRedraw As Boolean = MyBase.Redraw
