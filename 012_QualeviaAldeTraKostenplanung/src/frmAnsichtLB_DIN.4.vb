@@ -181,10 +181,9 @@ Partial Public Class frmAnsichtLB_DIN
 
                 varBaseRowIndex = -1
                 If varNewGroup Then
-                    ' Group details are matched on Kennung "LB" and the formatted key, whatever
-                    ' standard this grid is sorted by.
+                    ' The group's cost group detail is the one whose number is the formatted key.
                     Dim varKoKostenGrpDets = From x As Object In varKoKostenGrpHead.KoKostenGrpDetailCol
-                                                    Where x.Kennung = "LB" AndAlso x.Nr = varLastKey
+                                                    Where x.DINNummer = varLastKey
 
                     ' If no group detail exists, all such items share a single catch-all header.
                     ' It is created only once per grid, even if several unknown groups appear.

@@ -148,9 +148,13 @@ Partial Public Class frmStart
     ''' for it, moved within the estimate, copied from another; a row without a parent stays.
     ''' </summary>
     Private Sub C1FlexGridClassicDetail_DragDrop(sender As Object, e As DragEventArgs) Handles C1FlexGridClassicDetail.DragDrop
-        If e Is Nothing OrElse Not e.Data.GetDataPresent(DataFormats.StringFormat) Then Exit Sub
-        Dim astr As String = TryCast(e.Data.GetData(DataFormats.StringFormat), String)
-        If astr Is Nothing OrElse Not astr.Contains("<KPLDragAndDrop>") Then Exit Sub
+        If e Is Nothing Then Exit Sub
+        Dim astr As String = Nothing
+        If e.Data.GetDataPresent(DataFormats.StringFormat) Then astr = TryCast(e.Data.GetData(DataFormats.StringFormat), String)
+        If astr Is Nothing OrElse Not astr.Contains("<KPLDragAndDrop>") Then
+            DropAusQuelle(e, astr)
+            Exit Sub
+        End If
         If KoProjektAktuell Is Nothing OrElse KoProjektAktuell.KoBKBNetAktuell Is Nothing Then Exit Sub
 
         Dim xs1 As New System.Xml.Serialization.XmlSerializer(GetType(clsKPLDragAndDrop))
@@ -221,6 +225,26 @@ Partial Public Class frmStart
         If bMove Then MOVEorCOPY = ""
         fillFlex(True, KoBKBNetDetailNeu, True)
         RefreshFlex(True)
+    End Sub
+
+    ''' <summary>
+    ''' The drops of the sources that DragOver takes besides rows: master texts dragged from the
+    ''' browser (the clip's drag area names them, "LBS") and SIRADOS building data (MDI text) go to
+    ''' the row under the point.
+    ''' </summary>
+    Private Sub DropAusQuelle(e As DragEventArgs, astr As String)
+        If clsClip Is Nothing Then clsClip = New bp_Runtime.bp_Clip
+        Dim bLBS As Boolean = clsClip.GetData(bp_Runtime.enumCLIP_StorageArea.CLIP_SYS) = "LBS"
+        If Not bLBS AndAlso (astr Is Nothing OrElse CheckDragCache(astr) <> "MDI") Then Exit Sub
+        Dim pt As Point = C1FlexGridClassicDetail.PointToClient(New Point(e.X, e.Y))
+        Dim row As Integer = C1FlexGridClassicDetail.HitTest(pt.X, pt.Y).Row
+        If row >= C1FlexGridClassicDetail.FixedRows Then C1FlexGridClassicDetail.Row = row
+        If bLBS Then
+            RaiseEvent StammtextPositionenAdded()
+            clsClip.Clear(bp_Runtime.enumCLIP_DeleteArea.BP_CLIP_DELETE_OLE)
+        Else
+            AddSiradosBaudatenPositionen(astr)
+        End If
     End Sub
 
     ''' <summary>
@@ -429,14 +453,126 @@ Partial Public Class frmStart
     End Sub
 
     ''' <summary>
-    ''' Creates the master-text browser on first use; it opens in the database last used.
+    ''' Creates the master-text browser on first use; it opens in the database last used. The
+    ''' positions taken over in it arrive through TakeData.
     ''' </summary>
     Private Sub StammtexteCreate()
         If clsStammtexte Is Nothing Then
             clsStammtexte = New bpClsStammtext.clsBpStamm32
             clsStammtexte.bMitUebernahme = True
+            AddHandler clsStammtexte.TakeData, AddressOf clsStammtexte_TakeData
+            AddHandler clsStammtexte.Schliessen, AddressOf clsStammtexte_Schliessen
         End If
         If LastStammtextDB <> "" Then clsStammtexte.sLvDbName = LastStammtextDB
+    End Sub
+
+    ''' <summary>
+    ''' The browser's take-over: the clip table names its database and the chosen text IDs.
+    ''' </summary>
+    Private Sub clsStammtexte_TakeData(ByRef OLE_Bereich As bp_Runtime.enumCLIP_StorageArea)
+        If clsClip Is Nothing Then clsClip = New bp_Runtime.bp_Clip
+        If clsClip.GetData(bp_Runtime.enumCLIP_StorageArea.CLIP_ClipTable) = "LBS" Then RaiseEvent StammtextPositionenAdded()
+    End Sub
+
+    ''' <summary>
+    ''' The browser is closed: it is hidden, and opens next time in the database last used.
+    ''' </summary>
+    Private Sub clsStammtexte_Schliessen(ByRef bChanged As Boolean)
+        LastStammtextDB = clsStammtexte.sLvDbName
+        clsStammtexte.bHide()
+    End Sub
+
+    Private Sub frmStart_StammtextPositionenAdded() Handles Me.StammtextPositionenAdded
+        AddStammtextPositionen()
+    End Sub
+
+    ''' <summary>
+    ''' Turns the master texts that the clip names (the browser's database and the IDs chosen) into
+    ''' positions and headings beside the current position or heading, else below the current row,
+    ''' in the order of their SelNr: each with the price of the price column set in the INI and the
+    ''' master text as its text source. The grid then shows the new positions marked.
+    ''' </summary>
+    Private Sub AddStammtextPositionen()
+        If InvokeRequired Then
+            Invoke(New AddStammtextPositions(AddressOf AddStammtextPositionen))
+            Exit Sub
+        End If
+        If Not bIsKostenschaetzungView OrElse KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell Is Nothing Then Exit Sub
+        Dim KoKoBKBNet As cKoBKBNet = KoProjektAktuell.KoBKBNetAktuell
+        Dim detailParent As cKoBKBNetDetail = KoKoBKBNet.KoBKBNetDetailAktuell
+        ' As with the other sources: only below a row without children or with cost groups,
+        ' entries or elements.
+        If KoKoBKBNet.bHasChildren(detailParent) AndAlso Not (KoKoBKBNet.bHasChildrenOfKennung(detailParent, "DINNR") OrElse
+                KoKoBKBNet.bHasChildrenOfKennung(detailParent, "FRENR") OrElse KoKoBKBNet.bHasChildrenOfKennung(detailParent, "ELENR")) Then
+            MsgBox(Trt("Hier kann keine 'Position' erstellt werden!"), MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, "'" & Trt("Position") & "'" & Trt("einfügen"))
+            Exit Sub
+        End If
+
+        ' The database is named <LB>_<text source>; the IDs are separated by Chr(158), and only
+        ' whole numbers go into the IN lists.
+        Dim objdb As String = clsClip.sFile
+        Dim szFile As String = FunktionenNET.OhnePfad(objdb, True)
+        Dim dbname As String = szFile.Substring(0, szFile.IndexOf("_"c))
+        Dim gueltigeIDs As New List(Of String)
+        For Each idTeil As String In clsClip.sIDList.Split(Chr(158), ","c)
+            Dim idWert As Long
+            If Long.TryParse(idTeil.Trim(), idWert) Then gueltigeIDs.Add(idWert.ToString())
+        Next
+        If gueltigeIDs.Count = 0 Then Exit Sub
+        Dim idListe As String = String.Join(",", gueltigeIDs)
+        Dim sirCol As Collection = GetObjectResultColl(objdb, GetType(cBaseTEXTE), "ID IN (" & idListe & ")", "SelNr", Nothing, Nothing)
+        If sirCol.Count = 0 Then Exit Sub
+        Dim varPreisSpalte As Short = getPreisSpalteFromINI()
+        Dim preisCol As Collection = GetObjectResultColl(objdb, GetType(bpEleKatDB.cBasePreise), "POSID IN (" & idListe & ") AND SpaltenNummer = " & varPreisSpalte, "POSID", Nothing, Nothing)
+        Dim dblMWSt As Double = KoKoBKBNet.MWStLosBauFre
+        If dblMWSt = 0 Then dblMWSt = GetMWSTSatz(KoProjektAktuell.ProNr)
+
+        Dim colNeu As New Collection
+        For Each met As cBaseTEXTE In sirCol
+            Dim preis As Decimal = 0
+            For Each pr As bpEleKatDB.cBasePreise In preisCol
+                If pr.POSID = met.ID Then
+                    preis = pr.Preis
+                    Exit For
+                End If
+            Next
+            ' A gross estimate holds its prices with VAT.
+            If KoKoBKBNet.BruttoFlag Then preis = preis + preis / 100 * CDec(dblMWSt)
+
+            ' After a position or heading, else as the first child of the row; each new entry is
+            ' the place of the next, so the batch keeps its order.
+            Dim elternID As Integer
+            Dim vorgaengerID As Integer = 0
+            Dim nachfolger As cKoBKBNetDetail
+            If detailParent.DetailIsPOSITION OrElse detailParent.DetailIsUEBERSCHRIFT OrElse detailParent.DetailIsROOTELEMENT Then
+                elternID = KoKoBKBNet.GetParent(detailParent).ID
+                vorgaengerID = detailParent.ID
+                nachfolger = KoKoBKBNet.GetNachbarNext(detailParent)
+            Else
+                elternID = detailParent.ID
+                nachfolger = KoKoBKBNet.GetFirstChild(detailParent)
+            End If
+            Dim nachfolgerID As Integer = If(nachfolger Is Nothing, 0, nachfolger.ID)
+            Dim textquelleColl As New Collection
+            textquelleColl.Add(New cTextQuelleLB(dbname, szFile, met.ID, met.Key, met.SelNr, varPreisSpalte, met.Zeit))
+
+            ' PosKZ "N" is a position; any other text is a heading.
+            If met.PosKZ = "N" Then
+                Dim bezKey As String = If(met.Key Is Nothing OrElse met.Key = "", met.SelNr.ToString, met.Key)
+                detailParent = KoKoBKBNet.insPosition(elternID, vorgaengerID, nachfolgerID, bezKey, met.Kurztext, met.Langtext, dbname, "LB:" & szFile,
+                                                      met.DinNr, met.DinNrNeu, met.DinNrNeu06, met.Din18, met.AKSNr, "", preis, met.Dimension, 0, "", textquelleColl, 1)
+                colNeu.Add(detailParent)
+            Else
+                detailParent = KoKoBKBNet.insUeberschrift(elternID, vorgaengerID, nachfolgerID, met.Kurztext, textquelleColl)
+            End If
+        Next
+
+        KoKoBKBNet.NewCalcAll("GPSCHAETZ", False)
+        Dim tvParent As TreeNode = CType(KoKoBKBNet.TvDetailTreeNodeCache.Item("D" & detailParent.ID), TreeNode).Parent
+        zeileHervorhebenRueckgaengig(C1FlexGridClassicDetail, C1FlexGridClassicDetail.Row, _BorderStandard_C1FlexGridClassicDetail)
+        fillFlexNeu(tvParent, detailParent, False)
+        RefreshFlex(True)
+        markDeMarkFixedColForDetailsInGrid(C1FlexGridClassicDetail, colNeu, My.Resources.flex_newdetail, False)
     End Sub
 
     ''' <summary>

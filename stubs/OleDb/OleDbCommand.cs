@@ -72,7 +72,7 @@ namespace OleDbStandIn
             SqliteConnection sqlite = OpenConnection().Sqlite;
             JetSql.Statement statement = JetSql.Translate(CommandText, connection);
             SqliteCommand command = Translated(sqlite, statement.Sql, statement.ParameterCount);
-            return new OleDbDataReader(command, command.ExecuteReader(behavior), connection);
+            return new OleDbDataReader(command, command.ExecuteReader(behavior), connection, behavior);
         }
 
         public override int ExecuteNonQuery()

@@ -160,4 +160,24 @@ Public Class ExtrasTests
             Sub() MitAufruf(1600, 962, 9620, Sub(form) Return))
         Assert.True(lv)
     End Sub
+
+    ''' <summary>
+    ''' Startmenü: no start menu answers the post, so the start menu program is started from the
+    ''' program folder (outside: a script in its place notes the call) and the main window closes.
+    ''' </summary>
+    <Fact>
+    Public Sub StartMenuIsStartedAndTheWindowCloses()
+        Dim geschlossen As Boolean = False
+        Dim befehl As String = PrintTests.Aufruf("Startmenue.exe",
+            Sub() TestSetup.ShowMainWindow(
+                Sub(form)
+                    AddHandler form.FormClosed, Sub() geschlossen = True
+                    ' Clicked as Klick does but without its DoEvents: under Mono that would take the
+                    ' quit message which the closing main window leaves for Application.Run.
+                    Dim knopf As Object = Feld(form, "RibbonButtonStartmenueModuleHome")
+                    knopf.GetType().GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(knopf, {EventArgs.Empty})
+                    Assert.True(geschlossen)
+                End Sub))
+        Assert.EndsWith("/Startmenue.exe", befehl)
+    End Sub
 End Class

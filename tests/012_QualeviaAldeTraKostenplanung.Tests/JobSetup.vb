@@ -203,6 +203,8 @@ Friend Module JobSetup
         NeueDatenbank(WinPfad("STRUKTUREN") & "LVSTRUK.BP3LV", "Massen.sql")
         NeueDatenbank(WinPfad("STRUKTUREN") & "LbInhaltStruk.BP3LB", "LBINHALT.sql")
         If Not File.Exists(WinPfad("SYSTEM") & "DATDRUCK.BP3DB") Then NeueDatenbank(WinPfad("SYSTEM") & "DATDRUCK.BP3DB", "DATDRUCK.Kopfzeilen.sql")
+        NeueDatenbank(WinPfad("STRUKTUREN") & "BKBNetDruStru.BP3KS", "BKBNetDruStru.sql")
+        NeueDatenbank(WinPfad("STRUKTUREN") & "DRUCKSTRUK.BP3DB", "Druckauftrag.sql")
         For Each ordner As String In {"LV", "LB", "KALKULATION"}
             Directory.CreateDirectory(WinPfad(ordner))
         Next
@@ -211,7 +213,8 @@ Friend Module JobSetup
 
     ''' <summary>
     ''' The installation's folders and empty databases that the program copies: a new estimate
-    ''' file, a new LV file and the LB contents; and the print lists.
+    ''' file, a new LV file and the LB contents; the print lists, and the print job's template and
+    ''' job description.
     ''' </summary>
     Friend Sub Strukturen()
         Assert.True(StrukturenDa)

@@ -1,4 +1,6 @@
+Imports System.IO
 Imports System.Windows.Forms
+Imports C1.Win.C1FlexGrid.Classic
 Imports Xunit
 
 ''' <summary>
@@ -37,5 +39,179 @@ Public Class PrintTests
         NeuesProjekt(370, "G-37", 3700)
         Dim messages = MitSchaetzung(370, 3700, Sub(form, grid) Klick(form, "RibbonButtonKostenDIN276StartReports"))
         Assert.Contains(messages, Function(m) m.Contains("keine Elementkalkulation"))
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action while an outside program of the suite stands in the program folder as a
+    ''' script that notes how it is called (its path and arguments); gives that call.
+    ''' </summary>
+    Friend Shared Function Aufruf(programm As String, action As Action) As String
+        Dim datei As String = WinPfad("PROGRAMM") & programm
+        Dim notiz As String = IO.Path.Combine(TestSetup.IniFolder, programm & ".txt")
+        IO.File.WriteAllText(datei, "#!/bin/sh" & vbLf & "echo ""$0 $*"" > """ & notiz & ".neu"" && mv """ & notiz & ".neu"" """ & notiz & """" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.GetFullPath(datei) & """").WaitForExit()
+        Try
+            action()
+            Dim bis As Date = Date.Now.AddSeconds(20)
+            While Not IO.File.Exists(notiz) AndAlso Date.Now < bis
+                Threading.Thread.Sleep(200)
+            End While
+            Return IO.File.ReadAllText(notiz).Trim()
+        Finally
+            IO.File.Delete(datei)
+            IO.File.Delete(notiz)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Kosten DIN 276 (KostenDIN276.exe, outside: its call is shown) is started from the program
+    ''' folder with the project of the element calculation.
+    ''' </summary>
+    <Fact>
+    Public Sub KostenDin276IsStartedWithTheProject()
+        NeuesProjekt(2204, "H2-04", 22040)
+        TestSetup.Execute(WinPfad("PROJEKT") & "PROJEKT.BP3DB", "INSERT INTO BKBNet (ID, ProjektID, NachLBoderDIN, bVergl, LfdNr, Bezeichnung) VALUES (?, ?, ?, ?, ?, ?)",
+                          22041, 2204, Qualevia.AldeTra.Allgemein.BPKoGrpCrea.cKoKostenGrpHead.NachElemente, 0, 2, "Elementkalkulation H2-04")
+        Dim befehl As String = Aufruf("KostenDIN276.exe", Sub() MitSchaetzung(2204, 22040, Sub(form, grid) Klick(form, "RibbonButtonKostenDIN276StartReports")))
+        Assert.EndsWith("/KostenDIN276.exe ELE2204", befehl)
+    End Sub
+
+    ''' <summary>The rows that the quick print (bp_Schnelldruck, outside) shows in its preview, and the preview's title.</summary>
+    Private Shared Function Schnelldruck(proID As Integer, bkbnetID As Integer, knopf As String, ByRef titel As String, ByRef text As String) As List(Of String)
+        Dim zeilen As New List(Of String)
+        Dim t As String = "", v As String = ""
+        MitSchaetzung(proID, bkbnetID,
+            Sub(form, grid) MitDialog(Of bp_Schnelldruck.frmSchnelldruckVorschau)(
+                Sub(vorschau)
+                    t = vorschau.Text
+                    v = TestSetup.Find(Of Label)(vorschau, "lblTextVorFlex").Text & "|" & TestSetup.Find(Of Label)(vorschau, "lblFusszeile").Text
+                    For Each item As ListViewItem In TestSetup.Find(Of ListView)(vorschau, "lvwSchnelldruck").Items
+                        zeilen.Add(String.Join(";", item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
+                    Next
+                    vorschau.Close()
+                End Sub,
+                Sub() Klick(form, knopf)))
+        titel = t
+        text = v
+        Return zeilen
+    End Function
+
+    ''' <summary>Schnelldruck prints the estimate's grid as it is shown, under a heading that names the estimate.</summary>
+    <Fact>
+    Public Sub QuickPrintShowsTheEstimateAsItIsPrinted()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2201, "H2-01", 22010)
+        Position(kg, "0010", "Fenster", 6, 700D)
+        Dim titel As String = "", text As String = ""
+        Dim zeilen = Schnelldruck(2201, 22010, "RibbonButtonSchnelldruckGridStartReports", titel, text)
+        Assert.StartsWith("Schätzung: 'Schätzung H2-01' nach", titel)
+        Assert.Contains(zeilen, Function(z) z.Contains("Fenster") AndAlso (z.Contains("4.200,00") OrElse z.Contains("4,200.00")))
+    End Sub
+
+    ''' <summary>
+    ''' Investitionsgenehmigung prints the estimate's cost groups with their sums, the project in
+    ''' the text before them, and the total.
+    ''' </summary>
+    <Fact>
+    Public Sub InvestmentApprovalPrintsTheCostGroupsAndTheTotal()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2202, "H2-02", 22020)
+        Position(kg, "0010", "Dach", 10, 150D)
+        kg.GPSchaetz = 1500D
+        kg.Speichern()
+        Dim titel As String = "", text As String = ""
+        Dim zeilen = Schnelldruck(2202, 22020, "RibbonButtonSchnelldruckInvestStartReports", titel, text)
+        Assert.Equal("Kostenschätzung zur Investitionsgenehmigung", titel)
+        Assert.Contains("Projekt-Nr.: H2-02", text)
+        Assert.Contains(zeilen, Function(z) z.Contains("300") AndAlso (z.Contains("1.500,00") OrElse z.Contains("1,500.00")))
+        Assert.Contains(zeilen, Function(z) z.Contains("Gesamtkosten"))
+    End Sub
+
+    ''' <summary>
+    ''' Schnelldruck Schätzungsvergleich: the estimates chosen in frmAuswahl (it opens on the current
+    ''' one) are compared side by side by their cost groups and sums.
+    ''' </summary>
+    <Fact>
+    Public Sub EstimateComparisonShowsTheCostGroupsOfTheEstimate()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2102, "H1-03", 21021)
+        Position(kg, "0010", "Fenster", 6, 700D)
+        ' The cost group holds the sum of its positions, as the program saves it.
+        kg.GPSchaetz = 4200D
+        kg.Speichern()
+        ' A project that the program saved is no student's (Gesichert False): the choice offers its estimates.
+        TestSetup.Execute(WinPfad("PROJEKT") & "PROJEKT.BP3DB", "UPDATE Projekt SET Gesichert = ? WHERE ID = ?", False, 2102)
+        Dim texte As New List(Of String)
+        MitSchaetzung(2102, 21021,
+            Sub(form, grid)
+                MitDialog(Of frmAnsichtSchaetzVgl)(
+                    Sub(dialog)
+                        ' The view fills its grid after the choice: it is read once it holds rows
+                        ' and is drawn again (or after a minute).
+                        Dim flex = TestSetup.Find(Of C1FlexGridClassic)(dialog, "C1FlexGridClassicUebersicht")
+                        Dim versuche As Integer = 0
+                        Dim warten As New Timer With {.Interval = 100}
+                        AddHandler warten.Tick,
+                            Sub()
+                                versuche += 1
+                                If (Not dialog.Visible OrElse flex.Redraw = RedrawSettings.flexRDNone OrElse flex.Rows <= flex.FixedRows) AndAlso versuche < 600 Then Return
+                                warten.Dispose()
+                                For r As Integer = 0 To flex.Rows - 1
+                                    For c As Integer = 0 To flex.Cols - 1
+                                        texte.Add(flex.TextMatrix(r, c))
+                                    Next
+                                Next
+                                dialog.Close()
+                            End Sub
+                        warten.Start()
+                    End Sub,
+                    Sub() MitDialog(Of frmAuswahl)(
+                        Sub(auswahl)
+                            ' Windows raises a form's Shown once; Mono raises it again when the view's
+                            ' Shown shows the view again after the choice.
+                            For Each vergleich As frmAnsichtSchaetzVgl In Application.OpenForms.OfType(Of frmAnsichtSchaetzVgl)()
+                                GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(vergleich, True)
+                            Next
+                            Klick(auswahl, "TSBOk")
+                        End Sub,
+                        Sub() Klick(form, "RibbonButtonSchnelldruckSchaetzungsVergleich")))
+            End Sub)
+        ' The cost group's row (positions are left out of the comparison) with its sum.
+        Dim zeile As Integer = texte.IndexOf("Bauwerk - Baukonstruktionen")
+        Assert.True(zeile > 0)
+        Assert.Contains(texte.Skip(zeile).Take(3), Function(t) t = "4,200.00" OrElse t = "4.200,00")
+    End Sub
+
+    ''' <summary>
+    ''' Drucken: the estimate is written into a print job file made from the template (its rows in
+    ''' BKBNetDruck, the job in Druckbeschreibung) that Druck.Net (032) reads.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintWritesTheJobFileOfTheEstimate()
+        Strukturen()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2100, "H1-01", 21001)
+        Position(kg, "0010", "Fenster", 6, 700D)
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), "kpl_druck_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(ordner)
+        Dim tmp As String = Environment.GetEnvironmentVariable("tmp")
+        Environment.SetEnvironmentVariable("tmp", ordner)
+        Try
+            MitSchaetzung(2100, 21001,
+                Sub(form, grid)
+                    MitDialog(Of frmDruck)(
+                        Sub(dialog)
+                            TestSetup.Find(Of Button)(dialog, "btnDrucken").PerformClick()
+                            dialog.Close()
+                        End Sub,
+                        Sub() Klick(form, "mnuDrucken"))
+                End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("tmp", tmp)
+        End Try
+        Dim auftrag As String = Directory.GetFiles(ordner).Single()
+        Dim job As Hashtable = Lies(auftrag, "SELECT * FROM Druckbeschreibung").Single()
+        Assert.Equal("Kostenschaetzung", job("LISTTYP"))
+        Assert.StartsWith("Schätzung H1-01 nach DIN 276:2008", CStr(job("UEBERSCHRIFT")))
+        Dim zeilen = Lies(auftrag, CStr(job("SQLSTRING")))
+        Assert.Contains(zeilen, Function(z) CStr(z("DETAILBEZ")) = "Fenster" AndAlso CDec(z("DETAILGPSCHAETZ")) = 4200D AndAlso CStr(z("PROJEKTPRONR")) = "H1-01")
+        Assert.DoesNotContain(zeilen, Function(z) CStr(z("DETAILKENNUNG")) = "PRONR")
+        Directory.Delete(ordner, True)
     End Sub
 End Class

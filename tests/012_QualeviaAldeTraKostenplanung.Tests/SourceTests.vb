@@ -124,6 +124,7 @@ Public Class SourceTests
         Assert.Equal("Innenwand", CStr(zeile("BEZEICHNUNG")))
         Assert.Equal("E-340.1", CStr(zeile("NR")))
     End Sub
+
     ''' <summary>
     ''' Ersetzen of an element: the catalogue is started for it, and the element chosen there takes
     ''' its place.
@@ -162,5 +163,255 @@ Public Class SourceTests
             End Sub)
         Assert.EndsWith(": E-340.1 Innenwand", titel)
         Assert.Equal("m2", dimension)
+    End Sub
+
+    ''' <summary>Runs the action in the program's German number format (the DBD catalogue's amounts are read so).</summary>
+    Private Shared Sub AufDeutsch(action As Action)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The asked variable of a DBD element gets the value that the user types over the one shown; gives
+    ''' the value shown.
+    ''' </summary>
+    Private Shared Function MitVariable(wert As String, action As Action) As String
+        Dim gezeigt As String = Nothing
+        MitDialog(Of bpDBDElemente.frmAskForVar)(
+            Sub(frage)
+                Dim eingabe As TextBox = TestSetup.Find(Of TextBox)(frage, "txtVariblenWert")
+                Do While eingabe.Tag Is Nothing
+                    Application.DoEvents()
+                Loop
+                gezeigt = eingabe.Text
+                eingabe.Text = wert
+                TestSetup.Find(Of Button)(frage, "btnOk").PerformClick()
+            End Sub, action)
+        Return gezeigt
+    End Function
+
+    ''' <summary>
+    ''' DBD cost elements: the DBD catalogue browser (an outside program; its stand-in answers from its
+    ''' data beside the program) opens for the current cost group, the user gives the element's
+    ''' variable, and the chosen element goes below the cost group with its positions, their
+    ''' quantities from the variable and their prices.
+    ''' </summary>
+    <Fact>
+    Public Sub DbdCostElementArrivesWithItsPositions()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2401, "H4-01", 24010)
+        AufDeutsch(Sub() MitSchaetzung(2401, 24010,
+                                       Sub(form, grid)
+                                           grid.Row = GridZeile(grid, kg)
+                                           MitVariable("12,5", Sub() Klick(form, "mnuElementeEinfuegenDBDKostenelemente"))
+                                       End Sub))
+        Dim element = Assert.Single(Lies(kg.FullDatabaseName, "SELECT ID, Bezeichnung, ELENRTyp, TextQuelle, EP FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID))
+        Assert.Equal({"Innenwand Kalksandstein 17,5 cm, verputzt", "FEINELEMENT", "DBD-KOSELE"}, {CStr(element("BEZEICHNUNG")), CStr(element("ELENRTYP")), CStr(element("TEXTQUELLE"))})
+        Dim positionen = Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, ELEFaktor, ELEPreis FROM BKBNetDetail WHERE ParentID = " & CInt(element("ID")) & " ORDER BY LfdNr")
+        Assert.Equal({"DBD0001", "DBD0002"}, positionen.Select(Function(p) CStr(p("NR"))))
+        Assert.Equal({"Mauerwerk KS 17,5 cm", "Innenputz Kalkgips"}, positionen.Select(Function(p) CStr(p("BEZEICHNUNG"))))
+        Assert.Equal({13.125, 25.0}, positionen.Select(Function(p) CDbl(p("ELEFAKTOR"))))
+        Assert.Equal({62.6D, 18.4D}, positionen.Select(Function(p) CDec(p("ELEPREIS"))))
+        ' The element's unit price is that of its positions (13.125 * 62.60 + 25 * 18.40).
+        Assert.Equal(1281.63D, CDec(element("EP")))
+    End Sub
+
+    ''' <summary>
+    ''' A DBD cost element is worked on again from its details: the catalogue opens on its ident with its
+    ''' variable as it was given, and the element given back takes the old one's place.
+    ''' </summary>
+    <Fact>
+    Public Sub DbdCostElementIsWorkedOnAgainFromItsDetails()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2403, "H4-03", 24030)
+        Dim gezeigt As String = Nothing
+        AufDeutsch(Sub() MitSchaetzung(2403, 24030,
+                                       Sub(form, grid)
+                                           grid.Row = GridZeile(grid, kg)
+                                           MitVariable("12,5", Sub() Klick(form, "mnuElementeEinfuegenDBDKostenelemente"))
+                                           ' The new element is the current row; the user opens its details.
+                                           Klick(form, "popmnuBearbeiteAktuellePosition")
+                                           Dim details As frmElemente = Application.OpenForms.OfType(Of frmElemente).Single()
+                                           gezeigt = MitVariable("20", Sub() TestSetup.Find(Of Button)(details, "btnDBDKostenelemente").PerformClick())
+                                           details.Close()
+                                       End Sub))
+        Assert.Equal("12,5", gezeigt)
+        Dim element = Assert.Single(Lies(kg.FullDatabaseName, "SELECT ID, TextQuelle FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID))
+        Assert.Equal("DBD-KOSELE", CStr(element("TEXTQUELLE")))
+        Dim positionen = Lies(kg.FullDatabaseName, "SELECT ELEFaktor FROM BKBNetDetail WHERE ParentID = " & CInt(element("ID")) & " ORDER BY LfdNr")
+        Assert.Equal({21.0, 40.0}, positionen.Select(Function(p) CDbl(p("ELEFAKTOR"))))
+    End Sub
+
+    ''' <summary>A master-text file of the LB folder (LB_source.BP3LB): its texts, positions with a price of column 1.</summary>
+    Private Shared Function Stammtexte(name As String, ParamArray texte As (Key As String, PosKZ As String, Kurztext As String, Preis As Decimal)()) As String
+        Dim datei As String = WinPfad("LB") & name
+        NeueDatenbank(datei)
+        For Each eintrag In texte
+            Dim zeile As New cBaseTEXTE With {.FullDatabaseName = datei, .Key = eintrag.Key, .SelNr = Array.IndexOf(texte, eintrag) + 1, .PosKZ = eintrag.PosKZ, .Kurztext = eintrag.Kurztext, .Dimension = "m2"}
+            zeile.Speichern()
+            If eintrag.PosKZ = "N" Then Call New bpEleKatDB.cBasePreise With {.FullDatabaseName = datei, .POSID = zeile.ID, .SpaltenNummer = 1, .Preis = eintrag.Preis}.Speichern()
+        Next
+        Return datei
+    End Function
+
+    ''' <summary>
+    ''' Positions from the master texts: the browser opens on a master-text file; the heading and
+    ''' position chosen there and taken over go below the current cost group, the position with its
+    ''' price.
+    ''' </summary>
+    <Fact>
+    Public Sub MasterTextsAreTakenOverFromTheBrowser()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2300, "H3-01", 23000)
+        Dim datei As String = Stammtexte("012_H301.BP3LB", ("", "", "Mauerarbeiten", 0D), ("012.0010", "N", "Mauerwerk der Innenwand", 85.5D), ("012.0020", "N", "Mauerwerk der Außenwand", 120D))
+        MitSchaetzung(2300, 23000,
+            Sub(form, grid)
+                grid.Row = GridZeile(grid, kg)
+                Klick(form, "mnuStammtextePosition")
+                Dim browser As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "Stammtexte" AndAlso f.Visible)
+                MitDatei(datei, Sub() TestSetup.Find(Of Button)(browser, "btnOeffnen").PerformClick())
+                Dim liste = TestSetup.Find(Of ListView)(browser, "lvTexte")
+                liste.Items(0).Selected = True
+                liste.Items(1).Selected = True
+                TestSetup.Find(Of Button)(browser, "btnUebernehmen").PerformClick()
+                TestSetup.Find(Of Button)(browser, "btnSchliessen").PerformClick()
+                Assert.False(browser.Visible)
+            End Sub)
+        Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, EP, FRENRTyp FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
+        Assert.Equal({"Mauerarbeiten", "Mauerwerk der Innenwand"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
+        Assert.Equal({"UEBERSCHRIFT", "POSITION"}, zeilen.Select(Function(z) CStr(z("FRENRTYP"))))
+        Assert.Equal("012.0010", CStr(zeilen(1)("NR")))
+        Assert.Equal(85.5D, CDec(zeilen(1)("EP")))
+    End Sub
+
+    ''' <summary>
+    ''' Master texts dragged from the browser onto a cost group of the estimate (the browser names
+    ''' them in the clip's drag area): they go first below it.
+    ''' </summary>
+    <Fact>
+    Public Sub MasterTextsDroppedOnACostGroupGoFirstBelowIt()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2301, "H3-02", 23010)
+        Position(kg, "0010", "Fassade", 40, 90D)
+        Dim datei As String = Stammtexte("012_H302.BP3LB", ("012.0010", "N", "Mauerwerk der Innenwand", 85.5D), ("012.0020", "N", "Mauerwerk der Außenwand", 120D))
+        Dim id As Integer = CInt(Lies(datei, "SELECT ID FROM TEXTE WHERE Kurztext = 'Mauerwerk der Außenwand'")(0)("ID"))
+        MitSchaetzung(2301, 23010,
+            Sub(form, grid)
+                Dim clip As bp_Runtime.bp_Clip = New bp_Runtime.bp_Clip With {.sModul = "LBS", .sFile = datei, .sIDList = CStr(id)}
+                clip.SetData(bp_Runtime.enumCLIP_StorageArea.CLIP_SYS)
+                Dim zelle As Rectangle = grid.GetCellRect(GridZeile(grid, kg), 1)
+                Dim punkt As Point = grid.PointToScreen(New Point(zelle.X + zelle.Width \ 2, zelle.Y + zelle.Height \ 2))
+                Dim drop As New DragEventArgs(New DataObject(DataFormats.StringFormat, CStr(id)), 0, punkt.X, punkt.Y, DragDropEffects.Copy, DragDropEffects.Copy)
+                grid.GetType().GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {drop})
+            End Sub)
+        Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Bezeichnung FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
+        Assert.Equal({"Mauerwerk der Außenwand", "Fassade"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
+    End Sub
+
+    ''' <summary>
+    ''' Positions from STLB, STLK, STL-By: the position picked in the catalogue picker goes below
+    ''' the current cost group with its texts, unit and price; its LB is the catalogue's.
+    ''' </summary>
+    <Fact>
+    Public Sub StlbPositionIsPickedInTheCatalogue()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2302, "H3-03", 23020)
+        Dim user As New MainWindowUser
+        user.OnForm(Of Form)(
+            Sub(picker)
+                MainWindowUser.Named(Of TextBox)(picker, "txtKatalog").Text = WinPfad("LB") & "012_STL.BP3LB"
+                MainWindowUser.Named(Of TextBox)(picker, "txtStlbNr").Text = "01201020304"
+                MainWindowUser.Named(Of TextBox)(picker, "txtKurztext").Text = "Mauerwerk der Innenwand"
+                MainWindowUser.Named(Of TextBox)(picker, "txtLangtext").Text = "Mauerwerk der Innenwand aus Kalksandstein, d = 17,5 cm"
+                MainWindowUser.Named(Of TextBox)(picker, "txtEinheit").Text = "m2"
+                MainWindowUser.Named(Of TextBox)(picker, "txtPreis").Text = "95"
+                MainWindowUser.ClickCaption(picker, "Übernehmen")
+            End Sub)
+        user.Run(
+            Sub(form)
+                MainWindowUser.OpenEstimate(form, 2302, "DIN06", 23020)
+                MainWindowUser.Grid(form).Row = GridZeile(MainWindowUser.Grid(form), kg)
+                MainWindowUser.Click(form, "popmnuSTLBSTLKSTLByPosition")
+            End Sub)
+        Dim zeile = Assert.Single(Lies(kg.FullDatabaseName, "SELECT Bezeichnung, Dimension, EP, LBNr, TextQuelleHistory FROM BKBNetDetail WHERE ParentID = " & kg.ID))
+        Assert.Equal("Mauerwerk der Innenwand", CStr(zeile("BEZEICHNUNG")))
+        Assert.Equal("m2", CStr(zeile("DIMENSION")))
+        Assert.Equal(95D, CDec(zeile("EP")))
+        Assert.Equal("012", CStr(zeile("LBNR")))
+        Assert.Contains("01201020304", CStr(zeile("TEXTQUELLEHISTORY")))
+    End Sub
+
+    ''' <summary>
+    ''' Positions from STLB-Bau: no catalogue is installed, so the user opens STLB-Bau online; the
+    ''' position chosen there arrives through the post and goes below the current cost group with
+    ''' its texts, unit, price and STLB-Bau ident.
+    ''' </summary>
+    <Fact>
+    Public Sub StlbBauPositionArrivesFromTheOnlineCatalogue()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2303, "H3-04", 23030)
+        Dim abfrage As String = "SELECT Bezeichnung, Dimension, EP, LBNr, DIN06Nr, TextQuelle, TextQuelleHistory FROM BKBNetDetail WHERE ParentID = " & kg.ID
+        Dim user As New MainWindowUser
+        user.Answer("Yes", "STLB-BAU ONLINE")
+        user.OnForm(Of Form)(
+            Sub(chooser)
+                MainWindowUser.Named(Of TextBox)(chooser, "txtMonat").Text = "10"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtJahr").Text = "2024"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtIdent").Text = "012-345-678"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtKurztext").Text = "Mauerwerk der Innenwand"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtLangtext").Text = "Mauerwerk der Innenwand, Kalksandstein, d = 17,5 cm"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtEinheit").Text = "m2"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtPreis").Text = "110"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtLB").Text = "012"
+                MainWindowUser.Named(Of TextBox)(chooser, "txtDIN276").Text = "331"
+                MainWindowUser.ClickCaption(chooser, "Übernehmen")
+            End Sub)
+        user.Run(
+            Sub(form)
+                MainWindowUser.OpenEstimate(form, 2303, "DIN06", 23030)
+                MainWindowUser.Grid(form).Row = GridZeile(MainWindowUser.Grid(form), kg)
+                MainWindowUser.Click(form, "popmnuSTLBBauPosition")
+                ' The catalogue is chosen from a thread of the program's own.
+                Dim bis As Date = Now.AddSeconds(30)
+                While Lies(kg.FullDatabaseName, abfrage).Count = 0 AndAlso Now < bis
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(20)
+                End While
+            End Sub)
+        Dim zeile = Assert.Single(Lies(kg.FullDatabaseName, abfrage))
+        Assert.Equal("Mauerwerk der Innenwand", CStr(zeile("BEZEICHNUNG")))
+        Assert.Equal("m2", CStr(zeile("DIMENSION")))
+        Assert.Equal(110D, CDec(zeile("EP")))
+        Assert.Equal("012", CStr(zeile("LBNR")))
+        Assert.Equal("331", CStr(zeile("DIN06NR")))
+        Assert.Equal("STLB-BAU", CStr(zeile("TEXTQUELLE")))
+        Assert.Contains("012-345-678", CStr(zeile("TEXTQUELLEHISTORY")))
+    End Sub
+
+    ''' <summary>
+    ''' Positions from SIRADOS: SIRADOS LIVE can't be started here (its desktop program is outside,
+    ''' and the online version would open in the default browser, which this machine does not name:
+    ''' the code's message shows it). The building data dragged from SIRADOS (its MDI text) onto a
+    ''' cost group go below it, each with its unit and from-price.
+    ''' </summary>
+    <Fact>
+    Public Sub SiradosPositionsDroppedOnACostGroupGoBelowIt()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2304, "H3-05", 23040)
+        Dim baudaten As String = String.Join(vbCrLf, "[FORMAT]a;ASCII;Format[END]", "#BEGIN[OBJECT]0", "[EINTRAG]01;UEBERSCHRIFT[END]", "[KURZTEXT]a;Rohbau[END]",
+            "#BEGIN[OBJECT]1", "[EINTRAG]012.0010;POSITION[END]", "[KURZTEXT]a;Mauerwerk der Innenwand[END]", "[LANGTEXT]a;Mauerwerk der Innenwand aus Kalksandstein,",
+            "d = 17,5 cm[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;70[END]", "[MITTELPREIS]a;80[END]", "[BISPREIS]a;95[END]", "#END[OBJECT]1", "#END[OBJECT]0", "[EMDIE]")
+        Dim messages = MitSchaetzung(2304, 23040,
+            Sub(form, grid)
+                Klick(form, "RibbonButtonPosEinfSirados")
+                Dim zelle As Rectangle = grid.GetCellRect(GridZeile(grid, kg), 1)
+                Dim punkt As Point = grid.PointToScreen(New Point(zelle.X + zelle.Width \ 2, zelle.Y + zelle.Height \ 2))
+                Dim drop As New DragEventArgs(New DataObject(DataFormats.StringFormat, baudaten), 0, punkt.X, punkt.Y, DragDropEffects.Copy, DragDropEffects.Copy)
+                grid.GetType().GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {drop})
+            End Sub)
+        Assert.Contains(messages, Function(m) m.StartsWith("SIRADOS LIVE konnte nicht gestartet werden"))
+        Dim zeile = Assert.Single(Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID))
+        Assert.Equal("012.0010", CStr(zeile("NR")))
+        Assert.Equal("Mauerwerk der Innenwand", CStr(zeile("BEZEICHNUNG")))
+        Assert.Equal("m2", CStr(zeile("DIMENSION")))
+        Assert.Equal(70D, CDec(zeile("EP")))
     End Sub
 End Class

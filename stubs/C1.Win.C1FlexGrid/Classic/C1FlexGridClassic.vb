@@ -85,11 +85,12 @@ Namespace C1.Win.C1FlexGrid.Classic
         ''' <summary>
         ''' The text of a cell as shown; setting it stores the value. A column that the grid does not
         ''' hold (ColIndex of a key not yet added: -1) shows no text, as forms read it while they are
-        ''' laid out before their columns exist.
+        ''' laid out before their columns exist; nor does row -1 (no row chosen), as a form reads it
+        ''' when it takes the selection away.
         ''' </summary>
         Public Property TextMatrix(row As Integer, col As Integer) As String
             Get
-                If col = -1 Then Return ""
+                If col = -1 OrElse row = -1 Then Return ""
                 Return GetDataDisplay(row, col)
             End Get
             Set(value As String)
@@ -257,6 +258,13 @@ Namespace C1.Win.C1FlexGrid.Classic
                 Return CType(MyBase.Cols(col).TextAlign, AlignmentSettings)
             End Get
             Set(value As AlignmentSettings)
+                ' Column -1 stands for every column, as in the classic grid.
+                If col = -1 Then
+                    For Each column As Column In MyBase.Cols
+                        column.TextAlign = CType(CInt(value), TextAlignEnum)
+                    Next
+                    Return
+                End If
                 MyBase.Cols(col).TextAlign = CType(CInt(value), TextAlignEnum)
             End Set
         End Property
