@@ -40,7 +40,9 @@ Partial Public Class frmAnsichtLB_DIN
             LBAktDetailAnzeige.Text = parLBAktDetailAnzeigeText
             ' The detail label is first set to the full free width. The total and position blocks
             ' below then take their own widths from it, so this line has to run before them.
-            LBAktDetailAnzeige.Width = StatusBar.Width - lngPBFortschrittWidth
+            ' Set only when it changes: under Mono every width set lays the status bar out and paints it
+            ' again, and the progress bar's Paint comes back here.
+            If LBAktDetailAnzeige.Width <> StatusBar.Width - lngPBFortschrittWidth Then LBAktDetailAnzeige.Width = StatusBar.Width - lngPBFortschrittWidth
         Else
             LBAktDetailAnzeige.Visible = False
             LBAktDetailAnzeige.Text = parLBAktDetailAnzeigeText

@@ -214,4 +214,54 @@ Public Class PrintTests
         Assert.DoesNotContain(zeilen, Function(z) CStr(z("DETAILKENNUNG")) = "PRONR")
         Directory.Delete(ordner, True)
     End Sub
+
+    ''' <summary>
+    ''' Ansicht nach LB / DIN: the view chosen in frmLB_DIN_Auswahl (DIN 276:2008) shows the estimate's
+    ''' positions under their cost groups, with the sums.
+    ''' </summary>
+    <Fact>
+    Public Sub ViewByDinShowsThePositionsUnderTheirCostGroups()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2150, "H1-50", 21500)
+        ' The position carries the cost group it is sorted under in the DIN 276:2008 view.
+        Dim fenster As cKoBKBNetDetail = Position(kg, "0010", "Fenster", 6, 700D)
+        fenster.DIN06Nr = "300"
+        fenster.Speichern()
+        Dim texte As New List(Of String)
+        MitSchaetzung(2150, 21500,
+            Sub(form, grid)
+                MitDialog(Of frmLB_DIN_Auswahl)(
+                    Sub(auswahl)
+                        For Each ansicht As CheckBox In {"chkLB", "chkAKS", "chkFreieKG", "chkDIN81", "chkDIN93", "chkDIN18"}.Select(Function(n) TestSetup.Find(Of CheckBox)(auswahl, n))
+                            ansicht.Checked = False
+                        Next
+                        TestSetup.Find(Of CheckBox)(auswahl, "chkDIN06").Checked = True
+                        TestSetup.Find(Of Button)(auswahl, "btnOk").PerformClick()
+                    End Sub,
+                    Sub() MitDialog(Of frmAnsichtLB_DIN)(
+                        Sub(ansicht)
+                            ' The view fills its grids on Shown and lets messages through meanwhile:
+                            ' it is read once its grid has rows and is drawn again (or after a minute).
+                            Dim flex = TestSetup.Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(ansicht, "C1FlexGridDIN06")
+                            Dim versuche As Integer = 0
+                            Dim warten As New Timer With {.Interval = 100}
+                            AddHandler warten.Tick,
+                                Sub()
+                                    versuche += 1
+                                    If (Not flex.Redraw OrElse flex.Rows.Count <= flex.Rows.Fixed) AndAlso versuche < 600 Then Return
+                                    warten.Dispose()
+                                    For r As Integer = 0 To flex.Rows.Count - 1
+                                        For c As Integer = 0 To flex.Cols.Count - 1
+                                            texte.Add(flex.GetDataDisplay(r, c))
+                                        Next
+                                    Next
+                                    ansicht.Close()
+                                End Sub
+                            warten.Start()
+                        End Sub,
+                        Sub() Klick(form, "mnuSchnelldruckNachLBDIN")))
+            End Sub)
+        Assert.Contains("300", texte)
+        Assert.Contains("Fenster", texte)
+        Assert.Contains(texte, Function(t) t.Replace(".", "").Replace(",", "").StartsWith("420000"))
+    End Sub
 End Class
