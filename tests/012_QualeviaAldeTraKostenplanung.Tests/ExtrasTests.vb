@@ -168,7 +168,7 @@ Public Class ExtrasTests
     <Fact>
     Public Sub StartMenuIsStartedAndTheWindowCloses()
         Dim geschlossen As Boolean = False
-        Dim befehl As String = PrintTests.Aufruf("Startmenue.exe",
+        Dim befehl As String = Aufruf("Startmenue.exe",
             Sub() TestSetup.ShowMainWindow(
                 Sub(form)
                     AddHandler form.FormClosed, Sub() geschlossen = True

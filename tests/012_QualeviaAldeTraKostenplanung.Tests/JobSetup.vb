@@ -84,8 +84,8 @@ Friend Module JobSetup
     Friend Function MitAufruf(code As Integer, proID As Integer, bkbnetID As Integer, action As Action(Of frmStart)) As List(Of String)
         Return TestSetup.ShowMainWindow(action,
             Sub(form)
-                For Each aufruf In {("_StartmenueDirektaufrufKonstante", code), ("_StartmenueDirektaufrufPRJID", proID), ("_StartmenueDirektaufrufBKBNETID", bkbnetID)}
-                    GetType(frmStart).GetField(aufruf.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, aufruf.Item2)
+                For Each direktaufruf In {("_StartmenueDirektaufrufKonstante", code), ("_StartmenueDirektaufrufPRJID", proID), ("_StartmenueDirektaufrufBKBNETID", bkbnetID)}
+                    GetType(frmStart).GetField(direktaufruf.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, direktaufruf.Item2)
                 Next
                 ' Windows activates the window before it is shown (Mono without a window manager does not).
                 AddHandler form.Load, Sub() GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {EventArgs.Empty})
@@ -219,4 +219,26 @@ Friend Module JobSetup
     Friend Sub Strukturen()
         Assert.True(StrukturenDa)
     End Sub
+
+    ''' <summary>
+    ''' Runs the action while an outside program of the suite stands in the program folder as a
+    ''' script that notes how it is called (its path and arguments); gives that call.
+    ''' </summary>
+    Friend Function Aufruf(programm As String, action As Action) As String
+        Dim datei As String = WinPfad("PROGRAMM") & programm
+        Dim notiz As String = IO.Path.Combine(TestSetup.IniFolder, programm & ".txt")
+        IO.File.WriteAllText(datei, "#!/bin/sh" & vbLf & "echo ""$0 $*"" > """ & notiz & ".neu"" && mv """ & notiz & ".neu"" """ & notiz & """" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.GetFullPath(datei) & """").WaitForExit()
+        Try
+            action()
+            Dim bis As Date = Date.Now.AddSeconds(20)
+            While Not IO.File.Exists(notiz) AndAlso Date.Now < bis
+                Threading.Thread.Sleep(200)
+            End While
+            Return IO.File.ReadAllText(notiz).Trim()
+        Finally
+            IO.File.Delete(datei)
+            IO.File.Delete(notiz)
+        End Try
+    End Function
 End Module

@@ -154,10 +154,7 @@ Friend Class MainWindowUser
 
     ''' <summary>A member of the main window that is no child control: a menu item, a ribbon item, a field.</summary>
     Friend Shared Function Member(Of T)(form As frmStart, name As String) As T
-        Dim flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
-        Dim prop As PropertyInfo = GetType(frmStart).GetProperty(name, flags)
-        If prop IsNot Nothing Then Return CType(prop.GetValue(form), T)
-        Return CType(GetType(frmStart).GetField(name, flags).GetValue(form), T)
+        Return CType(JobSetup.Feld(form, name), T)
     End Function
 
     ''' <summary>Clicks the main window's menu item, context menu item, button or ribbon item of that name.</summary>

@@ -42,28 +42,6 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' Runs the action while an outside program of the suite stands in the program folder as a
-    ''' script that notes how it is called (its path and arguments); gives that call.
-    ''' </summary>
-    Friend Shared Function Aufruf(programm As String, action As Action) As String
-        Dim datei As String = WinPfad("PROGRAMM") & programm
-        Dim notiz As String = IO.Path.Combine(TestSetup.IniFolder, programm & ".txt")
-        IO.File.WriteAllText(datei, "#!/bin/sh" & vbLf & "echo ""$0 $*"" > """ & notiz & ".neu"" && mv """ & notiz & ".neu"" """ & notiz & """" & vbLf)
-        Process.Start("chmod", "+x """ & IO.Path.GetFullPath(datei) & """").WaitForExit()
-        Try
-            action()
-            Dim bis As Date = Date.Now.AddSeconds(20)
-            While Not IO.File.Exists(notiz) AndAlso Date.Now < bis
-                Threading.Thread.Sleep(200)
-            End While
-            Return IO.File.ReadAllText(notiz).Trim()
-        Finally
-            IO.File.Delete(datei)
-            IO.File.Delete(notiz)
-        End Try
-    End Function
-
-    ''' <summary>
     ''' Kosten DIN 276 (KostenDIN276.exe, outside: its call is shown) is started from the program
     ''' folder with the project of the element calculation.
     ''' </summary>
