@@ -1,8 +1,9 @@
 // Stand-in for the cost-state class cls_AVA_ProKos of the outside tendering component
 // bp_AVA_ProKos (a VB6 program that is not to be had). Plain: it takes the settings and writes
-// no cost state, so the version the caller passes stays as it is.
+// no cost state, so the version the caller passes stays as it is; it notes each call it gets.
 namespace bp_AVA_ProKos
 {
+    using System.Collections.Generic;
     using System.Runtime.InteropServices;
 
     [ProgId("bp_AVA_ProKos.cls_AVA_ProKos"), ClassInterface(ClassInterfaceType.AutoDispatch)]
@@ -18,8 +19,12 @@ namespace bp_AVA_ProKos
         /// </summary>
         public string sLVIds_withKommas { get; set; } = "";
 
+        /// <summary>Every cost state made (its name and project number), for the host to look at.</summary>
+        public static List<string> Calls { get; } = new List<string>();
+
         public bool Make_ProKos_Kostenstand(string sProNr, object vNachLBOderDin, object vBrutto, ref int lVersionId, string sMitLosBTNrs = "", bool bMitLosBTNr = false, bool bMitSchaetzGP = false, int nAnzeige = 0)
         {
+            Calls.Add("Make_ProKos_Kostenstand " + sProNr);
             return false;
         }
 

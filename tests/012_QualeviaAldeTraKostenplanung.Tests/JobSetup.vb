@@ -66,14 +66,8 @@ Friend Module JobSetup
     Friend Function MitSchaetzung(proID As Integer, bkbnetID As Integer, action As Action(Of frmStart, C1FlexGridClassic)) As List(Of String)
         Return TestSetup.ShowMainWindow(
             Sub(form)
-                Dim tree = TestSetup.Find(Of TreeView)(form, "tvProjekte")
-                Dim projekt As TreeNode = tree.Nodes("P" & proID)
-                tree.SelectedNode = projekt
-                projekt.Expand()
-                Dim katalog As TreeNode = projekt.Nodes("XDIN06")
-                katalog.Expand()
-                tree.SelectedNode = katalog.Nodes("K" & bkbnetID)
-                action(form, TestSetup.Find(Of C1FlexGridClassic)(form, "C1FlexGridClassicDetail"))
+                MainWindowUser.OpenEstimate(form, proID, "DIN06", bkbnetID)
+                action(form, MainWindowUser.Grid(form))
             End Sub)
     End Function
 

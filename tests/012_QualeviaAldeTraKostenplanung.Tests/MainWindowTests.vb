@@ -29,6 +29,9 @@ Public Class MainWindowTests
         Dim startup As MethodInfo = appType.GetMethod("MyApplication_Startup", BindingFlags.NonPublic Or BindingFlags.Instance)
 
         Dim messages = TestSetup.Run(Sub() startup.Invoke(app, New Object() {app, args}))
+        ' The program ends here. Its failure handler (Application.ThreadException, added with the
+        ' application object) goes with it, so it closes no window of a later test.
+        appType.GetEvent("UnhandledException").RemoveEventHandler(app, [Delegate].CreateDelegate(GetType(UnhandledExceptionEventHandler), app, "MyApplication_UnhandledException"))
 
         ' The theme that ships beside the program is registered first.
         Assert.Equal("QualeviaKPL", C1.Win.C1Themes.C1ThemeController.ApplicationTheme)

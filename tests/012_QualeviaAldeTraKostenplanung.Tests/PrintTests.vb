@@ -54,6 +54,18 @@ Public Class PrintTests
         Assert.EndsWith("/KostenDIN276.exe ELE2204", befehl)
     End Sub
 
+    ''' <summary>
+    ''' Kostenfortschreibung: the cost state of the current project is asked of the AVA program's
+    ''' cost-state engine (bp_AVA_ProKos, outside: its stand-in notes the call) by the project number.
+    ''' </summary>
+    <Fact>
+    Public Sub CostProgressIsAskedForTheCurrentProject()
+        NeuesProjekt(2205, "H2-05", 22050)
+        bp_AVA_ProKos.cls_AVA_ProKos.Calls.Clear()
+        MitSchaetzung(2205, 22050, Sub(form, grid) Klick(form, "RibbonButtonKostenfortStartReports"))
+        Assert.Equal({"Make_ProKos_Kostenstand H2-05"}, bp_AVA_ProKos.cls_AVA_ProKos.Calls)
+    End Sub
+
     ''' <summary>The rows that the quick print (bp_Schnelldruck, outside) shows in its preview, and the preview's title.</summary>
     Private Shared Function Schnelldruck(proID As Integer, bkbnetID As Integer, knopf As String, ByRef titel As String, ByRef text As String) As List(Of String)
         Dim zeilen As New List(Of String)

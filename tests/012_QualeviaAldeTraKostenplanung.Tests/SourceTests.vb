@@ -221,6 +221,59 @@ Public Class SourceTests
     End Sub
 
     ''' <summary>
+    ''' DBD-BIM elements: the program opens a session at the DBD-BIM service (its stand-in on this
+    ''' machine, the address a setting of the client library), asking the user for the DBD-BIM login,
+    ''' which it keeps; then its page. The page's takeover of an element (done here as the page does it)
+    ''' brings the element, its quantity asked from the user and its work item below the current cost
+    ''' group.
+    ''' </summary>
+    <Fact>
+    Public Sub DbdBimElementArrivesAfterTheLoginWithTheAskedQuantity()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2402, "H4-02", 24020)
+        Dim settings = CType(Type.GetType("bp_DBDBimClientLibraryV2.My.MySettings, bpDBDBimClientLibraryV2").GetProperty("Default").GetValue(Nothing), System.Configuration.SettingsBase)
+        settings("BIMServiceUrl") = "http://127.0.0.1:47124/bim/soap"
+        ' No DBD-BIM login is stored yet.
+        Calletra_Schreiben("DBD-BIM", "OnlineUser", "")
+        Calletra_Schreiben("DBD-BIM", "UseOffline", "0")
+        ' The page's browser window has no engine here; its paint calls fail and are passed over.
+        Dim malen As Threading.ThreadExceptionEventHandler = Sub(s, e) Return
+        AddHandler Application.ThreadException, malen
+        Try
+            Using server As New DBDServices.BimService("http://127.0.0.1:47124/bim/", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bim.xml"))
+                Using WebPage.Page.WhenOpen("TfrmGUI",
+                    Sub(seite)
+                        Using client As New Net.WebClient
+                            client.DownloadString(server.GuiUrl & "?choose=BIM-IW-175")
+                        End Using
+                        WebPage.Page.Navigate(WebPage.Page.Find(Of Microsoft.Web.WebView2.WinForms.WebView2)(seite), "http://localhost/bp_DBDBIMClientLibrary/callback")
+                        seite.Close()
+                    End Sub)
+                    AufDeutsch(Sub() MitSchaetzung(2402, 24020,
+                        Sub(form, grid)
+                            grid.Row = GridZeile(grid, kg)
+                            MitDialog(Of bpDBDElemente.frmDBDBIMLogin)(
+                                Sub(login)
+                                    TestSetup.Find(Of TextBox)(login, "txtBenutzername").Text = "bim.planer"
+                                    TestSetup.Find(Of TextBox)(login, "txtPasswort").Text = "bim2024"
+                                    TestSetup.Find(Of Button)(login, "btnOK").PerformClick()
+                                End Sub,
+                                Sub() MitVariable("4", Sub() Klick(form, "RibbonButtonElementeDBDBIMEinfSchaetzungStruktur")))
+                        End Sub))
+                End Using
+                Assert.Contains("BeginSession", server.Calls)
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, malen
+        End Try
+        Assert.Equal({"bim.planer", "bim2024"}, {bpDBDElemente.DBDCatalog.DBDBIMOnlineUser, bpDBDElemente.DBDCatalog.DBDBIMOnlineUserPW})
+        Dim element = Assert.Single(Lies(kg.FullDatabaseName, "SELECT ID, Bezeichnung, TextQuelle, Dimension, Menge FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID))
+        Assert.Equal({"Innenwand KS 17,5", "DBD-BIMELE", "m2"}, {CStr(element("BEZEICHNUNG")), CStr(element("TEXTQUELLE")), CStr(element("DIMENSION"))})
+        Assert.Equal(4.0, CDbl(element("MENGE")))
+        Dim position = Assert.Single(Lies(kg.FullDatabaseName, "SELECT Bezeichnung, ELEPreis FROM BKBNetDetail WHERE ParentID = " & CInt(element("ID"))))
+        Assert.Equal(62.6D, CDec(position("ELEPREIS")))
+    End Sub
+
+    ''' <summary>
     ''' A DBD cost element is worked on again from its details: the catalogue opens on its ident with its
     ''' variable as it was given, and the element given back takes the old one's place.
     ''' </summary>
