@@ -236,8 +236,11 @@ Public Class SourceTests
         Calletra_Schreiben("DBD-BIM", "OnlineUser", "")
         Calletra_Schreiben("DBD-BIM", "UseOffline", "0")
         ' The page's browser window has no engine here; its paint calls fail and are passed over.
-        Dim malen As Threading.ThreadExceptionEventHandler = Sub(s, e) Return
-        AddHandler Application.ThreadException, malen
+        ' Meanwhile no other failure handler is asked: the application framework's (there once
+        ' anything reads My.Application) would end the program.
+        Dim handler As Reflection.FieldInfo = GetType(Application).GetField("ThreadException", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+        Dim vorher As Object = handler.GetValue(Nothing)
+        handler.SetValue(Nothing, New Threading.ThreadExceptionEventHandler(Sub(s, e) Return))
         Try
             Using server As New DBDServices.BimService("http://127.0.0.1:47124/bim/", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bim.xml"))
                 Using WebPage.Page.WhenOpen("TfrmGUI",
@@ -263,7 +266,7 @@ Public Class SourceTests
                 Assert.Contains("BeginSession", server.Calls)
             End Using
         Finally
-            RemoveHandler Application.ThreadException, malen
+            handler.SetValue(Nothing, vorher)
         End Try
         Assert.Equal({"bim.planer", "bim2024"}, {bpDBDElemente.DBDCatalog.DBDBIMOnlineUser, bpDBDElemente.DBDCatalog.DBDBIMOnlineUserPW})
         Dim element = Assert.Single(Lies(kg.FullDatabaseName, "SELECT ID, Bezeichnung, TextQuelle, Dimension, Menge FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID))
