@@ -1,5 +1,5 @@
 // Stand-in for clsSchnelldruck of the outside component bp_Schnelldruck (a VB6 quick print of a
-// grid with header, footer and a text before it, not to be had). Plain: StarteSchnelldruck lays out
+// grid with header, footer and a text before it, not to be had). StarteSchnelldruck lays out
 // the header, the text before the grid, the grid's shown rows and columns and the footer, and
 // prints them through the printer of this machine; with the preview it first shows them in a
 // window whose Drucken prints. The print dialog comes first when bMitDialog is set, and the print

@@ -178,6 +178,16 @@ Friend Class MainWindowUser
         Return Named(Of C1FlexGridClassic)(form, "C1FlexGridClassicDetail")
     End Function
 
+    ''' <summary>
+    ''' The user drops the text on the grid's row, in screen coordinates as the drop event gives them.
+    ''' </summary>
+    Friend Shared Sub DropText(grid As C1FlexGridClassic, row As Integer, text As String, effect As DragDropEffects)
+        Dim cell As Drawing.Rectangle = grid.GetCellRect(row, 1)
+        Dim screen As Drawing.Point = grid.PointToScreen(New Drawing.Point(cell.X + 1, cell.Y + 1))
+        Dim args As New DragEventArgs(New DataObject(DataFormats.StringFormat, text), 0, screen.X, screen.Y, DragDropEffects.Move Or DragDropEffects.Copy, effect)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {args})
+    End Sub
+
     ''' <summary>The grid's row whose column NR shows nr.</summary>
     Friend Shared Function RowOf(grid As C1FlexGridClassic, nr As String) As Integer
         For row As Integer = grid.FixedRows To grid.Rows - 1

@@ -116,6 +116,30 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' The texts of every cell of a view's grid, read once the view has filled it; the view is closed
+    ''' then. The views fill their grid after they are shown and let messages through meanwhile: the
+    ''' grid is read when the view is visible and the grid holds rows and is drawn again (or after a
+    ''' minute).
+    ''' </summary>
+    Private Shared Sub GefuellteAnsicht(ansicht As Form, flex As C1.Win.C1FlexGrid.C1FlexGrid, texte As List(Of String))
+        Dim versuche As Integer = 0
+        Dim warten As New Timer With {.Interval = 100}
+        AddHandler warten.Tick,
+            Sub()
+                versuche += 1
+                If (Not ansicht.Visible OrElse Not flex.Redraw OrElse flex.Rows.Count <= flex.Rows.Fixed) AndAlso versuche < 600 Then Return
+                warten.Dispose()
+                For r As Integer = 0 To flex.Rows.Count - 1
+                    For c As Integer = 0 To flex.Cols.Count - 1
+                        texte.Add(flex.GetDataDisplay(r, c))
+                    Next
+                Next
+                ansicht.Close()
+            End Sub
+        warten.Start()
+    End Sub
+
+    ''' <summary>
     ''' Schnelldruck Schätzungsvergleich: the estimates chosen in frmAuswahl (it opens on the current
     ''' one) are compared side by side by their cost groups and sums.
     ''' </summary>
@@ -132,26 +156,7 @@ Public Class PrintTests
         MitSchaetzung(2102, 21021,
             Sub(form, grid)
                 MitDialog(Of frmAnsichtSchaetzVgl)(
-                    Sub(dialog)
-                        ' The view fills its grid after the choice: it is read once it holds rows
-                        ' and is drawn again (or after a minute).
-                        Dim flex = TestSetup.Find(Of C1FlexGridClassic)(dialog, "C1FlexGridClassicUebersicht")
-                        Dim versuche As Integer = 0
-                        Dim warten As New Timer With {.Interval = 100}
-                        AddHandler warten.Tick,
-                            Sub()
-                                versuche += 1
-                                If (Not dialog.Visible OrElse flex.Redraw = RedrawSettings.flexRDNone OrElse flex.Rows <= flex.FixedRows) AndAlso versuche < 600 Then Return
-                                warten.Dispose()
-                                For r As Integer = 0 To flex.Rows - 1
-                                    For c As Integer = 0 To flex.Cols - 1
-                                        texte.Add(flex.TextMatrix(r, c))
-                                    Next
-                                Next
-                                dialog.Close()
-                            End Sub
-                        warten.Start()
-                    End Sub,
+                    Sub(dialog) GefuellteAnsicht(dialog, TestSetup.Find(Of C1FlexGridClassic)(dialog, "C1FlexGridClassicUebersicht"), texte),
                     Sub() MitDialog(Of frmAuswahl)(
                         Sub(auswahl)
                             ' Windows raises a form's Shown once; Mono raises it again when the view's
@@ -228,26 +233,7 @@ Public Class PrintTests
                         TestSetup.Find(Of Button)(auswahl, "btnOk").PerformClick()
                     End Sub,
                     Sub() MitDialog(Of frmAnsichtLB_DIN)(
-                        Sub(ansicht)
-                            ' The view fills its grids on Shown and lets messages through meanwhile:
-                            ' it is read once its grid has rows and is drawn again (or after a minute).
-                            Dim flex = TestSetup.Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(ansicht, "C1FlexGridDIN06")
-                            Dim versuche As Integer = 0
-                            Dim warten As New Timer With {.Interval = 100}
-                            AddHandler warten.Tick,
-                                Sub()
-                                    versuche += 1
-                                    If (Not flex.Redraw OrElse flex.Rows.Count <= flex.Rows.Fixed) AndAlso versuche < 600 Then Return
-                                    warten.Dispose()
-                                    For r As Integer = 0 To flex.Rows.Count - 1
-                                        For c As Integer = 0 To flex.Cols.Count - 1
-                                            texte.Add(flex.GetDataDisplay(r, c))
-                                        Next
-                                    Next
-                                    ansicht.Close()
-                                End Sub
-                            warten.Start()
-                        End Sub,
+                        Sub(ansicht) GefuellteAnsicht(ansicht, TestSetup.Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(ansicht, "C1FlexGridDIN06"), texte),
                         Sub() Klick(form, "mnuSchnelldruckNachLBDIN")))
             End Sub)
         Assert.Contains("300", texte)

@@ -356,10 +356,7 @@ Public Class SourceTests
             Sub(form, grid)
                 Dim clip As bp_Runtime.bp_Clip = New bp_Runtime.bp_Clip With {.sModul = "LBS", .sFile = datei, .sIDList = CStr(id)}
                 clip.SetData(bp_Runtime.enumCLIP_StorageArea.CLIP_SYS)
-                Dim zelle As Rectangle = grid.GetCellRect(GridZeile(grid, kg), 1)
-                Dim punkt As Point = grid.PointToScreen(New Point(zelle.X + zelle.Width \ 2, zelle.Y + zelle.Height \ 2))
-                Dim drop As New DragEventArgs(New DataObject(DataFormats.StringFormat, CStr(id)), 0, punkt.X, punkt.Y, DragDropEffects.Copy, DragDropEffects.Copy)
-                grid.GetType().GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {drop})
+                MainWindowUser.DropText(grid, GridZeile(grid, kg), CStr(id), DragDropEffects.Copy)
             End Sub)
         Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Bezeichnung FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
         Assert.Equal({"Mauerwerk der Außenwand", "Fassade"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
@@ -458,10 +455,7 @@ Public Class SourceTests
         Dim messages = MitSchaetzung(2304, 23040,
             Sub(form, grid)
                 Klick(form, "RibbonButtonPosEinfSirados")
-                Dim zelle As Rectangle = grid.GetCellRect(GridZeile(grid, kg), 1)
-                Dim punkt As Point = grid.PointToScreen(New Point(zelle.X + zelle.Width \ 2, zelle.Y + zelle.Height \ 2))
-                Dim drop As New DragEventArgs(New DataObject(DataFormats.StringFormat, baudaten), 0, punkt.X, punkt.Y, DragDropEffects.Copy, DragDropEffects.Copy)
-                grid.GetType().GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {drop})
+                MainWindowUser.DropText(grid, GridZeile(grid, kg), baudaten, DragDropEffects.Copy)
             End Sub)
         Assert.Contains(messages, Function(m) m.StartsWith("SIRADOS LIVE konnte nicht gestartet werden"))
         Dim zeile = Assert.Single(Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID))

@@ -258,7 +258,7 @@ Public Class StructureTests
 
     ''' <summary>
     ''' The user drops the rows that the grid's drag carries (its payload: the items of these IDs) on
-    ''' the row of the item target, in screen coordinates as the drop event gives them.
+    ''' the row of the item target.
     ''' </summary>
     Private Shared Sub Drop(form As frmStart, from As KplTestData.Schaetzung, projektID As Integer, sourceIDs As Integer(), target As Integer, effect As DragDropEffects)
         Dim payload As New clsKPLDragAndDrop
@@ -267,10 +267,7 @@ Public Class StructureTests
         Call New Xml.Serialization.XmlSerializer(GetType(clsKPLDragAndDrop)).Serialize(text, payload)
         Dim grid = MainWindowUser.Grid(form)
         Dim row As Integer = Enumerable.Range(0, grid.Rows).Single(Function(r) CStr(grid.RowData(r)) = "D" & target)
-        Dim cell As Drawing.Rectangle = grid.GetCellRect(row, 1)
-        Dim screen As Drawing.Point = grid.PointToScreen(New Drawing.Point(cell.X + 1, cell.Y + 1))
-        Dim args As New DragEventArgs(New DataObject(text.ToString()), 0, screen.X, screen.Y, DragDropEffects.Move Or DragDropEffects.Copy, effect)
-        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {args})
+        MainWindowUser.DropText(grid, row, text.ToString(), effect)
     End Sub
 
     ''' <summary>
