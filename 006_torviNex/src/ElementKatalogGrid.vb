@@ -711,6 +711,7 @@ Public Class ElementKatalogGrid
                                 targetAfterElement = NewElement
                             End If
                         Next
+                        _ElementKatalog.SaveElementeToDB()
                         Me.Redraw = False
                         Try
                             RefreshGridElement(targetParentElement)

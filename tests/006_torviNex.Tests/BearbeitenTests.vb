@@ -120,4 +120,23 @@ Public Class BearbeitenTests
         Assert.Empty(sirados.Children.Single().Item.Children)
         Assert.Equal({"1012.100"}, kat.StartElement.Item.Children.First(Function(c) c.Kurztext = "Eigene").Item.Children.Select(Function(c) c.Nummer))
     End Sub
+    <Fact>
+    Public Sub APositionDroppedAsACopyOnAnotherElementIsSaved()
+        Using form As FormElementKatalog = TestSetup.Open()
+            ShowDetails(form, "1012.100")
+            Dim detail As EleDetailGrid = TestSetup.Detail(form)
+            TestSetup.SelectRow(detail, TestSetup.RowOf(detail, "1012.110.10"))
+            Dim dragged As Object = TestSetup.Invoke(detail, "GetElementsForCopy")
+
+            ' Dropped with the mouse over another fine element: a copy, as the parents differ.
+            Dim cell As Drawing.Rectangle = detail.GetCellRect(TestSetup.RowOf(detail, "1012.120"), detail.GetCol("Nummer"), True)
+            Cursor.Position = detail.PointToScreen(New Drawing.Point(cell.X + 2, cell.Y + cell.Height \ 2))
+            Application.DoEvents()
+            TestSetup.Invoke(detail, "_flex_DragDrop", detail, New DragEventArgs(New DataObject(dragged), 0, Cursor.Position.X, Cursor.Position.Y, DragDropEffects.All, DragDropEffects.Copy))
+            Assert.Contains("1012.110.10", TestSetup.Rows(detail).Skip(TestSetup.RowOf(detail, "1012.120")).Select(Function(r) r.Split(" "c)(0)))
+        End Using
+
+        Dim kat As ClassElementKatalog = TestSetup.Loaded()
+        Assert.Contains("1012.110.10", kat.ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = "1012.120").Children.Select(Function(c) c.Nummer))
+    End Sub
 End Class

@@ -166,11 +166,21 @@ Public Class DiensteTests
                                           dialog.BeginInvoke(Sub()
                                                                  TestSetup.Invoke(dialog, "GrundBezugsdatumFestlegenToolStripMenuItem_Click", Nothing, EventArgs.Empty)
                                                                  TestSetup.Control(Of RadioButton)(dialog, "radPreisindex").Checked = True
-                                                                 TestSetup.Control(Of TextBox)(dialog, "txtBezugsdatum").Text = "4/2024"
+                                                                 ' The quarter box is filled only through "...", from the index's quarters.
+                                                                 TestSetup.Invoke(dialog, "btnBezugsdatum_Click", Nothing, EventArgs.Empty)
+                                                                 ' OK, as its button sets it; a missing quarter keeps the dialog open, then it is cancelled.
                                                                  dialog.DialogResult = DialogResult.OK
+                                                                 TestSetup.Invoke(dialog, "btnOk_Click", Nothing, EventArgs.Empty)
+                                                                 If dialog.DialogResult = DialogResult.None Then dialog.DialogResult = DialogResult.Cancel
                                                              End Sub)
-                                      Else
+                                      ElseIf dialog.Text = "Preisindex" Then
+                                          Dim quarters As ListBox = TestSetup.Control(Of ListBox)(dialog, "lstQuartale")
+                                          quarters.SelectedIndex = quarters.Items.Cast(Of String).ToList().FindIndex(Function(q) q.StartsWith("4/2024 "))
+                                          dialog.DialogResult = DialogResult.OK
+                                      ElseIf TypeOf dialog Is FormGrundBezug Then
                                           TestSetup.Control(Of TextBox)(dialog, "txtBezugsdatumGrund").Text = "1/2023"
+                                          dialog.DialogResult = DialogResult.OK
+                                      Else
                                           dialog.DialogResult = DialogResult.OK
                                       End If
                                   End Sub)
