@@ -111,12 +111,20 @@ Friend Class DocumentState
             If first < 0 Then Exit For
             starts.Add(first)
         Next
+        ' The space above and below paragraphs (kept beside the text) moves the lines after it down.
+        Dim text As String = box.Text
+        Dim shift As Integer = 0
         For i As Integer = 0 To starts.Count - 1
             Dim finish As Integer = If(i + 1 < starts.Count, starts(i + 1), box.TextLength)
             Dim top As Integer = Units.PixelsToTwips(box.GetPositionFromCharIndex(starts(i)).Y)
             Dim bottom As Integer = If(i + 1 < starts.Count, Units.PixelsToTwips(box.GetPositionFromCharIndex(starts(i + 1)).Y), top + lineHeight)
             If bottom <= top Then bottom = top + lineHeight
-            lines.Add(New Line(starts(i) + 1, finish - starts(i), New Rectangle(0, top, Units.PixelsToTwips(box.Width), bottom - top)))
+            If starts(i) = 0 OrElse text(starts(i) - 1) = ControlChars.Lf Then
+                If starts(i) > 0 Then shift += body.Distance(starts(i) - 1, False)
+                shift += body.Distance(starts(i), True)
+            End If
+            lines.Add(New Line(starts(i) + 1, finish - starts(i), New Rectangle(0, top + shift, Units.PixelsToTwips(box.Width), bottom - top)) With {
+                .Shift = shift})
         Next
         If body Is Main Then
             Dim pageTop As Double = 0
@@ -153,8 +161,13 @@ Friend Class DocumentState
             box.DrawToBitmap(shot, New Rectangle(0, 0, shot.Width, shot.Height))
             box.Height = oldHeight
             Using g As Graphics = Graphics.FromImage(image)
-                g.DrawImage(shot, New Rectangle(Units.TwipsToPixels(Margins(0)), 0, shot.Width, height),
-                            New Rectangle(0, Units.TwipsToPixels(page.Bounds.Top), shot.Width, height), GraphicsUnit.Pixel)
+                ' Each line of the page at its place, below the space of the paragraphs before it.
+                For Each line As Line In GetLines(Main).Where(Function(l) l.Page = page.Number)
+                    Dim lineHeight As Integer = Units.TwipsToPixels(line.TextBounds.Height)
+                    Dim target As Integer = Units.TwipsToPixels(line.TextBounds.Top - page.Bounds.Top)
+                    g.DrawImage(shot, New Rectangle(Units.TwipsToPixels(Margins(0)), target, shot.Width, lineHeight),
+                                New Rectangle(0, Units.TwipsToPixels(line.TextBounds.Top - line.Shift), shot.Width, lineHeight), GraphicsUnit.Pixel)
+                Next
             End Using
         End Using
         Return image
@@ -518,6 +531,8 @@ Public Class Line
     Friend ReadOnly Length As Integer
     Public ReadOnly Property TextBounds As Rectangle
     Public Property Page As Integer = 1
+    ''' <summary>The space of the paragraphs above the line, in twips.</summary>
+    Friend Shift As Integer
 End Class
 
 Public Class LineCollection
