@@ -5,9 +5,10 @@
 -- Typ the field type (1 fixed text, 2 data, 3 picture, 4 long text (RTF), 8 line or frame, 9 text that may
 -- run over pages, 10 number with levels, 11 system value, 13 picture); DataField the column of the job's
 -- SQL that fills it, DataType its type (1 Yes/No, 8 date, 10 text, 12 memo); Gruppe the level that prints
--- it (-3 date, -4 page number in system values); Top, Left, Width, Heigth its place (body in twips, header
--- and footer in pixels); Align 0 right, else left; Shape 1 frame, 3 horizontal, 4 vertical line; FillStyle
--- 0 filled, 1 not; Farbe an OLE colour; BildInhalt the picture of a picture field (PWidth, PHeight).
+-- it (-3 date, -4 page number in system values); Top, Left, Width, Heigth its place in millimetres (body
+-- fields from the top of their record, header and footer fields from theirs); Align 0 right, else left;
+-- Shape 1 frame, 3 horizontal, 4 vertical line; FillStyle 0 filled, 1 not; Farbe an OLE colour; BildInhalt
+-- the picture of a picture field (PWidth, PHeight).
 CREATE TABLE [Elemente];
 ALTER TABLE [Elemente] ADD [ID] AUTOINCREMENT;
 CREATE INDEX PrimaryKey ON [Elemente] ([ID]) WITH PRIMARY;

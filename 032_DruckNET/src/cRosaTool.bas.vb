@@ -30,8 +30,8 @@ Partial Public Class cRosaTool_bas
     Public sSeitenNr As String
 
     ''' <summary>
-    ''' Draws one list field at the vertical offset sgPrnRefY, in twips. Type 9 text sets sgPrnRefY
-    ''' to the bottom of the printed text and returns it.
+    ''' Draws one list field at the vertical offset sgPrnRefY, in millimetres. Type 9 text sets
+    ''' sgPrnRefY to the bottom of the printed text and returns it.
     ''' </summary>
     Function List_Control2Print(ByRef FeldVar As FeldType, ByRef sgPrnRefY As Double, ByRef Inhalt As String, ByRef bIsFooter As Boolean) As Single
         On Error GoTo Err_List_Control2Print
@@ -75,10 +75,10 @@ Partial Public Class cRosaTool_bas
                     RI.Style.ImageAlign.StretchVert = True
                     RI.Style.ImageAlign.KeepAspectRatio = False
                     RI.Image = img
-                    RI.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip)
-                    RI.Height = New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Twip)
+                    RI.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm)
+                    RI.Height = New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Mm)
                     ' This branch returns nothing explicitly, so the function ends with 0.
-                    m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit((sgPrnRefY + FeldVar.Top), C1.C1Preview.UnitTypeEnum.Twip), RI)
+                    m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit((sgPrnRefY + FeldVar.Top), C1.C1Preview.UnitTypeEnum.Mm), RI)
                 End If
             Case 8  '--- Linie/Rechteck/Ellipse
                 'Linie/Rechteck/Ellipse nur drucken, wenn über das Var-File, "Druck-of-empty=1" eingestellt ist.
@@ -97,38 +97,38 @@ Partial Public Class cRosaTool_bas
                                     ' Shapes are built at 0,0 with their own size and placed by
                                     ' RenderDirect at Left and Top + sgPrnRefY, so sgPrnRefY only
                                     ' shifts them down.
-                                    Dim rrec0 = New C1.C1Preview.RenderRectangle(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                                 New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                                 New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                                 New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Twip),
+                                    Dim rrec0 = New C1.C1Preview.RenderRectangle(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                                 New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                                 New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                                 New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Mm),
                                                                                  bBStyle, bColor)
 
-                                    m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip), rrec0)
+                                    m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm), rrec0)
 
                                 Case 1   '--- nicht gefüllte Fläche
-                                    Dim rrec1 = New C1.C1Preview.RenderRectangle(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                                 New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                                 New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                                 New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Twip),
+                                    Dim rrec1 = New C1.C1Preview.RenderRectangle(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                                 New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                                 New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                                 New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Mm),
                                                                                  bBStyle)
-                                    m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip), rrec1)
+                                    m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm), rrec1)
                             End Select
                         ' Shapes.Line runs down from the field's top-left over Height, and
                         ' Shapes.HLine runs right over Width. Any other shape draws nothing.
                         Case Shapes.Line   'vertikal
-                            Dim rvLine As New C1.C1Preview.RenderLine(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                      New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Twip),
+                            Dim rvLine As New C1.C1Preview.RenderLine(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                      New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Mm),
                                                                       bBStyle)
-                            m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip), rvLine)
+                            m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm), rvLine)
                         Case Shapes.HLine   'horizontal
-                            Dim rhLine As New C1.C1Preview.RenderLine(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                      New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip),
-                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Twip),
+                            Dim rhLine As New C1.C1Preview.RenderLine(New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                      New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm),
+                                                                      New C1.C1Preview.Unit(0, C1.C1Preview.UnitTypeEnum.Mm),
                                                                       bBStyle)
-                            m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip), rhLine)
+                            m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm), rhLine)
                     End Select
                     ' Shapes do not move the reference Y.
                     Return sgPrnRefY
@@ -167,9 +167,9 @@ Partial Public Class cRosaTool_bas
                 rxtext.Style.FontUnderline = FeldVar.FontUnderline
                 rxtext.Style.FontStrikeout = FeldVar.FontStrikethru
                 rxtext.Style.FontItalic = FeldVar.FontItalic
-                rxtext.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip)
-                PrnRefY = New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip)
-                PrnRefX = New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip)
+                rxtext.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm)
+                PrnRefY = New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm)
+                PrnRefX = New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm)
                 ' Alignment is set only when Collect is 0: nonzero Align means left, and 0 means
                 ' right.
                 If Not (FeldVar.Collect <> 0) Then
@@ -183,18 +183,18 @@ Partial Public Class cRosaTool_bas
                 m_C1DOC.RenderDirect(PrnRefX, PrnRefY, rxtext)
 
                 'nach Testdruck checken, ob Element über das Seitenende hinausgeht---------------
-                Dim iHeight As Double = m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Twip)
+                Dim iHeight As Double = m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Mm)
                 Dim bNeue As Boolean = False
                 ' Overflow is tested against the page height minus sgFooterHeight, once from the
                 ' fragment's actual bottom and once from the start Y plus the fragment height.
-                If m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Twip) + m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Twip) > m_C1DOC.PageLayout.PageSettings.Height.Value - sgFooterHeight Then
+                If m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Mm) + m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Mm) > m_C1DOC.PageLayout.PageSettings.Height.Value - sgFooterHeight Then
                     'Element geht bereits im Testdruck über das Seitenende hinaus
                     bNeue = True
                 ElseIf PrnRefY.Value + iHeight > m_C1DOC.PageLayout.PageSettings.Height.Value - sgFooterHeight Then
                     bNeue = True
                 Else
                     'wieder zurück auf den alten Stand der Y-Position
-                    sgPrnRefY = m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Twip) + m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Twip)
+                    sgPrnRefY = m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Mm) + m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Mm)
                 End If
 
                 If bNeue Then
@@ -203,7 +203,7 @@ Partial Public Class cRosaTool_bas
                     ' measure how the text breaks across pages. None of its pages are copied into
                     ' m_C1DOC.
                     Dim Cdh2 As New C1.C1Preview.C1PrintDocument
-                    Cdh2.DefaultUnit = C1.C1Preview.UnitTypeEnum.Twip
+                    Cdh2.DefaultUnit = C1.C1Preview.UnitTypeEnum.Mm
                     Cdh2.PageLayout.PageSettings.Landscape = m_C1DOC.PageLayout.PageSettings.Landscape
                     Cdh2.PageLayout.PageSettings.Height = m_C1DOC.PageLayout.PageSettings.Height
                     Cdh2.PageLayout.PageSettings.Width = m_C1DOC.PageLayout.PageSettings.Width
@@ -213,7 +213,7 @@ Partial Public Class cRosaTool_bas
                     Cdh2.PageLayout.PageSettings.RightMargin = m_C1DOC.PageLayout.PageSettings.RightMargin
 
                     '------------------neu fürs Fußfeld
-                    Dim rRechtport = New C1.C1Preview.RenderRectangle(New C1.C1Preview.Unit(100, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit(sgHeaderHeight, C1.C1Preview.UnitTypeEnum.Twip))
+                    Dim rRechtport = New C1.C1Preview.RenderRectangle(New C1.C1Preview.Unit(100, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit(sgHeaderHeight, C1.C1Preview.UnitTypeEnum.Mm))
                     rRechtport.X = 0 '----> x ist die erste Spalte
                     rRechtport.Y = 0 '----> y ist die erste Zeile
                     Cdh2.PageLayout.PageHeader = New C1.C1Preview.RenderArea()
@@ -232,7 +232,7 @@ Partial Public Class cRosaTool_bas
                     rxt.Style.FontUnderline = FeldVar.FontUnderline
                     rxt.Style.FontStrikeout = FeldVar.FontStrikethru
                     rxt.Style.FontItalic = FeldVar.FontItalic
-                    rxt.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip)
+                    rxt.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm)
                     rxt.Y = PrnRefY
                     rxt.X = PrnRefX
                     If Not (FeldVar.Collect <> 0) Then
@@ -246,8 +246,8 @@ Partial Public Class cRosaTool_bas
                     Cdh2.Body.Children.Add(rxt)
                     Cdh2.Generate()
                     ' After an overflow, the new reference Y is the bottom of the text's last
-                    ' fragment on the last page of Cdh2, in twips from that page's top.
-                    sgPrnRefY = Cdh2.FromRU(rxt.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Twip) + Cdh2.FromRU(rxt.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Twip)
+                    ' fragment on the last page of Cdh2, in millimetres from that page's top.
+                    sgPrnRefY = Cdh2.FromRU(rxt.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Mm) + Cdh2.FromRU(rxt.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Mm)
                     ' Each page beyond the first in Cdh2 adds one page break to m_C1DOC and
                     ' advances AktSeite and sSeitenNr. For example, text spanning 3 pages in Cdh2
                     ' adds 2 breaks and raises both counters by 2.
@@ -265,12 +265,12 @@ Partial Public Class cRosaTool_bas
                     ' The page label is built from AktSeite, not from sSeitenNr.
                     bp_M.SetSeite(seite & " " & AktSeite.ToString)
                 Else
-                    sgPrnRefY = m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Twip) + m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Twip)
+                    sgPrnRefY = m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Height, C1.C1Preview.UnitTypeEnum.Mm) + m_C1DOC.FromRU(rxtext.LastFragment.Bounds.Y, C1.C1Preview.UnitTypeEnum.Mm)
                 End If
                 '-------------------------------------------------------------------------------------
                 If Left(FeldVar.DataFeld, 8).ToUpper = "KURZTEXT" Then
-                    ' This is the usable body height per page. For example, a 16838-twip A4 page
-                    ' with a 1000-twip footer and a 1500-twip header leaves 14338 twips.
+                    ' This is the usable body height per page. For example, a 297 mm A4 page
+                    ' with a 20 mm footer and a 30 mm header leaves 247 mm.
                     Dim PageHeight As Double = m_C1DOC.PageLayout.PageSettings.Height.Value - sgFooterHeight - sgHeaderHeight
                     Dim sRtfInfo As New ClassRtfSizeInfo(PartialNumber, pagetmp, AktSeite, PosYNow, sgPrnRefY, posXNow, posWidthNow, PageHeight, sgHeaderHeight, lAktDatensatz)
                     _RtfSizeInfo.Add(sRtfInfo)
@@ -295,9 +295,9 @@ Partial Public Class cRosaTool_bas
                             cBitmapImageCol.Add(img)
                             Dim RI As New C1.C1Preview.RenderImage()
                             RI.Image = img
-                            RI.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Twip)
-                            RI.Height = New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Twip)
-                            m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip), RI)
+                            RI.Width = New C1.C1Preview.Unit(FeldVar.Width, C1.C1Preview.UnitTypeEnum.Mm)
+                            RI.Height = New C1.C1Preview.Unit(FeldVar.Height, C1.C1Preview.UnitTypeEnum.Mm)
+                            m_C1DOC.RenderDirect(New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm), New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm), RI)
                             sRtf = ""
                             Exit Select
                         Case 12
@@ -352,26 +352,26 @@ Partial Public Class cRosaTool_bas
                     b.Text = sRtf
                     ' Text objects join the Body flow at absolute X and Y with automatic height.
                     b.Height = "auto"
-                    b.X = New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Twip)
-                    b.Y = New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip)
+                    b.X = New C1.C1Preview.Unit(FeldVar.Left, C1.C1Preview.UnitTypeEnum.Mm)
+                    b.Y = New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm)
                     m_C1DOC.Body.Children.Add(b)
-                    PrnRefY = New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Twip)
+                    PrnRefY = New C1.C1Preview.Unit(FeldVar.Top + sgPrnRefY, C1.C1Preview.UnitTypeEnum.Mm)
                     ' Bookmarks and the sgPrnRefY return apply only when Collect is 0 or below.
                     ' Otherwise the function ends with 0.
                     If FeldVar.Collect <= 0 Then
                         ' Right-aligned text is measured, taken out of the body and drawn directly
-                        ' so its right edge lands at Left + Width. For example, Left 1000, Width
-                        ' 2000 and text 600 twips wide give X 2400.
+                        ' so its right edge lands at Left + Width. For example, Left 150, Width
+                        ' 25 and text 15 mm wide give X 160.
                         If FeldVar.Align = 0 Then
                             'wenn rechtsbündig, dann anderen Objektaufbau verwenden
 
                             Dim sSize1 As C1.C1Preview.SizeD = Nothing
                             sSize1 = b.CalcSize("auto", "auto")
-                            Dim Hoehe As Double = m_C1DOC.FromRU(sSize1.Height, C1.C1Preview.UnitTypeEnum.Twip)
-                            Dim Breite As Double = m_C1DOC.FromRU(sSize1.Width, C1.C1Preview.UnitTypeEnum.Twip)
+                            Dim Hoehe As Double = m_C1DOC.FromRU(sSize1.Height, C1.C1Preview.UnitTypeEnum.Mm)
+                            Dim Breite As Double = m_C1DOC.FromRU(sSize1.Width, C1.C1Preview.UnitTypeEnum.Mm)
 
                             m_C1DOC.Body.Children.Remove(b)
-                            PrnRefX = New C1.C1Preview.Unit(FeldVar.Left + FeldVar.Width - Breite, C1.C1Preview.UnitTypeEnum.Twip)
+                            PrnRefX = New C1.C1Preview.Unit(FeldVar.Left + FeldVar.Width - Breite, C1.C1Preview.UnitTypeEnum.Mm)
                             m_C1DOC.RenderDirect(PrnRefX, PrnRefY, b)
                         End If
 

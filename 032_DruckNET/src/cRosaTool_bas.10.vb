@@ -138,10 +138,10 @@ Partial Public Class cRosaTool_bas
                         ' eigentlich gibt es auch eine selbstgemischte Farbe....eigentlich gibt's die gar nicht in Rosa
                         Dim container As RenderEmpty = New RenderEmpty
                         With container
-                            .X = New Unit(FeldVar.Left, UnitTypeEnum.Pixel)
-                            .Y = New Unit(FeldVar.Top, UnitTypeEnum.Pixel)
-                            .Width = New Unit(FeldVar.Width, UnitTypeEnum.Pixel)
-                            .Height = New Unit(FeldVar.Height, UnitTypeEnum.Pixel)
+                            .X = New Unit(FeldVar.Left, UnitTypeEnum.Mm)
+                            .Y = New Unit(FeldVar.Top, UnitTypeEnum.Mm)
+                            .Width = New Unit(FeldVar.Width, UnitTypeEnum.Mm)
+                            .Height = New Unit(FeldVar.Height, UnitTypeEnum.Mm)
                             If isFirmenkopf Then .ZOrder = HeaderZOrder
                             .BordersSplitHorzMode = BordersSplitMode.Inside ' ' Keine Border am Seitenumbruch nach unter auf nächste Seite und zurück nach oben...
                             .SplitHorzBehavior = SplitBehaviorEnum.Never
@@ -151,21 +151,21 @@ Partial Public Class cRosaTool_bas
                         ' container.
                         Select Case FeldVar.FillStyle
                             Case cFillStyle.Solid
-                                Dim rr As RenderRectangle = New RenderRectangle(New Unit(0, UnitTypeEnum.Pixel), New Unit(0, UnitTypeEnum.Pixel), New Unit(FeldVar.Width, UnitTypeEnum.Pixel), New Unit(FeldVar.Height, UnitTypeEnum.Pixel), checkLineDef, farbe)
+                                Dim rr As RenderRectangle = New RenderRectangle(New Unit(0, UnitTypeEnum.Mm), New Unit(0, UnitTypeEnum.Mm), New Unit(FeldVar.Width, UnitTypeEnum.Mm), New Unit(FeldVar.Height, UnitTypeEnum.Mm), checkLineDef, farbe)
                                 container.Children.Add(rr)
                                 raHead.Children.Add(container)
 
                             Case cFillStyle.Transparent
-                                Dim rr As RenderRectangle = New RenderRectangle(New Unit(0, UnitTypeEnum.Pixel), New Unit(0, UnitTypeEnum.Pixel), New Unit(FeldVar.Width, UnitTypeEnum.Pixel), New Unit(FeldVar.Height, UnitTypeEnum.Pixel), checkLineDef)
+                                Dim rr As RenderRectangle = New RenderRectangle(New Unit(0, UnitTypeEnum.Mm), New Unit(0, UnitTypeEnum.Mm), New Unit(FeldVar.Width, UnitTypeEnum.Mm), New Unit(FeldVar.Height, UnitTypeEnum.Mm), checkLineDef)
                                 container.Children.Add(rr)
                                 raHead.Children.Add(container)
                         End Select
                     Case 4 ' als Linie 
-                        Dim r1 As RenderLine = New RenderLine(New Unit(FeldVar.Left, UnitTypeEnum.Pixel), New Unit(FeldVar.Top, UnitTypeEnum.Pixel), New Unit(FeldVar.Left, UnitTypeEnum.Pixel), New Unit(FeldVar.Top + FeldVar.Height, UnitTypeEnum.Pixel), checkLineDef)
+                        Dim r1 As RenderLine = New RenderLine(New Unit(FeldVar.Left, UnitTypeEnum.Mm), New Unit(FeldVar.Top, UnitTypeEnum.Mm), New Unit(FeldVar.Left, UnitTypeEnum.Mm), New Unit(FeldVar.Top + FeldVar.Height, UnitTypeEnum.Mm), checkLineDef)
                         If isFirmenkopf Then r1.ZOrder = HeaderZOrder
                         raHead.Children.Add(r1)
                     Case 3 ' als Linie
-                        Dim r1 As RenderLine = New RenderLine(New Unit(FeldVar.Left, UnitTypeEnum.Pixel), New Unit(FeldVar.Top, UnitTypeEnum.Pixel), New Unit(FeldVar.Left + FeldVar.Width, UnitTypeEnum.Pixel), New Unit(FeldVar.Top, UnitTypeEnum.Pixel), checkLineDef)
+                        Dim r1 As RenderLine = New RenderLine(New Unit(FeldVar.Left, UnitTypeEnum.Mm), New Unit(FeldVar.Top, UnitTypeEnum.Mm), New Unit(FeldVar.Left + FeldVar.Width, UnitTypeEnum.Mm), New Unit(FeldVar.Top, UnitTypeEnum.Mm), checkLineDef)
                         If isFirmenkopf Then r1.ZOrder = HeaderZOrder
                         raHead.Children.Add(r1)
                 End Select
@@ -201,10 +201,10 @@ Partial Public Class cRosaTool_bas
                 r.Style.ImageAlign.StretchVert = True
                 r.Style.ImageAlign.KeepAspectRatio = False
                 r.Image = bild
-                r.Y = New Unit(FeldVar.Top, UnitTypeEnum.Pixel)
-                r.X = New Unit(FeldVar.Left, UnitTypeEnum.Pixel)
-                r.Width = New Unit(FeldVar.Width, UnitTypeEnum.Pixel)
-                r.Height = New Unit(FeldVar.Height, UnitTypeEnum.Pixel)
+                r.Y = New Unit(FeldVar.Top, UnitTypeEnum.Mm)
+                r.X = New Unit(FeldVar.Left, UnitTypeEnum.Mm)
+                r.Width = New Unit(FeldVar.Width, UnitTypeEnum.Mm)
+                r.Height = New Unit(FeldVar.Height, UnitTypeEnum.Mm)
                 If isFirmenkopf Then r.ZOrder = HeaderZOrder
                 raHead.Children.Add(r)
 
@@ -272,37 +272,37 @@ Partial Public Class cRosaTool_bas
                     rr.Text = HsString
 
                     rr.Height = "auto"
-                    rr.Y = New Unit(FeldVar.Top, UnitTypeEnum.Pixel)
+                    rr.Y = New Unit(FeldVar.Top, UnitTypeEnum.Mm)
 
                     ' With Collect above 0, neither X nor Width is set, so the text keeps the
                     ' object's defaults.
                     If FeldVar.Collect <= 0 Then
 
                         If FeldVar.Align = cAlign.Left Then
-                            rr.X = New Unit(FeldVar.Left, UnitTypeEnum.Pixel)
-                            rr.Width = New Unit(FeldVar.Width, UnitTypeEnum.Pixel)
+                            rr.X = New Unit(FeldVar.Left, UnitTypeEnum.Mm)
+                            rr.Width = New Unit(FeldVar.Width, UnitTypeEnum.Mm)
                             m_C1DOC.Body.Children.Add(rr)
 
                             ' The text is added to the body only so that CalcSize can measure it.
                             ' It is removed again below and finally placed in raHead, so the
                             ' measuring must stay between this Add and the Remove.
                             Dim sizeD = rr.CalcSize("auto", UnitTypeEnum.Pixel)
-                            Dim breite = m_C1DOC.FromRU(sizeD.Width, Global.C1.C1Preview.UnitTypeEnum.Pixel)
+                            Dim breite = m_C1DOC.FromRU(sizeD.Width, Global.C1.C1Preview.UnitTypeEnum.Mm)
                             ' Page tags are only filled in when the document renders, so for page
                             ' fields the width is measured on the field's own text instead of the
                             ' tag.
                             If FeldVar.DataFeld.ToUpper = "SYSTEMWERT.SEITEN" Or FeldVar.DataFeld.ToUpper = "SYSTEMWERT.SEITE" Or FeldVar.Gruppe = -4 Then
                                 rr.Text = FeldVar.FeldText
                                 sizeD = rr.CalcSize("auto", UnitTypeEnum.Pixel)
-                                breite = m_C1DOC.FromRU(sizeD.Width, Global.C1.C1Preview.UnitTypeEnum.Pixel)
+                                breite = m_C1DOC.FromRU(sizeD.Width, Global.C1.C1Preview.UnitTypeEnum.Mm)
                                 rr.Text = HsString
                             End If
                             ' When the text is wider than the field, the box grows to the left and
                             ' keeps its right edge. Left 100, Width 50 and a measured width of 80
                             ' give X 70 and Width 80, so the right edge stays at 150.
                             If rr.Width.Value < breite Then
-                                rr.X = New Unit(FeldVar.Left + FeldVar.Width - breite, UnitTypeEnum.Pixel)
-                                rr.Width = New Unit(breite, UnitTypeEnum.Pixel)
+                                rr.X = New Unit(FeldVar.Left + FeldVar.Width - breite, UnitTypeEnum.Mm)
+                                rr.Width = New Unit(breite, UnitTypeEnum.Mm)
                             End If
                             m_C1DOC.Body.Children.Remove(rr)
                             ' Text in this branch always ends up right-aligned, so widening the
@@ -310,7 +310,7 @@ Partial Public Class cRosaTool_bas
                             rr.Style.TextAlignHorz = AlignHorzEnum.Right
 
                         Else
-                            rr.X = New Unit(FeldVar.Left, UnitTypeEnum.Pixel)
+                            rr.X = New Unit(FeldVar.Left, UnitTypeEnum.Mm)
                         End If
                     End If
 

@@ -103,6 +103,33 @@ Public Class DruckNETTests
         Assert.NotNull(Lesen("FRMPreview"))
     End Sub
 
+    ''' <summary>The texts of each page of the preview's HTML, with their places (left, top) in mm.</summary>
+    Private Function Seitenfelder(datei As String) As List(Of List(Of Tuple(Of String, Double, Double)))
+        Dim mm = Function(pt As String) Double.Parse(pt, Globalization.CultureInfo.InvariantCulture) * 25.4 / 72
+        Dim feld As New System.Text.RegularExpressions.Regex("left:([-\d.E]+)pt;top:([-\d.E]+)pt;[^>]*>([^<]*)</div>")
+        Return File.ReadAllText(datei).Split({"position:relative;"}, StringSplitOptions.None).Skip(1).Select(
+            Function(seite) feld.Matches(seite).Cast(Of System.Text.RegularExpressions.Match)().Select(
+                Function(f) Tuple.Create(Net.WebUtility.HtmlDecode(f.Groups(3).Value), mm(f.Groups(1).Value), mm(f.Groups(2).Value))).ToList()).ToList()
+    End Function
+
+    <Fact>
+    Public Sub FieldsStandAtTheirPlacesAndTheRecordsFollowEachOtherDownThePage()
+        Lauf("Vorschau", auftrag & ";V;N")
+        Dim seite = Seitenfelder(Path.Combine(ordner, "ergebnis.htm")).Single()
+        Dim feld = Function(text As String) seite.Single(Function(f) f.Item1 = text)
+        ' The layout's places are millimetres: the header's title at 20/2, the short texts at 35, the
+        ' footer's "Seite" at 160 at the foot of the page.
+        Assert.InRange(feld("Leistungsverzeichnis").Item2, 19.5, 20.5)
+        Assert.InRange(feld("Leistungsverzeichnis").Item3, 1.5, 2.5)
+        Assert.InRange(feld("Oberboden abtragen").Item2, 34.5, 35.5)
+        Assert.InRange(feld("Seite").Item2, 159.5, 160.5)
+        Assert.True(feld("Seite").Item3 > 250)
+        ' Each record stands below the one before, under its long text (6 mm below its short text).
+        Assert.True(feld("Oberboden abtragen").Item3 > 9)
+        Assert.True(feld("Baugrube ausheben").Item3 > feld("Oberboden abtragen").Item3 + 9)
+        Assert.True(feld("Mauerwerk KS 24 cm").Item3 > feld("Baugrube ausheben").Item3 + 9)
+    End Sub
+
     <Fact>
     Public Sub PageRangeDialogComesUnlessTheIniOrAnAnchorPageSkipsIt()
         Setzen("Vorschau_Ohne_Dialog", "0")
