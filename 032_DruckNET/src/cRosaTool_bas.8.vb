@@ -209,9 +209,7 @@ Partial Public Class cRosaTool_bas
         ' CShort rounds the bottom to a whole number, and the value is restored after the page
         ' change.
         sgLok = CShort(sgAktUnten)
-        If List_FooterDruck(pds, sgPageRefY) Then 'Fusszeile in allen Fällen drucken
-            PrevNewPage(vbNullString, False, False)
-        End If
+        List_FooterDruck(pds, sgPageRefY) 'Fusszeile in allen Fällen drucken
         System.Windows.Forms.Application.DoEvents()
         If bOhneSeitenwechsel = 0 Then
             PrevNewPage(vbNullString, bForceNewMultiDoc, StartsWithBreak)
@@ -298,8 +296,7 @@ Err_Printer_NewPage:
         sgFootRefY = m_C1DOC.PageLayout.PageSettings.Height.Value - sgFooterHeight
 
         With frmPreview.C1Preview
-            ' The result is False when the current record is empty, and List_PrinterNewPage then
-            ' skips its extra PrevNewPage call.
+            ' The result is False when the current record is empty.
             If recPDS.Count = 0 Then
                 List_FooterDruck = False 'keine DATENSÄTZE
             Else

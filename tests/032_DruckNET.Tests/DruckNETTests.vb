@@ -131,6 +131,31 @@ Public Class DruckNETTests
     End Sub
 
     <Fact>
+    Public Sub AListOfSeveralPagesGoesOnOnTheNextPageUnderHeaderAndAboveFooter()
+        Lauf("", auftrag & ";V;N")
+        ' The job's three positions copied four times over: 48 positions.
+        Dim felder As String = "HIER1NR, HIER1TITEL, HIER1BEZ, LFDNRSTR, KURZTEXT, LANGTEXT, MENGE, EINHEIT"
+        Using db As New OleDbStandIn.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & auftrag)
+            db.Open()
+            For i = 1 To 4
+                Using befehl As New OleDbStandIn.OleDbCommand("INSERT INTO LV (" & felder & ") SELECT " & felder & " FROM LV ORDER BY ID", db)
+                    befehl.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Lauf("Vorschau", auftrag & ";V;N", auftragSchreiben:=False)
+        Dim seiten = Seitenfelder(Path.Combine(ordner, "ergebnis.htm"))
+        Dim kurztexte = {"Oberboden abtragen", "Baugrube ausheben", "Mauerwerk KS 24 cm"}
+        Assert.True(seiten.Count >= 2)
+        For Each seite In seiten
+            Assert.Contains(seite, Function(f) f.Item1 = "Leistungsverzeichnis")
+            Assert.Contains(seite, Function(f) f.Item1 = "Seite")
+            Assert.Contains(seite, Function(f) kurztexte.Contains(f.Item1))
+        Next
+        Assert.Equal(48, seiten.Sum(Function(s) s.Where(Function(f) kurztexte.Contains(f.Item1)).Count()))
+    End Sub
+
+    <Fact>
     Public Sub PageRangeDialogComesUnlessTheIniOrAnAnchorPageSkipsIt()
         Setzen("Vorschau_Ohne_Dialog", "0")
         Dim mitDialog = Lauf("", auftrag & ";V;N")
