@@ -260,14 +260,16 @@ namespace C1.C1Preview
                     C1Page page = view.Pages[next];
                     SizeF size = PagedView.PageSize(page);
                     Graphics g = e.Graphics;
-                    g.PageUnit = GraphicsUnit.Display; // hundredths of an inch, as PageBounds
+                    // world units are points; Mono's printer graphics draw text too large and too far
+                    // out when points reach it through a scale from hundredths of an inch
+                    g.PageUnit = GraphicsUnit.Point;
                     float scale = 1f;
-                    RectangleF bounds = e.PageBounds;
+                    RectangleF bounds = e.PageBounds; // hundredths of an inch
                     if (options != null && options.PageScaling == PageScalingEnum.Fit)
                         scale = Math.Min(bounds.Width * 0.72f / size.Width, bounds.Height * 0.72f / size.Height);
                     if (options != null && options.CenterPage)
-                        g.TranslateTransform((bounds.Width - size.Width * scale / 0.72f) / 2, (bounds.Height - size.Height * scale / 0.72f) / 2);
-                    g.ScaleTransform(scale / 0.72f, scale / 0.72f); // world units are points
+                        g.TranslateTransform((bounds.Width * 0.72f - size.Width * scale) / 2, (bounds.Height * 0.72f - size.Height * scale) / 2);
+                    g.ScaleTransform(scale, scale);
                     PagedView.Draw(page, g);
                     next++;
                     e.HasMorePages = next <= last;
