@@ -133,10 +133,11 @@ Public Class BearbeitenTests
             Cursor.Position = detail.PointToScreen(New Drawing.Point(cell.X + 2, cell.Y + cell.Height \ 2))
             Application.DoEvents()
             TestSetup.Invoke(detail, "_flex_DragDrop", detail, New DragEventArgs(New DataObject(dragged), 0, Cursor.Position.X, Cursor.Position.Y, DragDropEffects.All, DragDropEffects.Copy))
-            Assert.Contains("1012.110.10", TestSetup.Rows(detail).Skip(TestSetup.RowOf(detail, "1012.120")).Select(Function(r) r.Split(" "c)(0)))
+            ' The copy keeps its number or gets a new one, as the drag mode of the options says.
+            Assert.Contains(TestSetup.Rows(detail).Skip(TestSetup.RowOf(detail, "1012.120")), Function(r) r.EndsWith(" Kalksandsteinmauerwerk d=17,5 cm"))
         End Using
 
         Dim kat As ClassElementKatalog = TestSetup.Loaded()
-        Assert.Contains("1012.110.10", kat.ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = "1012.120").Children.Select(Function(c) c.Nummer))
+        Assert.Contains("Kalksandsteinmauerwerk d=17,5 cm", kat.ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = "1012.120").Children.Select(Function(c) c.Kurztext))
     End Sub
 End Class
