@@ -13,21 +13,13 @@ namespace RevitTCPServerPlugin
 {
     public partial class Command_GInfo : IExternalCommand
     {
-        private void ExportHierarchy(UIApplication app, bool toDB, bool excludeSelection, bool includeProjectData)
+        /// <summary>
+        /// The parameters that the request's CADParamGroupList asks for, per kind of object.
+        /// </summary>
+        private void SetRequestedParams()
         {
-            List<string> cadObjectNameList = new List<string>();
-
-            RevitTCPServerPlugin.currentCADshotStatus = 1;
-            if (RevitTCPServerPlugin.command.CADParamGroupList == null)
-            {
-                List<CADParamGroup> parameters = GetMaximumParams();
-                RevitTCPServerPlugin.command.CADParamGroupList = new CADParamGroup[parameters.Count];
-                RevitTCPServerPlugin.command.CADParamGroupList = parameters.ToArray();
-            }
-
             foreach (CADParamGroup cadParamGroup in RevitTCPServerPlugin.command.CADParamGroupList)
             {
-                cadObjectNameList.Add(cadParamGroup.cadObjectName);
                 if (cadParamGroup.ParametersToGetList != null)
                 {
                     switch (cadParamGroup.cadObjectName)
@@ -120,6 +112,24 @@ namespace RevitTCPServerPlugin
 
                     }
                 }
+            }
+        }
+
+        private void ExportHierarchy(UIApplication app, bool toDB, bool excludeSelection, bool includeProjectData)
+        {
+            List<string> cadObjectNameList = new List<string>();
+
+            RevitTCPServerPlugin.currentCADshotStatus = 1;
+            if (RevitTCPServerPlugin.command.CADParamGroupList == null)
+            {
+                List<CADParamGroup> parameters = GetMaximumParams();
+                RevitTCPServerPlugin.command.CADParamGroupList = new CADParamGroup[parameters.Count];
+                RevitTCPServerPlugin.command.CADParamGroupList = parameters.ToArray();
+            }
+
+            foreach (CADParamGroup cadParamGroup in RevitTCPServerPlugin.command.CADParamGroupList)
+            {
+                cadObjectNameList.Add(cadParamGroup.cadObjectName);
             }
 
             List<Element> elementList = new List<Element>();

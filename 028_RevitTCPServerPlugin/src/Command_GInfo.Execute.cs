@@ -50,6 +50,10 @@ namespace RevitTCPServerPlugin
                 {
                     SetFullParams();
                 }
+                else
+                {
+                    SetRequestedParams();
+                }
                 if (revit.ActiveUIDocument != null)
                 {
                     m_v3d = new FilteredElementCollector(revit.ActiveUIDocument.Document).OfClass(typeof(View3D)).Cast<View3D>().FirstOrDefault(v => !v.IsTemplate);
