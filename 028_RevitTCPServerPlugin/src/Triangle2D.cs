@@ -94,8 +94,8 @@ namespace RevitTCPServerPlugin
             System.Collections.Generic.List<int> sideIndices = this.GetSideIndicesByLenght();
 
 
-            // AngleTo is unsigned, so the rotation direction is the same whatever the side's
-            // orientation.
+            // UV.AngleTo is measured counterclockwise from the side to the X axis (0 to 2 PI), so
+            // turning by it lays the side on the X axis whatever its orientation.
             double angle = 0;
             if (sideIndices[0] == 0)
             {

@@ -166,6 +166,13 @@ namespace RevitHost
                 HandOrientation = hand, FacingOrientation = facing, CreatedPhaseId = phase.Id
             };
             instance.ChangeTypeId(symbol.Id);
+            // A door or window is as wide and high as its type says.
+            Parameter width = symbol.get_Parameter(BuiltInParameter.WINDOW_WIDTH), height = symbol.get_Parameter(BuiltInParameter.WINDOW_HEIGHT);
+            if (width != null && height != null)
+            {
+                instance.Width = width.AsDouble();
+                instance.Height = height.AsDouble();
+            }
             Add(doc, instance, category, symbol.Name);
             P(instance, BuiltInParameter.FAMILY_LEVEL_PARAM, "Level", level.Id);
             P(instance, BuiltInParameter.ALL_MODEL_MARK, "Mark", mark);

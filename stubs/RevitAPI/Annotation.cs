@@ -76,8 +76,9 @@ namespace Autodesk.Revit.DB
         public Color ProjectionLineColor { get { return Get("ProjectionLineColor") as Color; } }
     }
 
-    // Shared parameters: the file that SharedParametersFilename names holds groups and definitions, one a
-    // line ("GROUP id name", "PARAM guid name datatype groupid", tab separated).
+    // Shared parameters: the file that SharedParametersFilename names holds groups and definitions in
+    // Revit's layout, tab separated: comment lines (#), the *META, *GROUP and *PARAM header lines, then one
+    // line a group ("GROUP id name") or definition ("PARAM guid name datatype datacategory groupid ...").
     public partial class ExternalDefinition : Definition
     {
         public Guid GUID { get; internal set; }
@@ -98,18 +99,20 @@ namespace Autodesk.Revit.DB
             foreach (string[] f in File.ReadAllLines(path).Select(l => l.Split('\t')))
             {
                 if (f[0] == "GROUP" && f.Length > 2) Groups.groups.Add(new DefinitionGroup(this, int.Parse(f[1]), f[2]));
-                if (f[0] == "PARAM" && f.Length > 4)
+                if (f[0] == "PARAM" && f.Length > 5)
                 {
-                    DefinitionGroup g = Groups.groups.First(x => x.id == int.Parse(f[4]));
-                    g.Definitions.items.Add(new ExternalDefinition { GUID = new Guid(f[1]), Name = f[2], ParameterType = (ParameterType)Enum.Parse(typeof(ParameterType), f[3]) });
+                    DefinitionGroup g = Groups.groups.First(x => x.id == int.Parse(f[5]));
+                    g.Definitions.items.Add(new ExternalDefinition { GUID = new Guid(f[1]), Name = f[2], ParameterType = (ParameterType)Enum.Parse(typeof(ParameterType), f[3], true) });
                 }
             }
         }
         public DefinitionGroups Groups { get; }
         internal void Write()
         {
-            List<string> lines = Groups.groups.Select(g => "GROUP\t" + g.id + "\t" + g.Name).ToList();
-            lines.AddRange(Groups.groups.SelectMany(g => g.Definitions.items.Select(d => "PARAM\t" + d.GUID + "\t" + d.Name + "\t" + d.ParameterType + "\t" + g.id)));
+            List<string> lines = new List<string> { "# This is a Revit shared parameter file.", "# Do not edit manually.", "*META\tVERSION\tMINVERSION", "META\t2\t1", "*GROUP\tID\tNAME" };
+            lines.AddRange(Groups.groups.Select(g => "GROUP\t" + g.id + "\t" + g.Name));
+            lines.Add("*PARAM\tGUID\tNAME\tDATATYPE\tDATACATEGORY\tGROUP\tVISIBLE\tDESCRIPTION\tUSERMODIFIABLE\tHIDEWHENNOVALUE");
+            lines.AddRange(Groups.groups.SelectMany(g => g.Definitions.items.Select(d => "PARAM\t" + d.GUID + "\t" + d.Name + "\t" + d.ParameterType.ToString().ToUpperInvariant() + "\t\t" + g.id + "\t1\t\t1\t0")));
             File.WriteAllLines(path, lines);
         }
     }

@@ -68,7 +68,13 @@ namespace Autodesk.Revit.DB
     }
     public partial class UV
     {
-        public double AngleTo(UV o) { double l = GetLength() * o.GetLength(); return l == 0 ? 0 : Math.Acos(Math.Max(-1, Math.Min(1, DotProduct(o) / l))); }
+        // Unlike XYZ.AngleTo, Revit measures this angle counterclockwise from this vector to the other, in [0, 2 PI).
+        public double AngleTo(UV o)
+        {
+            if (GetLength() == 0 || o.GetLength() == 0) return 0;
+            double angle = Math.Atan2(CrossProduct(o), DotProduct(o));
+            return angle < 0 ? angle + 2 * Math.PI : angle;
+        }
     }
     public partial class Transform
     {
@@ -192,7 +198,14 @@ namespace Autodesk.Revit.DB
             XYZ min = new XYZ(Math.Max(a.Min.X, b.Min.X), Math.Max(a.Min.Y, b.Min.Y), Math.Max(a.Min.Z, b.Min.Z));
             XYZ max = new XYZ(Math.Min(a.Max.X, b.Max.X), Math.Min(a.Max.Y, b.Max.Y), Math.Min(a.Max.Z, b.Max.Z));
             if (max.X <= min.X || max.Y <= min.Y || max.Z <= min.Z) return new Solid();
-            return Solid.Prism(new List<XYZ> { min, new XYZ(max.X, min.Y, min.Z), new XYZ(max.X, max.Y, min.Z), new XYZ(min.X, max.Y, min.Z) }, max.Z - min.Z, null);
+            Solid s = Solid.Prism(new List<XYZ> { min, new XYZ(max.X, min.Y, min.Z), new XYZ(max.X, max.Y, min.Z), new XYZ(min.X, max.Y, min.Z) }, max.Z - min.Z, null);
+            // The openings of either solid's faces that lie in a face of the result stay open in it.
+            Outline box = new Outline(min, max);
+            foreach (PlanarFace f in s.faces)
+                foreach (PlanarFace o in solid0.faces.Concat(solid1.faces).Where(o => o.FaceNormal.CrossProduct(f.FaceNormal).IsZeroLength() && Math.Abs(o.Origin.Subtract(f.Origin).DotProduct(f.FaceNormal)) < 1e-9))
+                    foreach (List<XYZ> hole in o.holes.Where(h => h.All(p => box.Contains(p, 1e-9))))
+                        f.AddHole(hole);
+            return s;
         }
     }
     public static partial class GeometryCreationUtilities
@@ -203,13 +216,22 @@ namespace Autodesk.Revit.DB
             XYZ d = extrusionDir.Normalize().Multiply(extrusionDist);
             Solid s = new Solid();
             List<XYZ> top = outline.Select(p => p.Add(d)).ToList();
-            s.faces.Add(new PlanarFace(Enumerable.Reverse(outline).ToList(), null));
-            s.faces.Add(new PlanarFace(top, null));
-            for (int i = 0; i < outline.Count; i++)
+            PlanarFace bottomFace = new PlanarFace(Enumerable.Reverse(outline).ToList(), null), topFace = new PlanarFace(top, null);
+            s.faces.Add(bottomFace);
+            s.faces.Add(topFace);
+            // Inner loops are openings through the extrusion, with their side faces.
+            List<List<XYZ>> loops = profileLoops.Select(l => l.SelectMany(c => c.Tessellate().Take(c.Tessellate().Count - 1)).ToList()).ToList();
+            foreach (List<XYZ> hole in loops.Skip(1))
             {
-                int j = (i + 1) % outline.Count;
-                s.faces.Add(new PlanarFace(new List<XYZ> { outline[i], outline[j], top[j], top[i] }, null));
+                bottomFace.AddHole(hole);
+                topFace.AddHole(hole.Select(p => p.Add(d)).ToList());
             }
+            foreach (List<XYZ> loop in loops)
+                for (int i = 0; i < loop.Count; i++)
+                {
+                    int j = (i + 1) % loop.Count;
+                    s.faces.Add(new PlanarFace(new List<XYZ> { loop[i], loop[j], loop[j].Add(d), loop[i].Add(d) }, null));
+                }
             return s;
         }
         public static Solid CreateRevolvedGeometry(Frame coordinateFrame, IList<CurveLoop> profileLoops, double startAngle, double endAngle)
@@ -806,7 +828,22 @@ namespace Autodesk.Revit.DB
             double z = Document.GetElement(LevelId) is Level ? ((Level)Document.GetElement(LevelId)).Elevation : a.Z;
             List<XYZ> p = new List<XYZ> { a.Subtract(side), b.Subtract(side), b.Add(side), a.Add(side) }.Select(q => new XYZ(q.X, q.Y, z)).ToList();
             ElementId material = WallType != null && WallType.Structure != null && WallType.Structure.layers.Count > 0 ? WallType.Structure.layers[0].MaterialId : null;
-            g.items.Add(Solid.Prism(p, Height, material));
+            Solid s = Solid.Prism(p, Height, material);
+            // The doors and windows that the wall hosts cut their openings through both of its sides.
+            foreach (FamilyInstance f in Document.elements.Values.OfType<FamilyInstance>().Where(i => i.Host == this && i.Location is LocationPoint))
+            {
+                XYZ c = ((LocationPoint)f.Location).Point, w = f.HandOrientation.Multiply(f.Width / 2), up = XYZ.BasisZ.Multiply(f.Height);
+                List<XYZ>[] sides = new[] { side.Negate(), side }.Select(o => new List<XYZ> { c.Subtract(w), c.Add(w), c.Add(w).Add(up), c.Subtract(w).Add(up) }.Select(q => q.Add(o)).ToList()).ToArray();
+                s.faces[2].AddHole(sides[0]);
+                s.faces[4].AddHole(sides[1]);
+                XYZ centre = c.Add(up.Multiply(0.5));
+                for (int i = 0; i < 4; i++)
+                {
+                    PlanarFace reveal = new PlanarFace(new List<XYZ> { sides[0][i], sides[0][(i + 1) % 4], sides[1][(i + 1) % 4], sides[1][i] }, material);
+                    s.faces.Add(reveal.FaceNormal.DotProduct(centre.Subtract(reveal.Origin)) < 0 ? new PlanarFace(Enumerable.Reverse(reveal.loop).ToList(), material) : reveal);
+                }
+            }
+            g.items.Add(s);
             return g;
         }
         public override BoundingBoxXYZ get_BoundingBox(View view) { GeometryElement g = get_Geometry(null); return g.GetBoundingBox(); }

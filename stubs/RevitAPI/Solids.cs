@@ -80,7 +80,7 @@ namespace Autodesk.Revit.DB
         internal Solid Transformed(Transform t)
         {
             Solid s = new Solid();
-            foreach (PlanarFace f in faces) s.faces.Add(new PlanarFace(f.loop.Select(t.OfPoint).ToList(), f.MaterialElementId));
+            foreach (PlanarFace f in faces) s.faces.Add(new PlanarFace(f.loop.Select(t.OfPoint).ToList(), f.MaterialElementId) { holes = f.holes.Select(h => h.Select(t.OfPoint).ToList()).ToList() });
             return s;
         }
         // A prism: the closed polygon (counter-clockwise seen from above) extruded by height.
@@ -103,40 +103,68 @@ namespace Autodesk.Revit.DB
     public partial class Face : GeometryObject
     {
         internal List<XYZ> loop;
+        // The openings in the face: inner loops that run against the outer one.
+        internal List<List<XYZ>> holes = new List<List<XYZ>>();
+        internal void AddHole(List<XYZ> hole)
+        {
+            holes.Add(AreaVector(hole).DotProduct(AreaVector(loop)) > 0 ? Enumerable.Reverse(hole).ToList() : hole);
+        }
+        static XYZ AreaVector(List<XYZ> l)
+        {
+            XYZ s = XYZ.Zero;
+            for (int i = 0; i < l.Count; i++) s = s.Add(l[i].CrossProduct(l[(i + 1) % l.Count]));
+            return s.Multiply(0.5);
+        }
         internal Face(List<XYZ> loop, ElementId materialId) { this.loop = loop; MaterialElementId = materialId ?? ElementId.InvalidElementId; }
         public ElementId MaterialElementId { get; }
         public Reference Reference { get { return null; } }
         public bool IsTwoSided { get { return false; } }
-        public double Area
-        {
-            get
-            {
-                XYZ s = XYZ.Zero;
-                for (int i = 0; i < loop.Count; i++) s = s.Add(loop[i].CrossProduct(loop[(i + 1) % loop.Count]));
-                return s.GetLength() / 2;
-            }
-        }
+        public double Area { get { return AreaVector(loop).GetLength() - holes.Sum(h => AreaVector(h).GetLength()); } }
         public EdgeArrayArray EdgeLoops
         {
             get
             {
-                EdgeArray a = new EdgeArray();
-                for (int i = 0; i < loop.Count; i++) a.items.Add(new Edge(Line.CreateBound(loop[i], loop[(i + 1) % loop.Count])));
                 EdgeArrayArray aa = new EdgeArrayArray();
-                aa.items.Add(a);
+                foreach (List<XYZ> l in new[] { loop }.Concat(holes))
+                {
+                    EdgeArray a = new EdgeArray();
+                    for (int i = 0; i < l.Count; i++) a.items.Add(new Edge(Line.CreateBound(l[i], l[(i + 1) % l.Count])));
+                    aa.items.Add(a);
+                }
                 return aa;
             }
         }
         public IList<CurveLoop> GetEdgesAsCurveLoops()
         {
-            return new List<CurveLoop> { CurveLoop.Create(EdgeLoops.get_Item(0).items.Select(e => e.AsCurve()).ToList()) };
+            return EdgeLoops.items.Select(a => CurveLoop.Create(a.items.Select(e => e.AsCurve()).ToList())).ToList();
         }
-        // A fan of triangles over the (convex or star-shaped) boundary.
+        // A fan of triangles over the (convex or star-shaped) boundary; a face with openings is cut into
+        // trapezoids between the U values of its corners, two triangles each.
         public Mesh Triangulate() { return Triangulate(0.5); }
         public Mesh Triangulate(double levelOfDetail)
         {
             Mesh m = new Mesh();
-            for (int i = 1; i + 1 < loop.Count; i++) m.triangles.Add(new MeshTriangle(loop[0], loop[i], loop[i + 1]) { mesh = m });
+            if (holes.Count == 0)
+            {
+                for (int i = 1; i + 1 < loop.Count; i++) m.triangles.Add(new MeshTriangle(loop[0], loop[i], loop[i + 1]) { mesh = m });
+                return m;
+            }
+            PlanarFace f = (PlanarFace)this;
+            List<UV[]> edges = new[] { loop }.Concat(holes).SelectMany(l => l.Select((p, i) => new[] { f.ToUV(p), f.ToUV(l[(i + 1) % l.Count]) }))
+                .Where(e => Math.Abs(e[0].U - e[1].U) > 1e-9).Select(e => e[0].U < e[1].U ? e : new[] { e[1], e[0] }).ToList();
+            List<double> us = edges.SelectMany(e => new[] { e[0].U, e[1].U }).Distinct().OrderBy(u => u).ToList();
+            Func<UV[], double, XYZ> at = (e, u) => f.Evaluate(new UV(u, e[0].V + (e[1].V - e[0].V) * (u - e[0].U) / (e[1].U - e[0].U)));
+            for (int k = 0; k + 1 < us.Count; k++)
+            {
+                double u0 = us[k], u1 = us[k + 1], um = (u0 + u1) / 2;
+                List<UV[]> crossing = edges.Where(e => e[0].U <= u0 + 1e-9 && e[1].U >= u1 - 1e-9).OrderBy(e => at(e, um).DotProduct(f.YVector)).ToList();
+                for (int i = 0; i + 1 < crossing.Count; i += 2)
+                {
+                    XYZ a = at(crossing[i], u0), b = at(crossing[i], u1), c = at(crossing[i + 1], u1), d = at(crossing[i + 1], u0);
+                    if (b.DistanceTo(c) > 1e-9) m.triangles.Add(new MeshTriangle(a, b, c) { mesh = m });
+                    if (a.DistanceTo(d) > 1e-9) m.triangles.Add(new MeshTriangle(a, c, d) { mesh = m });
+                }
+            }
             return m;
         }
         public XYZ ComputeNormal(UV point) { return Normal(); }
@@ -163,11 +191,11 @@ namespace Autodesk.Revit.DB
         public bool IsInside(UV point)
         {
             PlanarFace f = (PlanarFace)this;
-            List<UV> p = loop.Select(x => f.ToUV(x)).ToList();
             bool inside = false;
-            for (int i = 0, j = p.Count - 1; i < p.Count; j = i++)
-                if ((p[i].V > point.V) != (p[j].V > point.V) && point.U < (p[j].U - p[i].U) * (point.V - p[i].V) / (p[j].V - p[i].V) + p[i].U)
-                    inside = !inside;
+            foreach (List<UV> p in new[] { loop }.Concat(holes).Select(l => l.Select(x => f.ToUV(x)).ToList()))
+                for (int i = 0, j = p.Count - 1; i < p.Count; j = i++)
+                    if ((p[i].V > point.V) != (p[j].V > point.V) && point.U < (p[j].U - p[i].U) * (point.V - p[i].V) / (p[j].V - p[i].V) + p[i].U)
+                        inside = !inside;
             return inside;
         }
     }

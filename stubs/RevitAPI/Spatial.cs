@@ -12,7 +12,18 @@ namespace Autodesk.Revit.DB
         public List<XYZ> Boundary { get; set; } = new List<XYZ>();
         public List<Element> BoundingElements { get; set; } = new List<Element>();
         public double Height { get; set; } = 10;
-        public string Number { get; set; } = "";
+        // As in Revit, the name and the number are the values of the ROOM_NAME and ROOM_NUMBER parameters.
+        string number = "";
+        public string Number
+        {
+            get { Parameter p = get_Parameter(BuiltInParameter.ROOM_NUMBER); return p == null ? number : p.AsString(); }
+            set { Parameter p = get_Parameter(BuiltInParameter.ROOM_NUMBER); if (p == null) number = value; else p.Set(value); }
+        }
+        public override string Name
+        {
+            get { Parameter p = get_Parameter(BuiltInParameter.ROOM_NAME); return p == null ? base.Name : p.AsString(); }
+            set { Parameter p = get_Parameter(BuiltInParameter.ROOM_NAME); if (p == null) base.Name = value; else p.Set(value); }
+        }
         public Level Level { get { return Document.GetElement(LevelId) as Level; } }
         public double Area
         {
