@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.InteropServices;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Automation;
@@ -23,6 +24,7 @@ namespace RevitHost
         public UIControlledApplication UIControlledApplication { get; private set; }
         public IExternalApplication AddIn { get; private set; }
         public AutomationElement Ribbon { get; private set; }
+        public AutomationElement ThinLines { get; private set; }
         volatile bool running;
 
         /// <summary>
@@ -66,6 +68,13 @@ namespace RevitHost
             AutomationElement mainWindow = new AutomationElement("Autodesk Revit " + Application.VersionNumber, ControlType.Window, "");
             Ribbon = mainWindow.Add(new AutomationElement("RibbonHostWindow", ControlType.Pane, "RibbonHostWindow") { BoundingRectangle = new System.Windows.Rect(0, 0, 1600, 150) });
             AutomationElement.Register(UIControlledApplication.MainWindowHandle, mainWindow);
+            // Revit's ribbon frame window: the quick access toolbar in its first child holds the Thin Lines toggle.
+            IntPtr frame = CreateStandInWindow(UIControlledApplication.MainWindowHandle, "AdImpApplicationFrame", "AdImpApplicationFrame", 1600, 150);
+            AutomationElement frameChild = new AutomationElement("", ControlType.Pane, "");
+            AutomationElement.Register(CreateStandInWindow(frame, "AdImpApplicationFrameChild", "", 1600, 150), frameChild);
+            ThinLines = frameChild.Add(new AutomationElement("Quick Access Toolbar", ControlType.Custom, "QuickAccessToolbar"))
+                .Add(new AutomationElement("Thin Lines", ControlType.Custom, "ID_THIN_LINES_RibbonItemControl"))
+                .Add(new AutomationElement("Thin Lines", ControlType.Button, "ID_THIN_LINES"));
 
             XElement addIn = XDocument.Load(addinManifest).Root.Elements("AddIn").First(a => (string)a.Attribute("Type") == "Application");
             string assemblyPath = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(addinManifest)), (string)addIn.Element("Assembly"));
@@ -94,6 +103,9 @@ namespace RevitHost
             idling.Start();
             return result;
         }
+
+        [DllImport("user32")]
+        static extern IntPtr CreateStandInWindow(IntPtr parent, string className, string title, int width, int height);
 
         /// <summary>
         /// Opens a document as a user would, on Revit's thread (between two Idling events).

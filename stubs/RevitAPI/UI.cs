@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Runtime.InteropServices;
 using Autodesk.Revit.ApplicationServices;
 using Autodesk.Revit.DB;
 using Autodesk.Revit.UI.Events;
@@ -46,6 +47,7 @@ namespace Autodesk.Revit.UI
         internal EventHandler<IdlingEventArgs> idling;
         internal EventHandler<ViewActivatedEventArgs> viewActivated;
         internal IntPtr mainWindowHandle = new IntPtr(0x10000);
+        internal IntPtr mdiClient;
         internal readonly List<PostableCommand> posted = new List<PostableCommand>();
     }
 
@@ -121,12 +123,70 @@ namespace Autodesk.Revit.UI
         internal void Activate(Document d)
         {
             ui.activeDocument = d;
+            if (d.ActiveView != null) ViewWindows.Open(this, d.ActiveView);
             if (d.ActiveView != null && ui.viewActivated != null) ui.viewActivated(this, new ViewActivatedEventArgs(d.ActiveView));
         }
         public event EventHandler<IdlingEventArgs> Idling { add { ui.idling += value; } remove { ui.idling -= value; } }
         public event EventHandler<ViewActivatedEventArgs> ViewActivated { add { ui.viewActivated += value; } remove { ui.viewActivated -= value; } }
         internal UISession Session { get { return ui; } }
         public void PostCommand(RevitCommandId commandId) { lock (ui.posted) ui.posted.Add(commandId.Command); }
+    }
+
+    // Revit's view windows as the add-in finds them through user32 (the native stand-in, stubs/win32): the
+    // main window's MDI client holds a window for each view shown, titled "<view type>: <view name> - <file
+    // name>"; showing one makes its view the active one, and its picture (gdi32's BitBlt) is the view's
+    // drawing with the selection in blue.
+    internal static class ViewWindows
+    {
+        [DllImport("user32")] static extern IntPtr CreateStandInWindow(IntPtr parent, string className, string title, int width, int height);
+        [DllImport("user32")] static extern void DestroyStandInWindow(IntPtr window);
+        [DllImport("user32")] static extern void SetStandInShowHandler(ShowHandler show);
+        // Named by its file: Mono maps the name gdi32 to libgdiplus.
+        [DllImport("libgdi32")] static extern void SetStandInPaintHandler(PaintHandler paint);
+        delegate void ShowHandler(IntPtr window, int command);
+        delegate IntPtr PaintHandler(IntPtr window);
+        static readonly ShowHandler show = Show;
+        static readonly PaintHandler paint = Paint;
+        static readonly Dictionary<IntPtr, View> views = new Dictionary<IntPtr, View>();
+        const int size = 640;
+
+        internal static void Open(UIApplication app, View view)
+        {
+            UISession ui = app.Session;
+            lock (views)
+            {
+                foreach (IntPtr closed in views.Where(w => !app.Application.Documents.Contains(w.Value.Document)).Select(w => w.Key).ToList())
+                {
+                    DestroyStandInWindow(closed);
+                    views.Remove(closed);
+                }
+                if (views.ContainsValue(view)) return;
+                if (ui.mdiClient == IntPtr.Zero)
+                {
+                    SetStandInShowHandler(show);
+                    SetStandInPaintHandler(paint);
+                    ui.mdiClient = CreateStandInWindow(ui.mainWindowHandle, "MDIClient", "", size, size);
+                }
+                string type = view.ViewType == ViewType.ThreeD ? "3D View" : System.Text.RegularExpressions.Regex.Replace(view.ViewType.ToString(), "(?<=[a-z])(?=[A-Z])", " ");
+                views[CreateStandInWindow(ui.mdiClient, "AfxFrameOrView", type + ": " + view.Name + " - " + System.IO.Path.GetFileName(view.Document.PathName), size, size)] = view;
+            }
+        }
+
+        // Shown normally, maximized or restored (SW_SHOWNORMAL, SW_MAXIMIZE, SW_SHOW, SW_RESTORE).
+        static void Show(IntPtr window, int command)
+        {
+            View view;
+            lock (views) if (!views.TryGetValue(window, out view)) return;
+            if (new[] { 1, 3, 5, 9 }.Contains(command) && view.Document.Application.Documents.Contains(view.Document)) new UIDocument(view.Document).ActiveView = view;
+        }
+
+        static IntPtr Paint(IntPtr window)
+        {
+            View view;
+            lock (views) if (!views.TryGetValue(window, out view)) return IntPtr.Zero;
+            using (System.Drawing.Bitmap picture = ImageExport.Draw(view.Document, view, size, new UIDocument(view.Document).Selection.GetElementIds()))
+                return picture.GetHbitmap();
+        }
     }
 
     public partial class UIDocument
