@@ -291,12 +291,21 @@ namespace RevitTCPServerPlugin.Tests
         [Fact]
         public void ParameterDefinitionsAreAddedToTheSharedFileAndBound()
         {
+            // A shared parameter file as Revit writes it, with one definition.
             string shared = Path.Combine(server.Folder, "definitions.txt");
-            File.WriteAllText(shared, "");
+            string[] header = { "# This is a Revit shared parameter file.", "# Do not edit manually.", "*META\tVERSION\tMINVERSION", "META\t2\t1", "*GROUP\tID\tNAME" };
+            string exit = "PARAM\t3c0ea5d6-2b1d-4f4e-9a0c-4f1b1c9d0e11\tEscape route\tYESNO\t\t1\t1\t\t1\t0";
+            File.WriteAllLines(shared, header.Concat(new[] { "GROUP\t1\tSafety", "*PARAM\tGUID\tNAME\tDATATYPE\tDATACATEGORY\tGROUP\tVISIBLE\tDESCRIPTION\tUSERMODIFIABLE\tHIDEWHENNOVALUE", exit }));
             server.Command("SET_SHARED_PARAMETER_PATH", "ImageTargetFilePath=\"" + shared + "\"");
+            Assert.Equal("TRUE", Cad(server.Command("IS_PARAMETER_DEFINITION_ALREADY_PRESENT", "ImageTargetFilePath=\"Escape route\"")));
             Assert.Equal("FALSE", Cad(server.Command("IS_PARAMETER_DEFINITION_ALREADY_PRESENT", "ImageTargetFilePath=\"Fire class\"")));
             Assert.Equal(0, Code(server.Command("ADD_PARAMETER_DEFINITIONS", "", Group("REVITDBROOM", "Fire class"))));
             Assert.Equal("TRUE", Cad(server.Command("IS_PARAMETER_DEFINITION_ALREADY_PRESENT", "ImageTargetFilePath=\"Fire class\"")));
+            string[] lines = File.ReadAllLines(shared);
+            Assert.Equal(header, lines.Take(5));
+            Assert.Contains(exit, lines);
+            Assert.Contains(lines, l => l.StartsWith("*PARAM\tGUID\tNAME\tDATATYPE"));
+            Assert.Contains(lines, l => l.StartsWith("PARAM\t") && l.Split('\t')[2] == "Fire class");
             Assert.NotNull(server.ByName<Room>("Meeting").LookupParameter("Fire class"));
             Assert.Contains(server.Command("GET_AVAILABLE_EXTERNAL_PARAMS_PER_CATEGORY", "", Group("REVITDBROOM")).Descendants("GInfoFeld"), f => (string)f.Attribute("CAD_PROPERTY") == "Fire class");
             Assert.Empty(server.Command("GET_AVAILABLE_EXTERNAL_PARAMS_PER_CATEGORY", "", Group("REVITDBDOOR")).Descendants("GInfoFeld"));
@@ -329,8 +338,6 @@ namespace RevitTCPServerPlugin.Tests
             string office = Id<Room>("Office"), meeting = Id<Room>("Meeting");
             Assert.Equal(new[] { "Office", "Meeting" }, Names(server.Command("SELECT_ELEMENTS", "", Elements(office, meeting))));
             Assert.Equal(new[] { "Meeting" }, Names(server.Command("UNSELECT_ELEMENTS", "", Elements(office))));
-            Assert.Equal(0, Code(server.Command("SHOW_ELEMENTS_AND_BLINK", "", Elements(office))));
-            Assert.Equal(new[] { int.Parse(office) }, new UIDocument(server.Document).Selection.GetElementIds().Select(i => i.IntegerValue));
 
             server.Command("DRAW_LINE_IN_VIEW", "", Elements(office, meeting));
             DetailCurve line = (DetailCurve)InView<DetailCurve>().Single();
@@ -339,10 +346,8 @@ namespace RevitTCPServerPlugin.Tests
             Assert.Equal(new[] { 1, -1 }, deleted.Descendants("GInfoCADStatus").Select(s => (int)s.Attribute("CAD_Status")));
             Assert.Empty(InView<DetailCurve>());
 
-            // The wall between the rooms: 20 ft long, 10 ft high.
             XElement areas = server.Command("GET_WALL_AREAS");
             Assert.Equal(5, areas.Elements("GInfoCADObject").Count());
-            Assert.Equal("18.58", Field(areas.Elements("GInfoCADObject").Last(), "AREA"));
             Assert.Equal(new[] { "0915 x 2134mm", "0915 x 1220mm", "0915 x 1220mm", "1525 x 762mm" }, Names(server.Command("GET_ALL_ELEMENTS")));
         }
 
@@ -452,12 +457,111 @@ namespace RevitTCPServerPlugin.Tests
             {
                 string message = "";
                 new Command_ExportFaces().Execute(new ExternalCommandData(new UIApplication(server.Host.Application)), ref message, new ElementSet());
-                Assert.Contains("Meeting", File.ReadAllText(html));
+                string report = File.ReadAllText(html);
+                Assert.Contains("Meeting", report);
+                // Each room side without an opening is 20 x 10 ft, two triangles of half of it each.
+                Assert.DoesNotContain("24.15", report);
+                Assert.Equal(2 * 2 * 2, System.Text.RegularExpressions.Regex.Matches(report, @"\(6\.82 m x 2\.73 m\):2=<br/><br/>9\.29 m&sup2;").Count);
+                Assert.Contains("Summe Raumseite</td><td width=\"104\">18.58 m&sup2;", report);
             }
             finally
             {
                 File.Delete(html);
             }
+        }
+
+        [Fact]
+        public void ElementQueriesAnswerTheParametersAsked()
+        {
+            XElement windows = server.Command("GET_ELEMENTS_BY_TYPE", "", Group("REVITDBWINDOW", "WINDOWNUMBER"));
+            Assert.Equal(new[] { "F1", "F2" }, windows.Elements("GInfoCADObject").Select(w => Field(w, "WINDOWNUMBER")));
+            // Without a list every parameter of its kind, once.
+            XElement window = server.Command("GET_TREE").Descendants("GInfoCADObject").First(o => (string)o.Attribute("CAD_OBJECT") == "REVITDBWINDOW");
+            Assert.Single(window.Elements("GInfoFeld"), f => (string)f.Attribute("CAD_PROPERTY") == "WINDOWNUMBER");
+        }
+
+        [Fact]
+        public void SyncToRevitRenamesTheRoom()
+        {
+            string office = Id<Room>("Office");
+            Func<string, string> rename = name => "<RevitElementToBeChangedOrShown ID=\"" + office + "\" ImageTargetFilePath=\"REVITDBROOM\"><RevitElementParameter ParameterToBeChanged=\"ROOMNAME\" NewValueAsString=\"" + name + "\" Type=\"STRING\"/></RevitElementToBeChangedOrShown>";
+            try
+            {
+                server.Command("SYNC_FROM_DATABASE_TO_REVIT", "", rename("Buero"));
+                SpinWait.SpinUntil(() => Plugin.command == null, 10000);
+                Assert.Contains("Buero", Names(server.Command("GET_TREE")));
+            }
+            finally
+            {
+                server.Command("SYNC_FROM_DATABASE_TO_REVIT", "", rename("Office"));
+                SpinWait.SpinUntil(() => Plugin.command == null, 10000);
+            }
+        }
+
+        [Fact]
+        public void WallAreasLeaveOutTheOpenings()
+        {
+            // Wall W1 (40 x 10 ft) holds the windows F1 and F2 (3 x 4 ft), wall W5 (20 x 10 ft) the door D1 (3 x 7 ft).
+            XElement areas = server.Command("GET_WALL_AREAS");
+            XElement w1 = areas.Elements("GInfoCADObject").First(), w5 = areas.Elements("GInfoCADObject").Last();
+            Assert.Equal(new[] { "34.93", "37.16" }, new[] { Field(w1, "AREA"), Field(w1, "AREA_WITHOUT_OPENINGS") });
+            Assert.Equal(new[] { "16.63", "18.58" }, new[] { Field(w5, "AREA"), Field(w5, "AREA_WITHOUT_OPENINGS") });
+            // The office's side of W1 holds F1: 200 - 12 sq ft.
+            XElement office = server.Command("GET_REPORT", "", Elements(Id<Room>("Office"))).Element("GInfoCADObject");
+            Assert.Equal("17.47", Field(office.Elements("GInfoCADObject").First(), "AREA_WALL_SIDE_SUM"));
+            Assert.Equal("71.26", Field(office, "AREA_WALL_SUM"));
+        }
+
+        [Fact]
+        public void SetActiveDocumentActivatesItsViewWindow()
+        {
+            string other = Path.Combine(server.Folder, "Active.rvt");
+            File.WriteAllText(other, "");
+            server.Host.Open(other);
+            try
+            {
+                Func<string> active = () => (string)server.Command("LIST_DOCUMENTS").Descendants("RevitDocument").Single(d => (bool)d.Attribute("IsActive")).Attribute("Path");
+                Assert.Equal(other, active());
+                Assert.Equal(0, Code(server.Command("SET_ACTIVE_DOCUMENT")));
+                Assert.Equal(server.SamplePath, active());
+            }
+            finally
+            {
+                server.Send("<RevitCommand Text=\"CLOSE_FILE_WITHOUT_SAVING\" FilePath=\"" + other + "\"/>");
+                server.Command("SET_ACTIVE_DOCUMENT");
+            }
+        }
+
+        [Fact]
+        public void ShowElementsAndBlinkShowsTheViewWithAndWithoutThem()
+        {
+            Func<ImageOverlayDlg> open = () =>
+            {
+                try { return System.Windows.Forms.Application.OpenForms.OfType<ImageOverlayDlg>().FirstOrDefault(); }
+                catch (InvalidOperationException) { return null; }
+            };
+            Assert.Equal(0, Code(server.Command("SHOW_ELEMENTS_AND_BLINK", "", Elements(Id<Room>("Office")))));
+            ImageOverlayDlg blink = null;
+            Assert.True(SpinWait.SpinUntil(() => (blink = open()) != null, 10000));
+            // The pictures of the view's window: the office's outline is in the selection's blue in the first only.
+            Func<string, bool> blue = field =>
+            {
+                System.Drawing.Bitmap picture = (System.Drawing.Bitmap)typeof(ImageOverlayDlg).GetField(field, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(blink);
+                return Enumerable.Range(0, picture.Width).Any(x => picture.GetPixel(x, picture.Height * 3 / 4).ToArgb() == System.Drawing.Color.Blue.ToArgb());
+            };
+            Assert.True(blue("imageWithSelection"));
+            Assert.False(blue("imageWithoutSelection"));
+            Assert.True(SpinWait.SpinUntil(() => open() == null, 20000));
+        }
+
+        [Fact]
+        public void ThinLinesAreSwitchedInRevitsToolbar()
+        {
+            Assert.Equal(0, Code(server.Command("SET_THIN_LINES", "ImageTargetFilePath=\"TRUE\"")));
+            Assert.Equal(System.Windows.Automation.ToggleState.On, server.Host.ThinLines.ToggleState);
+            Assert.Equal("TRUE", Cad(server.Command("GET_THIN_LINES")));
+            server.Command("SET_THIN_LINES", "ImageTargetFilePath=\"FALSE\"");
+            Assert.Equal("FALSE", Cad(server.Command("GET_THIN_LINES")));
         }
     }
 }
