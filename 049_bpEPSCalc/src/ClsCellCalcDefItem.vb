@@ -143,12 +143,12 @@ End Class
                             End If
 
 
-                            ' With lBieter100Proz only Param "Bieter100Proz" matches, otherwise
-                            ' only an empty Param; any other Param never matches column 8. VB
-                            ' string "=" treats Nothing as "", so a Param missing from the XML
-                            ' counts as empty.
+                            ' With a 100 % bidder set (lBieter100Proz not -1) only Param
+                            ' "Bieter100Proz" matches, otherwise only an empty Param; any other
+                            ' Param never matches column 8. VB string "=" treats Nothing as "", so
+                            ' a Param missing from the XML counts as empty.
                             If formelTemplate.Column = 8 AndAlso formelTemplate.LineType = sBuffer(0) Then
-                                If aParams.lBieter100Proz Then
+                                If aParams.lBieter100Proz <> -1 Then
                                     If formelTemplate.Param = "Bieter100Proz" Then
                                         Return CType(formelTemplate, clsFormulaTemplateItem)
                                     End If

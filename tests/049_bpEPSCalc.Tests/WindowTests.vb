@@ -79,6 +79,25 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub EditingAPriceRecalculatesTheDeviations()
+        Using cmp As New Comparison()
+            cmp.Open()
+            cmp.OnForm(Sub()
+                           Dim g = cmp.Grid
+                           Assert.True(g.StartEditing(2, g.Cols("F2").Index))
+                           g.Editor.Text = "10"
+                           Assert.True(g.FinishEditing())
+
+                           ' Bau Meier's position costs 1375 now, the cheapest: Huber's 1400 lies 25
+                           ' above it, Schulz's 1500 125; the cheapest shows none.
+                           Assert.Equal("25", CStr(g(2, g.Cols("F10").Index)))
+                           Assert.Equal("125", CStr(g(2, g.Cols("F15").Index)))
+                           Assert.Equal("", CStr(g(2, g.Cols("F5").Index)))
+                       End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportsFromTheRibbonAndOpensTheFileAgain()
         Using cmp As New Comparison(Sub(p) p.bLockExcelSheet = True)
             cmp.Open()
