@@ -41,8 +41,8 @@ Public Class clsFlexCalcGridProps
         oGr = _flex.CreateGraphics
         oGr.PageUnit = GraphicsUnit.Pixel
         Cursor.Current = Cursors.WaitCursor
-        ' AutoSizeCols runs first, so columns skipped below still get a fitted width.
-        _flex.AutoSizeCols()
+        ' The columns keep the widths of the stored layout (LoadColumnWith); a fit to the
+        ' texts would undo the widths the user set.
 
 
         oMeter = New bp_Runtime.bp_Meter
@@ -88,9 +88,9 @@ Public Class clsFlexCalcGridProps
 
                             Next
 
-                            ' When every cell is empty, lMax stays 0 and the width from
-                            ' AutoSizeCols is kept.
-                            _flex.Cols(col).WidthDisplay = IIf(lMax > 0, lMax, _flex.Cols(col).Width)
+                            ' The column only widens to its texts, so a wider stored width
+                            ' stays, as does the width when every cell is empty.
+                            _flex.Cols(col).WidthDisplay = IIf(lMax > _flex.Cols(col).Width, lMax, _flex.Cols(col).Width)
                         End If
                     End If
                 End If

@@ -232,6 +232,7 @@ Public Class WindowTests
             cmp.Open()
             Assert.Equal(New Drawing.Point(40, 30), cmp.OnForm(Function() cmp.Form.Location))
             Assert.Equal(900, cmp.OnForm(Function() cmp.Form.Width))
+            Assert.Equal(200, cmp.OnForm(Function() cmp.Grid.Cols("Kurztext").Width))
         End Using
     End Sub
 
