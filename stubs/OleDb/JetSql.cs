@@ -7,7 +7,8 @@
 //   list fills the fields named as the SELECT's columns;
 // - CREATE TABLE without fields, ALTER TABLE ... ADD field type [NOT NULL] [DEFAULT x],
 //   ADD field AUTOINCREMENT (COUNTER), CREATE [UNIQUE] INDEX ... ON table (fields) [WITH PRIMARY];
-//   ALTER TABLE ... DROP COLUMN and DROP TABLE are SQLite's own.
+//   ALTER TABLE ... DROP COLUMN and DROP TABLE are SQLite's own;
+// - [table.field] and the outer query's table.field of a subselect in FROM that has no alias.
 // [Bracketed] names, joins and the aggregate functions are SQLite's own too. Text compares without
 // regard to case, as in Jet (COLLATE NOCASE). A date is kept as text "yyyy-MM-dd HH:mm:ss" (a time
 // alone on Jet's day zero, 1899-12-30), True as -1.
@@ -64,6 +65,11 @@ namespace OleDbStandIn
                     statement.ParameterCount++;
                     output.Add("@p" + statement.ParameterCount);
                 }
+                else if (token[0] == '[' && token.IndexOf('.') > 0)
+                {
+                    // Jet reads [table.field] as [table].[field]: its names hold no dots.
+                    output.Add("[" + Bare(token).Replace(".", "].[") + "]");
+                }
                 else if (upper == "TRUE" || upper == "FALSE")
                 {
                     output.Add(upper == "TRUE" ? "-1" : "0");
@@ -97,6 +103,7 @@ namespace OleDbStandIn
                     output.Add(token);
                 }
             }
+            NameSubselects(output);
             int into = IntoIndex(output);
             if (into >= 0)
             {
@@ -457,6 +464,49 @@ namespace OleDbStandIn
                 last--;
             }
             return last;
+        }
+
+        /// <summary>
+        /// Jet lets a query name a table of a subselect in its FROM that has no alias, as in
+        /// "SELECT COUNT(ADR.ID) FROM (SELECT ADR.ID FROM ADR WHERE ...)"; SQLite knows such a subselect
+        /// only by an alias: it gets the name of the subselect's table that the query outside it names.
+        /// </summary>
+        private static void NameSubselects(List<string> tokens)
+        {
+            string[] notAnAlias = { "WHERE", "GROUP", "ORDER", "HAVING", "INNER", "LEFT", "RIGHT", "JOIN", "UNION", "ON" };
+            for (int from = 0; from < tokens.Count; from++)
+            {
+                int open, select;
+                if (tokens[from].ToUpperInvariant() != "FROM" || !NextIs(tokens, from, t => t == "(", out open)
+                    || !NextIs(tokens, open, t => t.ToUpperInvariant() == "SELECT", out select))
+                {
+                    continue;
+                }
+                int close = open, depth = 0;
+                do
+                {
+                    depth += tokens[close] == "(" ? 1 : tokens[close] == ")" ? -1 : 0;
+                } while (depth > 0 && ++close < tokens.Count);
+                int after;
+                if (close >= tokens.Count || (NextIs(tokens, close, t => t[0] == '[' || char.IsLetter(t[0]), out after)
+                    && Array.IndexOf(notAnAlias, tokens[after].ToUpperInvariant()) < 0))
+                {
+                    continue;
+                }
+                HashSet<string> inside = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+                for (int i = open + 1; i < close; i++)
+                {
+                    inside.Add(Bare(tokens[i]));
+                }
+                for (int i = 0; i + 1 < tokens.Count; i++)
+                {
+                    if ((i < open || i > close) && tokens[i + 1] == "." && inside.Contains(Bare(tokens[i])))
+                    {
+                        tokens.Insert(close + 1, " AS " + tokens[i]);
+                        break;
+                    }
+                }
+            }
         }
 
         /// <summary>The INTO of "SELECT ... INTO table ... FROM", outside parentheses; else -1.</summary>

@@ -138,6 +138,7 @@ Public Class FilterTreeTests
     <Fact>
     Public Sub Multi_field_filter_add_edit_delete_stays_in_Tree_Filter()
         Starte()
+        Dim count As String = Nothing
         Dim unexpected = MitAntworten(Sub() Menue(Knoten("MULTI_FIELD_FILTERS"), "Filter hinzufügen"),
             Sub(dialog)
                 Steuerelement(Of ListBox)(dialog, "ListBoxFelder").SelectedItem = "Ort"
@@ -146,9 +147,13 @@ Public Class FilterTreeTests
                 grid.FinishEditing()
                 grid(1, "Bedingung") = "="
                 grid(1, "Wert") = "München"
+                ' Testen counts the addresses of the filter being built.
+                Steuerelement(Of Button)(dialog, "btn_Test").PerformClick()
+                count = Steuerelement(Of TextBox)(dialog, "txtBox_Test").Text
                 Steuerelement(Of TextBox)(dialog, "txtBox_FilterName").Text = "Münchner"
                 Steuerelement(Of Button)(dialog, "btn_OK").PerformClick()
             End Sub)
+        Assert.Equal("2", count)
         Assert.Equal("-Filter;;( ADR.Ort = 'München' )", TreeFilter("SELECT [Tag] FROM Tree_Filter WHERE [Text]='Münchner'")(0)("TAG"))
 
         Starte()
