@@ -909,6 +909,8 @@ Public Class clsFlexCalcGridMakeColumns
 
         For i = 1 To 15
             sgCols(i) = Val(Qualevia.Allgemein.Base.FunktionenNET.UParseString(nIPos, sReihe, "|"))
+            ' After the last entry UParseString would start again at the front of the list.
+            If nIPos = 0 Then sReihe = ""
             ' From entry 7 on, empty or zero entries become 1300, since Val of an empty entry is
             ' 0. Layouts 0 to 3 list only 11 defaults, so entries 12 to 15 start at 1300 there.
             If i > 6 And sgCols(i) = 0 Then

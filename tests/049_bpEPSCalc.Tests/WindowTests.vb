@@ -215,24 +215,28 @@ Public Class WindowTests
 
     <Fact>
     Public Sub KeepsWindowPositionAndColumnWidthsInTheIni()
+        Dim deviation As Integer
         Using cmp As New Comparison()
             cmp.Open()
             cmp.OnForm(Sub()
                            cmp.Form.SetBounds(40, 30, 900, 600)
-                           cmp.Grid.Cols("Kurztext").Width = 200
+                           cmp.Grid.Cols("Kurztext").Width = 300
+                           deviation = cmp.Grid.Cols("F5").Width
                        End Sub)
             cmp.Close()
         End Using
         Dim ini As String = File.ReadAllText(Path.Combine(Comparison.IniFolder, "AldeTra.INI"))
         Assert.Contains("frmMain=40;30;900;600", ini)
-        ' The widths of columns 1 to 11 in twips, of the layout with formulas (4): Kurztext 200 px.
-        Assert.Matches("EPS-Cols4=[ 0-9]+\| 3000\|", ini)
+        ' The widths of columns 1 to 11 in twips, of the layout with formulas (4): Kurztext 300 px.
+        Assert.Matches("EPS-Cols4=[ 0-9]+\| 4500\|", ini)
 
         Using cmp As New Comparison()
             cmp.Open()
             Assert.Equal(New Drawing.Point(40, 30), cmp.OnForm(Function() cmp.Form.Location))
             Assert.Equal(900, cmp.OnForm(Function() cmp.Form.Width))
-            Assert.Equal(200, cmp.OnForm(Function() cmp.Grid.Cols("Kurztext").Width))
+            ' The next start shows them; the columns past the stored ones keep their default.
+            Assert.Equal(300, cmp.OnForm(Function() cmp.Grid.Cols("Kurztext").Width))
+            Assert.Equal(deviation, cmp.OnForm(Function() cmp.Grid.Cols("F5").Width))
         End Using
     End Sub
 
