@@ -415,11 +415,11 @@ Friend Class clsSAPTextImportWork
     End Function
 
     Public Function TXT2ListOfString(ByVal FullPath As String) As List(Of String)
-        ' Encoding.Default is the system ANSI code page on .NET Framework. A missing file throws.
+        ' The file is ANSI (code page 1252). A missing file throws.
         ' An empty file gives an empty list.
         TXT2ListOfString = New List(Of String)
         'https://www.dotnetperls.com/streaming-file-read
-        TXT2ListOfString.AddRange(File.ReadAllLines(FullPath, Encoding.Default))
+        TXT2ListOfString.AddRange(File.ReadAllLines(FullPath, Encoding.GetEncoding(1252)))
     End Function
 
     ''' <summary>

@@ -13,7 +13,7 @@ Public Class ReadDA11
     <DispId(1)> _
     Public Function Convert(sFilenameIn As String, sFilenameOut As String) As Boolean
         Try
-            Dim sReader As New StreamReader(sFilenameIn, Encoding.Default)
+            Dim sReader As New StreamReader(sFilenameIn, Encoding.GetEncoding(1252))
             Dim sLine As String = Nothing
             GAEBHierachie = New Baum(GAEBWriter)
             '======GAEB versions_und Projektinformationen erzeugen=====

@@ -20,13 +20,13 @@ Public Class clsPSPLogg_Work
                 'Datei vorhanden; Pfad wieder abfriemeln
                 If info.Directory.Exists Then
                     LogText = vbCrLf & LogText
-                    File.AppendAllText(LogFileName, LogText, System.Text.Encoding.Default)
+                    File.AppendAllText(LogFileName, LogText, System.Text.Encoding.GetEncoding(1252))
                     log_this = True
                 End If
             Else
                 If info.Directory.Exists Then
                     LogText = LogText
-                    File.WriteAllText(LogFileName, LogText, System.Text.Encoding.Default)
+                    File.WriteAllText(LogFileName, LogText, System.Text.Encoding.GetEncoding(1252))
                     log_this = True
                 End If
             End If
@@ -91,7 +91,7 @@ Public Class clsPSPLogg_Work
         If FunktionenNET.UexistNet(LogTextdatei_PfadName, False, True) = True Then
             textFileContents = TXT2ListOfString(LogTextdatei_PfadName)
 
-            flxLog.LoadGrid(LogTextdatei_PfadName, FileFormatEnum.TextTab, FileFlags.None, System.Text.Encoding.Default)
+            flxLog.LoadGrid(LogTextdatei_PfadName, FileFormatEnum.TextTab, FileFlags.None, System.Text.Encoding.GetEncoding(1252))
             FillFlex = True
             flxLog.Row = flxLog.Rows - 1
         End If
@@ -121,14 +121,14 @@ Public Class clsPSPLogg_Work
     ''' </summary>
     Function Flex2Logdatei(ByVal flxLog As C1FlexGridClassic, ByVal LogTextdatei_PfadName As String) As Boolean
         If flxLog.Rows > 1 Then
-            flxLog.SaveGrid(LogTextdatei_PfadName, FileFormatEnum.TextTab, FileFlags.None, System.Text.Encoding.Default)
+            flxLog.SaveGrid(LogTextdatei_PfadName, FileFormatEnum.TextTab, FileFlags.None, System.Text.Encoding.GetEncoding(1252))
         End If
     End Function
     Private Function TXT2ListOfString(ByVal FullPath As String) As List(Of String)
         Dim oList As New List(Of String)
 
         ' read from file 
-        oList.AddRange(File.ReadAllLines(FullPath, System.Text.Encoding.Default))
+        oList.AddRange(File.ReadAllLines(FullPath, System.Text.Encoding.GetEncoding(1252)))
         TXT2ListOfString = oList 'return the list
     End Function
 

@@ -62,7 +62,7 @@ Public Class STLK
             Else
                 filename = newpath & "\STB_" & System.IO.Path.GetFileName(filename)
             End If
-            Using writer As New System.IO.StreamWriter(filename, False, System.Text.Encoding.Default)
+            Using writer As New System.IO.StreamWriter(filename, False, System.Text.Encoding.GetEncoding(1252))
                 For Each tmp In stlblines
                     writer.WriteLine(tmp)
                 Next
@@ -291,7 +291,7 @@ Public Class STLK
     Public Function ReadFromStlk(ByVal filename As String)
         Try
 
-            Using reader As New System.IO.StreamReader(filename, System.Text.Encoding.Default)
+            Using reader As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(1252))
                 Dim line As String
                 Do
                     line = reader.ReadLine()

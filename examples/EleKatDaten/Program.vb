@@ -244,7 +244,7 @@ Public Module EleKatDaten
             "[KURZTEXT]1;Porenbeton 24 cm[END]", "[EINHEIT]1;m2[END]", "[MENGE]1;1[END]",
             "#BEGIN[OBJECT]3", "[EINTRAG]1012.120.10;POSITION[END]", "[KURZTEXT]1;Porenbetonmauerwerk d=24 cm[END]",
             "[EINHEIT]1;m2[END]", "[VONPREIS]1;60[END]", "[MITTELPREIS]1;70[END]", "[BISPREIS]1;80[END]", "[MENGE]1;1[END]",
-            "#END[OBJECT]3", "#END[OBJECT]2", "#END[OBJECT]1", "#END[OBJECT]0", "[EMDIE]"}, Encoding.Default)
+            "#END[OBJECT]3", "#END[OBJECT]2", "#END[OBJECT]1", "#END[OBJECT]0", "[EMDIE]"}, Encoding.GetEncoding(1252))
         Directory.CreateDirectory(WinPfad("ELESKIZZEN"))
         Using sketch As New System.Drawing.Bitmap(64, 48), stream As FileStream = File.Create(WinPfad("ELESKIZZEN") & "KS175.png")
             sketch.Save(stream, System.Drawing.Imaging.ImageFormat.Png)

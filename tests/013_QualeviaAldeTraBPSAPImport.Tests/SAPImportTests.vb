@@ -15,7 +15,7 @@ Public Class SAPImportTests
     Public Sub New()
         Assert.NotNull(TestSetup.IniFolder)
         log = NewFile("AVA_PSP_Protokoll.txt")
-        File.WriteAllText(log, "", Encoding.Default)
+        File.WriteAllText(log, "", Encoding.GetEncoding(1252))
         Bechwin_Schreiben("SAP", "PSPProtokollDatei-Import", log)
     End Sub
 
@@ -25,7 +25,7 @@ Public Class SAPImportTests
 
     Private Shared Function PspFile(ParamArray lines() As String) As String
         Dim file As String = NewFile("P_PSP.txt")
-        IO.File.WriteAllLines(file, lines, Encoding.Default)
+        IO.File.WriteAllLines(file, lines, Encoding.GetEncoding(1252))
         Return file
     End Function
 
@@ -53,7 +53,7 @@ Public Class SAPImportTests
     <Fact>
     Public Sub APspFileBecomesProjectElementsAndCostGroupsAndIsLogged()
         Dim file As String = PspFile(
-            Line("P100", "Neubau Schule", "1"),
+            Line("P100", "Neubau Schulgebäude", "1"),
             Line("P1001", "Bauteil Nord", "2"),
             "",
             Line("P1001300", "Bauwerk Baukonstruktion", "3"),
@@ -65,7 +65,7 @@ Public Class SAPImportTests
         Dim projekt As New cBaseProjekt With {.ProNr = "P100"}
         projekt.Laden()
         Assert.Equal(projekt.ID, projektID)
-        Assert.Equal("Neubau Schule", projekt.ProBez)
+        Assert.Equal("Neubau Schulgebäude", projekt.ProBez)
         Assert.Equal("GEWO_276", projekt.KGFrei_Name1)
         Dim header As New cBasePSPHeader With {.PSPH_ProjektID = projektID}
         header.Laden()
@@ -90,7 +90,7 @@ Public Class SAPImportTests
         Assert.Equal("Innenwaende", groups("340").Bezeichnung)
 
         Assert.False(IO.File.Exists(file))
-        Dim logged As String = IO.File.ReadAllText(log, Encoding.Default)
+        Dim logged As String = IO.File.ReadAllText(log, Encoding.GetEncoding(1252))
         Assert.Contains(vbTab & "Import PSP" & vbTab & "P_PSP" & vbTab, logged)
         Assert.EndsWith(vbTab & "k.Fehler", logged)
     End Sub
@@ -124,7 +124,7 @@ Public Class SAPImportTests
         Dim user As New Dialogs
         user.Answer("OK", "nicht gefunden").Run(Sub() projektID = New clsSAPTextImport With {.SAP_Textdatei_PfadName = NewFile("fehlt.txt")}.Start_Import())
         Assert.Equal(0, projektID)
-        Assert.EndsWith(vbTab & "Fehler", IO.File.ReadAllText(log, Encoding.Default))
+        Assert.EndsWith(vbTab & "Fehler", IO.File.ReadAllText(log, Encoding.GetEncoding(1252)))
 
         ' A level deeper than the import keeps parents for.
         Dim file As String = PspFile(Line("P300", "Kita", "1"), Line("P3001", "Haus", "2"), Line("P3001300", "Bau", "3"), Line("P3001311", "Tief", "6"))

@@ -18,7 +18,7 @@ Public Class ConvertTests
     Private Shared Function Convert(ByRef result As XElement, ParamArray lines As String()) As Boolean
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Dim input = Path.Combine(dir, "in.d11"), output = Path.Combine(dir, "out.X31")
-        File.WriteAllLines(input, lines, Text.Encoding.Default)
+        File.WriteAllLines(input, lines, Text.Encoding.GetEncoding(1252))
         Dim ok = New bp_X31Converter.ReadDA11().Convert(input, output)
         If ok Then result = XElement.Load(output)
         Return ok
@@ -53,6 +53,14 @@ Public Class ConvertTests
         Assert.True(Convert(x, Header("  PPPP", "000"), Line("1 Aushub", "  0042")))
         Assert.Empty(x.Descendants(Ns + "BoQCtgy"))
         Assert.Equal("0042", x.Descendants(Ns + "Item").Single().Attribute("RNoPart").Value)
+    End Sub
+
+    <Fact>
+    Public Sub UmlautsAndDecimalCommasOfTheAnsiFileReachTheTakeoff()
+        Dim x As XElement = Nothing
+        Assert.True(Convert(x, Header("  PPPP", "000"), Line("1 Türzarge 0,88*2", "  0042", "Maße lt. Plan")))
+        Assert.Equal("1 Türzarge 0,88*2", x.Descendants(Ns + "QTakeoff").Single().Attribute("Row").Value)
+        Assert.Equal("Maße lt. Plan", x.Descendants().Single(Function(e) e.Name.LocalName = "Explanation").Value)
     End Sub
 
     <Fact>

@@ -16,7 +16,7 @@ Public Class LogTests
     ''' <summary>A log file of the kind of run that already holds one line, named in the ini.</summary>
     Private Function LogFile(key As String) As String
         Dim file As String = NewFile("AVA_PSP_Protokoll.txt")
-        IO.File.WriteAllText(file, "01.12.2026" & vbTab & "09.30" & vbTab & "Import PSP" & vbTab & "alt" & vbTab & "jemand" & vbTab & "k.Fehler", Encoding.Default)
+        IO.File.WriteAllText(file, "01.12.2026" & vbTab & "09.30" & vbTab & "Import PSP" & vbTab & "alt" & vbTab & "Müller" & vbTab & "k.Fehler", Encoding.GetEncoding(1252))
         Bechwin_Schreiben("SAP", key, file)
         Return file
     End Function
@@ -35,12 +35,26 @@ Public Class LogTests
         Assert.True(Logging("Export PSP", "Fehler").Log_these_props())
 
         Dim user As String = New clsMyUserNo2().GetUserName()
-        Dim lines() As String = File.ReadAllLines(importLog, Encoding.Default)
+        Dim lines() As String = File.ReadAllLines(importLog, Encoding.GetEncoding(1252))
         Assert.Equal(2, lines.Length)
         Assert.Equal("14.12.2026" & vbTab & "10.05" & vbTab & "Import PSP" & vbTab & "P100_PSP" & vbTab & user & vbTab & "k.Fehler", lines(1))
-        lines = File.ReadAllLines(exportLog, Encoding.Default)
+        lines = File.ReadAllLines(exportLog, Encoding.GetEncoding(1252))
         Assert.Equal(2, lines.Length)
         Assert.Equal("Export PSP" & vbTab & "P100_PSP" & vbTab & user & vbTab & "Fehler", lines(1).Substring(17))
+    End Sub
+
+    <Fact>
+    Public Sub TheLineGoesIntoAnEmptyLogInAnsi()
+        Dim log As String = NewFile("AVA_PSP_Protokoll.txt")
+        File.WriteAllBytes(log, {})
+        Bechwin_Schreiben("SAP", "PSPProtokollDatei-Import", log)
+        Dim eintrag As clsPSPLogging = Logging("Import PSP", "k.Fehler")
+        eintrag.PSP_DateiName = "/daten/sap/Prüfhalle_2,5.txt"
+
+        Assert.True(eintrag.Log_these_props())
+
+        Dim text As String = Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(log))
+        Assert.Equal("14.12.2026" & vbTab & "10.05" & vbTab & "Import PSP" & vbTab & "Prüfhalle_2,5" & vbTab & New clsMyUserNo2().GetUserName() & vbTab & "k.Fehler", text.TrimStart(ChrW(13), ChrW(10)))
     End Sub
 
     <Fact>
@@ -56,6 +70,7 @@ Public Class LogTests
             Dim grid As C1FlexGridClassic = Dialogs.Named(Of C1FlexGridClassic)(shown, "FlexLogg")
             Assert.Equal(4, grid.Rows)
             Assert.Equal("Fehler", grid.TextMatrix(2, 6))
+            Assert.Equal("Müller", grid.TextMatrix(1, 5))
 
             ' Nothing selected: the user is asked to mark rows, and the file keeps them all.
             Dim user As New Dialogs
@@ -66,7 +81,7 @@ Public Class LogTests
             grid.IsSelected(2) = True
             user = New Dialogs
             user.Answer("Yes", "gelöscht").Run(Sub() Dialogs.ClickNamed(shown, "cmdDelete"))
-            Dim lines() As String = File.ReadAllLines(log, Encoding.Default)
+            Dim lines() As String = File.ReadAllLines(log, Encoding.GetEncoding(1252))
             Assert.Single(lines)
             Assert.EndsWith(vbTab & "k.Fehler", lines(0))
             Assert.StartsWith("14.12.2026", lines(0))

@@ -72,6 +72,19 @@ Public Class ImportTests
         Assert.Equal(3, cache.Count)
     End Sub
 
+    <Fact>
+    Public Sub AnAnsiFileKeepsItsUmlautsAndDecimalCommas()
+        Dim file As String = Path.Combine(TestSetup.IniFolder, "Tuer.MDI")
+        IO.File.WriteAllLines(file, {"#BEGIN[OBJECT]0", "[EINTRAG]X;UEBERSCHRIFT[END]", "#BEGIN[OBJECT]1", "[EINTRAG]4712;POSITION[END]",
+                                     "[KURZTEXT]1;Türzarge[END]", "[MITTELPREIS]1;12,5[END]", "[MENGE]1;0,5[END]", "[EMDIE]"}, Encoding.GetEncoding(1252))
+        Dim root As New ClassInnerUeberschrift
+        Call New ClassSiradosMDIImport().CreateElementsFromMDIFile(New Collection, root, file, 2, "HOC")
+
+        Dim tuer As ClassContainer = root.Children.Single().Item.Children.Single()
+        Assert.Equal("Türzarge", tuer.Kurztext)
+        Assert.Equal({12.5, 0.5}, {tuer.Preis, tuer.Menge})
+    End Sub
+
     ''' <summary>
     ''' Stands in for the text editor that the program converts old notes with; the notes here are
     ''' plain text.

@@ -216,9 +216,9 @@ Public Class ClassSiradosMDIImport
 
     Public Sub CreateElementsFromMDIFile(ByRef ElementCache As Collection, ByVal StartElement As IClassInnerItem, ByVal filename As String, ByVal PreisSpalte As Integer, ByVal stammQuelle As String)
         Try
-            ' Encoding.Default is the system ANSI code page. If the file cannot be opened, it is
-            ' skipped silently.
-            Dim tx As New System.IO.StreamReader(filename, System.Text.Encoding.Default)
+            ' The file is ANSI (code page 1252). If the file cannot be opened, it is skipped
+            ' silently.
+            Dim tx As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(1252))
             CreateElementsFromMDIText(ElementCache, StartElement, tx, PreisSpalte, stammQuelle)
         Catch ex As Exception
 
