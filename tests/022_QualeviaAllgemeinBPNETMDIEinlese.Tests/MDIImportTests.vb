@@ -16,7 +16,7 @@ Public Class MDIImportTests
         "[LANGTEXT]a;Kalksandstein," & vbCrLf & " 24 cm[END]" & vbCrLf &
         "[EINHEIT]a;m²[END]" & vbCrLf &
         "[MITTELPREIS]a;125[END]" & vbCrLf &
-        "[MENGE]a;2[END]" & vbCrLf &
+        "[MENGE]a;0,5[END]" & vbCrLf &
         "#BEGIN[OBJECT]2" & vbCrLf &
         "[EINTRAG]012.0010;POSITION[END]" & vbCrLf &
         "[KURZTEXT]a;Mauerwerk[END]" & vbCrLf &
@@ -64,7 +64,7 @@ Public Class MDIImportTests
         Dim element = Assert.IsType(Of ClassEleStruktur)(Assert.Single(heading.EleItems))
         ' The text after the first ";" is kept whole; a tag over several lines is joined without breaks.
         Assert.Equal({"E100", "Außenwand; tragend", "Kalksandstein, 24 cm", "m²"}, {element.Nummer, element.KurzText, element.Langtext, element.Einheit})
-        Assert.Equal({125.0, 125.0, 2.0, 2.0}, {element.MittelPreis, element.Preis, element.Menge, CDbl(element.Level)})
+        Assert.Equal({125.0, 125.0, 0.5, 2.0}, {element.MittelPreis, element.Preis, element.Menge, CDbl(element.Level)})
         Assert.Same(cache("E100"), element.Element)
         Dim position = Assert.IsType(Of ClassPosStruktur)(Assert.Single(element.EleItems))
         Assert.Equal("N", Assert.IsType(Of ClassPosition)(position.Element).PosStatus)
@@ -94,14 +94,14 @@ Public Class MDIImportTests
         Dim placements As List(Of ClassEleStruktur) = root.EleItems.SelectMany(Function(heading) heading.EleItems).OfType(Of ClassEleStruktur).Where(Function(node) node.Nummer = "E100").ToList()
         Assert.Equal(2, placements.Count)
         Assert.Same(placements(0).Element, placements(1).Element)
-        Assert.Equal({2.0, 3.0}, placements.Select(Function(node) node.Menge).OrderBy(Function(menge) menge))
+        Assert.Equal({0.5, 3.0}, placements.Select(Function(node) node.Menge).OrderBy(Function(menge) menge))
         Assert.True(cache.Contains("012.0010_2"))
         Assert.True(cache.Contains("UES_1"))
     End Sub
 
     <Fact>
     Public Sub ATagThatDoesNotFitItsNodeEndsTheFileKeepingWhatWasRead()
-        Dim broken As String = Rohbau.Replace("[MENGE]a;2[END]", "[POSSTATUS]a;N[END]")
+        Dim broken As String = Rohbau.Replace("[MENGE]a;0,5[END]", "[POSSTATUS]a;N[END]")
         Dim root As New ClassEleItem
 
         Call New ClassSiradosMDIImport().CreateElementsFromMDIFile(New Collection, root, Write(NewFolder(), "Rohbau.MDI", broken, 1252))

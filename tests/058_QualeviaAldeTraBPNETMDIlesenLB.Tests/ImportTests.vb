@@ -27,6 +27,7 @@ Public Class ImportTests
         Assert.Equal({"UG", "UT", "N", "N"}, texte.Select(Function(row) CStr(row("POSKZ"))))
         Dim position As Hashtable = texte(2)
         Assert.Equal({"012.001.0.010", "Mauerwerk KS 24 cm", "m²", "Außenwand", "   1  10"}, {position("KEY"), position("KURZTEXT"), position("DIMENSION"), position("STICHWORT"), position("UGUT1")})
+        Assert.Equal(0.9, CDbl(position("ZEIT")))
         Assert.StartsWith("Mauerwerk aus Kalksandstein, Dicke 24 cm, Mörtelgruppe", Encoding.Default.GetString(CType(position("LANGTEXT"), Byte())))
         Assert.Equal(Path.GetFullPath(Skizzen() & "KS24.BMP"), Path.GetFullPath(position("BILDDATEI").ToString().Replace("\", "/")))
         Assert.True(IO.File.Exists(Skizzen() & "KS24.BMP"))

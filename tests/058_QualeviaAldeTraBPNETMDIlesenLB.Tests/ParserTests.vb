@@ -18,6 +18,7 @@ Public Class ParserTests
         Dim position As ClassSiradosLB = items(3)
         Assert.Equal({"Außenwand", "Skizzen\KS24.WMF", "012.001.0.010", "1", "m²"}, {position.Stichwort, position.SkizzenName, position.PositionsNummer, position.PositionsID, position.Einheit})
         Assert.Equal({80.0, 95.0, 110.0, 92.0, 50.0, 40.0, 2.0}, {position.vonPreis, position.MittelPreis, position.BisPreis, position.Kalkulationspreis, position.Material, position.Lohn, position.Geraet})
+        Assert.Equal(0.9, position.Zeit)
         Assert.True(vars.VonMittelBisPreisVorhanden AndAlso vars.KalkPreisVorhanden)
     End Sub
 
