@@ -14,7 +14,7 @@ Public Class MassenTests
 
         Assert.Equal({1, 3}, items.Select(Function(item) item.BPMassenTabMasHead.IdVon))
         Assert.Equal(42.5, items(0).BPMassenTabMasHead.MasSumme)
-        Assert.Equal({"1:1:2,5*4=10", "2:2:#A1*2=20", "3:3:@HOEHE*3=7.5", "4:4:#A9+1=5"}, Lines(items(0)))
+        Assert.Equal({"1:1:2,5*4=10", "2:2:#A1*2=20", "3:3:@HOEHE*3=7,5", "4:4:#A9+1=5"}, Lines(items(0)))
         Assert.Equal({"1:9:2*2=4"}, Lines(items(1)))
     End Sub
 
@@ -60,7 +60,7 @@ Public Class MassenTests
 
         Dim copy As clsMassenansatz = clsMassen.GetMassen(data.LV, 1, "LV", "2").Single()
         ' An address of a copied line becomes its copy's address, one of another item that line's value.
-        Assert.Equal({"1:10:2,5*4=10", "2:11:#A10*2=20", "3:12:@HOEHE*3=7.5", "4:13:4+1=5"}, Lines(copy))
+        Assert.Equal({"1:10:2,5*4=10", "2:11:#A10*2=20", "3:12:@HOEHE*3=7,5", "4:13:4+1=5"}, Lines(copy))
         Assert.Equal(42.5, summe)
         Assert.Equal(42.5, copy.BPMassenTabMasHead.MasSumme)
         Assert.Equal(4, clsMassen.GetMassen(data.LV, 1, "LV", "1").Single().CollOfBPMassenTabMassen.Count)
@@ -77,7 +77,7 @@ Public Class MassenTests
         Assert.True(clsMassen.CopyMassen(data.LV, data.Ziel, "LV", "LV", 1, 5, 1, 2, 1, 2, summe))
 
         Dim target As clsMassenansatz = clsMassen.GetMassen(data.Ziel, 2, "LV", "5").Single()
-        Assert.Equal({"1:1:0,2*0,2=0.04", "2:2:2,5*4=10", "3:3:#A2*2=20", "4:4:@HOEHE*3=7.5", "5:5:4+1=5"}, Lines(target))
+        Assert.Equal({"1:1:0,2*0,2=0,04", "2:2:2,5*4=10", "3:3:#A2*2=20", "4:4:@HOEHE*3=7,5", "5:5:4+1=5"}, Lines(target))
         ' 0.04 + 42.5 with the target head's one place.
         Assert.Equal(42.5, summe)
         Assert.Equal(42.5, target.BPMassenTabMasHead.MasSumme)

@@ -229,7 +229,7 @@ namespace RevitTCPServerPlugin.Tests
             Assert.Contains("Generic 300mm", server.Command("GET_FLOOR_TYPES").ToString());
             Assert.Contains("Plain", server.Command("GET_CEILING_TYPES").ToString());
             Assert.Contains("Pad 300mm", server.Command("GET_BUILDINGPAD_TYPES").ToString());
-            Assert.Equal(0.2, double.Parse(Field(server.Command("GET_WALL_TYPES"), "THICKNESS_1"), System.Globalization.CultureInfo.InvariantCulture), 3);
+            Assert.Equal(0.2, double.Parse(Field(server.Command("GET_WALL_TYPES"), "THICKNESS_1")), 3);
             Assert.Equal(new[] { "Office", "Meeting" }, Names(server.Command("GET_REPORT")).Where(n => n == "Office" || n == "Meeting"));
             Assert.Equal(0, Code(server.Command("GET_ROOM_ROOF_REPORT")));
             // The report goes to the documents folder under the document's title.

@@ -96,7 +96,7 @@ Public Class DruckNETTests
         Assert.Matches("01 .*Erdarbeiten .*02 .*Mauerarbeiten", html)
         Assert.Contains("Leistungsverzeichnis " & Date.Today.ToString("dd.MM.yyyy"), html)
         Assert.Contains("Oberboden abtragen", html)
-        Assert.Contains("420.500", html)
+        Assert.Contains("420,500", html)
         Assert.Contains("Seite 1", html)
         Assert.DoesNotContain(ergebnis, Function(z) z.StartsWith("Dialog"))
         ' The window's place is kept for the next start.

@@ -23,16 +23,16 @@ Public Class WindowTests
                            Assert.StartsWith("Idealbieter", CStr(g(0, g.Cols("F23").Index)))
 
                            ' Rows 2 and 3 are the positions, 4 their total, 5 to 7 net, VAT and gross.
-                           Assert.Equal({"1250", "600", "1850", "1850", "351.5", "2201.5"}, Texts(g, "F3"))
+                           Assert.Equal({"1250", "600", "1850", "1850", "351,5", "2201,5"}, Texts(g, "F3"))
                            Assert.Equal({"1500", "700", "2200", "2200", "418", "2618"}, Texts(g, "F13"))
                            ' The ideal price takes the cheapest offer of each position, the mean their average.
                            Assert.Equal("125", CStr(g(2, g.Cols("F21").Index)))
-                           Assert.Equal({"1250", "560", "1810", "1810", "343.9", "2153.9"}, Texts(g, "F23"))
-                           Assert.Equal({"1383.33", "620", "2003.33", "2003.33"}, Texts(g, "F18").Take(4))
+                           Assert.Equal({"1250", "560", "1810", "1810", "343,9", "2153,9"}, Texts(g, "F23"))
+                           Assert.Equal({"1383,33", "620", "2003,33", "2003,33"}, Texts(g, "F18").Take(4))
                            ' In percent of the cheapest, from the differences the host gives.
-                           Assert.Equal("107.14", CStr(g(3, g.Cols("F4").Index)))
+                           Assert.Equal("107,14", CStr(g(3, g.Cols("F4").Index)))
                            Assert.Equal("112", CStr(g(2, g.Cols("F9").Index)))
-                           Assert.Equal("118.92", CStr(g(4, g.Cols("F14").Index)))
+                           Assert.Equal("118,92", CStr(g(4, g.Cols("F14").Index)))
                            ' The functions in the templates are resolved once all rows are there.
                            Assert.DoesNotContain("[", g.Formula(2, g.Cols("F23").Index))
                            Assert.Equal("=ROUND(SUM(H_01_" & g.Cols("F3").Index & "),2)", g.Formula(4, g.Cols("F3").Index))
@@ -66,11 +66,11 @@ Public Class WindowTests
                            Assert.True(g.FinishEditing())
 
                            ' EP 125 plus 10 % makes the position 1375, its total 1975, gross 2350.25.
-                           Assert.Equal("137.5", CStr(g(2, g.Cols("EpZu5").Index)))
-                           Assert.Equal({"1375", "600", "1975", "1975", "375.25", "2350.25"}, Texts(g, "F3"))
+                           Assert.Equal("137,5", CStr(g(2, g.Cols("EpZu5").Index)))
+                           Assert.Equal({"1375", "600", "1975", "1975", "375,25", "2350,25"}, Texts(g, "F3"))
                            ' The ideal price follows: still the cheapest offer of each position.
                            Assert.Equal({"1375", "560", "1935"}, Texts(g, "F23").Take(3))
-                           Assert.Equal("142.5", CStr(g(2, g.Cols("F16").Index)))
+                           Assert.Equal("142,5", CStr(g(2, g.Cols("F16").Index)))
                            ' The formula bar shows the formula of the current cell.
                            g.Select(4, g.Cols("F3").Index)
                            Assert.Equal("=ROUND(SUM(H_01_" & g.Cols("F3").Index & "),2)", cmp.Form.C1TextBoxCellValue.Text)

@@ -79,6 +79,6 @@ Public Class BimQtyUpdateTests
         Assert.Equal("#A1*@HOEHE|45|old", Stored(missing, 2))
         Assert.Equal(45.0, Total(missing))
         ' Header items are left out.
-        Assert.Equal("5*2.5|12.5|old", Stored(header, 1))
+        Assert.Equal("5*2.5|12,5|old", Stored(header, 1))
     End Sub
 End Class

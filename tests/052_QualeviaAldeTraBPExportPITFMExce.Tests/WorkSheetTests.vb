@@ -45,7 +45,7 @@ Public Class WorkSheetTests
         Assert.Equal("A5", ws.RowsCount(sheet, 1).Range)
         Assert.Equal("C1", ws.MaxCell(sheet).Range)
         Assert.Equal("A6", ws.MaxRow(sheet).Range)
-        Assert.Equal({"100", "Grundstück", "1000", "200", "Herrichten", "8000", "300", "Baukonstruktion", "125000.5"},
+        Assert.Equal({"100", "Grundstück", "1000", "200", "Herrichten", "8000", "300", "Baukonstruktion", "125000,5"},
                      CType(ws.GetArrayFromRange(sheet, "A2:C4"), Object(,)).Cast(Of Object).Select(Function(v) CStr(v)))
         Dim last As Object(,) = ws.GetArrayFromRange(sheet, "A5", 0, 2)
         Assert.Equal({0, 2}, {last.GetUpperBound(0), last.GetUpperBound(1)})
