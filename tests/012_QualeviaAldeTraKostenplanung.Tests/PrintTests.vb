@@ -30,7 +30,7 @@ Public Class PrintTests
             End Sub)
         Assert.NotNull(diagramm)
         Assert.Contains("Schätzung G-33", diagramm.Text)
-        Assert.Contains(diagramm.Controls.Cast(Of Control), Function(c) c.Text.Contains("4,200.00") OrElse c.Text.Contains("4.200,00"))
+        Assert.Contains(diagramm.Controls.Cast(Of Control), Function(c) c.Text.Contains("4.200,00"))
     End Sub
 
     ''' <summary>Kosten DIN 276 (KostenDIN276.exe, outside) reports from an element calculation: a project without one is told so.</summary>
@@ -94,7 +94,7 @@ Public Class PrintTests
         Dim titel As String = "", text As String = ""
         Dim zeilen = Schnelldruck(2201, 22010, "RibbonButtonSchnelldruckGridStartReports", titel, text)
         Assert.StartsWith("Schätzung: 'Schätzung H2-01' nach", titel)
-        Assert.Contains(zeilen, Function(z) z.Contains("Fenster") AndAlso (z.Contains("4.200,00") OrElse z.Contains("4,200.00")))
+        Assert.Contains(zeilen, Function(z) z.Contains("Fenster") AndAlso z.Contains("4.200,00"))
     End Sub
 
     ''' <summary>
@@ -111,7 +111,7 @@ Public Class PrintTests
         Dim zeilen = Schnelldruck(2202, 22020, "RibbonButtonSchnelldruckInvestStartReports", titel, text)
         Assert.Equal("Kostenschätzung zur Investitionsgenehmigung", titel)
         Assert.Contains("Projekt-Nr.: H2-02", text)
-        Assert.Contains(zeilen, Function(z) z.Contains("300") AndAlso (z.Contains("1.500,00") OrElse z.Contains("1,500.00")))
+        Assert.Contains(zeilen, Function(z) z.Contains("300") AndAlso z.Contains("1.500,00"))
         Assert.Contains(zeilen, Function(z) z.Contains("Gesamtkosten"))
     End Sub
 
@@ -171,7 +171,7 @@ Public Class PrintTests
         ' The cost group's row (positions are left out of the comparison) with its sum.
         Dim zeile As Integer = texte.IndexOf("Bauwerk - Baukonstruktionen")
         Assert.True(zeile > 0)
-        Assert.Contains(texte.Skip(zeile).Take(3), Function(t) t = "4,200.00" OrElse t = "4.200,00")
+        Assert.Contains(texte.Skip(zeile).Take(3), Function(t) t = "4.200,00")
     End Sub
 
     ''' <summary>

@@ -64,7 +64,7 @@ Public Class EinfuegenTests
     Public Sub Date_date_field_and_input_fields()
         Dim f As FormTextEditor = Editor(bieterfeld:=True)
         Klick(f, f.RibbonDatum)
-        Assert.Equal(Now.ToShortDateString(), f.TextControl.Text.TrimEnd())
+        Assert.Equal(Now.ToString("dd.MM.yyyy"), f.TextControl.Text.TrimEnd())
         Klick(f, f.RibbonInsertDatum)
         Klick(f, f.RibbonInsertFeld)
         Klick(f, f.RibbonInsertBieterFeld)
