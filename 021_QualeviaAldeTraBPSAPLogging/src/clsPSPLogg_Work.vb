@@ -7,16 +7,16 @@ Imports C1.Win.C1FlexGrid.Classic
 
 Public Class clsPSPLogg_Work
     ''' <summary>
-    ''' An existing file gets CRLF before the new text, and a new file gets the text alone, so
-    ''' the file never ends in a line break. Nothing is written if the folder is missing, and
-    ''' the result is then False.
+    ''' A file with text gets CRLF before the new text, and a new or empty file gets the text
+    ''' alone, so the file never ends in a line break. Nothing is written if the folder is
+    ''' missing, and the result is then False.
     ''' </summary>
     Function log_this(ByVal bLogging As Boolean, ByVal LogFileName As String, ByVal LogText As String) As Boolean
         On Error Resume Next
         'Auf Exist überprüfen!!!!
         Dim info As New FileInfo(LogFileName)
         If bLogging = True Then
-            If Len(Dir(LogFileName)) > 0 Then
+            If Len(Dir(LogFileName)) > 0 AndAlso FileLen(LogFileName) > 0 Then
                 'Datei vorhanden; Pfad wieder abfriemeln
                 If info.Directory.Exists Then
                     LogText = vbCrLf & LogText

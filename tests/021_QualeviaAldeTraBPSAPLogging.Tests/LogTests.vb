@@ -54,7 +54,7 @@ Public Class LogTests
         Assert.True(eintrag.Log_these_props())
 
         Dim text As String = Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(log))
-        Assert.Equal("14.12.2026" & vbTab & "10.05" & vbTab & "Import PSP" & vbTab & "Prüfhalle_2,5" & vbTab & New clsMyUserNo2().GetUserName() & vbTab & "k.Fehler", text.TrimStart(ChrW(13), ChrW(10)))
+        Assert.Equal("14.12.2026" & vbTab & "10.05" & vbTab & "Import PSP" & vbTab & "Prüfhalle_2,5" & vbTab & New clsMyUserNo2().GetUserName() & vbTab & "k.Fehler", text)
     End Sub
 
     <Fact>
