@@ -310,7 +310,7 @@ Partial Public Class frmStart
 
         For Each sItem As String In sConstSTRUKTURID
             If InStr(sItem, "BKBNETBEZ", CompareMethod.Binary) = 0 Then
-                sItem = Replace(sItem, " ", "")
+                sItem = sItem.Replace(" ", "")
             End If
             If sItem.StartsWith("#") Then
                 Dim sZahl As String = sItem.Substring("#".Length)

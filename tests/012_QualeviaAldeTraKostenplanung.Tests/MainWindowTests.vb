@@ -106,7 +106,8 @@ Public Class MainWindowTests
 
     ''' <summary>
     ''' A call from the start menu (frmStart's command line) is split into its action and ids; the
-    ''' blanks of every item but the estimate's name are dropped.
+    ''' blanks of every item but the estimate's name are dropped. A start without arguments (an empty
+    ''' command line) is no call and sets nothing.
     ''' </summary>
     <Fact>
     Public Sub StartMenuCallIsSplitIntoItsIds()
@@ -116,8 +117,11 @@ Public Class MainWindowTests
         Dim form As frmStart = Nothing
         TestSetup.Run(Sub() form = New frmStart)
         parse.Invoke(form, values)
+        Dim ohne As Object() = {"", 0, 0, 0, "", 0, ""}
+        parse.Invoke(form, ohne)
         form.Dispose()
         Assert.Equal({1400, 0, 11, "2024-01", 21, "Kosten schätzung"}, values.Skip(1))
+        Assert.Equal({0, 0, 0, "", 0, ""}, ohne.Skip(1))
     End Sub
 
     ''' <summary>The rate typed in the dialog of a new estimate is the one it gets.</summary>
