@@ -32,7 +32,7 @@ Public Class cBaseKalk_Ele
 
     <IsDBField(IsPrimeryKey:=True, IsAutoIncrement:=True)> Public Property ID() As Integer
     <IsDBField(IsSecondaryKey:=True)> Public Property KalkulationsID() As Integer
-    <IsDBField(LenText:=50)> Public Property HierKey() As String
+    <IsDBField(IsSecondaryKey:=True, LenText:=50)> Public Property HierKey() As String
     <IsDBField(LenText:=50)> Public Property HierParentKey() As String
     <IsDBField()> Public Property Sortnumber() As Double
     <IsDBField(LenText:=10)> Public Property BechKZ() As String

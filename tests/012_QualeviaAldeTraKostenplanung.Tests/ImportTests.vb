@@ -324,6 +324,8 @@ Public Class ImportTests
         File.WriteAllBytes(datei, New Byte() {})
         Call New cBaseKalk_Ele With {.FullDatabaseName = datei, .KalkulationsID = kalkulation.Id, .HierKey = "E1", .HierParentKey = "PRJK-62", .Sortnumber = 1,
                                     .BechKZ = "E", .ElementTyp = "FEINELEMENT", .Nummer = "E1", .Kurztext = "Bodenplatte", .Einheit = "m2", .Preis = 50D}.Speichern()
+        Call New cBaseKalk_Ele With {.FullDatabaseName = datei, .KalkulationsID = kalkulation.Id, .HierKey = "E2", .HierParentKey = "PRJK-62", .Sortnumber = 2,
+                                    .BechKZ = "E", .ElementTyp = "FEINELEMENT", .Nummer = "E2", .Kurztext = "Außenwand", .Einheit = "m2", .Preis = 80D}.Speichern()
 
         Dim neu As String = ""
         MitSchaetzung(620, 6200,
@@ -336,7 +338,7 @@ Public Class ImportTests
                 neu = TestSetup.Find(Of TreeView)(form, "tvProjekte").SelectedNode.Text
             End Sub)
         Assert.Equal("K1", neu)
-        Dim zeilen = Lies(WinPfad("BKB") & "K-62.BP3KS", "SELECT Kennung, Nr, Bezeichnung FROM BKBNetDetail WHERE KoID <> 6200 AND Kennung <> 'PRONR'")
-        Assert.Equal("ELENR E1 Bodenplatte", CStr(Assert.Single(zeilen)("KENNUNG")) & " " & CStr(zeilen(0)("NR")) & " " & CStr(zeilen(0)("BEZEICHNUNG")))
+        Dim zeilen = Lies(WinPfad("BKB") & "K-62.BP3KS", "SELECT Kennung, Nr, Bezeichnung FROM BKBNetDetail WHERE KoID <> 6200 AND Kennung <> 'PRONR' ORDER BY LfdNr")
+        Assert.Equal({"ELENR E1 Bodenplatte", "ELENR E2 Außenwand"}, zeilen.Select(Function(z) CStr(z("KENNUNG")) & " " & CStr(z("NR")) & " " & CStr(z("BEZEICHNUNG"))))
     End Sub
 End Class
