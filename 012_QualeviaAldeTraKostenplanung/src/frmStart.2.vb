@@ -133,6 +133,8 @@ Public Partial Class frmStart
                     clsBaudatenCollection = New Collection
 
                     bUebernahme = True
+                    ' Each new position is the place of the next, so the positions keep their order.
+                    Dim AnkerBKBNetDetail As cKoBKBNetDetail = ParentBKBNetDetail
 
                     For Each sirAdos As bp_GetBaudaten.clsGetBaudaten In clsBaudaten.colSirBaudaten
 
@@ -218,23 +220,23 @@ Public Partial Class frmStart
 
 
                         'Suchen des Parents
-                        If ParentBKBNetDetail.DetailIsPOSITION Or ParentBKBNetDetail.DetailIsUEBERSCHRIFT Or ParentBKBNetDetail.DetailIsROOTELEMENT Then
+                        If AnkerBKBNetDetail.DetailIsPOSITION Or AnkerBKBNetDetail.DetailIsUEBERSCHRIFT Or AnkerBKBNetDetail.DetailIsROOTELEMENT Then
 
-                            ParentID = ParentBKBNetDetail.KoBKBNetParent.GetParent(ParentBKBNetDetail).ID
-                            ID = ParentBKBNetDetail.ID
-                            'suchen eines nach ParentBKBNetDetail befindlichen Nachbarn
+                            ParentID = AnkerBKBNetDetail.KoBKBNetParent.GetParent(AnkerBKBNetDetail).ID
+                            ID = AnkerBKBNetDetail.ID
+                            'suchen eines nach AnkerBKBNetDetail befindlichen Nachbarn
                             Dim insertBefore As CKoBKBNetDetail
-                            insertBefore = ParentBKBNetDetail.KoBKBNetParent.GetNachbarNext(ParentBKBNetDetail)
+                            insertBefore = AnkerBKBNetDetail.KoBKBNetParent.GetNachbarNext(AnkerBKBNetDetail)
                             If Not insertBefore Is Nothing Then
                                 newlID = insertBefore.ID
                             Else
                                 newlID = 0
                             End If
                         Else
-                            ParentID = ParentBKBNetDetail.ID
+                            ParentID = AnkerBKBNetDetail.ID
                             ID = 0
                             Dim insertBefore As CKoBKBNetDetail
-                            insertBefore = ParentBKBNetDetail.KoBKBNetParent.GetFirstChild(ParentBKBNetDetail)
+                            insertBefore = AnkerBKBNetDetail.KoBKBNetParent.GetFirstChild(AnkerBKBNetDetail)
                             If Not insertBefore Is Nothing Then
                                 newlID = insertBefore.ID
                             Else
@@ -278,6 +280,7 @@ Public Partial Class frmStart
 
                         If Not newKoBKBNetDetail Is Nothing Then
                             clsBaudatenCollection.Add(newKoBKBNetDetail)
+                            AnkerBKBNetDetail = newKoBKBNetDetail
                             ff = ff + 1
                         End If
 

@@ -444,24 +444,27 @@ Public Class SourceTests
     ''' Positions from SIRADOS: SIRADOS LIVE can't be started here (its desktop program is outside,
     ''' and the online version would open in the default browser, which this machine does not name:
     ''' the code's message shows it). The building data dragged from SIRADOS (its MDI text) onto a
-    ''' cost group go below it, each with its unit and from-price.
+    ''' cost group go first below it in the order they came, each with its unit and from-price.
     ''' </summary>
     <Fact>
     Public Sub SiradosPositionsDroppedOnACostGroupGoBelowIt()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(2304, "H3-05", 23040)
+        Position(kg, "0010", "Fassade", 40, 90D)
         Dim baudaten As String = String.Join(vbCrLf, "[FORMAT]a;ASCII;Format[END]", "#BEGIN[OBJECT]0", "[EINTRAG]01;UEBERSCHRIFT[END]", "[KURZTEXT]a;Rohbau[END]",
             "#BEGIN[OBJECT]1", "[EINTRAG]012.0010;POSITION[END]", "[KURZTEXT]a;Mauerwerk der Innenwand[END]", "[LANGTEXT]a;Mauerwerk der Innenwand aus Kalksandstein,",
-            "d = 17,5 cm[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;70[END]", "[MITTELPREIS]a;80[END]", "[BISPREIS]a;95[END]", "#END[OBJECT]1", "#END[OBJECT]0", "[EMDIE]")
+            "d = 17,5 cm[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;70[END]", "[MITTELPREIS]a;80[END]", "[BISPREIS]a;95[END]", "#END[OBJECT]1",
+            "#BEGIN[OBJECT]1", "[EINTRAG]012.0020;POSITION[END]", "[KURZTEXT]a;Mauerwerk der Außenwand[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;110[END]", "#END[OBJECT]1",
+            "#END[OBJECT]0", "[EMDIE]")
         Dim messages = MitSchaetzung(2304, 23040,
             Sub(form, grid)
                 Klick(form, "RibbonButtonPosEinfSirados")
                 MainWindowUser.DropText(grid, GridZeile(grid, kg), baudaten, DragDropEffects.Copy)
             End Sub)
         Assert.Contains(messages, Function(m) m.StartsWith("SIRADOS LIVE konnte nicht gestartet werden"))
-        Dim zeile = Assert.Single(Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID))
-        Assert.Equal("012.0010", CStr(zeile("NR")))
-        Assert.Equal("Mauerwerk der Innenwand", CStr(zeile("BEZEICHNUNG")))
-        Assert.Equal("m2", CStr(zeile("DIMENSION")))
-        Assert.Equal(70D, CDec(zeile("EP")))
+        Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
+        Assert.Equal({"012.0010", "012.0020", "0010"}, zeilen.Select(Function(z) CStr(z("NR"))))
+        Assert.Equal("Mauerwerk der Innenwand", CStr(zeilen(0)("BEZEICHNUNG")))
+        Assert.Equal({"m2", "m2"}, zeilen.Take(2).Select(Function(z) CStr(z("DIMENSION"))))
+        Assert.Equal({70D, 110D}, zeilen.Take(2).Select(Function(z) CDec(z("EP"))))
     End Sub
 End Class
