@@ -152,7 +152,7 @@ Public Class clsProjTree
 
         ' Released on both paths, after OutAufrufparameter has been read, because the COM object
         ' is not usable once released.
-        Marshal.ReleaseComObject(rCreaProj)
+        If Marshal.IsComObject(rCreaProj) Then Marshal.ReleaseComObject(rCreaProj)
         rCreaProj = Nothing
 
     End Function

@@ -334,7 +334,7 @@ Partial Public Class frmProjTree
         ' The flag is read before the COM object is released, because the object cannot be used
         ' afterwards.
         berSet = creaProjNet.bSetBerechtigungenInDic
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(creaProjNet)
+        If System.Runtime.InteropServices.Marshal.IsComObject(creaProjNet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(creaProjNet)
         If newProId > 0 Then
             ' The logged-in user's rights for the new project are written into the rights
             ' dictionary.

@@ -204,6 +204,37 @@ Public Class ProjectTreeToolTests
         Assert.Equal("#3200" & S & "STRUKTURID:2" & S & "PRJID:12" & S & "PRJ:2024-02" & S & "LVID:31" & S & "LVNR:01", tree.OutAufrufparameter)
     End Sub
 
+    ''' <summary>
+    ''' A new project from the start menu's call (clsProjTree.CreateProjekt): the user gives its number
+    ''' and description in the create dialog; the project stands, open, in the structure given, and the
+    ''' call parameters name it.
+    ''' </summary>
+    <Fact>
+    Public Sub CreatesAProjectInAStructure()
+        Dim tree As New clsProjTree
+        Dim id As Integer
+        Try
+            TestSetup.Run(Sub() id = tree.CreateProjekt(3),
+                Sub(dialog)
+                    Dim felder = Alle(dialog).OfType(Of TextBox)().ToList()
+                    felder(0).Text = "2025-03"
+                    felder(1).Text = "Neubau Sporthalle"
+                    Alle(dialog).OfType(Of Button)().Single(Function(b) b.Text = "OK").PerformClick()
+                End Sub)
+            Dim projekt = Assert.Single(Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(TestSetup.ProjektDB, "SELECT ID, ProBez, StrukturId, Projektstatus FROM Projekt WHERE ProNr = '2025-03'"))
+            Assert.Equal({id, 3}, {CInt(projekt("ID")), CInt(projekt("STRUKTURID"))})
+            Assert.Equal("Neubau Sporthalle", CStr(projekt("PROBEZ")))
+            Assert.True(CBool(projekt("PROJEKTSTATUS")))
+            Assert.Equal("#0" & S & "STRUKTURID:3" & S & "PRJID:" & id & S & "PRJ:2025-03", tree.OutAufrufparameter)
+        Finally
+            TestSetup.Execute(TestSetup.ProjektDB, "DELETE FROM Projekt WHERE ProNr = ?", "2025-03")
+        End Try
+    End Sub
+
+    Private Shared Function Alle(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Alle(c)))
+    End Function
+
     <Fact>
     Public Sub AddsAndDeletesAStructureLevel()
         Bechwin_Schreiben("bp_ProjTreeNet", "ShowStruktur", -1)
