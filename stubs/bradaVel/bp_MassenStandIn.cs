@@ -1,10 +1,14 @@
 // Stand-in for the quantity take-off form bp_Massen of the outside component bradaVel (a VB6
 // program that is not to be had). It holds what the caller hands it and answers through the
-// events the callers handle: NewFill opens the form for one position, Save reports the quantity
-// sum through MassenSaved, bHide closes the form and reports MassenClosed. It shows no window.
+// events the callers handle: NewFill opens the form for one position, Save reports the sum of the
+// position's quantity lines in its database through MassenSaved, bHide closes the form and reports
+// MassenClosed. It shows no window.
 namespace bradaVel
 {
+    using System;
+    using System.IO;
     using System.Runtime.InteropServices;
+    using OleDbStandIn;
 
     [ProgId("bradaVel.bp_Massen"), ClassInterface(ClassInterfaceType.None)]
     public class bp_MassenStandIn : bp_Massen
@@ -64,12 +68,34 @@ namespace bradaVel
         }
 
         /// <summary>
-        /// Saves the quantities: reports their sum and whether the position is reckoned with them.
+        /// Saves the quantities: reports their sum and whether the position is reckoned with them
+        /// (it has quantity lines). The sum is that of the position's lines (TabMassen of sKennVon
+        /// and lIdVon in sDBPfad\sDBDatei) without a mark KZ, as the quantity library sums them, each
+        /// line's formula worked out by the library's evaluator.
         /// </summary>
         public bool Save(ref bool bMitMessage)
         {
-            double sum = dMasSum;
-            bool withQuantities = bMitMas;
+            double sum = 0;
+            bool withQuantities = false;
+            using (var connection = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path.Combine(sDBPfad, sDBDatei)))
+            using (var command = new OleDbCommand("SELECT RechenText, KZ FROM TabMassen WHERE KennVon = ? AND IdVon = ?", connection))
+            {
+                command.Parameters.AddWithValue("?", Convert.ToString(sKennVon));
+                command.Parameters.AddWithValue("?", lIdVon);
+                connection.Open();
+                using (var reader = command.ExecuteReader())
+                {
+                    while (reader.Read())
+                    {
+                        withQuantities = true;
+                        if (Convert.ToString(reader["KZ"]) != "") continue;
+                        string formula = Convert.ToString(reader["RechenText"]);
+                        sum += Qualevia.AldeTra.BPMassen.modEvaluate.EVALUATE(ref formula);
+                    }
+                }
+            }
+            dMasSum = sum;
+            bMitMas = withQuantities;
             MassenSaved?.Invoke(ref sum, ref withQuantities);
             bMasChanged = false;
             return true;

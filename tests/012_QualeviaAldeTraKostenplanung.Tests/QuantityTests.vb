@@ -7,13 +7,18 @@ Imports Xunit
 Public Class QuantityTests
 
     ''' <summary>
-    ''' The ribbon's Massenberechnung opens the quantity form on the current position; the sum that
-    ''' the form saves becomes the position's quantity and, with its unit price, its estimated value.
+    ''' The ribbon's Massenberechnung opens the quantity form on the current position; the sum of its
+    ''' quantity lines that the form saves becomes the position's quantity and, with its unit price,
+    ''' its estimated value.
     ''' </summary>
     <Fact>
     Public Sub MassenberechnungTakesTheSavedSumIntoThePosition()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(310, "Q-31", 3100)
         Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 10, 50D)
+        ' The quantity lines of the position in the estimate file: 7.5 and 5 m2.
+        For Each linie In {(1, "2,5 * 3"), (2, "(4 - 1,5) * 2")}
+            TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMassen (KennVon, IdVon, MasZl, MasAdr, RechenText) VALUES (?, ?, ?, ?, ?)", "KSDETAIL", wand.ID, linie.Item1, CStr(linie.Item1), linie.Item2)
+        Next
 
         MitSchaetzung(310, 3100,
             Sub(form, grid)
@@ -25,9 +30,7 @@ Public Class QuantityTests
                 Assert.Equal({"KSDETAIL", CObj(wand.ID), 3100, 310}, {massen.sKennVon, massen.lIdVon, massen.lLVIdInPro, massen.lProId})
                 Assert.Equal("Q-31.BP3KS", massen.sDBDatei)
 
-                ' The user enters quantities in the form and saves: 12.5 m2.
-                massen.dMasSum = 12.5
-                massen.bMitMas = True
+                ' The user saves the quantities in the form.
                 massen.Save(False)
                 Assert.Equal("12.500", grid.TextMatrix(grid.Row, grid.ColIndex("MENGE")).Replace(",", "."))
             End Sub)
