@@ -222,7 +222,7 @@ Public Class SourceTests
 
     ''' <summary>
     ''' DBD-BIM elements: the program opens a session at the DBD-BIM service (its stand-in on this
-    ''' machine, the address a setting of the client library), asking the user for the DBD-BIM login,
+    ''' machine, at the address that the program's configuration names), asking the user for the DBD-BIM login,
     ''' which it keeps; then its page. The page's takeover of an element (done here as the page does it)
     ''' brings the element, its quantity asked from the user and its work item below the current cost
     ''' group.
@@ -231,7 +231,10 @@ Public Class SourceTests
     Public Sub DbdBimElementArrivesAfterTheLoginWithTheAskedQuantity()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(2402, "H4-02", 24020)
         Dim settings = CType(Type.GetType("bp_DBDBimClientLibraryV2.My.MySettings, bpDBDBimClientLibraryV2").GetProperty("Default").GetValue(Nothing), System.Configuration.SettingsBase)
-        settings("BIMServiceUrl") = "http://127.0.0.1:47124/bim/soap"
+        ' The program's configuration names the service's address (the test process's own is the test's).
+        Dim programm = Configuration.ConfigurationManager.OpenExeConfiguration(GetType(frmStart).Assembly.Location)
+        Dim adresse As String = CType(programm.GetSection("applicationSettings/bp_DBDBimClientLibraryV2.My.MySettings"), Configuration.ClientSettingsSection).Settings.Get("BIMServiceUrl").Value.ValueXml.InnerText
+        settings("BIMServiceUrl") = adresse
         ' No DBD-BIM login is stored yet.
         Calletra_Schreiben("DBD-BIM", "OnlineUser", "")
         Calletra_Schreiben("DBD-BIM", "UseOffline", "0")
@@ -242,7 +245,7 @@ Public Class SourceTests
         Dim vorher As Object = handler.GetValue(Nothing)
         handler.SetValue(Nothing, New Threading.ThreadExceptionEventHandler(Sub(s, e) Return))
         Try
-            Using server As New DBDServices.BimService("http://127.0.0.1:47124/bim/", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bim.xml"))
+            Using server As New DBDServices.BimService(adresse.Substring(0, adresse.LastIndexOf("/"c) + 1), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bim.xml"))
                 Using WebPage.Page.WhenOpen("TfrmGUI",
                     Sub(seite)
                         Using client As New Net.WebClient
