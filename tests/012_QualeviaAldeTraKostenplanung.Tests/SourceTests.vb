@@ -55,7 +55,7 @@ Public Class SourceTests
         NeueDatenbank(lv)
         Call New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseLV With {.ID = -1, .FullDatabaseName = lv}.Laden_NoMsg()
         Dim ids As New List(Of String)
-        For Each lvPosition In {("01.0010", "Mauerwerk", 12.5, 80D), ("01.0020", "Innenputz", 30.0, 20D)}
+        For Each lvPosition In {("01.0010", "Mauerwerk", 12.5, 80D), ("01.0020", "Innenputz", 30.0, 20D), ("01.0030", "Estrich", 45.0, 25D)}
             Dim zeile As New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseLV With {.FullDatabaseName = lv, .PosNr = lvPosition.Item1.Replace(".", ""), .PosNrForm = lvPosition.Item1, .LfdNr = ids.Count + 1, .sHierStufe = "P",
                                            .PosKZ = "", .GAEBPosKZ = "", .Kurztext = lvPosition.Item2, .Dimension = "m2", .LVMenge = lvPosition.Item3, .EPInklZu = lvPosition.Item4}
             zeile.Speichern()
@@ -74,9 +74,9 @@ Public Class SourceTests
         ' AVA is an outside program: its call is shown.
         Assert.Contains(messages, Function(m) m.EndsWith("ava.exe"))
         Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Bezeichnung, Menge, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
-        Assert.Equal({"Mauerwerk", "Innenputz"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
-        Assert.Equal({12.5, 30.0}, zeilen.Select(Function(z) CDbl(z("MENGE"))))
-        Assert.Equal({80D, 20D}, zeilen.Select(Function(z) CDec(z("EP"))))
+        Assert.Equal({"Mauerwerk", "Innenputz", "Estrich"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
+        Assert.Equal({12.5, 30.0, 45.0}, zeilen.Select(Function(z) CDbl(z("MENGE"))))
+        Assert.Equal({80D, 20D, 25D}, zeilen.Select(Function(z) CDec(z("EP"))))
     End Sub
 
     ''' <summary>An element as the element catalogue sends it (its XML, one rough element of KG 340).</summary>
