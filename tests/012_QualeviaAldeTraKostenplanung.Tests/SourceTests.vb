@@ -55,7 +55,7 @@ Public Class SourceTests
         NeueDatenbank(lv)
         Call New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseLV With {.ID = -1, .FullDatabaseName = lv}.Laden_NoMsg()
         Dim ids As New List(Of String)
-        For Each lvPosition In {("01.0010", "Mauerwerk", 12.5, 80D), ("01.0020", "Innenputz", 30.0, 20D)}
+        For Each lvPosition In {("01.0010", "Mauerwerk", 12.5, 80D), ("01.0020", "Innenputz", 30.0, 20D), ("01.0030", "Estrich", 45.0, 25D)}
             Dim zeile As New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseLV With {.FullDatabaseName = lv, .PosNr = lvPosition.Item1.Replace(".", ""), .PosNrForm = lvPosition.Item1, .LfdNr = ids.Count + 1, .sHierStufe = "P",
                                            .PosKZ = "", .GAEBPosKZ = "", .Kurztext = lvPosition.Item2, .Dimension = "m2", .LVMenge = lvPosition.Item3, .EPInklZu = lvPosition.Item4}
             zeile.Speichern()
@@ -74,9 +74,9 @@ Public Class SourceTests
         ' AVA is an outside program: its call is shown.
         Assert.Contains(messages, Function(m) m.EndsWith("ava.exe"))
         Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Bezeichnung, Menge, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
-        Assert.Equal({"Mauerwerk", "Innenputz"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
-        Assert.Equal({12.5, 30.0}, zeilen.Select(Function(z) CDbl(z("MENGE"))))
-        Assert.Equal({80D, 20D}, zeilen.Select(Function(z) CDec(z("EP"))))
+        Assert.Equal({"Mauerwerk", "Innenputz", "Estrich"}, zeilen.Select(Function(z) CStr(z("BEZEICHNUNG"))))
+        Assert.Equal({12.5, 30.0, 45.0}, zeilen.Select(Function(z) CDbl(z("MENGE"))))
+        Assert.Equal({80D, 20D, 25D}, zeilen.Select(Function(z) CDec(z("EP"))))
     End Sub
 
     ''' <summary>An element as the element catalogue sends it (its XML, one rough element of KG 340).</summary>
@@ -222,7 +222,7 @@ Public Class SourceTests
 
     ''' <summary>
     ''' DBD-BIM elements: the program opens a session at the DBD-BIM service (its stand-in on this
-    ''' machine, the address a setting of the client library), asking the user for the DBD-BIM login,
+    ''' machine, at the address that the program's configuration names), asking the user for the DBD-BIM login,
     ''' which it keeps; then its page. The page's takeover of an element (done here as the page does it)
     ''' brings the element, its quantity asked from the user and its work item below the current cost
     ''' group.
@@ -231,7 +231,10 @@ Public Class SourceTests
     Public Sub DbdBimElementArrivesAfterTheLoginWithTheAskedQuantity()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(2402, "H4-02", 24020)
         Dim settings = CType(Type.GetType("bp_DBDBimClientLibraryV2.My.MySettings, bpDBDBimClientLibraryV2").GetProperty("Default").GetValue(Nothing), System.Configuration.SettingsBase)
-        settings("BIMServiceUrl") = "http://127.0.0.1:47124/bim/soap"
+        ' The program's configuration names the service's address (the test process's own is the test's).
+        Dim programm = Configuration.ConfigurationManager.OpenExeConfiguration(GetType(frmStart).Assembly.Location)
+        Dim adresse As String = CType(programm.GetSection("applicationSettings/bp_DBDBimClientLibraryV2.My.MySettings"), Configuration.ClientSettingsSection).Settings.Get("BIMServiceUrl").Value.ValueXml.InnerText
+        settings("BIMServiceUrl") = adresse
         ' No DBD-BIM login is stored yet.
         Calletra_Schreiben("DBD-BIM", "OnlineUser", "")
         Calletra_Schreiben("DBD-BIM", "UseOffline", "0")
@@ -242,7 +245,7 @@ Public Class SourceTests
         Dim vorher As Object = handler.GetValue(Nothing)
         handler.SetValue(Nothing, New Threading.ThreadExceptionEventHandler(Sub(s, e) Return))
         Try
-            Using server As New DBDServices.BimService("http://127.0.0.1:47124/bim/", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bim.xml"))
+            Using server As New DBDServices.BimService(adresse.Substring(0, adresse.LastIndexOf("/"c) + 1), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bim.xml"))
                 Using WebPage.Page.WhenOpen("TfrmGUI",
                     Sub(seite)
                         Using client As New Net.WebClient
@@ -444,24 +447,27 @@ Public Class SourceTests
     ''' Positions from SIRADOS: SIRADOS LIVE can't be started here (its desktop program is outside,
     ''' and the online version would open in the default browser, which this machine does not name:
     ''' the code's message shows it). The building data dragged from SIRADOS (its MDI text) onto a
-    ''' cost group go below it, each with its unit and from-price.
+    ''' cost group go first below it in the order they came, each with its unit and from-price.
     ''' </summary>
     <Fact>
     Public Sub SiradosPositionsDroppedOnACostGroupGoBelowIt()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(2304, "H3-05", 23040)
+        Position(kg, "0010", "Fassade", 40, 90D)
         Dim baudaten As String = String.Join(vbCrLf, "[FORMAT]a;ASCII;Format[END]", "#BEGIN[OBJECT]0", "[EINTRAG]01;UEBERSCHRIFT[END]", "[KURZTEXT]a;Rohbau[END]",
             "#BEGIN[OBJECT]1", "[EINTRAG]012.0010;POSITION[END]", "[KURZTEXT]a;Mauerwerk der Innenwand[END]", "[LANGTEXT]a;Mauerwerk der Innenwand aus Kalksandstein,",
-            "d = 17,5 cm[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;70[END]", "[MITTELPREIS]a;80[END]", "[BISPREIS]a;95[END]", "#END[OBJECT]1", "#END[OBJECT]0", "[EMDIE]")
+            "d = 17,5 cm[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;70[END]", "[MITTELPREIS]a;80[END]", "[BISPREIS]a;95[END]", "#END[OBJECT]1",
+            "#BEGIN[OBJECT]1", "[EINTRAG]012.0020;POSITION[END]", "[KURZTEXT]a;Mauerwerk der Außenwand[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;110[END]", "#END[OBJECT]1",
+            "#END[OBJECT]0", "[EMDIE]")
         Dim messages = MitSchaetzung(2304, 23040,
             Sub(form, grid)
                 Klick(form, "RibbonButtonPosEinfSirados")
                 MainWindowUser.DropText(grid, GridZeile(grid, kg), baudaten, DragDropEffects.Copy)
             End Sub)
         Assert.Contains(messages, Function(m) m.StartsWith("SIRADOS LIVE konnte nicht gestartet werden"))
-        Dim zeile = Assert.Single(Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID))
-        Assert.Equal("012.0010", CStr(zeile("NR")))
-        Assert.Equal("Mauerwerk der Innenwand", CStr(zeile("BEZEICHNUNG")))
-        Assert.Equal("m2", CStr(zeile("DIMENSION")))
-        Assert.Equal(70D, CDec(zeile("EP")))
+        Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
+        Assert.Equal({"012.0010", "012.0020", "0010"}, zeilen.Select(Function(z) CStr(z("NR"))))
+        Assert.Equal("Mauerwerk der Innenwand", CStr(zeilen(0)("BEZEICHNUNG")))
+        Assert.Equal({"m2", "m2"}, zeilen.Take(2).Select(Function(z) CStr(z("DIMENSION"))))
+        Assert.Equal({70D, 110D}, zeilen.Take(2).Select(Function(z) CDec(z("EP"))))
     End Sub
 End Class
