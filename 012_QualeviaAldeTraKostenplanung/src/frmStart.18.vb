@@ -126,9 +126,9 @@ Partial Public Class frmStart
                                 isOhneGP = clsKoPosTypen.Liste(postyp).OhneGP
                             End If
 
-                            ' Both branches set italics and back colour, so a row whose position
+                            ' Both branches set italics and text colour, so a row whose position
                             ' type changed since the last pass loses its previous look.
-                            ' DIFFBUDGETSCHAETZ is left out of the back colour in both cases.
+                            ' DIFFBUDGETSCHAETZ keeps its own text colour in both cases.
                             If isOhneGP Then
                                 .Cell(cs.flexcpFontItalic, iRow, .ColIndex("NR")) = True
                                 .Cell(cs.flexcpFontItalic, iRow, .ColIndex("BEZEICHNUNG")) = True
@@ -138,7 +138,7 @@ Partial Public Class frmStart
 
                                 For i As Integer = .FixedCols To .Cols - 1
                                     If i <> .ColIndex("DIFFBUDGETSCHAETZ") Then
-                                        .Cell(cs.flexcpBackColor, iRow, i) = Color.Gray
+                                        .Cell(cs.flexcpForeColor, iRow, i) = Color.Gray
                                     End If
                                 Next
                             Else
@@ -150,7 +150,7 @@ Partial Public Class frmStart
 
                                 For i As Integer = .FixedCols To .Cols - 1
                                     If i <> .ColIndex("DIFFBUDGETSCHAETZ") Then
-                                        .Cell(cs.flexcpBackColor, iRow, i) = Color.Black
+                                        .Cell(cs.flexcpForeColor, iRow, i) = Color.Black
                                     End If
                                 Next
                             End If
@@ -169,7 +169,7 @@ Partial Public Class frmStart
                                 ' and their icon shows whether that estimate is computed.
                                 If kobkbd.DetailIsHIERARCHIE OrElse kobkbd.DetailIsUEBERSCHRIFT Then
                                     For i As Integer = .FixedCols To .Cols - 1
-                                        .Cell(cs.flexcpForeColor, iRow, i) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, i) = sperrFarbeFlex
                                     Next
                                     Dim imgkey As String = ""
                                     If kobkbd.DetailIsHIERARCHIE Then
@@ -225,87 +225,87 @@ Partial Public Class frmStart
                                     ' type locks them all.
                                     If kobkbd.Kennung = "DINNR" Or kobkbd.Kennung = "FRENR" Then
                                         If hasDIN06 And kobkbd.Kennung = "DINNR" Then
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN06NR")) = sperrFarbeFlex
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN06NR")) = sperrFarbeFlex
                                         Else
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN06NR")) = farbwert
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN06NR")) = farbwert
                                         End If
                                         If hasDIN18 And kobkbd.Kennung = "DINNR" Then
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN18NR")) = sperrFarbeFlex
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN18NR")) = sperrFarbeFlex
                                         Else
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN18NR")) = farbwert
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN18NR")) = farbwert
                                         End If
                                         If hasDINKGS18 And kobkbd.Kennung = "DINNR" Then
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("DINFREINR")) = sperrFarbeFlex
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("DINFREINR")) = sperrFarbeFlex
                                         Else
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("DINFREINR")) = farbwert
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("DINFREINR")) = farbwert
                                         End If
                                         If hasLB And kobkbd.Kennung = "DINNR" Then
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("LBNR")) = sperrFarbeFlex
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("LBNR")) = sperrFarbeFlex
                                         Else
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("LBNR")) = farbwert
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("LBNR")) = farbwert
                                         End If
                                     Else
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN06NR")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN18NR")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIN18NR")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("DINFREINR")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("LBNR")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN06NR")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN18NR")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIN18NR")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("DINFREINR")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("LBNR")) = sperrFarbeFlex
                                     End If
 
                                     If isLOSNR Then
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("NR")) = farbwert
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("BEZEICHNUNG")) = farbwert
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("NR")) = farbwert
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("BEZEICHNUNG")) = farbwert
                                     Else
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("NR")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("BEZEICHNUNG")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("NR")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("BEZEICHNUNG")) = sperrFarbeFlex
                                     End If
 
                                     ' Tax, quantity flag and budget difference columns are always
                                     ' locked on non-heading rows.
-                                    .Cell(cs.flexcpForeColor, iRow, icol) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, icolmwst) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, iColdiffbudget) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, iColmwstneu) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("MWST")) = farbwert
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("BEMERKUNG")) = farbwert
+                                    .Cell(cs.flexcpBackColor, iRow, icol) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, icolmwst) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, iColdiffbudget) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, iColmwstneu) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("MWST")) = farbwert
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("BEMERKUNG")) = farbwert
 
                                     ' The project row's position type is locked. All other rows
                                     ' take the row colour.
                                     If kobkbd.Kennung = "PRONR" Then
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("POSTYP")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("POSTYP")) = sperrFarbeFlex
                                     Else
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("POSTYP")) = farbwert
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("POSTYP")) = farbwert
                                     End If
 
                                     ' GPBUDGET is locked for all rows while the budget is locked
                                     ' project-wide. Otherwise it is locked only where the row's
                                     ' budget is computed.
                                     If KoProjektAktuell.KoBKBNetAktuell.GPBudgetGesperrt Then
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPBUDGET")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPBUDGET")) = sperrFarbeFlex
                                     Else
                                         If kobkbd.GPBudgetErrechnet Then
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPBUDGET")) = sperrFarbeFlex
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPBUDGET")) = sperrFarbeFlex
                                         Else
-                                            .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPBUDGET")) = farbwert
+                                            .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPBUDGET")) = farbwert
                                         End If
                                     End If
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGPSCHAETZ")) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EPPROBRI")) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EPPROBGF")) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EPPROWF")) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EPPROHNF")) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGPSCHAETZ")) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EPPROBRI")) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EPPROBGF")) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EPPROWF")) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EPPROHNF")) = sperrFarbeFlex
 
                                     ' A computed estimate locks the input columns. Cost group rows
                                     ' and free cost group rows that are not of type POSITION are
                                     ' marked with a sum icon.
                                     If kobkbd.GPSchaetzErrechnet Then
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSION")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSIONONLY")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("KENNWERTONLY")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("MENGE")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
-                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSION")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSIONONLY")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("KENNWERTONLY")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("MENGE")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
                                         If kobkbd.Kennung = "DINNR" Then
                                             Dim imgkey As String = "flex_kgsum"
                                             .Cell(cs.flexcpPicture, iRow, .ColIndex("NR"), iRow, .ColIndex("NR")) = imlFlex.Images(imgkey)
@@ -326,17 +326,17 @@ Partial Public Class frmStart
                                                 ' only.
                                                 If kobkbd.TextQuelle.ToUpper = "DBD-KOSELE" OrElse kobkbd.TextQuelle.ToUpper = "DBD-BIMELE" Then
                                                     'hier wird die Farbe immer von Kosen Elementen übernommen
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSION")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSIONONLY")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("KENNWERTONLY")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSION")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSIONONLY")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("KENNWERTONLY")) = sperrFarbeFlex
                                                     If kobkbd.TextQuelle.ToUpper = "DBD-KOSELE" Then
-                                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("MENGE")) = sperrFarbeFlex
+                                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("MENGE")) = sperrFarbeFlex
                                                     Else
-                                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("MENGE")) = farbwert
+                                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("MENGE")) = farbwert
                                                     End If
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
                                                 End If
                                             End If
                                         Else
@@ -351,33 +351,33 @@ Partial Public Class frmStart
                                             Dim dimTyp As Integer = KoProjektAktuell.KoBKBNetAktuell.WhatIsDimension([dim])
                                             Select Case dimTyp
                                                 Case -1, 0, 3
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSION")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSIONONLY")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("KENNWERTONLY")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("MENGE")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EP")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPSCHAETZ")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSION")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSIONONLY")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("KENNWERTONLY")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("MENGE")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EP")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPSCHAETZ")) = farbwert
                                                     If dimTyp = -1 Or dimTyp = 3 Then
-                                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = farbwert
+                                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = farbwert
                                                     Else
-                                                        .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
+                                                        .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
                                                     End If
                                                 Case 1
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSION")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSIONONLY")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("KENNWERTONLY")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("MENGE")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EP")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSION")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSIONONLY")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("KENNWERTONLY")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("MENGE")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EP")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
                                                 Case 2
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSION")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("DIMENSIONONLY")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("KENNWERTONLY")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("MENGE")) = farbwert
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
-                                                    .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSION")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("DIMENSIONONLY")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("KENNWERTONLY")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("MENGE")) = farbwert
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("GPSCHAETZ")) = sperrFarbeFlex
+                                                    .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = farbwert
                                             End Select
 
                                             If kobkbd.Kennung = "DINNR" Then
@@ -386,29 +386,29 @@ Partial Public Class frmStart
                                                 .Cell(cs.flexcpPicture, iRow, .ColIndex("NR"), iRow, .ColIndex("NR")) = imlFlex.Images(imgkey)
                                             End If
                                             If kobkbd.Kennung = "ELENR" Then
-                                                .Cell(cs.flexcpForeColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
-                                                .Cell(cs.flexcpForeColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
+                                                .Cell(cs.flexcpBackColor, iRow, .ColIndex("EP")) = sperrFarbeFlex
+                                                .Cell(cs.flexcpBackColor, iRow, .ColIndex("PRZVONGP")) = sperrFarbeFlex
                                             End If
                                         End If
                                     End If
 
-                                    .Cell(cs.flexcpForeColor, iRow, icolepfaktor) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, icolepfaktorkz) = sperrFarbeFlex
-                                    .Cell(cs.flexcpForeColor, iRow, icolepgesamt) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, icolepfaktor) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, icolepfaktorkz) = sperrFarbeFlex
+                                    .Cell(cs.flexcpBackColor, iRow, icolepgesamt) = sperrFarbeFlex
                                     If kobkbd.DetailIsPOSITION Then
                                         ' EPFAKTOR copies whatever colour EP has just received
                                         ' from the dimension or text-source rules, so this step
                                         ' has to stay after them. For a position row EPFAKTOR is
                                         ' then editable exactly when EP is.
-                                        Dim col As Color = .Cell(cs.flexcpForeColor, iRow, icolep)
-                                        .Cell(cs.flexcpForeColor, iRow, icolepfaktor) = col
+                                        Dim col As Color = .Cell(cs.flexcpBackColor, iRow, icolep)
+                                        .Cell(cs.flexcpBackColor, iRow, icolepfaktor) = col
                                     End If
                                     ' This runs after the position rule, so a row that is both a
                                     ' position and a root element ends up with EPFAKTOR in the
                                     ' row's unlock colour.
                                     If kobkbd.DetailIsROOTELEMENT Then
                                         Dim col As Color = farbwert
-                                        .Cell(cs.flexcpForeColor, iRow, icolepfaktor) = col
+                                        .Cell(cs.flexcpBackColor, iRow, icolepfaktor) = col
                                     End If
 
                                     Dim eptext As String = .TextMatrix(iRow, icolep)
@@ -434,9 +434,9 @@ Partial Public Class frmStart
                                     If filarray IsNot Nothing Then
                                         For Each i As Integer In filarray
                                             If bol Then
-                                                .Cell(cs.flexcpForeColor, iRow, i) = vglSpaltenFarbeFlex
+                                                .Cell(cs.flexcpBackColor, iRow, i) = vglSpaltenFarbeFlex
                                             Else
-                                                .Cell(cs.flexcpForeColor, iRow, i) = vglSpaltenFarbeFlexAlternate
+                                                .Cell(cs.flexcpBackColor, iRow, i) = vglSpaltenFarbeFlexAlternate
                                             End If
                                             bol = Not bol
                                         Next
@@ -444,18 +444,18 @@ Partial Public Class frmStart
 
                                     If faarray IsNot Nothing Then
                                         For Each i As Integer In faarray
-                                            .Cell(cs.flexcpForeColor, iRow, i) = vglSpaltenFarbeFlexAKTUELLE
+                                            .Cell(cs.flexcpBackColor, iRow, i) = vglSpaltenFarbeFlexAKTUELLE
                                         Next
                                     End If
 
                                     ' ColIndex returns -1 when the key is absent, so the marker
                                     ' column is styled only if it exists and is not column 0.
                                     If icolwingmarker > 0 Then
-                                        .Cell(cs.flexcpForeColor, iRow, icolwingmarker) = sperrFarbeFlex
+                                        .Cell(cs.flexcpBackColor, iRow, icolwingmarker) = sperrFarbeFlex
                                         Dim ft As Font = fontWINGDINGS
                                         .Cell(cs.flexcpFont, iRow, icolwingmarker, iRow, icolwingmarker) = ft
                                         .Cell(cs.flexcpFontBold, iRow, icolwingmarker, iRow, icolwingmarker) = True
-                                        .Cell(cs.flexcpBackColor, iRow, icolwingmarker, iRow, icolwingmarker) = colorUeberschriftenLabelGridsBackColor
+                                        .Cell(cs.flexcpForeColor, iRow, icolwingmarker, iRow, icolwingmarker) = colorUeberschriftenLabelGridsBackColor
                                     End If
 
 

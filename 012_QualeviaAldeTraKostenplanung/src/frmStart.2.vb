@@ -662,6 +662,11 @@ Public Partial Class frmStart
 
         PanelKoVgl.Dock = DockStyle.Fill
         C1FlexGridClassicVgl.Dock = DockStyle.Fill
+        ' Docking follows the z-order from the back: the caption labels go behind their grids, so
+        ' they take the top edge first and the grids fill the space below them, not beneath them.
+        lblUeberschriftGridDetail.SendToBack()
+        lblUeberschriftGridNachDINNR.SendToBack()
+        lblUeberschriftGridVgl.SendToBack()
 
 
         fill_animatedCursors()

@@ -94,6 +94,23 @@ Public Class MainWindowTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The estimate as the window shows it: each grid's header row stands below its caption, and a
+    ''' cost group row is dark text on the lock colour where it may not be edited.
+    ''' </summary>
+    <Fact>
+    Public Sub TheEstimateShowsHeaderRowsBelowTheCaptionsAndLockedCellsInTheLockColour()
+        JobSetup.MitSchaetzung(11, 21,
+            Sub(form, grid)
+                For Each gridAndCaption In {(grid, "lblUeberschriftGridDetail"), (TestSetup.Find(Of C1FlexGridClassic)(form, "C1FlexGridClassicNachDINNR"), "lblUeberschriftGridNachDINNR")}
+                    Assert.Equal(TestSetup.Find(Of Label)(form, gridAndCaption.Item2).Bottom, gridAndCaption.Item1.Top)
+                Next
+                Dim row300 As Integer = MainWindowUser.RowOf(grid, "300")
+                Assert.Equal(Color.Black, grid.Cell(CellPropertySettings.flexcpForeColor, row300, grid.ColIndex("BEZEICHNUNG")))
+                Assert.Equal(BPNetKPL.ModC1FlexNetC.sperrFarbeFlex, grid.Cell(CellPropertySettings.flexcpBackColor, row300, grid.ColIndex("BEZEICHNUNG")))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub ClosingSavesTheWindowPosition()
         TestSetup.ShowMainWindow(Sub(form) form.SetBounds(60, 40, 900, 640))
