@@ -403,7 +403,7 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         ''' <summary>Outline level of a row for drawing: its own for nodes, one below its node for data rows.</summary>
-        Private Function IndentLevel(row As Integer) As Integer
+        Friend Function IndentLevel(row As Integer) As Integer
             Dim r As Row = _rows(row)
             If r._isNode Then Return r._level
             For i As Integer = row - 1 To _rows.Fixed Step -1

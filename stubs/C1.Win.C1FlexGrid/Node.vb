@@ -24,9 +24,10 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
+        ''' <summary>The outline level; a data row's is one below the node it lies under.</summary>
         Public Property Level As Integer
             Get
-                Return _row._level
+                Return Grid.IndentLevel(_row.Index)
             End Get
             Set(value As Integer)
                 _row._level = value
@@ -103,7 +104,7 @@ Namespace C1.Win.C1FlexGrid
             Dim i As Integer = _row.Index + 1
             While i < rows.Count
                 Dim r As Row = rows(i)
-                If r._isNode AndAlso r._level <= _row._level Then Exit While
+                If r._isNode AndAlso r._level <= Level Then Exit While
                 i += 1
             End While
             Return i - 1
@@ -132,7 +133,7 @@ Namespace C1.Win.C1FlexGrid
                 Case NodeTypeEnum.Parent
                     For i As Integer = index - 1 To rows.Fixed Step -1
                         Dim r As Row = rows(i)
-                        If r._isNode AndAlso r._level < _row._level Then Return r.Node
+                        If r._isNode AndAlso r._level < Level Then Return r.Node
                     Next
                     Return Nothing
                 Case NodeTypeEnum.Root
@@ -155,7 +156,7 @@ Namespace C1.Win.C1FlexGrid
                     Else
                         siblings = New List(Of Row)
                         For i As Integer = rows.Fixed To rows.Count - 1
-                            If rows(i)._isNode AndAlso rows(i)._level = _row._level Then siblings.Add(rows(i))
+                            If rows(i)._isNode AndAlso rows(i)._level = Level Then siblings.Add(rows(i))
                         Next
                     End If
                     Dim k As Integer = siblings.IndexOf(_row)
@@ -176,18 +177,18 @@ Namespace C1.Win.C1FlexGrid
             Select Case nodeType
                 Case NodeTypeEnum.FirstChild
                     index = _row.Index + 1
-                    level = _row._level + 1
+                    level = Me.Level + 1
                 Case NodeTypeEnum.LastChild
                     index = LastDescendantIndex() + 1
-                    level = _row._level + 1
+                    level = Me.Level + 1
                 Case NodeTypeEnum.PreviousSibling, NodeTypeEnum.FirstSibling
                     Dim target As Node = If(nodeType = NodeTypeEnum.FirstSibling, GetNode(NodeTypeEnum.FirstSibling), Me)
                     index = target.Row.Index
-                    level = _row._level
+                    level = Me.Level
                 Case Else
                     Dim target As Node = If(nodeType = NodeTypeEnum.LastSibling, GetNode(NodeTypeEnum.LastSibling), Me)
                     index = target.LastDescendantIndex() + 1
-                    level = _row._level
+                    level = Me.Level
             End Select
             Dim n As Node = Grid.Rows.InsertNode(index, level)
             If data IsNot Nothing Then n.Data = data

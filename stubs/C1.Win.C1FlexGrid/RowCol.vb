@@ -262,10 +262,12 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        ''' <summary>The node of this row (made a node row if it was not one).</summary>
+        ''' <summary>
+        ''' The node of this row. A data row stays one: its node has the level below the node it
+        ''' lies under and does not collapse.
+        ''' </summary>
         Public ReadOnly Property Node As Node
             Get
-                If Not _isNode Then IsNode = True
                 If _node Is Nothing Then _node = New Node(Me)
                 Return _node
             End Get

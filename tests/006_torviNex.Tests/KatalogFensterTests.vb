@@ -24,6 +24,39 @@ Public Class KatalogFensterTests
         End Using
     End Sub
 
+    ''' <summary>The tree's rows that the user sees, as "number text".</summary>
+    Private Function Shown(tree As EleTreeGrid) As String()
+        Return Enumerable.Range(1, tree.Rows.Count - 1).Where(Function(i) tree.Rows(i).IsVisible).Select(Function(i) TestSetup.Rows(tree)(i - 1)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' An element's children are behind its placeholder row until it is opened; the placeholders
+    ''' stay hidden, also in the part of the tree that a deletion fills anew.
+    ''' </summary>
+    <Fact>
+    Public Sub ElementsShowTheirChildrenWhenOpenedAndAfterADeletion()
+        Dim kat As ClassElementKatalog = TestSetup.Loaded()
+        Dim eigene As ClassInnerItem = kat.StartElement.Item.Children.First(Function(c) c.Kurztext = "Eigene").Item
+        For Each nummer As String In {"1012.100", "1012.100"}
+            kat.AddNewObjectToKatalog(eigene, Nothing, kat.ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = nummer))
+        Next
+        kat.SaveElementeToDB()
+        Using form As FormElementKatalog = TestSetup.Open()
+            Dim tree As EleTreeGrid = TestSetup.Tree(form)
+            Assert.Equal({"Sirados Hochbau", "Mauerarbeiten", "Eigene"}, Shown(tree))
+            For Each parent As String In {"Mauerarbeiten", "1012.100 Innenwand Kalksandstein", "Eigene"}
+                tree.Rows(TestSetup.Rows(tree).IndexOf(parent) + 1).Node.Expanded = True
+            Next
+            Dim wand As String = "1012.100 Innenwand Kalksandstein"
+            Assert.Equal({"Sirados Hochbau", "Mauerarbeiten", wand, "1012.110 KS-Mauerwerk 17,5 cm", "1012.120 Porenbeton 24 cm", "Eigene", wand, wand}, Shown(tree))
+
+            TestSetup.Invoke(form, "BechFlexTree_MouseClick", tree, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            TestSetup.SelectRow(tree, TestSetup.Rows(tree).LastIndexOf(wand) + 1)
+            TestSetup.WithDialogs(Sub() TestSetup.Click(form, "RibbonButtonDelete"), TestSetup.Answering(DialogResult.OK))
+            Assert.Equal({"Sirados Hochbau", "Mauerarbeiten", wand, "1012.110 KS-Mauerwerk 17,5 cm", "1012.120 Porenbeton 24 cm", "Eigene", wand}, Shown(tree))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TheRibbonFiltersByTypeAndSearchesByText()
         Using form As FormElementKatalog = TestSetup.Open()
