@@ -553,12 +553,22 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        ''' <summary>The selected block, normalized; in row modes it spans all scrollable columns.</summary>
+        ''' <summary>
+        ''' The selected block, normalized; in row modes it spans all scrollable columns. In ListBox
+        ''' mode, while the cursor row is not marked, the marked rows (Row.Selected) are the block.
+        ''' </summary>
         Public ReadOnly Property Selection As CellRange
             Get
                 Dim sel As New CellRange(Me, _row, _col, _rowSel, _colSel)
+                If IsListBoxMode AndAlso (_row < _rows.Fixed OrElse Not _rows(_row)._selected) Then
+                    Dim marked As List(Of Row) = _rows._list.FindAll(Function(r) r._selected AndAlso r.Index >= _rows.Fixed)
+                    If marked.Count > 0 Then
+                        sel.r1 = marked(0).Index
+                        sel.r2 = marked(marked.Count - 1).Index
+                    End If
+                End If
                 sel.Normalize()
-                If IsRowMode AndAlso _row >= 0 Then
+                If IsRowMode AndAlso sel.r1 >= 0 Then
                     sel.c1 = _cols.Fixed
                     sel.c2 = _cols.Count - 1
                 ElseIf (_selectionMode = SelectionModeEnum.Column OrElse _selectionMode = SelectionModeEnum.ColumnRange) AndAlso _col >= 0 Then

@@ -67,6 +67,29 @@ Public Class DiensteTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The element that the caller names (elenr=) is selected at the start, and Übernehmen hands it
+    ''' back without a click on its row.
+    ''' </summary>
+    <Fact>
+    Public Sub TakeSendsTheElementTheCallerPreselected()
+        Dim post As bp_Post = New bp_Post
+        AddHandler post.PostReceive, AddressOf Receive
+        Try
+            Using form As FormElementKatalog = TestSetup.Open(Sub(f)
+                                                                  f.ReceiverName = "KOSTENPLANUNG"
+                                                                  f.InitialSelectedNummer = "1012.100"
+                                                              End Sub)
+                TestSetup.Click(form, "RibbonButtonTake")
+                Dim kat As New ClassElementKatalog
+                kat.DeserializeElementeFromXml(Messages("KOSTENPLANUNG").Single()(2))
+                Assert.Equal({"1012.100"}, kat.StartElement.Item.Children.Select(Function(c) c.Nummer))
+            End Using
+        Finally
+            RemoveHandler post.PostReceive, AddressOf Receive
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PositionsOfAMasterLBAreTakenFromTheSharedClipboard()
         Using form As FormElementKatalog = TestSetup.Open()
