@@ -23,6 +23,7 @@ Namespace C1.Win.C1FlexGrid
         Private _col As Integer = -1
         Private _rowSel As Integer = -1
         Private _colSel As Integer = -1
+        Private _cursorMoved As Boolean
 
         Private _selectionMode As SelectionModeEnum = SelectionModeEnum.Default
         Private _allowEditing As Boolean = True
@@ -205,8 +206,17 @@ Namespace C1.Win.C1FlexGrid
             LayoutChanged()
         End Sub
 
-        ''' <summary>Keeps the cursor on a cell that exists, quietly.</summary>
+        ''' <summary>
+        ''' Keeps the cursor on a cell that exists, quietly. Until it is moved, the cursor stands on the
+        ''' first scrollable cell, also after the fixed rows or columns change.
+        ''' </summary>
         Private Sub ClampCursor()
+            If Not _cursorMoved Then
+                _row = -1
+                _col = -1
+                _rowSel = -1
+                _colSel = -1
+            End If
             If _row >= _rows.Count Then _row = If(_rows.Count > _rows.Fixed, _rows.Count - 1, -1)
             If _row < 0 AndAlso _rows.Count > _rows.Fixed Then _row = _rows.Fixed
             If _col >= _cols.Count Then _col = If(_cols.Count > _cols.Fixed, _cols.Count - 1, -1)
@@ -636,6 +646,7 @@ Namespace C1.Win.C1FlexGrid
             _col = col
             _rowSel = rowSel
             _colSel = colSel
+            _cursorMoved = True
             InvalidateGrid()
             If rowColChanged Then OnAfterRowColChange(New RangeEventArgs(oldRC, newRC))
             OnAfterSelChange(New RangeEventArgs(oldSel, Selection))

@@ -146,8 +146,9 @@ Public Class ProjectTreeToolTests
         TestSetup.Run(Sub() tree.ShowTree(1100),
             Sub(dialog)
                 Dim grid = TestSetup.Find(Of C1FlexGrid)(dialog, "C1FlexGrid1")
+                ' The cursor stands in the tree column from the start: the search looks there.
+                Assert.Equal(0, grid.Col)
                 grid.Row = 0
-                grid.Col = 0
                 Tool(dialog, "ToolStripButtonSearch").PerformClick()
                 Dim search As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "frmSearch")
                 search.Controls.Find("cboSucheNach", True).Single.Text = "RATHAUS"
