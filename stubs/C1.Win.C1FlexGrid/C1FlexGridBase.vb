@@ -23,6 +23,7 @@ Namespace C1.Win.C1FlexGrid
         Private _col As Integer = -1
         Private _rowSel As Integer = -1
         Private _colSel As Integer = -1
+        Private _cursorMoved As Boolean
 
         Private _selectionMode As SelectionModeEnum = SelectionModeEnum.Default
         Private _allowEditing As Boolean = True
@@ -205,8 +206,17 @@ Namespace C1.Win.C1FlexGrid
             LayoutChanged()
         End Sub
 
-        ''' <summary>Keeps the cursor on a cell that exists, quietly.</summary>
+        ''' <summary>
+        ''' Keeps the cursor on a cell that exists, quietly. Until it is moved, the cursor stands on the
+        ''' first scrollable cell, also after the fixed rows or columns change.
+        ''' </summary>
         Private Sub ClampCursor()
+            If Not _cursorMoved Then
+                _row = -1
+                _col = -1
+                _rowSel = -1
+                _colSel = -1
+            End If
             If _row >= _rows.Count Then _row = If(_rows.Count > _rows.Fixed, _rows.Count - 1, -1)
             If _row < 0 AndAlso _rows.Count > _rows.Fixed Then _row = _rows.Fixed
             If _col >= _cols.Count Then _col = If(_cols.Count > _cols.Fixed, _cols.Count - 1, -1)
@@ -553,12 +563,22 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        ''' <summary>The selected block, normalized; in row modes it spans all scrollable columns.</summary>
+        ''' <summary>
+        ''' The selected block, normalized; in row modes it spans all scrollable columns. In ListBox
+        ''' mode, while the cursor row is not marked, the marked rows (Row.Selected) are the block.
+        ''' </summary>
         Public ReadOnly Property Selection As CellRange
             Get
                 Dim sel As New CellRange(Me, _row, _col, _rowSel, _colSel)
+                If IsListBoxMode AndAlso (_row < _rows.Fixed OrElse Not _rows(_row)._selected) Then
+                    Dim marked As List(Of Row) = _rows._list.FindAll(Function(r) r._selected AndAlso r.Index >= _rows.Fixed)
+                    If marked.Count > 0 Then
+                        sel.r1 = marked(0).Index
+                        sel.r2 = marked(marked.Count - 1).Index
+                    End If
+                End If
                 sel.Normalize()
-                If IsRowMode AndAlso _row >= 0 Then
+                If IsRowMode AndAlso sel.r1 >= 0 Then
                     sel.c1 = _cols.Fixed
                     sel.c2 = _cols.Count - 1
                 ElseIf (_selectionMode = SelectionModeEnum.Column OrElse _selectionMode = SelectionModeEnum.ColumnRange) AndAlso _col >= 0 Then
@@ -626,6 +646,7 @@ Namespace C1.Win.C1FlexGrid
             _col = col
             _rowSel = rowSel
             _colSel = colSel
+            _cursorMoved = True
             InvalidateGrid()
             If rowColChanged Then OnAfterRowColChange(New RangeEventArgs(oldRC, newRC))
             OnAfterSelChange(New RangeEventArgs(oldSel, Selection))
