@@ -1,4 +1,7 @@
+using System;
 using System.Runtime.InteropServices;
+using System.Threading;
+using System.Windows.Forms;
 using bp_Runtime;
 using Xunit;
 
@@ -11,8 +14,9 @@ namespace bpRuntime.Tests
             public int Calls;
             public string Sender, Receiving;
             public enumPOST_MessageType MessageType;
-            public object Tag;
+            public object Tag, Reply;
             public bool Answer;
+            public Thread Thread;
 
             public void PostReceive(ref enumPOST_SenderType eSenderType, ref string sSenderSubType, ref int lSenderID, ref enumPOST_ReceiverType eReceiverType, ref string sReceiverSubType, ref int lReceiverID, ref enumPOST_MessageType eMessageType, ref int lMessageID, ref bool bMessageToNetwork, ref string sDB_Source, ref string sDB_IDList, ref object vTag, ref enumCLIP_StorageArea eCLIP_StorageArea, ref bool bSendBack)
             {
@@ -21,6 +25,8 @@ namespace bpRuntime.Tests
                 Receiving = sReceiverSubType;
                 MessageType = eMessageType;
                 Tag = vTag;
+                Thread = Thread.CurrentThread;
+                if (Reply != null) vTag = Reply;
                 bSendBack = Answer;
             }
         }
@@ -48,6 +54,46 @@ namespace bpRuntime.Tests
             Assert.True(answered);
             Assert.Equal(0, gone.Calls);
             receiverPost.PostReceive -= listening.PostReceive;
+        }
+
+        /// <summary>
+        /// The address manager's answer to the text editor, sent from another program of the
+        /// installation (here a second application domain, with receivers and port of its own).
+        /// </summary>
+        static void SendFromAnotherProgram()
+        {
+            bool answered = false;
+            object tag = "ADRESSEN.BP3DB";
+            new bp_Post().PostSend(enumPOST_SenderType.ClassPost, "ADRESSEN", 0, enumPOST_ReceiverType.Client, "bp_AddressWrapper", vTag: ref tag, bSendback: ref answered);
+            AppDomain.CurrentDomain.SetData("answer", answered + " " + tag);
+        }
+
+        [Fact]
+        public void PostReachesTheReceiversOfAnotherProgramOnTheirUIThreadAndTakesTheirAnswerBack()
+        {
+            AppDomain program = AppDomain.CreateDomain("AdressManager", null, AppDomain.CurrentDomain.SetupInformation);
+            var editor = new Receiver { Answer = true, Reply = "inserted" };
+            bp_Post post = null;
+            var window = new Form();
+            window.Load += (s, e) =>
+            {
+                post = new bp_Post();
+                post.PostReceive += editor.PostReceive;
+            };
+            window.Shown += (s, e) => new Thread(() =>
+            {
+                program.DoCallBack(SendFromAnotherProgram);
+                window.BeginInvoke((Action)window.Close);
+            }).Start();
+            Application.Run(window);
+            post.PostReceive -= editor.PostReceive;
+
+            Assert.Equal(1, editor.Calls);
+            Assert.Equal("ADRESSEN", editor.Sender);
+            Assert.Equal("ADRESSEN.BP3DB", editor.Tag);
+            Assert.Same(Thread.CurrentThread, editor.Thread);
+            Assert.Equal("True inserted", program.GetData("answer"));
+            AppDomain.Unload(program);
         }
 
         [Fact]
