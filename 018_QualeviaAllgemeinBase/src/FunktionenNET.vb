@@ -101,6 +101,8 @@ Public Module FunktionenNET
                     End If
                 End If
         End Select
+        ' The program started from this path takes its folder from it, so its separators are this system's.
+        GetEXEmitPfad = GetEXEmitPfad.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
     End Function
     ''' <summary>

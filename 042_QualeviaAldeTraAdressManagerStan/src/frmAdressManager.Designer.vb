@@ -19,6 +19,7 @@ Partial Class frmAdressManager
     Private Sub InitializeComponent()
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
         Me.btnKategorien = New System.Windows.Forms.ToolStripButton()
+        Me.btnUebernehmen = New System.Windows.Forms.ToolStripButton()
         Me.lblFilter = New System.Windows.Forms.ToolStripLabel()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.FilterTree1 = New Qualevia.AldeTra.AdressManager.Components.AdrFilt.FilterTree()
@@ -37,13 +38,19 @@ Partial Class frmAdressManager
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnKategorien, Me.lblFilter})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnKategorien, Me.btnUebernehmen, Me.lblFilter})
         Me.ToolStrip1.Name = "ToolStrip1"
         '
         'btnKategorien
         '
         Me.btnKategorien.Name = "btnKategorien"
         Me.btnKategorien.Text = ModAllgTranNet.Trt("Kategorien") & "..."
+        '
+        'btnUebernehmen
+        '
+        Me.btnUebernehmen.Name = "btnUebernehmen"
+        Me.btnUebernehmen.Text = ModAllgTranNet.Trt("Übernehmen")
+        Me.btnUebernehmen.Visible = False
         '
         'lblFilter
         '
@@ -77,7 +84,7 @@ Partial Class frmAdressManager
         Me.dgvAdressen.AllowUserToAddRows = False
         Me.dgvAdressen.AllowUserToDeleteRows = False
         Me.dgvAdressen.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.dgvAdressen.MultiSelect = False
+        Me.dgvAdressen.MultiSelect = True
         Me.dgvAdressen.Name = "dgvAdressen"
         Me.dgvAdressen.ReadOnly = True
         Me.dgvAdressen.RowHeadersVisible = False
@@ -113,6 +120,7 @@ Partial Class frmAdressManager
     End Sub
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
     Friend WithEvents btnKategorien As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnUebernehmen As System.Windows.Forms.ToolStripButton
     Friend WithEvents lblFilter As System.Windows.Forms.ToolStripLabel
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents FilterTree1 As Qualevia.AldeTra.AdressManager.Components.AdrFilt.FilterTree

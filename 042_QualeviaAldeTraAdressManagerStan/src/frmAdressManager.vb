@@ -33,6 +33,7 @@ Public Class frmAdressManager
         InitializeComponent()
         KatView1.InterfaceDB = DatabaseWrapper.Instance
         FilterTree1.InterfaceDB = DatabaseWrapper.Instance
+        btnUebernehmen.Visible = ApplicationStartup.ModulKennung <> ""
     End Sub
 
     Private Sub frmAdressManager_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -82,6 +83,31 @@ Public Class frmAdressManager
     Private Sub dgvAdressen_SelectionChanged(sender As Object, e As EventArgs) Handles dgvAdressen.SelectionChanged
         ShowCategories()
     End Sub
+
+#Region "Choice for the caller"
+    Private Sub dgvAdressen_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvAdressen.CellDoubleClick
+        If e.RowIndex >= 0 Then TakeAddresses()
+    End Sub
+
+    Private Sub btnUebernehmen_Click(sender As Object, e As EventArgs) Handles btnUebernehmen.Click
+        TakeAddresses()
+    End Sub
+
+    ''' <summary>
+    ''' Started by a program with a module id (the text editor gives its document's GUID), the window
+    ''' hands the selected addresses (a serial letter takes several) back to it through the post: to
+    ''' bp_AddressWrapper, with the module id as source, the address database as tag and the IDs
+    ''' separated by Chr(158).
+    ''' </summary>
+    Private Sub TakeAddresses()
+        If ApplicationStartup.ModulKennung = "" Then Exit Sub
+        Dim ids As String = String.Join(Chr(158), dgvAdressen.SelectedRows.Cast(Of DataGridViewRow).OrderBy(Function(r) r.Index).Select(Function(r) r.Cells("ID").Value))
+        If ids = "" Then Exit Sub
+        Dim post As bp_Runtime.bp_Post = New bp_Runtime.bp_Post
+        post.PostSend(bp_Runtime.enumPOST_SenderType.ClassPost, "ADRESSEN", 0, bp_Runtime.enumPOST_ReceiverType.Client, "bp_AddressWrapper", 0,
+                      bp_Runtime.enumPOST_MessageType.Request, 0, False, ApplicationStartup.ModulKennung, ids, AddressDB, bp_Runtime.enumCLIP_StorageArea.Status, False, False)
+    End Sub
+#End Region
 
 #Region "Filter tree"
     Private Sub FilterTree1_FilterApply(sender As Object, e As FilterEventArgs) Handles FilterTree1.FilterApply

@@ -25,8 +25,9 @@ Friend Class ClassAdressStarter
                 MsgBox(Allgemein.Base.ModAllgTranNet.Trt("Programm nicht verfügbar!") + vbLf + devExpFullName, vbSystemModal + MsgBoxStyle.Information, Allgemein.Base.ModAllgTranNet.Trt(Caption))
                 Exit Sub
             End If
-            ' GUID is passed as the module identifier.
-            Dim devExpStartInfo As New System.Diagnostics.ProcessStartInfo(devExpFullName, CreateParams(GUID, AdressIDs, DatabasePath, Caption))
+            ' GUID is passed as the module identifier. The fields go as one quoted argument, so that the
+            ' database path keeps its spaces and separators.
+            Dim devExpStartInfo As New System.Diagnostics.ProcessStartInfo(devExpFullName, """" & CreateParams(GUID, AdressIDs, DatabasePath, Caption) & """")
             devExpStartInfo.UseShellExecute = True
             System.Diagnostics.Process.Start(devExpStartInfo)
         End If

@@ -1,10 +1,10 @@
 ' Example host of the AVA text editor (045), doing the host's part: it installs the databases that the
 ' editor reads (from the schemas beside it, with two addresses and one letterhead), creates ClassTextEditor,
 ' sets its properties, opens a file or a new document, sends INIT through bp_Post, prints the editor's
-' messages (SAVED, SAVEDUNDER, SAVEDIALOG, CLOSED ...) and ends when the editor is closed. It also answers
-' for the address manager as the running AdressManager.exe would: "Adresse" or "Adressen auswählen" get
-' the addresses 1 and 2, and the command line that the editor would start it with is printed. A new letter
-' that is taken and ended (SAVEDIALOG_EXIT) is kept under its FileName, and the editor closed.
+' messages (SAVED, SAVEDUNDER, SAVEDIALOG, CLOSED ...) and ends when the editor is closed. "Adresse" and
+' "Adressen auswählen" start the installation's AdressManager.exe, whose choice comes back through the
+' post. A new letter that is taken and ended (SAVEDIALOG_EXIT) is kept under its FileName, and the editor
+' closed.
 ' Usage: QualeviaAVATextEditor.Example.exe                    a new letter (Texte\Vorlage_Brief.docx)
 '        QualeviaAVATextEditor.Example.exe ava 1|2|3          a new AVA text (Texte\Vorlage_AVA<n>.docx)
 '        QualeviaAVATextEditor.Example.exe file [format]      a file; format 1 text, 4 HTML, 5 RTF, 12 DOCX
@@ -76,20 +76,13 @@ Module Program
         Return True
     End Function
 
-    ''' <summary>The editor's messages to the host, and the requests to the address manager.</summary>
+    ''' <summary>The editor's messages to the host.</summary>
     Private Sub Post_PostReceive(ByRef eSenderType As bp_Runtime.enumPOST_SenderType, ByRef sSenderSubType As String, ByRef lSenderID As Integer, ByRef eReceiverType As bp_Runtime.enumPOST_ReceiverType, ByRef sReceiverSubType As String, ByRef lReceiverID As Integer, ByRef eMessageType As bp_Runtime.enumPOST_MessageType, ByRef lMessageID As Integer, ByRef bMessageToNetwork As Boolean, ByRef sDB_Source As String, ByRef sDB_IDList As String, ByRef vTag As Object, ByRef eCLIP_StorageArea As bp_Runtime.enumCLIP_StorageArea, ByRef bSendBack As Boolean) Handles Post.PostReceive
         If sReceiverSubType = "AVA" Then
             Console.WriteLine("Editor -> AVA: " & CStr(vTag))
             ' A new letter is left to the host to name; this host keeps it under its FileName and ends it.
             If CStr(vTag) = "SAVEDIALOG_EXIT" Then TextEditor.Close()
             If CStr(vTag) = "CLOSED" Then Application.ExitThread()
-        ElseIf sReceiverSubType = "ADRESSEN" AndAlso CStr(vTag) = "IF_RUNNING" Then
-            bSendBack = True
-        ElseIf sReceiverSubType = "ADRESSEN" AndAlso CStr(vTag) = "STARTSHOW" Then
-            Console.WriteLine("AdressManager.exe " & sDB_Source.Replace(Chr(158), "¦"))
-            Dim guid As String = Split(sDB_Source, Chr(158))(0)
-            Post.PostSend(bp_Runtime.enumPOST_SenderType.ClassPost, "ADRESSEN", 0, bp_Runtime.enumPOST_ReceiverType.Client, "bp_AddressWrapper", 0,
-                bp_Runtime.enumPOST_MessageType.Request, 0, False, guid, "1" & Chr(158) & "2", WinPfad("ADRESSEN") & "ADRESSEN.BP3DB", bp_Runtime.enumCLIP_StorageArea.Status, False, True)
         End If
     End Sub
 End Module

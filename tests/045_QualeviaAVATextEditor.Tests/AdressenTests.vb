@@ -1,4 +1,4 @@
-Imports Qualevia.AVA.TextEditor
+﻿Imports Qualevia.AVA.TextEditor
 Imports Qualevia.Allgemein.DB
 Imports TXTextControl
 Imports Xunit
@@ -31,14 +31,60 @@ Public Class AdressenTests
         Assert.Equal("Firma|Müller Bau GmbH||Hauptstraße 1|80331 München|", f.TextControl.Text.Replace(vbLf, "|").TrimEnd())
     End Sub
 
+    ''' <summary>
+    ''' The user's choice in the address manager's list (see DoppelklickInDerListe), made again while the
+    ''' list may still be loading; the editor takes messages until its text holds the text given.
+    ''' </summary>
+    Private Shared Function Gewaehlt(f As FormTextEditor, text As String, row As Integer, Optional firstRow As Integer = -1) As String
+        Dim until As Date = Now.AddSeconds(60)
+        Do
+            DoppelklickInDerListe("BPTEXTEDITOR", row, firstRow)
+            Dim wait As Date = Now.AddSeconds(5)
+            While Not f.TextControl.Text.Contains(text) AndAlso Now < wait
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            End While
+        Loop Until f.TextControl.Text.Contains(text) OrElse Now > until
+        Return f.TextControl.Text.Replace(vbLf, "|").TrimEnd()
+    End Function
+
+    ''' <summary>
+    ''' The installation's address manager (the program beside the tests, in the folder below PROGRAMM
+    ''' where the editor looks for it) is started for the document; the address chosen there is
+    ''' inserted, and a serial letter gets the two addresses chosen there.
+    ''' </summary>
     <Fact>
     Public Sub Without_a_running_address_manager_its_program_is_started()
         NeueUmgebung()
+        Dim programm As String = IO.Path.GetDirectoryName(FunktionenNET.GetEXEmitPfad("AdressManager.exe"))
+        Process.Start("ln", "-s """ & AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & """ """ & programm & """").WaitForExit()
         Dim host As New Gastgeber
         Dim f As FormTextEditor = Editor(host, "")
-        Dim unexpected = MitAntworten(Sub() Klick(f, f.RibbonAddress))
-        Assert.Equal({"Programm nicht verfügbar!" & vbLf & FunktionenNET.GetEXEmitPfad("AdressManager.exe")}, unexpected)
-        Assert.EndsWith("AdressManager.exe", FunktionenNET.GetEXEmitPfad("AdressManager.exe"))
+        ' This test's address database (the default one keeps the folder of the first test's ini).
+        f.Document.AdressDB = Adressen()
+        Dim beenden As Action =
+            Sub()
+                For Each manager As Process In Process.GetProcesses()
+                    If IO.File.Exists("/proc/" & manager.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & manager.Id & "/cmdline").Contains(f.Document.GUID) Then
+                        manager.Kill()
+                        manager.WaitForExit()
+                    End If
+                Next
+            End Sub
+        Try
+            Assert.Empty(MitAntworten(Sub() Klick(f, f.RibbonAddress)))
+            Assert.Equal("Büro|Architekturbüro Weber||Am Markt 3|86150 Augsburg|", Gewaehlt(f, "Weber", 1))
+            beenden()
+
+            f.TextControl.Text = ""
+            f.Document.TextFelder.CreateDataField("Name1")
+            Klick(f, f.RibbonStartAdress)
+            Assert.Equal("Müller Bau GmbH", Gewaehlt(f, "Müller", 1, firstRow:=0))
+            Klick(f, f.RibbonNextDS)
+            Assert.Equal("Architekturbüro Weber", f.TextControl.Text.TrimEnd())
+        Finally
+            beenden()
+        End Try
     End Sub
 
     <Theory>
