@@ -106,6 +106,44 @@ Public Class ExtrasTests
     End Sub
 
     ''' <summary>
+    ''' The address manager started from the module menu is the installation's (where the program
+    ''' looks for it, below PROGRAMM) and opens the installation's address database, which it keeps
+    ''' open (the databases it makes for it, missing here, go again afterwards).
+    ''' </summary>
+    <Fact>
+    Public Sub AddressManagerOpensTheInstallationsAddresses()
+        Dim programm As String = Installiert("AdressManager.exe")
+        Dim adressen As String = Path.GetFullPath((WinPfad("ADRESSEN") & "ADRESSEN.BP3DB").Replace("\"c, "/"c))
+        Dim gemacht As String() = {adressen, WinPfad("SYSTEM") & "AdrVorgabe.BP3DB", WinPfad("LB") & "LBINHALT.BP3DB"}.Where(Function(f) Not File.Exists(f)).ToArray()
+        Dim offen As Boolean = False
+        Try
+            TestSetup.ShowMainWindow(
+                Sub(form)
+                    Klick(form, "RibbonButtonAdressenModuleExtras")
+                    Dim bis As Date = Now.AddSeconds(60)
+                    While Not offen AndAlso Now < bis
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(200)
+                        For Each manager As Process In Laufend(programm)
+                            Dim find As Process = Process.Start(New ProcessStartInfo("find", "/proc/" & manager.Id & "/fd -lname """ & adressen & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                            offen = offen OrElse find.StandardOutput.ReadToEnd() <> ""
+                            find.WaitForExit()
+                        Next
+                    End While
+                End Sub)
+        Finally
+            For Each manager As Process In Laufend(programm)
+                manager.Kill()
+                manager.WaitForExit()
+            Next
+            For Each f As String In gemacht
+                File.Delete(f)
+            Next
+        End Try
+        Assert.True(offen)
+    End Sub
+
+    ''' <summary>
     ''' A call from the start menu to open an estimate (1400): the window opens on the estimate it
     ''' names, with its rows in the grid.
     ''' </summary>

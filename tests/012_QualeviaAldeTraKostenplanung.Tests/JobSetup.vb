@@ -235,4 +235,26 @@ Friend Module JobSetup
             IO.File.Delete(notiz)
         End Try
     End Function
+
+    ''' <summary>
+    ''' The installation's program of that name (beside the tests) where the main window looks for it,
+    ''' below PROGRAMM; gives its path there.
+    ''' </summary>
+    Friend Function Installiert(programm As String) As String
+        Dim pfad As String = FunktionenNET.GetEXEmitPfad(programm)
+        Process.Start("ln", "-sfn """ & AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & """ """ & IO.Path.GetDirectoryName(pfad) & """").WaitForExit()
+        Return pfad
+    End Function
+
+    ''' <summary>The running processes of the program at that path.</summary>
+    Friend Function Laufend(pfad As String) As List(Of Process)
+        Return Process.GetProcesses().Where(
+            Function(p)
+                Try
+                    Return IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(pfad)
+                Catch ex As IO.IOException
+                    Return False
+                End Try
+            End Function).ToList()
+    End Function
 End Module

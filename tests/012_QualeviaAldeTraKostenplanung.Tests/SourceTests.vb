@@ -125,6 +125,75 @@ Public Class SourceTests
         Assert.Equal("E-340.1", CStr(zeile("NR")))
     End Sub
 
+    ''' <summary>Lets the main window take messages until the condition holds (half a minute at most).</summary>
+    Private Shared Sub Bis(condition As Func(Of Boolean))
+        Dim until As Date = Now.AddSeconds(30)
+        While Not condition() AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Elements from the installation's element catalogue: "Elementkatalog ..." starts the real
+    ''' bpEleStarter where the program looks for it (below PROGRAMM); two elements taken there (asked
+    ''' for by their GUIDs, as a drop of them asks) arrive through the post below the current cost
+    ''' group. A second request reaches the running catalogue instead of starting another.
+    ''' </summary>
+    <Fact>
+    Public Sub ElementsTakenInTheRunningCatalogueArrive()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(315, "Q-315", 3150)
+        Dim programm As String = Installiert("bpEleStarter.exe")
+        ' The catalogue's data as the installation gives it, with a catalogue made by its MDI import;
+        ' the cost groups of DPOOL stay the main window's.
+        Dim dpool As String = WinPfad("SYSTEM") & "DPOOL.BP3DB"
+        Dim kostengruppen As Byte() = File.ReadAllBytes(dpool)
+        Directory.CreateDirectory(WinPfad("ELEMENTE"))
+        EleKatDaten.EleKatDaten.Make()
+        File.WriteAllBytes(dpool, kostengruppen)
+        File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Struktur.bp3db", New bpEleKatDB.cBaseElementKatalog_Elemente().FullDatabaseName, True)
+        File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Cache_Struktur.bp3db", New bpEleKatDB.cBaseElkat_Cache().FullDatabaseName, True)
+        Dim katalog As New bpEleKatBase.bpEleKat.ClassElementKatalog(True)
+        katalog.ImportFromMDIFile(katalog.CreateElementCacheByNumber(), EleKatDaten.EleKatDaten.MdiFile(), katalog.StartElement.Item, 2, "HOC")
+        katalog.CreateElementCache(katalog.StartElement)
+        katalog.CreateContainerCache()
+        katalog.SaveElementeToDB()
+        Dim guids As String = String.Join(";", {"1012.110", "1012.120"}.Select(Function(nummer) katalog.GetElementByNumber(nummer).GUID))
+        Dim elemente As String = "SELECT Nr, Bezeichnung FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID & " ORDER BY Nr"
+        Dim kataloge As Integer = 0
+        Dim messages As List(Of String)
+        Try
+            messages = MitSchaetzung(315, 3150,
+                Sub(form, grid)
+                    grid.Row = GridZeile(grid, kg)
+                    Klick(form, "mnuElementeEinfuegenElementkatalog")
+                    ' The catalogue takes messages once the installation's post folder names it; then it loads.
+                    Bis(Function() Directory.GetFiles(Path.Combine(TestSetup.IniFolder, "bp_Post")).Length > 1)
+                    Dim geladen As Date = Now.AddSeconds(8)
+                    Bis(Function() Now > geladen)
+                    Dim post As bp_Runtime.bp_Post = New bp_Runtime.bp_Post
+                    post.PostSend(0, "kostenplanung", 0, 0, "BPELESTARTER", 0, 0, 0, False, Nothing, Nothing, "getelements=" & guids, 0, False, False)
+                    Bis(Function() Lies(kg.FullDatabaseName, elemente).Count = 2)
+
+                    Klick(form, "mnuElementeEinfuegenElementkatalog")
+                    Dim ende As Date = Now.AddSeconds(5)
+                    Bis(Function()
+                            kataloge = Math.Max(kataloge, Laufend(programm).Count)
+                            Return Now > ende
+                        End Function)
+                End Sub)
+        Finally
+            For Each kat As Process In Laufend(programm)
+                kat.Kill()
+                kat.WaitForExit()
+            Next
+        End Try
+
+        Assert.Contains(messages, Function(m) m.EndsWith(": 2 Stück"))
+        Assert.Equal({"KS-Mauerwerk 17,5 cm", "Porenbeton 24 cm"}, Lies(kg.FullDatabaseName, elemente).Select(Function(z) CStr(z("BEZEICHNUNG"))))
+        Assert.Equal(1, kataloge)
+    End Sub
+
     ''' <summary>
     ''' Ersetzen of an element: the catalogue is started for it, and the element chosen there takes
     ''' its place.
