@@ -229,9 +229,9 @@ Public Class frmAuswahl
     Private Sub btnAbbruch_Click(sender As Object, e As EventArgs) Handles btnAbbruch.Click
         Me.RetID = 0
         Me.RetIDs = ""
-        ' Hide keeps the form and its public result fields alive, so the caller can still read
-        ' RetID and RetIDs.
-        Me.Hide()
+        ' Closing a dialog shown with ShowDialog keeps the form and its public result fields, so
+        ' the caller can still read RetID and RetIDs.
+        Me.Close()
     End Sub
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
@@ -258,7 +258,7 @@ Public Class frmAuswahl
                 Me.RetIDs = Me.RetID.ToString
             End If
 
-            Me.Hide()
+            Me.Close()
         End With
 
     End Sub

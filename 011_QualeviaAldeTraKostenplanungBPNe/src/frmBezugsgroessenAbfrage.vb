@@ -174,9 +174,9 @@ Public Class frmBezugsgroessenAbfrage
 
         mvarOkPressed = True
 
-        ' Hidden rather than closed, so the caller can still read OkPressed, the values and
-        ' Faktor.
-        Me.Hide()
+        ' Closed from ShowDialog the form stays, so the caller can still read OkPressed, the values
+        ' and Faktor.
+        Me.Close()
 
     End Sub
 
@@ -221,6 +221,6 @@ Public Class frmBezugsgroessenAbfrage
 
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
         ' OkPressed stays False, so the caller can tell a cancel from a confirmation.
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

@@ -200,14 +200,14 @@ Public Class frmSchaetzungAusLVsErstellen
         Me.MitBT = Me.chbMitBTGliederung.Checked
         Me.MitPositionen = Me.chkMitPositionen.Checked
         Me.OkPressed = True
-        ' Hide ends ShowDialog but keeps the form, so the caller can still read the public fields.
+        ' Close ends ShowDialog but keeps the form, so the caller can still read the public fields.
         ' OkPressed tells OK apart from cancel.
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
         ' OkPressed stays False, so the caller sees a cancel.
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cobKGArt_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cobKGArt.SelectedIndexChanged

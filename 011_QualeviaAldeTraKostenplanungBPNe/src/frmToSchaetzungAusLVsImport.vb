@@ -226,13 +226,13 @@ Public Class frmToSchaetzungAusLVsImport
         Me.MitBT = Me.chbMitBTGliederung.Checked
 
         Me.OkPressed = True
-        ' The form is hidden rather than closed, so the caller can still read the public fields.
+        ' Closed from ShowDialog the form stays, so the caller can still read the public fields.
         ' OkPressed stays False on cancel.
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cobKGArt_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cobKGArt.SelectedIndexChanged

@@ -194,13 +194,13 @@ Public Class frmVglProjektErstellen
         Double.TryParse(txtBezugsgroesseWert.Text, KenngroessenWert)
 
         OkPressed = True
-        ' Hide instead of Close keeps the instance, so the caller can still read the public
+        ' Close ends ShowDialog but keeps the instance, so the caller can still read the public
         ' fields.
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ''' <summary>

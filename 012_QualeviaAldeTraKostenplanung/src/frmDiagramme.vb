@@ -45,7 +45,7 @@ Public Class frmDiagramme
     Private Sub frmDiagramme_SchaetzungAktuellChanged() Handles Me.SchaetzungAktuellChanged
         If mvarSchaetzungAktuell Is Nothing Then
             If Me.Visible Then
-                Me.Hide()
+                Me.Close()
             End If
             Exit Sub
         End If
@@ -389,10 +389,10 @@ Public Class frmDiagramme
     End Sub
 
     ''' <summary>
-    ''' Hides instead of closing, so the instance and its settings can be shown again.
+    ''' Ends the dialog; the instance and its settings stay, as ShowDialog keeps a closed form.
     ''' </summary>
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
@@ -777,7 +777,7 @@ Public Class frmDiagramme
             Me.Cursor = Cursors.Default
             bpChart.ShowChart()
 
-            Me.Hide()
+            Me.Close()
         Catch ex As Exception
         Finally
             ' Finally runs after success, after the silent Catch and after the Exit Sub in Case

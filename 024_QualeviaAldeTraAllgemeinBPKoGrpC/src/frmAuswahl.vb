@@ -224,12 +224,13 @@ Public Class frmAuswahl
     End Sub
 
     ''' <summary>
-    ''' Hides instead of closing, so the caller can still read the cleared return fields.
+    ''' Closing a dialog shown with ShowDialog keeps the form, so the caller can still read the
+    ''' cleared return fields.
     ''' </summary>
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
         RetID = 0
         RetIDs = ""
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
@@ -254,7 +255,7 @@ Public Class frmAuswahl
                 RetIDs = RetID.ToString
             End If
 
-            Me.Hide()
+            Me.Close()
         End With
     End Sub
 

@@ -164,7 +164,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub chbSystemKGsAnzeigen_CheckedChanged(sender As Object, e As EventArgs) Handles chbSystemKGsAnzeigen.CheckedChanged
@@ -310,7 +310,7 @@ Public Class frmMain
                         ' exists.
                         PostViaRuntime_KGDeleted()
                         MsgBox(Trt("Kostengruppe '") & myKoKostenGrpHead.Name & Trt("' wurde gelöscht"), MsgBoxStyle.Information, Trt("KG Gelöscht"))
-                        Me.Hide()
+                        Me.Close()
                     End If
 
                 End If
@@ -1171,7 +1171,7 @@ Public Class frmMain
         Me.Cursor = Cursors.Default
 
         If (mySpeichernOK) Then
-            Me.Hide()
+            Me.Close()
         End If
     End Sub
 

@@ -95,8 +95,8 @@ Public Class frmImport
         mvarbOk = fields_validation()
 
         If mvarbOk Then
-            ' Hiding instead of closing keeps the entered values readable by the caller.
-            Me.Hide()
+            ' Closed from ShowDialog the form stays, so the entered values remain readable by the caller.
+            Me.Close()
         End If
 
     End Sub
@@ -235,7 +235,7 @@ excel_import:
     End Sub
 
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExcel.Click

@@ -82,10 +82,10 @@ Public Class frmExcelKGImport
         End Try
     End Sub
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' Hide rather than Close keeps the form and its fields readable by the caller; an invalid
-        ' entry keeps the dialog open.
+        ' Closed from ShowDialog the form stays, so its fields remain readable by the caller; an
+        ' invalid entry keeps the dialog open.
         mvarbOk = fields_validation()
-        If mvarbOk = True Then Hide()
+        If mvarbOk = True Then Close()
     End Sub
     ''' <summary>
     ''' Stops at the first failing field, shows a message, focuses that control and returns False.
@@ -222,7 +222,7 @@ Public Class frmExcelKGImport
         End If
     End Sub
     Private Sub btnAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbbruch.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnExcel_Click(sender As Object, e As EventArgs) Handles btnExcel.Click

@@ -7,11 +7,11 @@ Public Class frmKatalogWahl
 
   Private Sub ButtonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
     OkPressed = True
-    Me.Hide()
+    Me.Close()
   End Sub
 
   Private Sub ButtonAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAbbruch.Click
-    Me.Hide()
+    Me.Close()
   End Sub
 
 End Class

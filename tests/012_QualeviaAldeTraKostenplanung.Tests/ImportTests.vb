@@ -137,10 +137,17 @@ Public Class ImportTests
     ''' </summary>
     <Fact>
     Public Sub FromLvsIntoExistingEstimate()
-        NeuesProjekt(420, "L-42", 4200)
+        Dim kg300 As cKoBKBNetDetail = NeuesProjekt(420, "L-42", 4200)
+        Dim kg400 = Zeile(kg300.FullDatabaseName, New cKoBKBNetDetail With {.KoID = 4200, .Kennung = "DINNR", .ParentID = kg300.ParentID, .Nr = "400",
+                                                                           .Bezeichnung = "Technische Anlagen", .LfdNr = 2, .HierStufe = 1, .MWSt = 19, .GPSchaetzErrechnet = True})
+        Dim leuchte = Position(kg400, "0010", "Leuchte", 6, 700D)
         Kostenstand(420, "300", 3500D)
         MitSchaetzung(420, 4200,
             Sub(form, grid)
+                ' The long form of a position is open beside the grid; afterwards it takes clicks again.
+                grid.Row = GridZeile(grid, leuchte)
+                Klick(form, "popmnuBearbeiteAktuellePosition")
+                Dim langform = CType(Feld(form, "globFrmPosLangform"), frmPosLangform)
                 MitDialog(Of frmNeuOrVorhanden)(
                     Sub(dialog)
                         dialog.NeueSchaetzung = False
@@ -153,7 +160,63 @@ Public Class ImportTests
                         Sub() Klick(form, "mnuAusLVs")))
                 Dim zeile As Integer = grid.FindRow("300", grid.FixedRows, grid.ColIndex("NR"), True)
                 Assert.Equal(3500D, CDec(grid(zeile, grid.ColIndex("GPSCHAETZ"))))
+                Assert.True(langform.Enabled, "the long form stays disabled")
             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' "aus Projekt / LVs" from another project, chosen in the project selection: its values come
+    ''' over scaled by the reference quantities that the user gives for both projects.
+    ''' </summary>
+    <Fact>
+    Public Sub FromLvsOfAnotherProjectScaledByReferenceQuantity()
+        Strukturen()
+        Dim fenster = Position(NeuesProjekt(430, "L-43", 4300), "0010", "Fenster", 6, 700D)
+        NeuesProjekt(431, "L-44", 4310)
+        ' The current project has an LV without lots too (the dialog takes the lot outline from its LVs).
+        Kostenstand(430)
+        Kostenstand(431, "300", 2000D)
+        KplTestData.Kenngroesse("BGF", "Brutto-Grundfläche")
+        Dim user As New MainWindowUser
+        user.OnForm(Of frmNeuOrVorhanden)(Sub(dialog) MainWindowUser.Named(Of Button)(dialog, "OK_Button").PerformClick()) _
+            .OnForm(Of Qualevia.AldeTra.Kostenplanung.BPNetKPL.frmSchaetzungAusLVsErstellen)(
+                Sub(dialog)
+                    ' Windows activates the shown dialog, which fills itself then (Mono without a window manager does not).
+                    GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dialog, {EventArgs.Empty})
+                    MainWindowUser.Named(Of Button)(dialog, "btnPRJAuswahl").PerformClick()
+                End Sub) _
+            .OnForm(Of Qualevia.AldeTra.Kostenplanung.BPNetKPL.frmAuswahl)(
+                Sub(auswahl)
+                    Dim list = MainWindowUser.Named(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(auswahl, "FlexAuswahl")
+                    list.Row = MainWindowUser.RowWith(list, "L-44")
+                    MainWindowUser.ClickTool(auswahl, "TSBOk")
+                End Sub) _
+            .OnForm(Of Qualevia.AldeTra.Kostenplanung.BPNetKPL.frmSchaetzungAusLVsErstellen)(
+                Sub(dialog)
+                    Assert.Equal("L-44", MainWindowUser.Named(Of TextBox)(dialog, "txtProNr").Text)
+                    MainWindowUser.Named(Of TextBox)(dialog, "txtBezeichnung").Text = "Aus L-44"
+                    MainWindowUser.Named(Of ComboBox)(dialog, "cobKGArt").SelectedItem = Qualevia.AldeTra.Allgemein.BPKoGrpCrea.cKoKostenGrpHead.GetAnzeigeNameFromName("DIN06")
+                    MainWindowUser.Named(Of Button)(dialog, "btnOk").PerformClick()
+                End Sub) _
+            .OnForm(Of Qualevia.AldeTra.Kostenplanung.BPNetKPL.frmBezugsgroessenAbfrage)(
+                Sub(dialog)
+                    MainWindowUser.Named(Of TextBox)(dialog, "txtQuellBezugsgroesseWert").Text = "1000"
+                    MainWindowUser.Named(Of TextBox)(dialog, "txtZielBezugsgroesseWert").Text = "500"
+                    MainWindowUser.Named(Of Button)(dialog, "btnOk").PerformClick()
+                End Sub) _
+            .Run(Sub(form)
+                     MainWindowUser.OpenEstimate(form, 430, "DIN06", 4300)
+                     ' The long form of a position is open beside the grid; afterwards it takes clicks again
+                     ' (it is hidden once the new estimate shows, and shown as it is for the next position).
+                     MainWindowUser.Grid(form).Row = GridZeile(MainWindowUser.Grid(form), fenster)
+                     MainWindowUser.Click(form, "popmnuBearbeiteAktuellePosition")
+                     Dim langform = MainWindowUser.Member(Of frmPosLangform)(form, "globFrmPosLangform")
+                     MainWindowUser.Click(form, "mnuAusLVs")
+                     Assert.True(langform.Enabled, "the long form stays disabled")
+                 End Sub)
+        Dim werte = Lies(WinPfad("BKB") & "L-43.BP3KS", "SELECT d.Nr, d.GPSchaetz FROM BKBNetDetail d WHERE d.KoID <> 4300 AND d.Kennung = 'DINNR'")
+        Assert.Equal("300", CStr(Assert.Single(werte)("NR")))
+        Assert.Equal(1000D, CDec(werte(0)("GPSCHAETZ")))
     End Sub
 
     ''' <summary>

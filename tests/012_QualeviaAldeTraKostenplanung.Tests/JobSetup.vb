@@ -122,9 +122,8 @@ Friend Module JobSetup
 
     ''' <summary>
     ''' Runs the action while the next dialog of type T that opens gets handled by answer (once;
-    ''' nested calls answer the dialogs one after the other).
-    ''' Under Mono a dialog that ends with Hide() leaves the window below disabled; it is enabled
-    ''' again, as Windows does.
+    ''' nested calls answer the dialogs one after the other). The windows left open take clicks
+    ''' again afterwards (they are enabled all the same, so that a failing test can close them).
     ''' </summary>
     Friend Sub MitDialog(Of T As Form)(answer As Action(Of T), action As Action)
         Dim done As Boolean = False
@@ -149,10 +148,9 @@ Friend Module JobSetup
             timer.Start()
             action()
         End Using
-        For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not open.Visible Then Continue For
-            open.Enabled = True
-        Next
+        Dim disabled As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso Not f.Enabled).ToList()
+        disabled.ForEach(Sub(f) f.Enabled = True)
+        Assert.Empty(disabled.Select(Function(f) f.Text))
     End Sub
 
     ''' <summary>

@@ -48,6 +48,11 @@ Friend Class MainWindowUser
                     ' Windows activates the window once it is shown; Xvfb without a window manager does not.
                     If System.Windows.Forms.Form.ActiveForm IsNot form Then GetType(System.Windows.Forms.Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {EventArgs.Empty})
                     job(form)
+                    ' The main window takes clicks again after the job's dialogs (it is enabled all the
+                    ' same, so that a failing test can close it).
+                    Dim enabled As Boolean = form.Enabled
+                    form.Enabled = True
+                    Xunit.Assert.True(enabled, "the main window stays disabled")
                 End Sub)
         End Using
         If failure IsNot Nothing Then Throw New Exception("The job failed; messages: " & String.Join(" | ", Messages), failure)
@@ -64,12 +69,13 @@ Friend Class MainWindowUser
         Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).Reverse().ToList()
         If (Now - started).TotalMinutes > 1 Then
             Unexpected.Add("timeout")
-            open.Where(Function(f) Not TypeOf f Is frmStart).ToList().ForEach(Sub(f) f.Close())
+            ' A window that Mono left disabled ignores Close.
+            open.Where(Function(f) Not TypeOf f Is frmStart).ToList().ForEach(Sub(f)
+                                                                                  f.Enabled = True
+                                                                                  f.Close()
+                                                                              End Sub)
             Return
         End If
-        ' Mono leaves the windows below a modal window disabled when it ends by Hide; Windows enables
-        ' them again, so the newest window takes the user's input.
-        If open.Count > 0 AndAlso Not open(0).Enabled Then open(0).Enabled = True
         ' The licence server's refusal is no step.
         For Each f As Form In open
             If IsMessageBox(f) AndAlso Not handled.Contains(f) AndAlso MessageText(f).Contains(LicenceRefused) Then

@@ -24,7 +24,6 @@ Public Class PrintTests
                         TestSetup.Find(Of RadioButton)(dialog, "rabPosEle").Checked = True
                         TestSetup.Find(Of Button)(dialog, "btnOk").PerformClick()
                         diagramm = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text.StartsWith("Projekt: G-33"))
-                        dialog.Close()
                     End Sub,
                     Sub() Klick(form, "mnuGrafischeDarstellung"))
             End Sub)

@@ -28,13 +28,18 @@ Friend Class Dialogs
         Return Me
     End Function
 
-    ''' <summary>Runs the job, which returns once its windows are closed; every step must have been taken.</summary>
+    ''' <summary>
+    ''' Runs the job from a window of the program that starts it; the job returns once its windows are
+    ''' closed, every step must have been taken and the caller's window takes clicks again.
+    ''' </summary>
     Friend Sub Run(job As Action)
         Dim started As Date = Now
-        Using timer As New Timer With {.Interval = 50}
+        Using caller As New Form With {.Text = "Aufrufer"}, timer As New Timer With {.Interval = 50}
+            caller.Show()
             AddHandler timer.Tick, Sub() Tick(started)
             timer.Start()
             job()
+            Xunit.Assert.True(caller.Enabled, "the caller's window stays disabled")
         End Using
         Xunit.Assert.Empty(Unexpected)
         Xunit.Assert.True(steps.Count = 0, steps.Count & " steps not taken; messages: " & String.Join(" | ", Messages))
@@ -51,12 +56,13 @@ Friend Class Dialogs
         Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).Reverse().ToList()
         If (Now - started).TotalMinutes > 1 Then
             Unexpected.Add("timeout")
-            open.ForEach(Sub(f) f.Close())
+            ' A window that Mono left disabled ignores Close.
+            open.ForEach(Sub(f)
+                             f.Enabled = True
+                             f.Close()
+                         End Sub)
             Return
         End If
-        ' Mono leaves the windows below a modal window disabled when it ends by Hide; Windows enables
-        ' them again, so the newest window takes the user's input.
-        If open.Count > 0 AndAlso Not open(0).Enabled Then open(0).Enabled = True
         If steps.Count > 0 Then
             Dim target As Form = open.FirstOrDefault(steps.Peek().Key)
             If target IsNot Nothing AndAlso (running.Count = 0 OrElse (target Is open(0) AndAlso Not running.Contains(target))) Then

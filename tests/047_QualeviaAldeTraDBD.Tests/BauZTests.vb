@@ -26,12 +26,17 @@ Public Class BauZTests
     <Fact>
     Public Sub ChoosesAmongSeveralOneOrNoCatalogue()
         Catalogue()
-        WebPage.Page.WhenOpen("frmKatalogWahl", Sub(form) WebPage.Page.Click(form, "ButtonOk"))
-        Assert.Equal("STLB-BauZ 2024-04", Chosen().PropKatalogAktuell.KatName)
-        ' A stored catalogue GUID picks that catalogue without asking.
-        Assert.Equal("STLB-BauZ 2023-04", Chosen(Guid2023).PropKatalogAktuell.KatName)
-        WebPage.Page.WhenOpen("frmKatalogWahl", Sub(form) WebPage.Page.Click(form, "ButtonAbbruch"))
-        Assert.False(New XMLBauZ().ChooseDBDBauZKatalog())
+        ' The window of the program that asks takes clicks again after the dialog.
+        Using caller As New Form With {.Text = "Aufrufer"}
+            caller.Show()
+            WebPage.Page.WhenOpen("frmKatalogWahl", Sub(form) WebPage.Page.Click(form, "ButtonOk"))
+            Assert.Equal("STLB-BauZ 2024-04", Chosen().PropKatalogAktuell.KatName)
+            ' A stored catalogue GUID picks that catalogue without asking.
+            Assert.Equal("STLB-BauZ 2023-04", Chosen(Guid2023).PropKatalogAktuell.KatName)
+            WebPage.Page.WhenOpen("frmKatalogWahl", Sub(form) WebPage.Page.Click(form, "ButtonAbbruch"))
+            Assert.False(New XMLBauZ().ChooseDBDBauZKatalog())
+            Assert.True(caller.Enabled)
+        End Using
         Catalogue(Function(text) text.Replace("Type=""BauZ"" Caption=""STLB-BauZ 2023-04""", "Type=""BT"" Caption=""alt"""))
         Assert.Equal("STLB-BauZ 2024-04", Chosen().PropKatalogAktuell.KatName)
         Catalogue(Function(text) text.Replace("Type=""BauZ""", "Type=""BT"""))
