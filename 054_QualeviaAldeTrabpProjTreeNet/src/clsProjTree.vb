@@ -110,6 +110,7 @@ Public Class clsProjTree
         mvarInFormHeight = objProjTree.InFormHeight
 
         mvarOutAufrufparameter = objProjTree.OutAufrufparameter
+        objProjTree.Dispose()
 
         If mvarOutAufrufparameter = "" Then
             ShowTree = False

@@ -30,8 +30,10 @@ Public Class ProjectTreeTests
                                  Optional expand As String = Nothing, Optional messages As List(Of String) = Nothing) As String
         Bechwin_Schreiben("bp_ProjTreeNet", "ShowStruktur", If(struktur, -1, 0))
         Dim tree As New clsProjTree
+        Dim window As Form = Nothing
         Dim shown = TestSetup.Run(Sub() tree.ShowTree(kind),
             Sub(dialog)
+                window = dialog
                 Dim grid = TestSetup.Find(Of C1FlexGrid)(dialog, "C1FlexGrid1")
                 If expand IsNot Nothing Then grid.Rows(RowOf(grid, expand)).Node.Expanded = True
                 rows?.AddRange(Listing(grid))
@@ -40,6 +42,9 @@ Public Class ProjectTreeTests
                 If dialog.Visible Then dialog.Close()
             End Sub)
         messages?.AddRange(shown)
+        ' The tree's window is disposed once ShowTree returns: left to the finalizer, Mono's disposal
+        ' of it fails in GDI+ and ends the program.
+        Assert.True(window.IsDisposed)
         Return tree.OutAufrufparameter
     End Function
 
