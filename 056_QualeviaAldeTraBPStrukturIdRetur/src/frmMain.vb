@@ -244,7 +244,7 @@ Public Class frmMain
         Call cmdCancel_Click(sender, e)
     End Sub
 
-    Private Sub frmMain_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize
+    Private Sub frmMain_Resize(sender As System.Object, e As System.EventArgs) Handles Me.Resize, Me.Load
         TreeGruppen.Width = Me.ClientSize.Width
 
         cmdCancel.Left = Me.ClientSize.Width - cmdCancel.Width - 15

@@ -21,6 +21,10 @@ Public Class StructurePickerTests
                 preselected = view.SelectedNode.Name
                 tree = AllNodes(view.Nodes).Select(Function(n) n.Name & " " & n.Text & " " & CStr(n.Tag)).ToArray
                 view.SelectedNode = view.Nodes.Find("S4", True).Single
+                ' The tree, OK and Abbrechen lie inside the window, as Mono's font scaling leaves it.
+                For Each name As String In {"TreeGruppen", "cmdOK", "cmdCancel"}
+                    Assert.True(dialog.ClientRectangle.Contains(TestSetup.Find(Of Control)(dialog, name).Bounds), name & " lies outside the window")
+                Next
                 TestSetup.Find(Of Button)(dialog, "cmdOK").PerformClick()
             End Sub)
         Assert.True(shown)
