@@ -120,7 +120,7 @@ Friend Class TextBody
                 Next
                 Return html.Append("</body></html>").ToString()
             Case Else
-                Return If(selectionOnly, Box.SelectedRtf, AddFieldTable(TrimLastParagraph(Box.Rtf)))
+                Return If(selectionOnly, Box.SelectedRtf, AddFieldTable(AddLayout(TrimLastParagraph(Box.Rtf))))
         End Select
     End Function
 
@@ -160,7 +160,8 @@ Friend Class TextBody
         End If
         Dim fieldTable As String = Nothing
         Dim styleTable As String = Nothing
-        If format = StringStreamType.RichTextFormat Then text = TakeTable(TakeTable(text, FieldTableTag, fieldTable), StyleTableTag, styleTable)
+        Dim pictures As New List(Of Image)
+        If format = StringStreamType.RichTextFormat Then text = TakePictures(TakeTable(TakeTable(text, FieldTableTag, fieldTable), StyleTableTag, styleTable), pictures)
         If Not selectionOnly Then Clear()
         Dim offset As Integer = Box.SelectionStart
         If format <> StringStreamType.RichTextFormat Then text = text.Replace(vbCrLf, vbLf)
@@ -171,6 +172,11 @@ Friend Class TextBody
         End If
         ResetTracking()
         If fieldTable IsNot Nothing Then RestoreFields(fieldTable, If(selectionOnly, offset, 0))
+        For Each picture As Image In pictures
+            picture.Body = Me
+            picture.TextPosition += If(selectionOnly, offset, 0)
+            ImageList.Add(picture)
+        Next
         If styleTable IsNot Nothing AndAlso Not selectionOnly Then RestoreStyles(styleTable)
     End Sub
 
@@ -216,6 +222,130 @@ Friend Class TextBody
         If extra = "" Then Return rtf
         Dim trimmed As String = rtf.TrimEnd()
         Return trimmed.Substring(0, trimmed.Length - 1) & extra & "}"
+    End Function
+
+    ' Mono's RichTextBox writes neither the alignment of the paragraphs nor pictures into its RTF, and
+    ' reads a picture as a character of its text: the alignment (\ql, \qc, \qr) and the images
+    ' ({\pict\pngblip ...} at their text positions) are written here, and a load takes the pictures
+    ' out before the box reads the text.
+
+    ''' <summary>The alignment of each paragraph (when one is not left aligned) and the images, put into the RTF of the box.</summary>
+    Private Function AddLayout(ByVal rtf As String) As String
+        Dim places As List(Of Integer) = Walk(rtf, Nothing)
+        Dim inserts As New List(Of KeyValuePair(Of Integer, String))
+        Dim text As String = Box.Text
+        Dim keepStart As Integer = Box.SelectionStart
+        Dim keepLength As Integer = Box.SelectionLength
+        Dim aligned As Boolean = False
+        Dim start As Integer = 0
+        Do
+            Box.Select(start, 0)
+            Dim word As String = "\ql "
+            If Box.SelectionAlignment = Windows.Forms.HorizontalAlignment.Center Then word = "\qc "
+            If Box.SelectionAlignment = Windows.Forms.HorizontalAlignment.Right Then word = "\qr "
+            aligned = aligned OrElse word <> "\ql "
+            inserts.Add(New KeyValuePair(Of Integer, String)(Place(places, start, rtf), word))
+            start = text.IndexOf(ControlChars.Lf, start) + 1
+        Loop While start > 0
+        Box.Select(keepStart, keepLength)
+        If Not aligned Then inserts.Clear()
+        For Each picture As Image In ImageList
+            If picture.Picture Is Nothing Then Continue For
+            Using stream As New MemoryStream()
+                picture.Picture.Save(stream, Imaging.ImageFormat.Png)
+                inserts.Add(New KeyValuePair(Of Integer, String)(Place(places, picture.TextPosition, rtf),
+                    "{\pict\pngblip\picw" & picture.Picture.Width & "\pich" & picture.Picture.Height & "\picwgoal" & picture.Size.Width &
+                    "\pichgoal" & picture.Size.Height & " " & BitConverter.ToString(stream.ToArray()).Replace("-", "") & "}"))
+            End Using
+        Next
+        For Each insert As KeyValuePair(Of Integer, String) In inserts.OrderByDescending(Function(i) i.Key)
+            rtf = rtf.Insert(insert.Key, insert.Value)
+        Next
+        Return rtf
+    End Function
+
+    ''' <summary>Where the character at a text position stands in the RTF; the end of the text is before the last brace.</summary>
+    Private Shared Function Place(ByVal places As List(Of Integer), ByVal position As Integer, ByVal rtf As String) As Integer
+        If position >= 0 AndAlso position < places.Count Then Return places(position)
+        Return rtf.LastIndexOf("}"c)
+    End Function
+
+    ''' <summary>Takes the pictures out of the RTF and gives them as images at their text positions.</summary>
+    Private Shared Function TakePictures(ByVal rtf As String, ByVal pictures As List(Of Image)) As String
+        Dim groups As New List(Of Integer())
+        Walk(rtf, groups)
+        For n As Integer = groups.Count - 1 To 0 Step -1
+            Dim group As String = rtf.Substring(groups(n)(0), groups(n)(1) - groups(n)(0) + 1)
+            rtf = rtf.Remove(groups(n)(0), group.Length)
+            ' The data is what stays of the group without its inner groups and control words.
+            Dim inner As String = group.Substring(1, group.Length - 2)
+            While RegularExpressions.Regex.IsMatch(inner, "\{[^{}]*\}")
+                inner = RegularExpressions.Regex.Replace(inner, "\{[^{}]*\}", "")
+            End While
+            Dim hex As String = RegularExpressions.Regex.Replace(RegularExpressions.Regex.Replace(inner, "\\[a-z]+-?\d* ?", ""), "[^0-9A-Fa-f]", "")
+            Dim data(hex.Length \ 2 - 1) As Byte
+            For i As Integer = 0 To data.Length - 1
+                data(i) = Convert.ToByte(hex.Substring(2 * i, 2), 16)
+            Next
+            Dim picture As Image
+            Try
+                picture = New Image(System.Drawing.Image.FromStream(New MemoryStream(data)))
+            Catch ex As ArgumentException
+                Continue For
+            End Try
+            Dim width As RegularExpressions.Match = RegularExpressions.Regex.Match(group, "\\picwgoal(\d+)")
+            Dim height As RegularExpressions.Match = RegularExpressions.Regex.Match(group, "\\pichgoal(\d+)")
+            If width.Success AndAlso height.Success Then picture.Size = New Size(CInt(width.Groups(1).Value), CInt(height.Groups(1).Value))
+            picture.TextPosition = groups(n)(2)
+            pictures.Insert(0, picture)
+        Next
+        Return rtf
+    End Function
+
+    ''' <summary>
+    ''' Walks the RTF: gives where each character of the text stands in it (a paragraph mark, a tab,
+    ''' an escaped or a hex character counts as one) and adds each picture group as its first and last
+    ''' index and the text position it stands at. Groups that hold no text are skipped.
+    ''' </summary>
+    Private Shared Function Walk(ByVal rtf As String, ByVal pictures As List(Of Integer())) As List(Of Integer)
+        Dim places As New List(Of Integer)
+        Dim token As New RegularExpressions.Regex("\G\\(?:([a-z]+)(-?\d+)? ?|'[0-9a-fA-F]{2}|([\\{}~_])|.)", RegularExpressions.RegexOptions.Singleline)
+        Dim depth As Integer = 0
+        Dim skipped As Integer = 0
+        Dim pictureStart As Integer = -1
+        Dim i As Integer = 0
+        While i < rtf.Length
+            Dim c As Char = rtf(i)
+            If c = "{"c Then
+                depth += 1
+                Dim word As RegularExpressions.Match = RegularExpressions.Regex.Match(rtf.Substring(i + 1, Math.Min(12, rtf.Length - i - 1)), "^\\(\*|fonttbl|colortbl|stylesheet|info|pict)")
+                If skipped = 0 AndAlso word.Success Then
+                    skipped = depth
+                    If word.Groups(1).Value = "pict" Then pictureStart = i
+                End If
+                i += 1
+            ElseIf c = "}"c Then
+                If depth = skipped Then
+                    skipped = 0
+                    If pictureStart >= 0 AndAlso pictures IsNot Nothing Then pictures.Add({pictureStart, i, places.Count})
+                    pictureStart = -1
+                End If
+                depth -= 1
+                i += 1
+            ElseIf c = "\"c Then
+                Dim m As RegularExpressions.Match = token.Match(rtf, i)
+                Dim word As String = m.Groups(1).Value
+                Dim counts As Boolean = If(m.Groups(1).Success, word = "par" OrElse word = "line" OrElse word = "tab" OrElse word = "u", m.Groups(3).Success OrElse m.Value.StartsWith("\'"))
+                If skipped = 0 AndAlso counts Then places.Add(i)
+                i += Math.Max(1, m.Length)
+                ' The character after \uN stands in for readers without Unicode.
+                If word = "u" AndAlso i < rtf.Length AndAlso rtf(i) <> "\"c AndAlso rtf(i) <> "{"c AndAlso rtf(i) <> "}"c Then i += 1
+            Else
+                If skipped = 0 AndAlso depth > 0 AndAlso c <> ControlChars.Cr AndAlso c <> ControlChars.Lf Then places.Add(i)
+                i += 1
+            End If
+        End While
+        Return places
     End Function
 
     Private Shared Function TakeTable(ByVal rtf As String, ByVal tag As String, ByRef table As String) As String

@@ -97,6 +97,38 @@ Public Class DateienTests
         Assert.Contains("Position", IO.File.ReadAllText(file))
     End Sub
 
+    <Fact>
+    Public Sub Alignment_and_an_image_are_kept_through_save_and_reopen()
+        NeueUmgebung()
+        Dim file As String = Datei("brief.rtf", "Links" & vbLf & "Mitte" & vbLf & "Rechts", StreamType.RichTextFormat)
+        Dim png As String = Path.Combine(Path.GetDirectoryName(file), "bild.png")
+        Using bmp As New Bitmap(40, 30)
+            bmp.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        Dim editor As New ClassTextEditor With {.FileName = file, .LoadFileFormat = 5, .SaveFileFormat = 5}
+        Assert.Empty(MitAntworten(Sub() editor.Open()))
+        Dim f As FormTextEditor = Formular()
+        f.TextControl.Select(8, 0)
+        Klick(f, f.RibbonAlignCenter)
+        f.TextControl.Select(14, 0)
+        Klick(f, f.RibbonAlignRight)
+        f.TextControl.Select(0, 0)
+        Assert.Empty(MitAntworten(Sub() f.InsertImage(png)))
+        Klick(f, f.RibbonMenuSave)
+        Assert.Contains("\pict", IO.File.ReadAllText(file))
+
+        Assert.Empty(MitAntworten(Sub() Call New ClassTextEditor With {.LoadFileFormat = 5}.Open(file)))
+        f = Formular()
+        Assert.Equal("Links" & vbLf & "Mitte" & vbLf & "Rechts", f.TextControl.Text.TrimEnd())
+        Assert.Equal(1, f.TextControl.Images.Count)
+        f.TextControl.Select(0, 0)
+        Assert.False(f.TextControl.InputFormat.Centered)
+        f.TextControl.Select(8, 0)
+        Assert.True(f.TextControl.InputFormat.Centered)
+        f.TextControl.Select(14, 0)
+        Assert.True(f.TextControl.InputFormat.RightAligned)
+    End Sub
+
     ''' <summary>Closing by the user asks about unsaved changes: Yes saves, No drops them, Cancel stays.</summary>
     <Theory>
     <InlineData(DialogResult.Yes, "SAVED,CLOSED", True)>
