@@ -138,7 +138,9 @@ Public Class SourceTests
     ''' Elements from the installation's element catalogue: "Elementkatalog ..." starts the real
     ''' bpEleStarter where the program looks for it (below PROGRAMM); two elements taken there (asked
     ''' for by their GUIDs, as a drop of them asks) arrive through the post below the current cost
-    ''' group. A second request reaches the running catalogue instead of starting another.
+    ''' group, each with its price: the sum of its positions as the catalogue holds them (1012.110's
+    ''' eventual position adds nothing). A second request reaches the running catalogue instead of
+    ''' starting another.
     ''' </summary>
     <Fact>
     Public Sub ElementsTakenInTheRunningCatalogueArrive()
@@ -159,7 +161,7 @@ Public Class SourceTests
         katalog.CreateContainerCache()
         katalog.SaveElementeToDB()
         Dim guids As String = String.Join(";", {"1012.110", "1012.120"}.Select(Function(nummer) katalog.GetElementByNumber(nummer).GUID))
-        Dim elemente As String = "SELECT Nr, Bezeichnung FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID & " ORDER BY Nr"
+        Dim elemente As String = "SELECT Nr, Bezeichnung, EP FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID & " ORDER BY Nr"
         Dim kataloge As Integer = 0
         Dim messages As List(Of String)
         Try
@@ -191,6 +193,7 @@ Public Class SourceTests
 
         Assert.Contains(messages, Function(m) m.EndsWith(": 2 Stück"))
         Assert.Equal({"KS-Mauerwerk 17,5 cm", "Porenbeton 24 cm"}, Lies(kg.FullDatabaseName, elemente).Select(Function(z) CStr(z("BEZEICHNUNG"))))
+        Assert.Equal({58D, 70D}, Lies(kg.FullDatabaseName, elemente).Select(Function(z) CDec(z("EP"))))
         Assert.Equal(1, kataloge)
     End Sub
 
