@@ -132,10 +132,7 @@ Public Class ExtrasTests
                     End While
                 End Sub)
         Finally
-            For Each manager As Process In Laufend(programm)
-                manager.Kill()
-                manager.WaitForExit()
-            Next
+            Deinstalliert(programm)
             For Each f As String In gemacht
                 File.Delete(f)
             Next

@@ -244,6 +244,18 @@ Friend Module JobSetup
         Return pfad
     End Function
 
+    ''' <summary>
+    ''' Ends the running processes of a program placed by Installiert and takes the place away again, so
+    ''' that later tests do not start it.
+    ''' </summary>
+    Friend Sub Deinstalliert(pfad As String)
+        For Each p As Process In Laufend(pfad)
+            p.Kill()
+            p.WaitForExit()
+        Next
+        Process.Start("rm", "-f """ & IO.Path.GetDirectoryName(pfad) & """").WaitForExit()
+    End Sub
+
     ''' <summary>The running processes of the program at that path.</summary>
     Friend Function Laufend(pfad As String) As List(Of Process)
         Return Process.GetProcesses().Where(

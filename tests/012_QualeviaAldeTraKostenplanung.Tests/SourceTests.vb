@@ -185,10 +185,7 @@ Public Class SourceTests
                         End Function)
                 End Sub)
         Finally
-            For Each kat As Process In Laufend(programm)
-                kat.Kill()
-                kat.WaitForExit()
-            Next
+            Deinstalliert(programm)
         End Try
 
         Assert.Contains(messages, Function(m) m.EndsWith(": 2 Stück"))
