@@ -198,7 +198,7 @@ namespace C1.C1Preview
         {
             if (Image != null && !_kept)
             {
-                Image = new Bitmap(Image);
+                Image = new Bitmap(Canvas.Picture(Image));
                 _kept = true;
             }
         }

@@ -140,7 +140,9 @@ Friend Class DocumentState
         Return lines
     End Function
 
-    ''' <summary>Draws the text of a page into a metafile, the size of the page.</summary>
+    ''' <summary>Draws the text of a page into a metafile, the size of the page. Mono records nothing into a
+    ''' metafile, so the page is drawn into a bitmap that the metafile carries as its Tag (the print
+    ''' document stand-in draws that).</summary>
     Friend Function DrawPage(ByVal page As Page) As Metafile
         Dim box As RichTextBox = Main.Box
         Dim width As Integer = Math.Max(1, Units.TwipsToPixels(PageWidth))
@@ -155,12 +157,14 @@ Friend Class DocumentState
             End Using
         End Using
         Dim contentHeight As Integer = Units.TwipsToPixels(page.Bounds.Top + page.Bounds.Height)
+        Dim picture As New Bitmap(width, height)
+        image.Tag = picture
         Using shot As New Bitmap(Math.Max(1, box.Width), Math.Max(1, contentHeight))
             Dim oldHeight As Integer = box.Height
             box.Height = Math.Max(box.Height, contentHeight)
             box.DrawToBitmap(shot, New Rectangle(0, 0, shot.Width, shot.Height))
             box.Height = oldHeight
-            Using g As Graphics = Graphics.FromImage(image)
+            Using g As Graphics = Graphics.FromImage(picture)
                 ' Each line of the page at its place, below the space of the paragraphs before it.
                 For Each line As Line In GetLines(Main).Where(Function(l) l.Page = page.Number)
                     Dim lineHeight As Integer = Units.TwipsToPixels(line.TextBounds.Height)

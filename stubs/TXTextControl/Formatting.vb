@@ -659,11 +659,25 @@ Friend Module Formats
 
     Friend Sub SetFont(ByVal box As RichTextBox, ByVal name As String, ByVal size As Single?, ByVal style As FontStyle?)
         Dim current As Font = If(box.SelectionFont, box.Font)
+        ' Mono's RichTextBox counts a selected line end twice, so it also formats the first character
+        ' after a selection that ends with a line break: that character keeps its font.
+        Dim start As Integer = box.SelectionStart, length As Integer = box.SelectedText.Length
+        Dim nextFont As Font = Nothing
+        If length > 0 AndAlso start + length < box.TextLength AndAlso box.Text(start + length - 1) = vbLf Then
+            box.Select(start + length, 1)
+            nextFont = box.SelectionFont
+            box.Select(start, length)
+        End If
         Try
             box.SelectionFont = New Font(If(String.IsNullOrEmpty(name), current.FontFamily.Name, name),
                                          If(size, current.SizeInPoints), If(style, current.Style), GraphicsUnit.Point)
         Catch ex As ArgumentException
         End Try
+        If nextFont IsNot Nothing Then
+            box.Select(start + length, 1)
+            box.SelectionFont = nextFont
+            box.Select(start, length)
+        End If
     End Sub
 
     Friend Sub SetStyle(ByVal box As RichTextBox, ByVal flag As FontStyle, ByVal value As Boolean)

@@ -128,6 +128,23 @@ Public Class DruckNETTests
         Assert.True(feld("Oberboden abtragen").Item3 > 9)
         Assert.True(feld("Baugrube ausheben").Item3 > feld("Oberboden abtragen").Item3 + 9)
         Assert.True(feld("Mauerwerk KS 24 cm").Item3 > feld("Baugrube ausheben").Item3 + 9)
+        ' The long texts, pictures of their text's pages, show their text from its first letter on,
+        ' a capital in each of the three: the empty line set in 1 pt above the text (the space below
+        ' the header) made it 1 pt as well.
+        Dim hoehen As New List(Of Integer)
+        For Each bild As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(Path.Combine(ordner, "ergebnis.htm")), "base64,([^""]+)")
+            Using b As New System.Drawing.Bitmap(New MemoryStream(Convert.FromBase64String(bild.Groups(1).Value)))
+                Dim dunkel = Function(x As Integer, y As Integer) b.GetPixel(x, y).A > 0 AndAlso b.GetPixel(x, y).GetBrightness() < 0.5
+                Dim spalte = Function(x As Integer) Enumerable.Range(0, b.Height).Where(Function(y) dunkel(x, y)).ToList()
+                ' The first letter: the columns from the first one with ink to the next one without.
+                Dim x0 As Integer = Enumerable.Range(0, b.Width).First(Function(x) spalte(x).Count > 0)
+                Dim zeilen = Enumerable.Range(x0, b.Width - x0).TakeWhile(Function(x) spalte(x).Count > 0).SelectMany(spalte).ToList()
+                hoehen.Add(zeilen.Max() - zeilen.Min() + 1)
+            End Using
+        Next
+        ' A capital of 10 pt covers 10 rows, a small letter 7 (a blank picture has no ink at all).
+        Assert.Equal(3, hoehen.Count)
+        Assert.All(hoehen, Sub(hoehe) Assert.InRange(hoehe, 9, 12))
     End Sub
 
     <Fact>
