@@ -195,6 +195,44 @@ Public Class SourceTests
     End Sub
 
     ''' <summary>
+    ''' Elements of a catalogue made by its Sirados MDI import whose prices stand on the elements
+    ''' themselves (the file gives them no positions): the import gives each its placeholder
+    ''' position, and the elements, as the catalogue hands them over, arrive with their prices.
+    ''' </summary>
+    <Fact>
+    Public Sub ElementsPricedInTheMdiFileArriveWithTheirPrices()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(316, "Q-316", 3160)
+        Dim dpool As String = WinPfad("SYSTEM") & "DPOOL.BP3DB"
+        Dim kostengruppen As Byte() = File.ReadAllBytes(dpool)
+        Directory.CreateDirectory(WinPfad("ELEMENTE"))
+        EleKatDaten.EleKatDaten.Make()
+        File.WriteAllBytes(dpool, kostengruppen)
+        File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Struktur.bp3db", New bpEleKatDB.cBaseElementKatalog_Elemente().FullDatabaseName, True)
+        Dim mdi As String = Path.Combine(TestSetup.IniFolder, "Waende.MDI")
+        File.WriteAllLines(mdi, {"#BEGIN[OBJECT]0", "[EINTRAG]1012.1;UEBERSCHRIFT[END]",
+                                 "#BEGIN[OBJECT]1", "[EINTRAG]E140;ELEMENT[END]", "[ELEMENTTYP]1;GROBELEMENT[END]", "[KURZTEXT]1;Wand 140[END]", "[MITTELPREIS]1;140[END]",
+                                 "#BEGIN[OBJECT]1", "[EINTRAG]E190;ELEMENT[END]", "[ELEMENTTYP]1;GROBELEMENT[END]", "[KURZTEXT]1;Wand 190[END]", "[MITTELPREIS]1;190[END]", "[EMDIE]"})
+        Using import As New bpEleKatBase.bpEleKat.FormSiradosMDIImport
+            import.Show()
+            TestSetup.Find(Of TextBox)(import, "TextBoxPath").Text = mdi & vbCrLf
+            TestSetup.Find(Of ComboBox)(import, "ComboBoxName").Text = "Sirados Wände"
+            TestSetup.Find(Of RadioButton)(import, "RadioButtonUeberschreiben2").Checked = True
+            TestSetup.Find(Of RadioButton)(import, "RadioButtonPreis2").Checked = True
+            TestSetup.Find(Of Button)(import, "ButtonOk").PerformClick()
+        End Using
+        Dim katalog As New bpEleKatBase.bpEleKat.ClassElementKatalog
+        katalog.LoadElementeFromDB()
+        Dim xml As String = katalog.SerializeElementsToXML({"E140", "E190"}.Select(Function(nummer) katalog.GetElementByNumber(nummer)).ToList())
+
+        MitSchaetzung(316, 3160,
+            Sub(form, grid)
+                grid.Row = GridZeile(grid, kg)
+                Senden(bp_Runtime.enumPOST_SenderType.Modul, "ELEMENTENET", "kostenplanung", xml)
+            End Sub)
+        Assert.Equal({140D, 190D}, Lies(kg.FullDatabaseName, "SELECT EP FROM BKBNetDetail WHERE Kennung = 'ELENR' AND ParentID = " & kg.ID & " ORDER BY Nr").Select(Function(z) CDec(z("EP"))))
+    End Sub
+
+    ''' <summary>
     ''' Ersetzen of an element: the catalogue is started for it, and the element chosen there takes
     ''' its place.
     ''' </summary>

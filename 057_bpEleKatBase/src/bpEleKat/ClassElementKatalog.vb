@@ -1086,8 +1086,8 @@ Public Class ClassElementKatalog
 
 	''' <summary>
 	''' An element without children and not of Typ TEXTELEMENT gets a placeholder position, e.g.
-	''' "330.1" gets "330.1_POS" with Menge 1. The placeholder is removed again once the element has
-	''' other children.
+	''' "330.1" gets "330.1_POS" with the element's price and Menge 1. The placeholder is removed again
+	''' once the element has other children.
 	''' </summary>
 	Public Sub FixEmptyElements(ByVal _Element As ClassInnerItem)
 		Dim posEle As ClassInnerPosition
@@ -1100,6 +1100,7 @@ Public Class ClassElementKatalog
 
 
 					posEle.Preisspalte = _Element.Preisspalte
+					posEle.Preis = _Element.Preis
 					posEle.PreisDatum = Now()
 					posEle.Einheit = _Element.Einheit
 					posEle.Kurztext = "Leerposition für Element" & _Element.Nummer.ToString
