@@ -101,7 +101,7 @@ namespace C1.C1Preview
             var image = obj as RenderImage;
             if (image != null)
             {
-                if (image.Image != null) canvas.DrawImage(Picture(image.Image), FitImage(image, rect));
+                if (image.Image != null) canvas.DrawImage(image.Image, FitImage(image, rect));
                 return;
             }
             var rectangle = obj as RenderRectangle;
@@ -122,13 +122,6 @@ namespace C1.C1Preview
         private static float LineWidth(LineDef line, UnitTypeEnum unit)
         {
             return line.Width.IsAbsolute ? (float)line.Width.ToPoints(unit) : 1f;
-        }
-
-        /// <summary>A metafile that carries its picture as Tag (the TX Text Control stand-in's pages: Mono
-        /// records nothing into a metafile) is drawn as that picture.</summary>
-        internal static Image Picture(Image image)
-        {
-            return image is System.Drawing.Imaging.Metafile && image.Tag is Image ? (Image)image.Tag : image;
         }
 
         private static RectangleF FitImage(RenderImage image, RectangleF rect)

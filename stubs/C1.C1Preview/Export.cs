@@ -60,7 +60,6 @@ namespace C1.C1Preview.Export
 
         internal static byte[] Png(Image image)
         {
-            image = Canvas.Picture(image);
             using (var ms = new MemoryStream())
             {
                 if (image is Metafile)

@@ -193,12 +193,13 @@ namespace C1.C1Preview
         public Image Image { get; set; }
 
         /// <summary>Once the image is laid out on a page, the document draws its own copy, so that
-        /// the caller may dispose the image it handed in.</summary>
+        /// the caller may dispose the image it handed in. A metafile that carries its picture as Tag
+        /// (the TX Text Control stand-in's pages: Mono records nothing into a metafile) is that picture.</summary>
         internal void KeepImage()
         {
             if (Image != null && !_kept)
             {
-                Image = new Bitmap(Canvas.Picture(Image));
+                Image = new Bitmap(Image is System.Drawing.Imaging.Metafile && Image.Tag is Image ? (Image)Image.Tag : Image);
                 _kept = true;
             }
         }

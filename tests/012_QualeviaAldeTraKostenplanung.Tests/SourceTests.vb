@@ -135,6 +135,19 @@ Public Class SourceTests
     End Sub
 
     ''' <summary>
+    ''' The catalogue's data as the installation gives it, with an empty element catalogue; the cost
+    ''' groups of DPOOL stay the main window's.
+    ''' </summary>
+    Private Shared Sub KatalogDaten()
+        Dim dpool As String = WinPfad("SYSTEM") & "DPOOL.BP3DB"
+        Dim kostengruppen As Byte() = File.ReadAllBytes(dpool)
+        Directory.CreateDirectory(WinPfad("ELEMENTE"))
+        EleKatDaten.EleKatDaten.Make()
+        File.WriteAllBytes(dpool, kostengruppen)
+        File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Struktur.bp3db", New bpEleKatDB.cBaseElementKatalog_Elemente().FullDatabaseName, True)
+    End Sub
+
+    ''' <summary>
     ''' Elements from the installation's element catalogue: "Elementkatalog ..." starts the real
     ''' bpEleStarter where the program looks for it (below PROGRAMM); two elements taken there (asked
     ''' for by their GUIDs, as a drop of them asks) arrive through the post below the current cost
@@ -146,14 +159,7 @@ Public Class SourceTests
     Public Sub ElementsTakenInTheRunningCatalogueArrive()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(315, "Q-315", 3150)
         Dim programm As String = Installiert("bpEleStarter.exe")
-        ' The catalogue's data as the installation gives it, with a catalogue made by its MDI import;
-        ' the cost groups of DPOOL stay the main window's.
-        Dim dpool As String = WinPfad("SYSTEM") & "DPOOL.BP3DB"
-        Dim kostengruppen As Byte() = File.ReadAllBytes(dpool)
-        Directory.CreateDirectory(WinPfad("ELEMENTE"))
-        EleKatDaten.EleKatDaten.Make()
-        File.WriteAllBytes(dpool, kostengruppen)
-        File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Struktur.bp3db", New bpEleKatDB.cBaseElementKatalog_Elemente().FullDatabaseName, True)
+        KatalogDaten()
         File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Cache_Struktur.bp3db", New bpEleKatDB.cBaseElkat_Cache().FullDatabaseName, True)
         Dim katalog As New bpEleKatBase.bpEleKat.ClassElementKatalog(True)
         katalog.ImportFromMDIFile(katalog.CreateElementCacheByNumber(), EleKatDaten.EleKatDaten.MdiFile(), katalog.StartElement.Item, 2, "HOC")
@@ -202,12 +208,7 @@ Public Class SourceTests
     <Fact>
     Public Sub ElementsPricedInTheMdiFileArriveWithTheirPrices()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(316, "Q-316", 3160)
-        Dim dpool As String = WinPfad("SYSTEM") & "DPOOL.BP3DB"
-        Dim kostengruppen As Byte() = File.ReadAllBytes(dpool)
-        Directory.CreateDirectory(WinPfad("ELEMENTE"))
-        EleKatDaten.EleKatDaten.Make()
-        File.WriteAllBytes(dpool, kostengruppen)
-        File.Copy(WinPfad("STRUKTUREN") & "ELKAT_Net_Struktur.bp3db", New bpEleKatDB.cBaseElementKatalog_Elemente().FullDatabaseName, True)
+        KatalogDaten()
         Dim mdi As String = Path.Combine(TestSetup.IniFolder, "Waende.MDI")
         File.WriteAllLines(mdi, {"#BEGIN[OBJECT]0", "[EINTRAG]1012.1;UEBERSCHRIFT[END]",
                                  "#BEGIN[OBJECT]1", "[EINTRAG]E140;ELEMENT[END]", "[ELEMENTTYP]1;GROBELEMENT[END]", "[KURZTEXT]1;Wand 140[END]", "[MITTELPREIS]1;140[END]",
