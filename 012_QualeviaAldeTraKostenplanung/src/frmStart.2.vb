@@ -275,7 +275,7 @@ Public Partial Class frmStart
                                                                             , sirAdos.DIN276, sirAdos.DIN276_18, "", sKonstArt _
                                                                             , uebernahmePreis _
                                                                             , sirAdos.Dimension, 0, "" _
-                                                                            , texteQueue, dblAufmassfaktor, 0)
+                                                                            , texteQueue, dblAufmassfaktor, 1)
 
 
                         If Not newKoBKBNetDetail Is Nothing Then

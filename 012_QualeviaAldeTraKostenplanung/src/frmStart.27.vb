@@ -397,7 +397,7 @@ Partial Public Class frmStart
                                             ' kept.
                                             kBKBNetDetail = KoProjektAktuell.KoBKBNetAktuell.insPosition(vorgänger, vorgängerVorgänger, nachfolger, baseLVItem.PosNrForm.ToString, baseLVItem.Kurztext, baseLVItem.Langtext, baseLVItem.QuellLB, textQuelle,
                                                                                                                 baseLVItem.Din, baseLVItem.DinNeu, baseLVItem.DinNeu06, baseLVItem.DIN18, baseLVItem.AKS, bldatz,
-                                                                                                                decEinzelpreis, baseLVItem.Dimension, dblMenge, "", TextQuellenColl, xPosMenge, 0)
+                                                                                                                decEinzelpreis, baseLVItem.Dimension, dblMenge, "", TextQuellenColl, xPosMenge, 1)
                                             ' Only answer 2 also imports the quantity takeoff, and
                                             ' only for items whose MassenKZ is "+".
                                             If ((iMengeUebernehmen = 2) AndAlso ((Not IsNothing(baseLVItem.MassenKZ)))) Then

@@ -55,13 +55,14 @@ Public Class SourceTests
         NeueDatenbank(lv)
         Call New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseLV With {.ID = -1, .FullDatabaseName = lv}.Laden_NoMsg()
         Dim ids As New List(Of String)
-        For Each lvPosition In {("01.0010", "Mauerwerk", 12.5, 80D), ("01.0020", "Innenputz", 30.0, 20D), ("01.0030", "Estrich", 45.0, 25D)}
+        For Each lvPosition In {("01.0030", "Mauerwerk", 12.5, 80D), ("01.0010", "Innenputz", 30.0, 20D), ("01.0020", "Estrich", 45.0, 25D)}
             Dim zeile As New Qualevia.AldeTra.Kostenplanung.BPNetKPL.cBaseLV With {.FullDatabaseName = lv, .PosNr = lvPosition.Item1.Replace(".", ""), .PosNrForm = lvPosition.Item1, .LfdNr = ids.Count + 1, .sHierStufe = "P",
                                            .PosKZ = "", .GAEBPosKZ = "", .Kurztext = lvPosition.Item2, .Dimension = "m2", .LVMenge = lvPosition.Item3, .EPInklZu = lvPosition.Item4}
             zeile.Speichern()
             ids.Add(CStr(zeile.ID))
         Next
 
+        Dim reihe As New List(Of Integer)
         Dim messages = MitSchaetzung(311, 3110,
             Sub(form, grid)
                 grid.Row = GridZeile(grid, kg)
@@ -69,7 +70,10 @@ Public Class SourceTests
                 Dim clip As bp_Runtime.bp_Clip = New bp_Runtime.bp_Clip With {.sFile = lv, .sIDList = String.Join(Chr(158), ids)}
                 clip.SetData(bp_Runtime.enumCLIP_StorageArea.bp_Clip_AllProjects)
                 MitFrage("Mengenübernahme", "Menge", Sub() Senden(bp_Runtime.enumPOST_SenderType.Dokument, "LV", "KOSNET", "TAKE_POSITIONEN_OLE"))
+                ' Into the empty cost group in the LV's order, though their numbers are not ascending.
+                reihe.AddRange({"01.0030", "01.0010", "01.0020"}.Select(Function(n) MainWindowUser.RowOf(grid, n)))
             End Sub)
+        Assert.Equal(reihe.OrderBy(Function(r) r), reihe)
 
         ' AVA is an outside program: its call is shown.
         Assert.Contains(messages, Function(m) m.EndsWith("ava.exe"))
@@ -566,12 +570,23 @@ Public Class SourceTests
             "d = 17,5 cm[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;70[END]", "[MITTELPREIS]a;80[END]", "[BISPREIS]a;95[END]", "#END[OBJECT]1",
             "#BEGIN[OBJECT]1", "[EINTRAG]012.0020;POSITION[END]", "[KURZTEXT]a;Mauerwerk der Außenwand[END]", "[EINHEIT]a;m2[END]", "[VONPREIS]a;110[END]", "#END[OBJECT]1",
             "#END[OBJECT]0", "[EMDIE]")
+        Dim leer = Zeile(kg.FullDatabaseName, New cKoBKBNetDetail With {.KoID = 23040, .Kennung = "DINNR", .ParentID = kg.ParentID, .Nr = "400",
+                                                                        .Bezeichnung = "Technische Anlagen", .LfdNr = 2, .HierStufe = 1, .MWSt = 19, .GPSchaetzErrechnet = True})
+        Dim nummern = {"025.0010", "024.0010", "026.0010"}
+        Dim reihe As New List(Of Integer)
         Dim messages = MitSchaetzung(2304, 23040,
             Sub(form, grid)
                 Klick(form, "RibbonButtonPosEinfSirados")
                 MainWindowUser.DropText(grid, GridZeile(grid, kg), baudaten, DragDropEffects.Copy)
+                ' On an empty cost group, numbers that are not ascending keep the order they came in.
+                MainWindowUser.DropText(grid, GridZeile(grid, leer), String.Join(vbCrLf, "[FORMAT]a;ASCII;Format[END]",
+                    String.Join(vbCrLf, nummern.Select(Function(n) "#BEGIN[OBJECT]1" & vbCrLf & "[EINTRAG]" & n & ";POSITION[END]" & vbCrLf & "[KURZTEXT]a;Wand " & n & "[END]" & vbCrLf & "[EINHEIT]a;m2[END]" & vbCrLf & "#END[OBJECT]1")),
+                    "[EMDIE]"), DragDropEffects.Copy)
+                reihe.AddRange(nummern.Select(Function(n) MainWindowUser.RowOf(grid, n)))
             End Sub)
         Assert.Contains(messages, Function(m) m.StartsWith("SIRADOS LIVE konnte nicht gestartet werden"))
+        Assert.Equal(reihe.OrderBy(Function(r) r), reihe)
+        Assert.Equal(nummern, Lies(kg.FullDatabaseName, "SELECT Nr FROM BKBNetDetail WHERE ParentID = " & leer.ID & " ORDER BY LfdNr").Select(Function(z) CStr(z("NR"))))
         Dim zeilen = Lies(kg.FullDatabaseName, "SELECT Nr, Bezeichnung, Dimension, EP FROM BKBNetDetail WHERE ParentID = " & kg.ID & " ORDER BY LfdNr")
         Assert.Equal({"012.0010", "012.0020", "0010"}, zeilen.Select(Function(z) CStr(z("NR"))))
         Assert.Equal("Mauerwerk der Innenwand", CStr(zeilen(0)("BEZEICHNUNG")))
