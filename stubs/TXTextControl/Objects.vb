@@ -80,6 +80,7 @@ Public Class ImageCollection
         image.Body = body
         image.TextPosition = If(textPosition < 0, body.Box.SelectionStart, textPosition)
         body.ImageList.Add(image)
+        body.Box.Invalidate()
         body.Document.Owner?.OnImageCreated(image)
         Return True
     End Function
@@ -99,6 +100,7 @@ Public Class ImageCollection
         Dim body As TextBody = _Owner()
         If Not body.ImageList.Remove(image) Then Return False
         image.Body = Nothing
+        body.Box.Invalidate()
         body.Document.Owner?.OnImageDeleted(image)
         Return True
     End Function

@@ -471,7 +471,31 @@ Public Class TextControl
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
         MyBase.OnTextChanged(e)
+        Invalidate()
         RaiseEvent Changed(Me, e)
+    End Sub
+
+    ' The RichTextBox draws no pictures: each image of the main text is drawn over the box once the box
+    ' has painted, at the place of the character it is anchored at; a change of the text or a scroll paints the box anew.
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &HF OrElse State.Main.ImageList.Count = 0 Then Return ' WM_PAINT
+        Using g As Graphics = CreateGraphics()
+            For Each image As Image In State.Main.ImageList.Where(Function(i) i.Picture IsNot Nothing)
+                g.DrawImage(image.Picture, New Rectangle(GetPositionFromCharIndex(image.TextPosition),
+                    New Size(Units.TwipsToPixels(image.Size.Width * image.HorizontalScaling / 100), Units.TwipsToPixels(image.Size.Height * image.VerticalScaling / 100))))
+            Next
+        End Using
+    End Sub
+
+    Protected Overrides Sub OnVScroll(ByVal e As EventArgs)
+        MyBase.OnVScroll(e)
+        Invalidate()
+    End Sub
+
+    Protected Overrides Sub OnHScroll(ByVal e As EventArgs)
+        MyBase.OnHScroll(e)
+        Invalidate()
     End Sub
 
     Protected Overrides Sub OnSelectionChanged(ByVal e As EventArgs)

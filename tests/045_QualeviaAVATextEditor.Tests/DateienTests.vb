@@ -103,6 +103,9 @@ Public Class DateienTests
         Dim file As String = Datei("brief.rtf", "Links" & vbLf & "Mitte" & vbLf & "Rechts", StreamType.RichTextFormat)
         Dim png As String = Path.Combine(Path.GetDirectoryName(file), "bild.png")
         Using bmp As New Bitmap(40, 30)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.Magenta)
+            End Using
             bmp.Save(png, Imaging.ImageFormat.Png)
         End Using
         Dim editor As New ClassTextEditor With {.FileName = file, .LoadFileFormat = 5, .SaveFileFormat = 5}
@@ -121,6 +124,7 @@ Public Class DateienTests
         f = Formular()
         Assert.Equal("Links" & vbLf & "Mitte" & vbLf & "Rechts", f.TextControl.Text.TrimEnd())
         Assert.Equal(1, f.TextControl.Images.Count)
+        Assert.Equal(Color.Magenta.ToArgb(), AmBildschirm(f.TextControl, 0, New Point(20, 15)).ToArgb())
         f.TextControl.Select(0, 0)
         Assert.False(f.TextControl.InputFormat.Centered)
         f.TextControl.Select(8, 0)

@@ -72,6 +72,18 @@ Friend Module EditorTestumgebung
         Alle(Of Button)(dialog).First(Function(b) b.Text = "Save").PerformClick()
     End Sub
 
+    ''' <summary>The colour seen on the screen in a text control, at a point from the place of a character.</summary>
+    Friend Function AmBildschirm(box As TXTextControl.TextControl, position As Integer, offset As Point) As Color
+        Application.DoEvents()
+        Dim at As Point = box.PointToScreen(box.GetPositionFromCharIndex(position))
+        Using shot As New Bitmap(1, 1)
+            Using g As Graphics = Graphics.FromImage(shot)
+                g.CopyFromScreen(at.X + offset.X, at.Y + offset.Y, 0, 0, shot.Size)
+            End Using
+            Return shot.GetPixel(0, 0)
+        End Using
+    End Function
+
     Friend Function Alle(Of T As Control)(parent As Control) As List(Of T)
         Dim result As New List(Of T)
         For Each c As Control In parent.Controls

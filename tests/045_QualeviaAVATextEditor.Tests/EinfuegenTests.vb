@@ -33,12 +33,17 @@ Public Class EinfuegenTests
         Dim f As FormTextEditor = Editor("Bild:")
         Dim png As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
         Using bmp As New Bitmap(40, 30)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.Magenta)
+            End Using
             bmp.Save(png, Imaging.ImageFormat.Png)
         End Using
         ' The file that the dialog of "Bild" hands on.
         Assert.Empty(MitAntworten(Sub() f.InsertImage(png)))
         Assert.Equal(1, f.TextControl.Images.Count)
         Assert.True(f.Document.DocumentDirty)
+        ' The picture is seen in the text area, at the place of its character.
+        Assert.Equal(Color.Magenta.ToArgb(), AmBildschirm(f.TextControl, 0, New Point(20, 15)).ToArgb())
     End Sub
 
 
