@@ -281,7 +281,7 @@ namespace Qualevia.Allgemein.DB
 						int forEndVar = Information.UBound(aMists, 1);
 						for (i = 0; i <= forEndVar; i++)
 						{
-							if (Strings.InStr(aMists[i], "#", CompareMethod.Binary) > 0)
+							if (Strings.InStr(aMists[i], "#", CompareMethod.Binary) > 0 && Strings.InStr(Strings.InStr(aMists[i], "#", CompareMethod.Binary) + 1, aMists[i], "#", CompareMethod.Binary) > 0)
 							{
 								// Only the first #...# pair in each comma piece is replaced; the
 								// text after the closing # is kept as is and appended after the
