@@ -219,11 +219,11 @@ namespace Qualevia.Allgemein.DB
                 {
                     case 1L:
                         text = "SELECT " + mvarOutFelder;
-                        text = text + " FROM " + mvarOutTabellen;
                         if (Operators.CompareString(mvarOutIntoTabellen, "", false) != 0)
                         {
                             text = text + " Into " + mvarOutIntoTabellen;
                         }
+                        text = text + " FROM " + mvarOutTabellen;
                         if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
                         {
                             text = text + " WHERE " + mvarOutBedingungen;
@@ -280,6 +280,7 @@ namespace Qualevia.Allgemein.DB
                 text = Strings.Replace(text, "=NO ", "=0 ", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, "=NO)", "=0)", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, " NO ", " 0 ", 1, -1, CompareMethod.Binary);
+                text = Strings.Replace(text, " NO)", " 0)", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, "=TRUE ", "=-1 ", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, "=TRUE)", "=-1)", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, " TRUE", " -1", 1, -1, CompareMethod.Binary);
@@ -297,9 +298,8 @@ namespace Qualevia.Allgemein.DB
                 text = Strings.Replace(text, " KEY,", " [KEY],", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, ",KEY,", ",[KEY],", 1, -1, CompareMethod.Binary);
                 text = Strings.Replace(text, "UCASE(", "Upper(", 1, -1, CompareMethod.Binary);
-                // TRIM becomes LTRIM, which only removes leading spaces.
-                text = Strings.Replace(text, "TRIM(", "LTRIM(", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "MID(", "SUBSTRING(", 1, -1, CompareMethod.Binary);
+                // TRIM becomes LTRIM(RTRIM(...)); existing LTRIM and RTRIM calls are kept.
+                text = TrimToServer(text);
                 // Clears a trailing comma before a closing parenthesis, including the one added
                 // above.
                 text = Strings.Replace(text, ",)", ")", 1, -1, CompareMethod.Binary);
@@ -338,6 +338,8 @@ namespace Qualevia.Allgemein.DB
                     string[] array5 = Strings.Split(text3, ",", -1, CompareMethod.Binary);
                     text = text2 + "'" + DupString(Conversions.ToInteger(array5[0]), Strings.Mid(array5[1], 2, Strings.Len(array5[1]) - 2)) + "'" + text4;
                 }
+                // MID becomes SUBSTRING only now, so the STRING( search above cannot meet it.
+                text = Strings.Replace(text, "MID(", "SUBSTRING(", 1, -1, CompareMethod.Binary);
                 return text;
             }
             /// <summary>
@@ -455,6 +457,37 @@ namespace Qualevia.Allgemein.DB
                 }
                 return text;
             }
+        }
+        /// <summary>TRIM(x) becomes LTRIM(RTRIM(x)) for the server; LTRIM and RTRIM calls stay as they are.</summary>
+        private static string TrimToServer(string s)
+        {
+            int i = Strings.InStr(s, "TRIM(", CompareMethod.Binary);
+            while (i > 0)
+            {
+                string before = i > 1 ? Strings.Mid(s, i - 1, 1) : "";
+                if (before != "L" && before != "R")
+                {
+                    int depth = 1;
+                    int j = i + 5;
+                    while (j <= Strings.Len(s) && depth > 0)
+                    {
+                        string c = Strings.Mid(s, j, 1);
+                        if (c == "(") depth++;
+                        else if (c == ")") depth--;
+                        j++;
+                    }
+                    if (depth == 0)
+                    {
+                        s = Left(s, i - 1) + "LTRIM(RTRIM(" + Strings.Mid(s, i + 5, j - 1 - (i + 5)) + "))" + Strings.Mid(s, j);
+                    }
+                    else
+                    {
+                        s = Left(s, i - 1) + "LTRIM(" + Strings.Mid(s, i + 5);
+                    }
+                }
+                i = Strings.InStr(i + 5, s, "TRIM(", CompareMethod.Binary);
+            }
+            return s;
         }
     }
 }

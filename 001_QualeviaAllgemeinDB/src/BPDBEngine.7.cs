@@ -153,10 +153,10 @@ namespace Qualevia.Allgemein.DB
 			switch (mvarTyp) {
 				case 1:
 					createSQLRet = "SELECT " + mvarOutFelder;
-					createSQLRet = createSQLRet + " FROM " + mvarOutTabellen;
 					if (mvarOutIntoTabellen != "") {
 						createSQLRet = createSQLRet + " Into " + mvarOutIntoTabellen;
 					}
+					createSQLRet = createSQLRet + " FROM " + mvarOutTabellen;
 					if (mvarOutBedingungen != "") {
 						createSQLRet = createSQLRet + " WHERE " + mvarOutBedingungen;
 					}
@@ -211,6 +211,7 @@ namespace Qualevia.Allgemein.DB
 			createSQLRet = createSQLRet.Replace("=NO ", "=0 ");
 			createSQLRet = createSQLRet.Replace("=NO)", "=0)");
 			createSQLRet = createSQLRet.Replace(" NO ", " 0 ");
+			createSQLRet = createSQLRet.Replace(" NO)", " 0)");
 			createSQLRet = createSQLRet.Replace("=TRUE ", "=-1 ");
 			createSQLRet = createSQLRet.Replace("=TRUE)", "=-1)");
 			createSQLRet = createSQLRet.Replace(" TRUE", " -1");

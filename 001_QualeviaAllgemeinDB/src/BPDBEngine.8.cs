@@ -28,6 +28,7 @@ namespace Qualevia.Allgemein.DB
 			CreateSQL = Strings.Replace(CreateSQL, "=NO ", "=0 ", 1, -1, CompareMethod.Binary);
 			CreateSQL = Strings.Replace(CreateSQL, "=NO)", "=0)", 1, -1, CompareMethod.Binary);
 			CreateSQL = Strings.Replace(CreateSQL, " NO ", " 0 ", 1, -1, CompareMethod.Binary);
+			CreateSQL = Strings.Replace(CreateSQL, " NO)", " 0)", 1, -1, CompareMethod.Binary);
 			CreateSQL = Strings.Replace(CreateSQL, "=TRUE ", "=-1 ", 1, -1, CompareMethod.Binary);
 			CreateSQL = Strings.Replace(CreateSQL, "=TRUE)", "=-1)", 1, -1, CompareMethod.Binary);
 			// Unlike " YES " this pattern has no trailing delimiter, so any word that starts with
