@@ -203,7 +203,8 @@ namespace Qualevia.Allgemein.DB
                             {
                                 ProjectData.SetProjectError(exception7);
                                 Exception ex = exception7;
-                                if (BPDBEngine.DBMode == 1)
+                                // Only a missing field (IndexOutOfRange) is created; any other error is reported below.
+                                if (BPDBEngine.DBMode == 1 && ex is IndexOutOfRangeException)
                                 {
                                     try
                                     {

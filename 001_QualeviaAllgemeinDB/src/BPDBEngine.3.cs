@@ -242,6 +242,20 @@ namespace Qualevia.Allgemein.DB
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
                         {
+                            // Nur bei IndexOutOfRange fehlt das Feld, sonst Fehler melden
+                            if (!(ex is IndexOutOfRangeException))
+                            {
+                                _ = Interaction.MsgBox("BPDBEngine.GetTypedResultList: Fehler in Tabelle'" +
+                                    firstWhile.TabellenName +
+                                    "' von Datenbank '" +
+                                    parFullDatabaseName +
+                                    "' Fehlermeldung: " +
+                                    ex.ToString(),
+                                    MsgBoxStyle.SystemModal, "ACCESS-Version");
+                                f_Reader.Close();
+                                f_Connection.Close();
+                                return null;
+                            }
                             try
                             {
                                 f_Reader.Close();
@@ -263,6 +277,7 @@ namespace Qualevia.Allgemein.DB
                                     firstWhile.FullDatabaseName +
                                     "' nicht angelegt werden.",
                                     MsgBoxStyle.SystemModal, "GetObjectResultList");
+                                return null;
                             }
                         }
                         else
@@ -549,6 +564,7 @@ namespace Qualevia.Allgemein.DB
                                         firstWhile.FullDatabaseName +
                                         "' nicht angelegt werden.",
                                         MsgBoxStyle.SystemModal, "GetObjectResultList");
+                                    return null;
                                 }
                             }
                             else
@@ -824,6 +840,20 @@ namespace Qualevia.Allgemein.DB
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
                         {
+                            // Nur bei IndexOutOfRange fehlt das Feld, sonst Fehler melden
+                            if (!(ex is IndexOutOfRangeException))
+                            {
+                                _ = Interaction.MsgBox("BPDBEngine.GetObjectResultColl: Fehler in Tabelle'" +
+                                    firstWhile.TabellenName +
+                                    "' von Datenbank '" +
+                                    parFullDatabaseName +
+                                    "' Fehlermeldung: " +
+                                    ex.ToString(),
+                                    MsgBoxStyle.SystemModal, "ACCESS-Version");
+                                f_Reader.Close();
+                                f_Connection.Close();
+                                return null;
+                            }
                             try
                             {
                                 f_Reader.Close();
@@ -845,6 +875,7 @@ namespace Qualevia.Allgemein.DB
                                     firstWhile.FullDatabaseName +
                                     "' nicht angelegt werden.",
                                     MsgBoxStyle.OkOnly, null);
+                                return null;
                             }
                         }
                         else
