@@ -346,7 +346,7 @@ namespace Qualevia.Allgemein.DB
             string defaultValueAsStr;
             if (parDefaultValue != null)
             {
-                defaultValueAsStr = parDefaultValue.ToString();
+                defaultValueAsStr = mitHochkomma(parDefaultValue) ? "'" + parDefaultValue.ToString() + "'" : parDefaultValue.ToString();
                 sql = sql + "DEFAULT " + defaultValueAsStr;
             }
             OleDbConnection myConn = null;
