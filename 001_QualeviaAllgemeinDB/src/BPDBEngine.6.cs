@@ -90,13 +90,17 @@ namespace Qualevia.Allgemein.DB
             {
                 sSQL = sSQL + FalseWHEREClause;
             }
-            else if (useWherePrimary)
+            else if (useWherePrimary & Operators.CompareString(sqlWherePrimary, "", false) != 0)
             {
                 sSQL = sSQL + sqlWherePrimary;
             }
-            else if (useWhereSecondary)
+            else if (useWhereSecondary & Operators.CompareString(sqlWhereSecondary, "", false) != 0)
             {
                 sSQL = sSQL + sqlWhereSecondary;
+            }
+            else
+            {
+                sSQL = sSQL + FalseWHEREClause;
             }
             sSQL = sSQL.Trim();
             // Each condition was appended with a trailing " AND ". After Trim that becomes "AND",
