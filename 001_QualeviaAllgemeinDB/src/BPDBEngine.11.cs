@@ -315,16 +315,16 @@ namespace Qualevia.Allgemein.DB
                     text3 = Strings.Replace(text3, "*", "%", 1, -1, CompareMethod.Binary);
                     text = text2 + text3 + text4;
                 }
-                // Turns IIF(c,a,b) into (CASE WHEN c THEN a ELSE b END). The arguments are cut at
-                // the first ")" and split on commas, so they must hold no parentheses or extra
-                // commas. Each pass removes one "IIF(", so the loop ends.
+                // Turns IIF(c,a,b) into (CASE WHEN c THEN a ELSE b END). The arguments run to the
+                // matching ")" and are split at the commas outside parentheses. Each pass removes
+                // one "IIF(", so the loop ends.
                 while (Strings.InStr(text, "IIF(", CompareMethod.Binary) > 0)
                 {
                     string text2 = Left(text, Strings.InStr(text, "IIF(", CompareMethod.Binary) - 1);
                     string text3 = Strings.Mid(text, Strings.InStr(text, "IIF(", CompareMethod.Binary) + 4);
-                    string text4 = Strings.Mid(text3, Strings.InStr(text3, ")", CompareMethod.Binary) + 1);
-                    text3 = Left(text3, Strings.InStr(text3, ")", CompareMethod.Binary) - 1);
-                    string[] array4 = Strings.Split(text3, ",", -1, CompareMethod.Binary);
+                    string text4 = Strings.Mid(text3, IndexOfClosingParen(text3) + 2);
+                    text3 = Left(text3, IndexOfClosingParen(text3));
+                    string[] array4 = SplitTopLevel(text3);
                     text = text2 + "(CASE WHEN " + array4[0] + " THEN " + array4[1] + " ELSE " + array4[2] + " END)" + text4;
                 }
                 // Expands STRING(n,'c') into a literal. The quotes of the second argument are

@@ -229,9 +229,8 @@ namespace Qualevia.Allgemein.DB
 			createSQLRet = createSQLRet.Replace(" KEY,", " [KEY],");
 			createSQLRet = createSQLRet.Replace(",KEY,", ",[KEY],");
 			createSQLRet = createSQLRet.Replace("UCASE(", "Upper(");
-			// TRIM becomes LTRIM, so only leading spaces are removed.
-			createSQLRet = createSQLRet.Replace("TRIM(", "LTRIM(");
-			createSQLRet = createSQLRet.Replace("MID(", "SUBSTRING(");
+			// TRIM becomes LTRIM(RTRIM(...)); LTRIM and RTRIM calls stay as they are.
+			createSQLRet = TrimToServer(createSQLRet);
 			// Removes a dangling comma before a closing parenthesis, including the one left by the
 			// appended ")" when the statement ends with a comma.
 			createSQLRet = createSQLRet.Replace(",)", ")");
@@ -257,9 +256,9 @@ namespace Qualevia.Allgemein.DB
 			while (createSQLRet.IndexOf("IIF(") >= 0) {
 				literalStr = createSQLRet.Substring(0, createSQLRet.IndexOf("IIF("));
 				tmpStr = createSQLRet.Substring(createSQLRet.IndexOf("IIF(") + 4);
-				postLiteralStr = tmpStr.Substring(tmpStr.IndexOf(")") + 1);
-				tmpStr = tmpStr.Substring(0, tmpStr.IndexOf(")"));
-				splitStr = tmpStr.Split(',');
+				postLiteralStr = tmpStr.Substring(IndexOfClosingParen(tmpStr) + 1);
+				tmpStr = tmpStr.Substring(0, IndexOfClosingParen(tmpStr));
+				splitStr = SplitTopLevel(tmpStr);
 				createSQLRet = literalStr + "(CASE WHEN " + splitStr[0] + " THEN " + splitStr[1] + " ELSE " + splitStr[2] + " END)" + postLiteralStr;
 			}
 			//STRING durch wiederholten Ausdruck ersetzen
@@ -271,8 +270,46 @@ namespace Qualevia.Allgemein.DB
 				splitStr = tmpStr.Split(',');
 				createSQLRet = literalStr + "'" + DupString(Conversions.ToInteger(splitStr[0]), splitStr[1].Substring(1, splitStr[1].Length - 2)) + "'" + postLiteralStr;
 			}
+			// MID wird erst jetzt zu SUBSTRING, damit die STRING(-Suche oben es nicht trifft
+			createSQLRet = createSQLRet.Replace("MID(", "SUBSTRING(");
 
 			return createSQLRet;
+		}
+
+		//Sucht die passende schließende Klammer
+		private static int IndexOfClosingParen(string s)
+		{
+			int depth = 0;
+			for (int k = 0; k < s.Length; k++) {
+				if (s[k] == '(') {
+					depth++;
+				} else if (s[k] == ')') {
+					if (depth == 0) {
+						return k;
+					}
+					depth--;
+				}
+			}
+			return -1;
+		}
+
+		//Teilt an Kommas außerhalb von Klammern
+		private static string[] SplitTopLevel(string s)
+		{
+			System.Collections.Generic.List<string> parts = new System.Collections.Generic.List<string>();
+			int depth = 0, start = 0;
+			for (int k = 0; k < s.Length; k++) {
+				if (s[k] == '(') {
+					depth++;
+				} else if (s[k] == ')') {
+					depth--;
+				} else if (s[k] == ',' && depth == 0) {
+					parts.Add(s.Substring(start, k - start));
+					start = k + 1;
+				}
+			}
+			parts.Add(s.Substring(start));
+			return parts.ToArray();
 		}
 
 		//Wiederholt einen Ausdruck mehrmals
