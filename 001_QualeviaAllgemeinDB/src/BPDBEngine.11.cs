@@ -339,7 +339,7 @@ namespace Qualevia.Allgemein.DB
                     text = text2 + "'" + DupString(Conversions.ToInteger(array5[0]), Strings.Mid(array5[1], 2, Strings.Len(array5[1]) - 2)) + "'" + text4;
                 }
                 // MID becomes SUBSTRING only now, so the STRING( search above cannot meet it.
-                text = Strings.Replace(text, "MID(", "SUBSTRING(", 1, -1, CompareMethod.Binary);
+                text = FixMidForSQLServer(text);
                 return text;
             }
             /// <summary>

@@ -271,7 +271,7 @@ namespace Qualevia.Allgemein.DB
 				createSQLRet = literalStr + "'" + DupString(Conversions.ToInteger(splitStr[0]), splitStr[1].Substring(1, splitStr[1].Length - 2)) + "'" + postLiteralStr;
 			}
 			// MID wird erst jetzt zu SUBSTRING, damit die STRING(-Suche oben es nicht trifft
-			createSQLRet = createSQLRet.Replace("MID(", "SUBSTRING(");
+			createSQLRet = FixMidForSQLServer(createSQLRet);
 
 			return createSQLRet;
 		}

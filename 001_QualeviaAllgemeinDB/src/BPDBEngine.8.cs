@@ -14,7 +14,7 @@ namespace Qualevia.Allgemein.DB
 		{
 			string FixKeywordsForSQLServer;
 
-			// Each replacement is a plain, case-sensitive substring swap, so only upper-case
+			// Each replacement is case-sensitive, so only upper-case
 			// keywords with exactly this surrounding punctuation are rewritten; lower-case or
 			// differently spaced SQL passes through unchanged.
 			CreateSQL = Strings.Replace(CreateSQL, " DISTINCTROW ", " DISTINCT ", 1, -1, CompareMethod.Binary);
@@ -52,15 +52,49 @@ namespace Qualevia.Allgemein.DB
 			CreateSQL = Strings.Replace(CreateSQL, ",KEY,", ",[KEY],", 1, -1, CompareMethod.Binary);
 			// functions
 			CreateSQL = Strings.Replace(CreateSQL, "UCASE(", "Upper(", 1, -1, CompareMethod.Binary);
-			// Only the leading side is trimmed after this rewrite, and because "LTRIM(" contains
-			// "TRIM(" this line must never run twice on the same text, or it yields "LLTRIM(".
-			CreateSQL = Strings.Replace(CreateSQL, "TRIM(", "LTRIM(", 1, -1, CompareMethod.Binary);
-			// Only the function name is swapped; the argument list is kept, so MID calls written
-			// with two arguments reach SQL Server unchanged in count.
-			CreateSQL = Strings.Replace(CreateSQL, "MID(", "SUBSTRING(", 1, -1, CompareMethod.Binary);
+			// TRIM(x) becomes LTRIM(RTRIM(x)); existing LTRIM( and RTRIM( calls are left as they are.
+			CreateSQL = TrimToServer(CreateSQL);
+			// MID calls become SUBSTRING; a two-argument call gets the text's DATALENGTH as length.
+			CreateSQL = FixMidForSQLServer(CreateSQL);
 			FixKeywordsForSQLServer = CreateSQL;
 
 			return FixKeywordsForSQLServer;
+		}
+
+		private static string FixMidForSQLServer(string sql)
+		{
+			var sb = new System.Text.StringBuilder();
+			int i = 0;
+			while (i < sql.Length)
+			{
+				if (string.CompareOrdinal(sql, i, "MID(", 0, 4) == 0)
+				{
+					int depth = 1, j = i + 4, commas = 0, firstComma = -1;
+					while (j < sql.Length && depth > 0)
+					{
+						char c = sql[j];
+						if (c == '(') depth++;
+						else if (c == ')') depth--;
+						else if (c == ',' && depth == 1) { commas++; if (firstComma < 0) firstComma = j; }
+						j++;
+					}
+					if (depth == 0)
+					{
+						sb.Append("SUBSTRING(").Append(FixMidForSQLServer(sql.Substring(i + 4, j - 1 - (i + 4))));
+						if (commas == 1)
+							sb.Append(", DATALENGTH(").Append(FixMidForSQLServer(sql.Substring(i + 4, firstComma - (i + 4)))).Append(")");
+						sb.Append(")");
+						i = j;
+						continue;
+					}
+					sb.Append("SUBSTRING(");
+					i += 4;
+					continue;
+				}
+				sb.Append(sql[i]);
+				i++;
+			}
+			return sb.ToString();
 		}
 
 		/// <summary>
