@@ -74,7 +74,7 @@ namespace Qualevia.Allgemein.DB
                 }
                 else
                 {
-                    Update = "@DELETE FROM Vorlagen WHERE Filename = '" + SqlText(parSicherungsName) + "'";
+                    Update = "@DELETE FROM Vorlagen WHERE Filename = '" + SqlText(parSicherungsName) + "' AND Typ = '" + SqlText(parTyp) + "'";
                     deleted = SetUpNonSELECT("DUMMY.BP3DB", Update) > 0L;
                     Update = "SELECT * FROM SavTables where Kennung = '" + SqlText(parTyp) + "'";
                     List<Hashtable> record5 = SetUpSELECT("DUMMY.BP3DB", Update);
