@@ -322,7 +322,7 @@ namespace Qualevia.Allgemein.DB
 												}
 												if (!flag4)
 												{
-													dataRow[text] = RuntimeHelpers.GetObjectValue(objectValue);
+													dataRow[text] = (objectValue == null) ? DBNull.Value : RuntimeHelpers.GetObjectValue(objectValue);
 												}
 											}
 										}
