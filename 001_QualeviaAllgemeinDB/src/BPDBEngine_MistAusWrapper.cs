@@ -290,9 +290,12 @@ namespace Qualevia.Allgemein.DB
                     j = Strings.Trim( Strings.Mid( j, Strings.Len( "INSERT INTO" ) + 1 ) );
                     // INSERT INTO <table> (<fields>) VALUES (<values>). The table name is
                     // everything before the first "(".
-                    mvarTabellen = Strings.Trim( Left( Strings.UCase( j ),
-                        Strings.InStr( Strings.UCase( j ), "(", CompareMethod.Binary ) - 1 ) );
-                    j = Strings.Mid( j, Strings.InStr( Strings.UCase( j ), "(", CompareMethod.Binary ) );
+                    if ( Strings.InStr( Strings.UCase( j ), "(", CompareMethod.Binary ) > 0 )
+                    {
+                        mvarTabellen = Strings.Trim( Left( Strings.UCase( j ),
+                            Strings.InStr( Strings.UCase( j ), "(", CompareMethod.Binary ) - 1 ) );
+                        j = Strings.Mid( j, Strings.InStr( Strings.UCase( j ), "(", CompareMethod.Binary ) );
+                    }
                     // A non-short-circuit & is used, so both tests are always evaluated. They are
                     // pure string lookups.
                     if ( Strings.UCase( Left( Strings.UCase( j ), 1 ) ) == "(" &
