@@ -134,6 +134,31 @@ namespace bp_dXML
 
 		public void Dispose()
 		{
+			bool lockTaken = false;
+			try
+			{
+				Monitor.Enter(this, ref lockTaken);
+				if (this.m_ConnectionPoint != null)
+				{
+					if (this.m_aEventSinkHelpers != null)
+					{
+						foreach (global::bp_dXML.__clsOnlineSBO_SinkHelper sinkHelper in this.m_aEventSinkHelpers)
+						{
+							this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+						}
+					}
+					Marshal.ReleaseComObject(this.m_ConnectionPoint);
+					this.m_ConnectionPoint = null;
+					this.m_aEventSinkHelpers = null;
+				}
+			}
+			finally
+			{
+				if (lockTaken)
+				{
+					Monitor.Exit(this);
+				}
+			}
 			global::System.GC.SuppressFinalize(this);
 		}
 	}
