@@ -176,7 +176,6 @@ namespace Qualevia.Allgemein.BPFilesVonNachSQLDLL
                     {
                         MsgBoxResult Answer = Interaction.MsgBox("File " + mDateiName + " already exists! Overwrite?", MsgBoxStyle.YesNo | MsgBoxStyle.Question, AssemblyName);
                         if (Answer == MsgBoxResult.No) return ROK;
-                        System.IO.File.Delete(mDateiName);
                     }
                 }
 
@@ -241,6 +240,7 @@ namespace Qualevia.Allgemein.BPFilesVonNachSQLDLL
                             }
                             // FileMode.Create truncates an existing file, so with Overwrite true
                             // the old content is replaced without asking.
+                            System.IO.File.Delete(mDateiName);
                             System.IO.FileStream fsrc = new System.IO.FileStream(mDateiName, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.Write);
                             fsrc.Write(data, 0, data.Length);
                             fsrc.Close();
@@ -250,7 +250,9 @@ namespace Qualevia.Allgemein.BPFilesVonNachSQLDLL
                             //** display a message to tell the resultset was empty
                             Interaction.MsgBox(mName + " not exist in Server-DB!", MsgBoxStyle.OkOnly, AssemblyName);
                         }
+                        drReader.Close();
                     }
+                    sqlServerConn.Close();
                 }
             }
 
