@@ -435,6 +435,7 @@ namespace RevitTCPServerPlugin
                                 {
                                     RevitTCPServerPlugin.Log("Error", ex);
                                     transDraw.RollBack();
+                                    throw;
                                 }
 
                                 try
