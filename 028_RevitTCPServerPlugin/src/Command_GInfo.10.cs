@@ -95,9 +95,9 @@ namespace RevitTCPServerPlugin
             double miterRitter1Neighbor = 0;
             double miterRitter2Neighbor = 0;
 
-            // The same rule holds for the neighbour angles. These values also feed NET_LENGTH, and
-            // they stay 0 unless both neighbour keys are in the request.
-            if (parameters.IndexOf("END_ANGLE_NEIGHBOR_1") > -1 && parameters.IndexOf("END_ANGLE_NEIGHBOR_2") > -1)
+            // The same rule holds for the neighbour angles. These values also feed NET_LENGTH, so
+            // they are computed as well whenever NET_LENGTH is in the request.
+            if ((parameters.IndexOf("END_ANGLE_NEIGHBOR_1") > -1 && parameters.IndexOf("END_ANGLE_NEIGHBOR_2") > -1) || parameters.IndexOf("NET_LENGTH") > -1)
                 RevitTCPServerPlugin.GetMiterValuesEvenIfAbut(m_revit, element, out miterRitter1Neighbor, out miterRitter2Neighbor);
             #endregion Standardparameters
 
@@ -266,7 +266,7 @@ namespace RevitTCPServerPlugin
                                 }
                                 else
                                 {
-                                    net_length = net_length - Math.Sin(otherWallWidth / 2);
+                                    net_length = net_length - Math.Sin(angle * Math.PI / 180) * (otherWallWidth / 2);
                                 }
                             }
                         }
@@ -286,7 +286,7 @@ namespace RevitTCPServerPlugin
                                 }
                                 else
                                 {
-                                    net_length = net_length - Math.Sin(otherWallWidth / 2);
+                                    net_length = net_length - Math.Sin(angle * Math.PI / 180) * (otherWallWidth / 2);
                                 }
                             }
                         }
