@@ -329,9 +329,10 @@ namespace RevitTCPServerPlugin
                                 catch (Exception ex) { RevitTCPServerPlugin.Log("Error", ex); }
                                 formatIt = (displayedNumbers > 0) ? true : false;
 
-                                WriteCADDataToDB(db, treeLevelToHandle, nodeToHandle, maxlevel, usr, displayedNumbers, formatIt, startNumber);
-
-                                RevitTCPServerPlugin.SendMessageToClient("Transfer abgeschlossen.", 0);
+                                if (WriteCADDataToDB(db, treeLevelToHandle, nodeToHandle, maxlevel, usr, displayedNumbers, formatIt, startNumber))
+                                {
+                                    RevitTCPServerPlugin.SendMessageToClient("Transfer abgeschlossen.", 0);
+                                }
                             }
                             else
                             {
@@ -395,7 +396,7 @@ namespace RevitTCPServerPlugin
             RevitTCPServerPlugin.currentCADshotStatus = 0;
         }
 
-        private void WriteCADDataToDB(RevitObjects.RevitObjects testData, int nodeLevel, int node, int maxDepth, string user, int displayedNumbers, bool formatIt, int startNumber)
+        private bool WriteCADDataToDB(RevitObjects.RevitObjects testData, int nodeLevel, int node, int maxDepth, string user, int displayedNumbers, bool formatIt, int startNumber)
         {
             string alias = "";
             if (testData.filePath != null)
@@ -407,6 +408,7 @@ namespace RevitTCPServerPlugin
                 alias = testData.alias;
             }
             OleDbStandIn.OleDbConnection conn = new OleDbStandIn.OleDbConnection(RevitTCPServerPlugin.command.udl);
+            bool written = true;
             // Open connection to the database
             try
             {
@@ -531,13 +533,16 @@ namespace RevitTCPServerPlugin
 
                 RevitTCPServerPlugin.result.IsCompleted = true;
                 RevitTCPServerPlugin.isCompleted = true;
+                RevitTCPServerPlugin.command = null;
                 RevitTCPServerPlugin.isBusy = false;
                 RevitTCPServerPlugin.Log("Fehler beim Versuch, in die Datenbank zu schreiben.", ex);
+                written = false;
             }
             // Close connection
             conn.Close();
 
             idcurrent_CID = -1;
+            return written;
         }
 
         private string GetTB_DEF_FELD_BY(OleDbStandIn.OleDbConnection conn, string cad_object_name, string cad_property_name)
