@@ -622,9 +622,9 @@ namespace RevitTCPServerPlugin
                                 }
                                 else // other data types
                                 {
-                                    // Other types start as no match, and the comparison runs only
-                                    // when the value reads as a number. Non-numeric text values
-                                    // are therefore never selected.
+                                    // Other types start as no match, and the comparison runs
+                                    // when the value could be read (the out flag of
+                                    // GetParamValueAsString), text and element ids included.
                                     bool isNumber = false;
                                     paramNamePresent = false;
                                     string valueString = GetParamValueAsString(p1, out isNumber);
@@ -646,8 +646,8 @@ namespace RevitTCPServerPlugin
                                                 break;
                                         }
                                         // A case-insensitive exact text match counts as a hit
-                                        // whatever the operator, even "!=".
-                                        if (valueString.ToUpper() == checkValue.ToUpper())
+                                        // for every operator except "!=".
+                                        if (operators[foundIndexOperator] != "!=" && valueString.ToUpper() == checkValue.ToUpper())
                                         {
                                             paramNamePresent = true;
                                         }
@@ -840,12 +840,11 @@ namespace RevitTCPServerPlugin
                     val = !val1.ToUpper().Contains(val2.ToUpper());
                     break;
                 case "(REGEX)":
-                    // An empty pattern never matches. The pattern is upper-cased too, so
-                    // lower-case letters in character classes or escapes change their meaning.
+                    // An empty pattern never matches. The pattern is matched ignoring case.
                     if (!String.IsNullOrEmpty(val2))
                     {
-                        Regex r = new Regex(val2.ToUpper());
-                        Match m = r.Match(val1.ToUpper());
+                        Regex r = new Regex(val2, RegexOptions.IgnoreCase);
+                        Match m = r.Match(val1);
                         if (m != null)
                         {
                             val = m.Success;
