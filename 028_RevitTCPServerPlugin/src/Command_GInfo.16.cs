@@ -108,7 +108,7 @@ namespace RevitTCPServerPlugin
 		/// Starts as the identity, so coordinates pass through unchanged until another transform is
 		/// assigned.
 		/// </summary>
-		private Transform m_globalTransform = Transform.Identity;
+		private Autodesk.Revit.DB.Transform m_globalTransform = Autodesk.Revit.DB.Transform.Identity;
 		
 
 		/// <summary>
