@@ -38,6 +38,7 @@ namespace RevitTCPServerPlugin
                     else
                     {
                         List<Element> elements = new List<Element>();
+                        isDesignOption = false;
 
                         switch (cpg.cadObjectName)
                         {
@@ -325,7 +326,7 @@ namespace RevitTCPServerPlugin
             result.Add(GetCADParamGroup("REVITDBWINDOW", ref defaultWindowParams));
             result.Add(GetCADParamGroup("REVITDBEQUIPMENT", ref defaultEquipmentParams));
             result.Add(GetCADParamGroup("REVITDBFLOOR", ref defaultFloorParams));
-            result.Add(GetCADParamGroup("REVITDBRLEVEL", ref defaultLevelParams));
+            result.Add(GetCADParamGroup("REVITDBLEVEL", ref defaultLevelParams));
             result.Add(GetCADParamGroup("REVITDBSTAIR", ref defaultStairParams));
             result.Add(GetCADParamGroup("REVITDBROOF", ref defaultRoofParams));
             result.Add(GetCADParamGroup("REVITDBWALL", ref defaultWallParams));
