@@ -67,7 +67,7 @@ namespace RevitTCPServerPlugin
       List<Element> areas = GetAreasByLevel(doc, level);
       foreach (Element element in areas)
       {
-        Room area = element as Room;
+        Area area = element as Area;
         if (area != null)
         {
           RevitObjects.GInfoCADObject newElem = GetGInfoCADObjectFromRevitElement(area, ref areaProps);
@@ -478,7 +478,7 @@ namespace RevitTCPServerPlugin
           foreach (RevitObjects.RevitElementToBeChangedOrShown revitElement in command.RevitElementToBeChangedList)
           {
             ElementId elemId = new ElementId(revitElement.ID);
-            Element elem = GetElement(app.ActiveUIDocument.Document, elemId);
+            Element elem = GetElement(doc, elemId);
 
             if ((elem != null) && (elem.Category != null))
             {
