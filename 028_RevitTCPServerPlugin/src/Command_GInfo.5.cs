@@ -37,7 +37,7 @@ namespace RevitTCPServerPlugin
 
 					// An open document that is also the active one cannot be closed through the
 					// API, so this flag sends it down the UI automation path.
-					if (app.ActiveUIDocument.Document.PathName == documentReference.PathName) { resultClose = true; }
+					if (app.ActiveUIDocument != null && app.ActiveUIDocument.Document.PathName == documentReference.PathName) { resultClose = true; }
 				}
 			}
 
@@ -121,7 +121,7 @@ namespace RevitTCPServerPlugin
 		{
 			FileInfo fileInfo = new FileInfo(RevitTCPServerPlugin.command.filePath);
 
-			// A missing file returns early without clearing the busy, completed or command state.
+			// A missing file returns early; SendMessageToClient clears the busy, completed and command state.
 			if (!fileInfo.Exists)
 			{
 				RevitTCPServerPlugin.SendMessageToClient("File " + fileInfo.FullName + " does not exist.", MessageLevel.Fatal);
@@ -176,7 +176,7 @@ namespace RevitTCPServerPlugin
 			}
 
 			// Turned on for the whole open sequence and turned off at the end, after any close and
-			// reopen; an exception from OpenDocumentFile leaves it on.
+			// reopen; an exception from OpenDocumentFile is caught, so it is still turned off.
 			RevitTCPServerPlugin.errorCloserIsActive = true;
 			bool result = false;
 			bool isDocumentOpenedInRevit = RevitTCPServerPlugin.documentIsAlreadyOpenedInRevit(RevitTCPServerPlugin.command.filePath);
@@ -230,11 +230,19 @@ namespace RevitTCPServerPlugin
 
 				// Opened without activating, so no window is created and the document stays
 				// hidden.
-				app.Application.OpenDocumentFile(fileInfo.FullName);
+				try
+				{
+					app.Application.OpenDocumentFile(fileInfo.FullName);
 
-				RevitTCPServerPlugin.SendMessageToClient("File " + fileInfo.FullName + " has been opened successfully in hidden mode.", MessageLevel.Ready);
-				// Completion and the cleared command are set only on the reopen path; when the
-				// file is already open hidden only the message is sent.
+					RevitTCPServerPlugin.SendMessageToClient("File " + fileInfo.FullName + " has been opened successfully in hidden mode.", MessageLevel.Ready);
+				}
+				catch (Exception ex)
+				{
+					RevitTCPServerPlugin.Log("Error", ex);
+					RevitTCPServerPlugin.SendMessageToClient("File " + fileInfo.FullName + " could not be opened in hidden mode.", MessageLevel.Error);
+				}
+				// Completion and the cleared command are set here too; when the file is already
+				// open hidden, SendMessageToClient sets them.
 				RevitTCPServerPlugin.isCompleted = true;
 				RevitTCPServerPlugin.command = null;
 
