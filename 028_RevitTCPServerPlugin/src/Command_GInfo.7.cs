@@ -168,7 +168,7 @@ namespace RevitTCPServerPlugin
                             // Imperial output sends the raw internal value in feet, unconverted,
                             // so the parameter is read again here instead of using the metric
                             // dRiserHeight.
-                            dburo_parameters.Add(new GInfoFeld("RISER", "Treppensteigung", "Riser", "TREPPENSTEIGUNG", "DOUBLE", 0, true, FormatNumber(element.get_Parameter(BuiltInParameter.STAIRS_ACTUAL_RISER_HEIGHT).AsDouble())));
+                            dburo_parameters.Add(new GInfoFeld("RISER", "Treppensteigung", "Riser", "TREPPENSTEIGUNG", "DOUBLE", 0, true, FormatNumber(paraHR != null ? paraHR.AsDouble() : 0.0)));
                         }
                     }
                     if (namee.Equals("TREAD"))
@@ -179,7 +179,7 @@ namespace RevitTCPServerPlugin
                         }
                         else
                         {
-                            dburo_parameters.Add(new GInfoFeld("TREAD", "Treppenauftritt", "Tread", "TREPPENAUFTRITT", "DOUBLE", 0, true, FormatNumber(element.get_Parameter(BuiltInParameter.STAIRS_ACTUAL_TREAD_DEPTH).AsDouble())));
+                            dburo_parameters.Add(new GInfoFeld("TREAD", "Treppenauftritt", "Tread", "TREPPENAUFTRITT", "DOUBLE", 0, true, FormatNumber(paraDT != null ? paraDT.AsDouble() : 0.0)));
                         }
                     }
                     if (namee.Equals("TREADWIDTH"))
@@ -258,8 +258,8 @@ namespace RevitTCPServerPlugin
         {
             // The area number is cut out of the element name and the trailing gap trimmed; for
             // example a name "Office 101" with number "101" becomes "Office". An empty Number
-            // would make Replace throw.
-            String name = (element.Name).Replace(element.Number, " ").TrimEnd();
+            // leaves the name as it is.
+            String name = String.IsNullOrEmpty(element.Number) ? element.Name : (element.Name).Replace(element.Number, " ").TrimEnd();
             GInfoCADObject cadObject = new GInfoCADObject(element.Id.IntegerValue, element.UniqueId, "REVITDBAREA", "Fläche", "Area", name);
             System.Collections.Generic.List<GInfoFeld> dburo_parameters = new System.Collections.Generic.List<GInfoFeld>();
 
