@@ -154,7 +154,7 @@ namespace RevitTCPServerPlugin
       string designOption = "";
       var designParam = element.get_Parameter(BuiltInParameter.ELEM_DESIGN_OPTION_ID);
       if (designParam != null)
-        designOption = designParam.AsString();
+        designOption = GetNameFromReferencedObject(designParam.AsElementId());
       string phaseName = "";
       ElementId phaseId = element.get_Parameter(BuiltInParameter.ROOM_PHASE_ID).AsElementId();
       if (phaseId != null)
@@ -586,9 +586,9 @@ namespace RevitTCPServerPlugin
 
       double arc = Math.Acos(Math.Sin(phi2) * Math.Sin(phi1) + Math.Cos(phi2) * Math.Cos(phi1) * Math.Cos(deltaLambda));//Длина дуги между двумя точками на сфере
 
-      distanceInMeters = RADIUS_EARTH_METER * arc / (2 * Math.PI);//Determination of the length of a spherical distance along an arc in meters
+      distanceInMeters = RADIUS_EARTH_METER * 1000 * arc / (2 * Math.PI);//Determination of the length of a spherical distance along an arc in meters
 
-      return distanceInMeters / 0.3048;
+      return distanceInMeters;
     }
 
     private XYZ GetCoords(XYZ source, double dx, double dy)
@@ -650,8 +650,8 @@ namespace RevitTCPServerPlugin
       double lon = actSitePos.Longitude / Math.PI * 180; //Долгота
       ProjectPosition actProjectPos = (element.Document.ActiveProjectLocation).get_ProjectPosition(XYZ.Zero);
 
-      lon = lon + refElLoc.X * 0.3048 / (RADIUS_EARTH_METER) / 360;
-      lat = lat + refElLoc.Y * 0.3048 / (RADIUS_EARTH_METER) / 360;
+      lon = lon + refElLoc.X * 0.3048 / (RADIUS_EARTH_METER * 1000) * 360;
+      lat = lat + refElLoc.Y * 0.3048 / (RADIUS_EARTH_METER * 1000) * 360;
       // Elevation is the transformed Z converted from feet to meters, and it is formatted with 4
       // decimals below.
       double ele = refElLoc.Z * 0.3048;
