@@ -15,7 +15,7 @@ namespace RevitTCPServerPlugin
     {
         /// <summary>
         /// Builds the BBOX field from the element's box in m_v3d, converted from feet to metres
-        /// with 0.3048 regardless of isMetric; a box 10 ft tall reports 3.048.
+        /// with 0.3048 when isMetric is set; a box 10 ft tall then reports 3.048.
         /// </summary>
         private RevitObjects.GInfoFeld GetBoundingBoxHeightField(Element element)
         {
@@ -25,7 +25,11 @@ namespace RevitTCPServerPlugin
             BoundingBoxXYZ elementBox = element.get_BoundingBox(m_v3d);
             if(elementBox != null)
             {
-                bBoxHeight = (elementBox.Max.Z - elementBox.Min.Z) * 0.3048;
+                bBoxHeight = elementBox.Max.Z - elementBox.Min.Z;
+                if (isMetric)
+                {
+                    bBoxHeight = bBoxHeight * 0.3048;    // Ft to m
+                }
             }
             RevitObjects.GInfoFeld bBoxHeightField = new RevitObjects.GInfoFeld("BBOX_HEIGHT", "Boundinghöhe", "Bounding height", "BBOX", "DOUBLE", 0, true, FormatNumber(bBoxHeight));
             return bBoxHeightField;
