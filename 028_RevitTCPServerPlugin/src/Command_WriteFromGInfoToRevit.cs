@@ -7,6 +7,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
+using System.Globalization;
 using System.Xml.Serialization;
 using System.Linq.Expressions;
 using RTCPS = RevitTCPServerPlugin.RevitTCPServerSettings;
@@ -658,24 +659,23 @@ namespace RevitTCPServerPlugin
                                                         }
                                                         else if (revitElementParameterToBeChanged.parameterToBeChanged == "FACTOR_TAXABILITY")
                                                         {
-                                                            // The value falls back to 0.0 when parsing fails,
-                                                            // and that 0 is still written. A bad input therefore
-                                                            // clears the existing factor instead of being
-                                                            // reported.
+                                                            // When parsing fails, nothing is written and the
+                                                            // value is reported as a failed parameter.
                                                             double factorTaxability = 0.00;
 
                                                             try
                                                             {
-                                                                // The dot is replaced by a comma so that the number
-                                                                // parses under a comma-decimal culture. For example,
-                                                                // "0.75" becomes "0,75", which is 0.75 there. Under
-                                                                // a dot-decimal culture, "0,75" would instead parse
-                                                                // as 75.
-                                                                factorTaxability = Convert.ToDouble(revitElementParameterToBeChanged.newValueAsString.Replace(".", ","));
+                                                                // A comma is replaced by a dot and the number is
+                                                                // parsed with the invariant culture, so "0,75" and
+                                                                // "0.75" both give 0.75 under any culture.
+                                                                factorTaxability = Convert.ToDouble(revitElementParameterToBeChanged.newValueAsString.Replace(",", "."), CultureInfo.InvariantCulture);
                                                             }
                                                             catch (Exception exc)
                                                             {
                                                                 RevitTCPServerPlugin.Log("Error", exc);
+                                                                missingElemParams.Add(new RevitObjects.RevitElementParameterToBeChanged(revitElementParameterToBeChanged.parameterToBeChanged, revitElementParameterToBeChanged.newValueAsString));
+                                                                RevitTCPServerPlugin.currentSyncStatus++;
+                                                                continue;
                                                             }
 
                                                             Parameter parameter = room.get_Parameter("Faktor Anrechenbarkeit");
@@ -695,11 +695,14 @@ namespace RevitTCPServerPlugin
 
                                                             try
                                                             {
-                                                                plasterDeduction = Convert.ToDouble(revitElementParameterToBeChanged.newValueAsString.Replace(".", ","));
+                                                                plasterDeduction = Convert.ToDouble(revitElementParameterToBeChanged.newValueAsString.Replace(",", "."), CultureInfo.InvariantCulture);
                                                             }
                                                             catch (Exception exc)
                                                             {
                                                                 RevitTCPServerPlugin.Log("Error", exc);
+                                                                missingElemParams.Add(new RevitObjects.RevitElementParameterToBeChanged(revitElementParameterToBeChanged.parameterToBeChanged, revitElementParameterToBeChanged.newValueAsString));
+                                                                RevitTCPServerPlugin.currentSyncStatus++;
+                                                                continue;
                                                             }
 
                                                             Parameter parameter = room.get_Parameter("Putzabzug");
