@@ -177,7 +177,7 @@ namespace RevitTCPServerPlugin
                 // Each component is cut to an int, so results below 1 become 0. Example: unit
                 // (1,0), distance 5 gives (0,-5).
                 x = (int)(-1 * unitaryVector.Y * distance);
-                y = (int)(-1 * unitaryVector.X * distance);
+                y = (int)(unitaryVector.X * distance);
             }
             else
             {
