@@ -363,6 +363,11 @@ namespace RevitTCPServerPlugin
                     evaluatedCurves.AddRange(RevitTCPServerPlugin.GetCurvedEvaluatedLinesFromCurve(app, curve, m_plane, segmentLength, false, startPoint, out endPoint));
                 }
             }
+            resultOffsetGroup = new CurveArray();
+            foreach (Curve evaluated in evaluatedCurves)
+            {
+                resultOffsetGroup.Append(evaluated);
+            }
             
             return resultOffsetGroup;
         }
