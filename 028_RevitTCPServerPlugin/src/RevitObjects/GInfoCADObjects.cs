@@ -173,6 +173,8 @@ namespace RevitObjects
         public GInfoFeld(string cadProperty, string eigenschaft, string eigenschaft_en, string feld, string feldart, int laenge, bool readOnly, string value)
         {
             this.cadProperty = cadProperty;
+            this.eigenschaft = eigenschaft;
+            this.eigenschaft_en = eigenschaft_en;
             this.feld = feld;
             this.feldart = feldart;
             this.laenge = laenge;
