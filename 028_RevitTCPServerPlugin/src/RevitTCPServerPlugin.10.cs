@@ -758,7 +758,7 @@ namespace RevitTCPServerPlugin
                 for (int i = ring.Size - shift; i > 0; --i) // shifting of closed non convex curveloops
                 {
                     var el = stack.Pop();
-                    stack.Push(el);
+                    stack = new Stack<Curve>(new[] { el }.Concat(stack.Reverse()));
                 }
 
                 var shiftedCurveArray = new CurveArray();
