@@ -248,8 +248,8 @@ namespace RevitTCPServerPlugin
 
         /// <summary>
         /// Picks the curve at an open end of a chain. An end point that does not occur exactly
-        /// twice among all end points is treated as an open end. If startPointIfPossible is not
-        /// itself one of those ends, it replaces the first open end as the point to look for. A
+        /// twice among all end points is treated as an open end. startPointIfPossible replaces the
+        /// first open end as the point to look for, whether or not it is one of those ends. A
         /// closed ring has no open end and yields the first curve; an empty array yields null.
         /// </summary>
         public static Curve GetStartingCurve(UIApplication app, CurveArray chainLines, XYZ startPointIfPossible)
@@ -277,7 +277,7 @@ namespace RevitTCPServerPlugin
                 var startPointToCompare = app.Application.Create.NewXYZ(distinctStartPoints[0]);
                 foreach( var distinctStartPoint in distinctStartPoints)
                 {
-                    if( !Contains(ref distinctStartPoints, startPointIfPossible))
+                    if( !Contains(ref distinctStartPoints, startPointIfPossible) || AlmostEqual(distinctStartPoint, startPointIfPossible))
                     {
                         startPointToCompare = app.Application.Create.NewXYZ(startPointIfPossible);
                     }
@@ -319,11 +319,11 @@ namespace RevitTCPServerPlugin
                 {
                     if (AlmostEqual(startPointIfPossible, GetEndPoint(startLine, 0)))
                     {
-                        nextDockingPoint = app.Application.Create.NewXYZ(GetEndPoint(startLine, 0));
+                        nextDockingPoint = app.Application.Create.NewXYZ(GetEndPoint(startLine, 1));
                     }
                     else
                     {
-                        nextDockingPoint = app.Application.Create.NewXYZ(GetEndPoint(startLine, 1));
+                        nextDockingPoint = app.Application.Create.NewXYZ(GetEndPoint(startLine, 0));
                     }
                     var startCurve = startLine;
                     sortedCurves.Append(startCurve);
@@ -521,14 +521,14 @@ namespace RevitTCPServerPlugin
 
         /// <summary>
         /// Returns the first unused curve touching dockingPoint, flipped when needed so it starts
-        /// there. Used curves are detected by Contains, so a flipped copy in sortedCurves still
+        /// there. Used curves are detected by Contains and IsIdentical, so a flipped copy in sortedCurves still
         /// counts as used.
         /// </summary>
         public static Curve GetAppendingCurve(UIApplication app, CurveArray inputCurves, XYZ dockingPoint, Curve precedingCurve, ref CurveArray sortedCurves)
         {
             foreach (Curve c in inputCurves)
             {
-                if (!Contains(sortedCurves, c) && IsAppending(c, dockingPoint))
+                if (!Contains(sortedCurves, c) && !ContainsIdentical(sortedCurves, c) && IsAppending(c, dockingPoint))
                 {
                     if (IsAppendingByStartPoint(c, dockingPoint))
                     {
@@ -542,6 +542,19 @@ namespace RevitTCPServerPlugin
             }
 
             return null;
+        }
+
+        private static bool ContainsIdentical(CurveArray curves, Curve inputCurve)
+        {
+            foreach (Curve curve in curves)
+            {
+                if (IsIdentical(curve, inputCurve))
+                {
+                    return true;
+                }
+            }
+
+            return false;
         }
 
         /// <summary>
