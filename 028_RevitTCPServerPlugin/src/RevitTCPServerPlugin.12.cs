@@ -681,16 +681,36 @@ namespace RevitTCPServerPlugin
             foreach (Curve c in unGroupedCurves)
             {
                 bool hasAppended = false;
+                CurveGroup firstGroup = null;
+                List<CurveGroup> mergedGroups = new List<CurveGroup>();
                 foreach (CurveGroup group in curveGroups)
                 {
-                    // A curve can join several groups at once, because the loop does not stop
-                    // after the first match, so it ends up duplicated. Groups are never merged,
-                    // which means the result depends on the order of the input curves.
+                    // A curve that reaches several groups joins the first of them, and the other
+                    // groups it reaches are merged into that one.
                     if (group.HasAppendingCurve(c))
                     {
-                        group.curves.Add(c);
+                        if (firstGroup == null)
+                        {
+                            group.curves.Add(c);
+                            firstGroup = group;
+                        }
+                        else
+                        {
+                            foreach (Curve mergedCurve in group.curves)
+                            {
+                                firstGroup.curves.Add(mergedCurve);
+                            }
+
+                            mergedGroups.Add(group);
+                        }
+
                         hasAppended = true;
                     }
+                }
+
+                foreach (CurveGroup mergedGroup in mergedGroups)
+                {
+                    curveGroups.Remove(mergedGroup);
                 }
 
                 if (!hasAppended)
@@ -739,13 +759,34 @@ namespace RevitTCPServerPlugin
             foreach (Curve c in unGroupedCurves)
             {
                 bool hasAppended = false;
+                CurveGroup firstGroup = null;
+                List<CurveGroup> mergedGroups = new List<CurveGroup>();
                 foreach (CurveGroup group in curveGroups)
                 {
                     if (group.HasAppendingCurve(c))
                     {
-                        group.curves.Add(c);
+                        if (firstGroup == null)
+                        {
+                            group.curves.Add(c);
+                            firstGroup = group;
+                        }
+                        else
+                        {
+                            foreach (Curve mergedCurve in group.curves)
+                            {
+                                firstGroup.curves.Add(mergedCurve);
+                            }
+
+                            mergedGroups.Add(group);
+                        }
+
                         hasAppended = true;
                     }
+                }
+
+                foreach (CurveGroup mergedGroup in mergedGroups)
+                {
+                    curveGroups.Remove(mergedGroup);
                 }
 
                 if (!hasAppended)
@@ -790,15 +831,36 @@ namespace RevitTCPServerPlugin
             foreach (Curve c in unGroupedCurves)
             {
                 bool hasAppended = false;
+                CurveGroup firstGroup = null;
+                List<CurveGroup> mergedGroups = new List<CurveGroup>();
                 foreach (CurveGroup group in curveGroups)
                 {
                     // The intersection point is passed along so that a curve which only reaches
                     // the crossing point can still join a group.
                     if (group.HasAppendingCurve(c, intersectionPoint))
                     {
-                        group.curves.Add(c);
+                        if (firstGroup == null)
+                        {
+                            group.curves.Add(c);
+                            firstGroup = group;
+                        }
+                        else
+                        {
+                            foreach (Curve mergedCurve in group.curves)
+                            {
+                                firstGroup.curves.Add(mergedCurve);
+                            }
+
+                            mergedGroups.Add(group);
+                        }
+
                         hasAppended = true;
                     }
+                }
+
+                foreach (CurveGroup mergedGroup in mergedGroups)
+                {
+                    curveGroups.Remove(mergedGroup);
                 }
 
                 if (!hasAppended)
@@ -935,7 +997,7 @@ namespace RevitTCPServerPlugin
 
             // The end point is only added for curves that were tessellated, even when
             // hasToBeFilledUp is set.
-            if (hasToBeFilledUp && !endPoint.IsAlmostEqualTo(intersectionPoint))
+            if (hasToBeFilledUp && (intersectionPoint == null || !endPoint.IsAlmostEqualTo(intersectionPoint)))
             {
                 if (isTesselated)
                 {
