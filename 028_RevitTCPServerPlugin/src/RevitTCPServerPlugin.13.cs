@@ -224,10 +224,10 @@ namespace RevitTCPServerPlugin
                     else
                     {
                         // Non-arc bounded curves use normalized parameters from 0 to 1. The loop
-                        // stops at divisions - 1 and then adds 1.0, so it yields divisions points
-                        // and divisions - 1 pieces. The Line branch yields divisions pieces.
+                        // stops at divisions and then adds 1.0, so it yields divisions + 1 points
+                        // and divisions pieces, like the Line branch.
                         double param = (double)(1.0 / (double)divisions);
-                        for (int i = 0; i < divisions - 1; i++)
+                        for (int i = 0; i < divisions; i++)
                         {
                             interPoint.Add(c.Evaluate(i * param, true));
                         }
@@ -355,7 +355,7 @@ namespace RevitTCPServerPlugin
 
             // Only unbounded arcs or ellipses are closed up to their last tessellation point, and
             // only when the walk did not already reach it.
-            if (hasToBeFilledUp && (!tempStart.IsAlmostEqualTo( intersectionPoint ) ) && curveIsUnbounded )
+            if (hasToBeFilledUp && (!tempStart.IsAlmostEqualTo( intersectionPoints[intersectionPoints.Count - 1] ) ) && curveIsUnbounded )
             {
                 intersectionPoints.Add(tempStart);
             }
@@ -458,7 +458,7 @@ namespace RevitTCPServerPlugin
                 intersectionPoints.Add(intersectionPoint);
             }
 
-            if (hasToBeFilledUp && (tempStart.IsAlmostEqualTo(intersectionPoint) == false) && curveIsUnbounded)
+            if (hasToBeFilledUp && (tempStart.IsAlmostEqualTo(intersectionPoints[intersectionPoints.Count - 1]) == false) && curveIsUnbounded)
             {
                 intersectionPoints.Add(tempStart);
             }
@@ -585,7 +585,7 @@ namespace RevitTCPServerPlugin
                 intersectionPoints.Add(intersectionPoint);
             }
 
-            if (hasToBeFilledUp && (tempStart.IsAlmostEqualTo( intersectionPoint ) == false) && curveIsUnbounded )
+            if (hasToBeFilledUp && (tempStart.IsAlmostEqualTo( intersectionPoints[intersectionPoints.Count - 1] ) == false) && curveIsUnbounded )
             {
                 intersectionPoints.Add(tempStart);
             }
@@ -727,10 +727,9 @@ namespace RevitTCPServerPlugin
                                     angle *= -1;
                                 }
 
-                                // The bounded-arc case here rotates about world Z, not
-                                // plane.Normal. The points therefore match the curved variant only
-                                // for arcs lying in a horizontal plane.
-                                Transform transform = GetRotation(circleCenter, app.Application.Create.NewXYZ( 0,0,1), angle);
+                                // The bounded-arc case here rotates about plane.Normal, so the
+                                // points match the curved variant.
+                                Transform transform = GetRotation(circleCenter, plane.Normal, angle);
                                 IntersectionResultArray intersection = new IntersectionResultArray();
 
                                 var result = GetTransformed(l, transform).Intersect(c, out intersection);
@@ -763,7 +762,7 @@ namespace RevitTCPServerPlugin
                                 {
                                     double angle = angleCircle * (double)(-i) * Math.PI;
                                     
-                                    Transform transform = GetRotation(circleCenter, app.Application.Create.NewXYZ(0, 0, 1), angle);
+                                    Transform transform = GetRotation(circleCenter, plane.Normal, angle);
                                     IntersectionResultArray intersection = new IntersectionResultArray();
 
                                     var result = GetTransformed(l, transform).Intersect(c, out intersection);
@@ -797,7 +796,7 @@ namespace RevitTCPServerPlugin
                     else
                     {
                         double param = (double)(1.0 / (double)divisions);
-                        for (int i = 0; i < divisions - 1; i++)
+                        for (int i = 0; i < divisions; i++)
                         {
                             interPoint.Add(c.Evaluate(i * param, true));
                         }
