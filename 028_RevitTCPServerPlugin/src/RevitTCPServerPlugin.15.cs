@@ -406,7 +406,7 @@ namespace RevitTCPServerPlugin
                 catch (System.Exception ex)
                 {
                     Log("Error", ex);
-                    result = new RevitObjects.RevitObjects("REVIT_INFO", "Elements are shown.", revitVersion, revitFlavour, revitBuild, pluginVersion, GetPluginPath(), 0);
+                    result = new RevitObjects.RevitObjects("REVIT_ERROR", "The elements could not be shown: " + ex.Message, revitVersion, revitFlavour, revitBuild, pluginVersion, GetPluginPath(), 11);
                     windowCloserIsActive = false;
                     isCompleted = true;
                     result.IsCompleted = true;
