@@ -104,7 +104,7 @@ namespace RevitTCPServerPlugin
                 if (!(e is Room) && e is FamilyInstance)
                 {
                     FamilyInstance fam = e as FamilyInstance;
-                    if (fam.Room != null)
+                    if (fam.Room != null && fam.Room.Id.IntegerValue == roomId)
                     {
                         foundElements.Add(e);
                     }
