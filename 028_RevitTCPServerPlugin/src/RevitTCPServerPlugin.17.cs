@@ -637,10 +637,10 @@ namespace RevitTCPServerPlugin
                             }
                             if (suffixIdx > -1)
                             {
-                                // The start is the first quote anywhere on the line, not the quote
-                                // just before the path. On a line like the samples above, the
-                                // result begins at the earlier quoted arguments.
-                                int tokenStart = line.IndexOf("\"");
+                                // The start is the last quote before the suffix, so earlier
+                                // quoted arguments on the line, as in the samples above, are
+                                // skipped.
+                                int tokenStart = line.LastIndexOf('"', suffixIdx);
                                 if (tokenStart > -1)
                                 {
                                     // The length adds 5 for the characters of .rte plus its
