@@ -662,6 +662,7 @@ namespace RevitTCPServerPlugin
                 // Triangulate gives the face's tessellation. Triangles that are not drawable are
                 // dropped.
                 faceMesh = (face as Face).Triangulate();
+                triangles.Clear();
 
                 for (int iTriangle = 0; iTriangle < faceMesh.NumTriangles; iTriangle++)
                 {
@@ -673,8 +674,8 @@ namespace RevitTCPServerPlugin
                     }
                 }
 
-                // The triangles list is not cleared between faces, so triangles from earlier faces
-                // are processed again with each later face's transforms and outline.
+                // The triangles list is cleared for each face, so only this face's triangles are
+                // processed with its transforms and outline.
                 foreach (Triangle3D triangle in triangles)
                 {
                     CurveArray triangleEdges = new CurveArray();
@@ -755,6 +756,19 @@ namespace RevitTCPServerPlugin
                             alEdgePoints.Add(triangleCurve.get_EndPoint(1));
                         }
                     }
+                    else
+                    {
+                        EdgeArrayArray edgeArrayArray = (face as Face).EdgeLoops;
+                        foreach (EdgeArray edgeArray in edgeArrayArray)
+                        {
+                            for (int i = 0; i < edgeArray.Size; i++)
+                            {
+                                Curve edge = GetCurveFromEdge(app, edgeArray[i]);
+                                alEdgePoints.Add(edge.get_EndPoint(0));
+                                alEdgePoints.Add(edge.get_EndPoint(1));
+                            }
+                        }
+                    }
 
                 }
 
@@ -796,8 +810,8 @@ namespace RevitTCPServerPlugin
                         rightDir = FindRightDirection(app, triangleNormalVec).Negate();
                     }
 
-                    // When this block is skipped, triangleEdges stays empty and the indexer on the
-                    // Triangle2D line below throws.
+                    // When this block is skipped, the face already lies flat and its triangle edges
+                    // are only shifted by transformBack.
                     if (normal.Z != 1) //Don't rotate faces that are already in the Z plane
                     {
                         alignAngle = rightDir;
@@ -870,6 +884,13 @@ namespace RevitTCPServerPlugin
                         foreach (Curve curve in curvesTransformedToXYandBack)
                         {
                             triangleEdges.Append(curve.get_Transformed(transformToSmallestValue));
+                        }
+                    }
+                    else
+                    {
+                        foreach (Curve curve in triangle.GetEdges(app))
+                        {
+                            triangleEdges.Append(curve.get_Transformed(transformBack));
                         }
                     }
 
