@@ -233,6 +233,13 @@ namespace RevitTCPServerPlugin
                         cta.Append(o.get_Transformed(centerTransform));
                     }
                 }
+                else
+                {
+                    foreach (Autodesk.Revit.DB.Curve c in t3d.GetEdges(app))
+                    {
+                        cta.Append(c);
+                    }
+                }
 
                 // second construct new triangle
                 t2d = new Triangle2D(app, GetEndPoint(cta[0], 0), GetEndPoint(cta[1], 0), GetEndPoint(cta[2], 0));
@@ -423,6 +430,13 @@ namespace RevitTCPServerPlugin
                         cta.Append(o.get_Transformed(centerTransform));
                     }
                 }
+                else
+                {
+                    foreach (Autodesk.Revit.DB.Curve c in t3d.GetEdges(app))
+                    {
+                        cta.Append(c);
+                    }
+                }
 
                 // second construct new triangle
                 t2d = new Triangle2D(app, GetEndPoint(cta[0], 0), GetEndPoint(cta[1], 0), GetEndPoint(cta[2], 0));
@@ -563,8 +577,8 @@ namespace RevitTCPServerPlugin
             // 1. find middle point from t2 to p1-t1 segment
             XYZ midSide = GetMedianPoint(app, t1, t2);
 
-            // 2. go one third of the way
-            double two_ninth = 1.0 / 3;
+            // 2. go two thirds of the way
+            double two_ninth = 2.0 / 3;
 
             // 3. get direction and multiply with the factor
             XYZ _final = app.Application.Create.NewXYZ(midSide.Subtract(t0).Multiply(two_ninth));
