@@ -321,7 +321,7 @@ namespace RevitTCPServerPlugin
                                     // Each BeginSend is asynchronous and not awaited, so delivery
                                     // in order depends on the socket queuing the sends in the
                                     // order they are issued.
-                                    client.BeginSend(sendBytes, 0, sendBytes.Length, SocketFlags.Partial, new AsyncCallback(SendData), client);
+                                    client.BeginSend(sendBytes, 0, sendBytes.Length, SocketFlags.None, new AsyncCallback(SendData), client);
                                 }
                                 if (restBytes > 0)
                                 {
@@ -347,6 +347,11 @@ namespace RevitTCPServerPlugin
                         catch (System.Exception e)
                         {
                             Log("An error occurred.", e);
+                            if (isSyncFromDatabaseToRevit == false && isUdlSyncFromRevitToDatabase == false)
+                            {
+                                command = null;
+                            }
+                            isBusy = false;
                         }
                     }
                     else
