@@ -149,10 +149,10 @@ namespace RevitTCPServerPlugin
                 int widthOfTriangleImage = 250;
                 int heightOfTriangleImage = widthOfTriangleImage;
 
-                // The cast gives null when the room has no LocationPoint, and reading .Point would
-                // then throw. pLocationPoint and touchingRadius are not used further in this
+                // The cast gives null when the room has no LocationPoint, and the point is then
+                // left null. pLocationPoint and touchingRadius are not used further in this
                 // method.
-                XYZ pLocationPoint = (r.Location as LocationPoint).Point;
+                XYZ pLocationPoint = (r.Location is LocationPoint) ? (r.Location as LocationPoint).Point : null;
 
                 double touchingRadius = 3;
 
@@ -566,9 +566,8 @@ namespace RevitTCPServerPlugin
 
             foreach (var item in rooms)
             {
-                // Unlike the export above, there is no empty check here. Replace throws if
-                // item.Number is null or empty.
-                var roomNameToDisplayInner = item.Name.Replace(item.Number, " ").TrimEnd();
+                // When item.Number is null or empty, the name is used as it is.
+                var roomNameToDisplayInner = String.IsNullOrEmpty(item.Number) ? item.Name : item.Name.Replace(item.Number, " ").TrimEnd();
 
                 GInfoCADObject roomObject = new GInfoCADObject(item.Id.IntegerValue, item.UniqueId, "REVITDBROOM", "Raum", "Room", roomNameToDisplayInner);
 
