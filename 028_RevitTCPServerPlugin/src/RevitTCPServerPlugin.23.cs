@@ -214,6 +214,10 @@ namespace RevitTCPServerPlugin
                     }
                 }
             }
+            if (hostId != null && hostId.IntegerValue != ElementId.InvalidElementId.IntegerValue)
+            {
+                return hostId.IntegerValue;
+            }
             return -1;
         }
 
@@ -228,7 +232,7 @@ namespace RevitTCPServerPlugin
             {
                 return 90;
             }
-            double angle = rX.AngleTo(rX);
+            double angle = rX.AngleTo(pz);
             return GetDegreesFromRadians(angle);
         }
 
