@@ -488,16 +488,16 @@ namespace RevitTCPServerPlugin
                             break;
                         case ViewPlanPreference.UseDependent:
 
-                            // A plan counts as dependent when it has a valid owner view id. An
-                            // owner id that is null or invalid counts as independent under
+                            // A plan counts as dependent when it has a valid primary view id. A
+                            // primary id that is null or invalid counts as independent under
                             // UseIndependent.
-                            fitsPreference = (vp.OwnerViewId != null) && (vp.OwnerViewId.IntegerValue != ElementId.InvalidElementId.IntegerValue);
+                            fitsPreference = (vp.GetPrimaryViewId() != null) && (vp.GetPrimaryViewId().IntegerValue != ElementId.InvalidElementId.IntegerValue);
                             break;
                         case ViewPlanPreference.UseIndependent:
                             //use all viewplans that are not dependent
-                            if (vp.OwnerViewId != null)
+                            if (vp.GetPrimaryViewId() != null)
                             {
-                                fitsPreference = vp.OwnerViewId.IntegerValue == ElementId.InvalidElementId.IntegerValue;
+                                fitsPreference = vp.GetPrimaryViewId().IntegerValue == ElementId.InvalidElementId.IntegerValue;
                             }
                             else
                             {
@@ -876,6 +876,7 @@ namespace RevitTCPServerPlugin
                             // An element hosted on the plan's level is accepted even when its
                             // height does not cross the level elevation.
                             if (GetLevelIdAnyWay(app, element, ref phases) == vP.GenLevel.Id.IntegerValue) return center;
+                            return null;
                         }
 
                     }
