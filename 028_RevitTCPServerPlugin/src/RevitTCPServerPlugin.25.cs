@@ -257,7 +257,7 @@ namespace RevitTCPServerPlugin
 
                 var pvec = ray.get_EndPoint(0).Subtract(ray.get_EndPoint(1)).CrossProduct(edge2);
                 if (ray.get_EndPoint(1).Z < ray.get_EndPoint(0).Z)
-                    pvec = ray.get_EndPoint(1).Subtract(ray.get_EndPoint(1)).CrossProduct(edge2);
+                    pvec = ray.get_EndPoint(0).Subtract(ray.get_EndPoint(1)).CrossProduct(edge2);
                 // The determinant and the barycentric values are narrowed to float, so the result
                 // carries float precision only.
                 var det = (float)edge1.DotProduct(pvec);
