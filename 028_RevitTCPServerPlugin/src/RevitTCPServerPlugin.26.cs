@@ -160,6 +160,7 @@ namespace RevitTCPServerPlugin
                                 list.Add(aboveCenterPoint);
                                 XYZ projNearestPoint = GetNearestPoint(app, ref list, aboveHorizontalCenterReverseLineProjectedPoint);
                                 var vecToMoveText2 = app.Application.Create.NewXYZ(aboveHorizontalCenterReverseLineProjectedPoint.Subtract(projNearestPoint));
+                                ElementTransformUtils.MoveElement(doc, aboveTextNote.Id, vecToMoveText2);
                             }
                         }
                     }
@@ -195,6 +196,7 @@ namespace RevitTCPServerPlugin
                                 list.Add(mid2);
                                 XYZ projNearestPoint = GetNearestPoint(app, ref list, aboveVerticalCenterLineProjectedPoint);
                                 var vecToMoveText1 = app.Application.Create.NewXYZ(aboveVerticalCenterLineProjectedPoint.Subtract(projNearestPoint));
+                                ElementTransformUtils.MoveElement(doc, aboveTextNote.Id, vecToMoveText1);
                             }
                             else if (distanceToCenter < distanceToReverseCenter)
                             {
@@ -203,6 +205,7 @@ namespace RevitTCPServerPlugin
                                 list.Add(aboveReverseCenterPoint);
                                 XYZ projNearestPoint = GetNearestPoint(app, ref list, aboveHorizontalCenterLineProjectedPoint);
                                 var vecToMoveText = app.Application.Create.NewXYZ(aboveHorizontalCenterLineProjectedPoint.Subtract(projNearestPoint));
+                                ElementTransformUtils.MoveElement(doc, aboveTextNote.Id, vecToMoveText);
                             }
                             else
                             {
@@ -211,6 +214,7 @@ namespace RevitTCPServerPlugin
                                 list.Add(firstInnerPoint);
                                 XYZ projNearestPoint = GetNearestPoint(app, ref list, aboveHorizontalCenterReverseLineProjectedPoint);
                                 var vecToMoveText2 = app.Application.Create.NewXYZ(aboveHorizontalCenterReverseLineProjectedPoint.Subtract(projNearestPoint));
+                                ElementTransformUtils.MoveElement(doc, aboveTextNote.Id, vecToMoveText2);
                             }
                         }
                     }
@@ -381,8 +385,15 @@ namespace RevitTCPServerPlugin
                     ids.Add(ele.Id);
                 }
                 var group = doc.Create.NewGroup(ids);
-                // Renaming the group type gives every group made here the same type name.
-                group.GroupType.Name = RTCPS.mTextGroupName;
+                // The first group type made here takes the shared type name; when that name is
+                // already in use, the type keeps its generated name.
+                try
+                {
+                    group.GroupType.Name = RTCPS.mTextGroupName;
+                }
+                catch (Autodesk.Revit.Exceptions.ArgumentException)
+                {
+                }
                 return group;
             }
             return null;
