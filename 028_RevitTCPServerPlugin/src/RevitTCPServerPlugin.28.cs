@@ -54,9 +54,10 @@ namespace RevitTCPServerPlugin {
             double textAlignOffset = 0;
             XYZ pointCorrectTextAlign = null;
             if (isColumnTextAlignment) {
-                // Column mode moves down by the heights already placed plus one gap. Example:
-                // currentHeight 0.5 and spacing 0.05 put this note's top 0.55 ft below newOrigin.
-                double upToStack = currentHeight + spacing;
+                // Column mode moves down by the heights already placed plus one gap per note.
+                // Example: currentIndex 1, currentHeight 0.5 and spacing 0.05 put this note's top
+                // 0.6 ft below newOrigin.
+                double upToStack = currentHeight + (currentIndex + 1) * spacing;
                 XYZ upShift = app.Application.Create.NewXYZ(nUp.Multiply(-upToStack));
                 XYZ textOrigin = app.Application.Create.NewXYZ(newOrigin.Add(upShift));
                 // innerTextAlignment 0 is left, 1 is centred and 2 is right within the widest
@@ -91,10 +92,10 @@ namespace RevitTCPServerPlugin {
                     break;
                 }
             } else {
-                // Row mode moves right by the widths already placed plus one gap. The alignment
-                // offset still shifts horizontally, so it moves the note within its slot of the
-                // row.
-                double rightToStack = currentWidth + spacing;
+                // Row mode moves right by the widths already placed plus one gap per note. The
+                // alignment offset still shifts horizontally, so it moves the note within its slot
+                // of the row.
+                double rightToStack = currentWidth + (currentIndex + 1) * spacing;
                 XYZ rightShift = app.Application.Create.NewXYZ(nRight.Multiply(rightToStack));
                 XYZ textOrigin = app.Application.Create.NewXYZ(newOrigin.Add(rightShift));
                 switch (innerTextAlignment) {
