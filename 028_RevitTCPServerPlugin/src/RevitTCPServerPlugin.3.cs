@@ -427,13 +427,13 @@ namespace RevitTCPServerPlugin
         public static void CloseFileViaUIAutomation_hidden2014(bool saveBeforeClosing)
         {
             OpenDummyFile();
-            foreach (Autodesk.Revit.DB.Document d in revit.Application.Documents)
+            foreach (Autodesk.Revit.DB.Document d in revit.Application.Documents.Cast<Autodesk.Revit.DB.Document>().ToList())
             {
                 if (d.PathName.ToUpper() == command.filePath.ToUpper())
                 {
                     if (d.ActiveView == null)
                     {
-                        d.Close(true);
+                        d.Close(saveBeforeClosing);
                     }
                 }
             }
