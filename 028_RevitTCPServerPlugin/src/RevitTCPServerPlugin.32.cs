@@ -26,8 +26,8 @@ namespace RevitTCPServerPlugin
                 Curve wallCurve = lCurve.Curve;
 
                 // Takes the Z at the curve's midpoint as the wall's base height. The translation
-                // then shifts the curve to the requested elevation; the shifted copy is used only
-                // to decide between line and arc.
+                // then shifts the curve to the requested elevation; the shifted copy is the one
+                // that gets offset.
                 double tz = wallCurve.Evaluate(0.5, true).Z; // bottom of the wall
                 XYZ tv = app.Application.Create.NewXYZ(0, 0, elevation - tz); // translation
                 Transform transform = PXTransform.get_Translation(tv);
@@ -48,13 +48,12 @@ namespace RevitTCPServerPlugin
                     XYZ dv2 = dv1.Negate();
 
                     Transform t1 = PXTransform.get_Translation(dv1);
-                    // The offsets are applied to the original curve, not to wCurve, so for
-                    // straight walls the result keeps the wall's own Z and not the requested
-                    // elevation.
-                    Curve c1 = wallCurve.get_Transformed(t1);
+                    // The offsets are applied to wCurve, so for straight walls the result lies
+                    // at the requested elevation.
+                    Curve c1 = wCurve.get_Transformed(t1);
 
                     Transform t2 = PXTransform.get_Translation(dv2);
-                    Curve c2 = wallCurve.get_Transformed(t2);
+                    Curve c2 = wCurve.get_Transformed(t2);
 
                     // Reversing one side makes c1, the end cap, c3 and the other cap run head to
                     // tail around a closed loop.
