@@ -593,7 +593,7 @@ private static bool logAtAll = true;
                         // matches. This is the inverse of "type or category". The non-negated path
                         // requires both.
                         if (negate)
-                            return (!(typeOK || bicOK || categoryIsNotNull));
+                            return (!((types.Count > 0 && typeOK) || (bics.Count > 0 && bicOK) || categoryIsNotNull));
 
                         return (typeOK && bicOK && categoryIsNotNull);
                     }
