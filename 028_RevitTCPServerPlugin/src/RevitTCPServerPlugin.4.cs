@@ -178,6 +178,11 @@ namespace RevitTCPServerPlugin
             return pictureData;
         }
 
+        private static string EscapeAttribute(object value)
+        {
+            return value == null ? "" : System.Security.SecurityElement.Escape(value.ToString());
+        }
+
         private static string convertFileToBase64String(string strFilePath)
         {
             byte[] fileBytes = File.ReadAllBytes(strFilePath);
@@ -414,13 +419,13 @@ namespace RevitTCPServerPlugin
                     // will lack it. ElapsedTimeInMilliseconds is always 0 and IsCompleted is
                     // always true in this branch.
                     string header = "<?xml version=\"1.0\" encoding=\"utf-8\"?><RevitObjects xmlns:xsi=\"http://www.w3.org/2001/XMLSchema-instance\" xmlns:xsd=\"http://www.w3.org/2001/XMLSchema\" RevitOutputType=\"REVIT_OUTPUT\" ErrorMessage=\""
-                        + revitObjects.errorMessage + "\" ErrorCode=\"" + revitObjects.errorCode
-                        + "\" ElapsedTimeInMilliseconds=\"0\" RevitVersion=\"" + revitObjects.revitVersion
-                        + "\" RevitFlavour=\"" + revitObjects.revitFlavour
-                        + "\" RevitBuild=\"" + revitObjects.revitBuild
-                        + "\" PluginVersion=\"" + revitObjects.pluginVersion
-                        + "\" PluginPath=\"" + revitObjects.pluginPath
-                        + "\" IsCompleted=\"true\" FilePath=\"" + revitObjects.filePath + "\">";
+                        + EscapeAttribute(revitObjects.errorMessage) + "\" ErrorCode=\"" + EscapeAttribute(revitObjects.errorCode)
+                        + "\" ElapsedTimeInMilliseconds=\"0\" RevitVersion=\"" + EscapeAttribute(revitObjects.revitVersion)
+                        + "\" RevitFlavour=\"" + EscapeAttribute(revitObjects.revitFlavour)
+                        + "\" RevitBuild=\"" + EscapeAttribute(revitObjects.revitBuild)
+                        + "\" PluginVersion=\"" + EscapeAttribute(revitObjects.pluginVersion)
+                        + "\" PluginPath=\"" + EscapeAttribute(revitObjects.pluginPath)
+                        + "\" IsCompleted=\"true\" FilePath=\"" + EscapeAttribute(revitObjects.filePath) + "\">";
                     builder.Append(header);
 
                     // Only GInfoTypenList is emitted on this path. An empty or null list gives a
@@ -455,12 +460,12 @@ namespace RevitTCPServerPlugin
                             // its children still go through the serializer. Attribute names here
                             // must match the XML names the serializer uses for the same class.
                             var cadObject = revitObjects.GInfoTypenList[0];
-                            string objectStart = "<GInfoCADObject CAD_OBJECT=\"" + cadObject.cadObject
-                                + "\" TYPENGRUPPE=\"" + cadObject.typenGruppe
-                                + "\" TYPENGRUPPE_EN=\"" + cadObject.typenGruppe_en
-                                + "\" CAD_HANDLE=\"" + cadObject.cadHandle
-                                + "\" CAD_GUID=\"" + cadObject.cadGUID
-                                + "\" ObjectName=\"" + cadObject.objectName + "\">";
+                            string objectStart = "<GInfoCADObject CAD_OBJECT=\"" + EscapeAttribute(cadObject.cadObject)
+                                + "\" TYPENGRUPPE=\"" + EscapeAttribute(cadObject.typenGruppe)
+                                + "\" TYPENGRUPPE_EN=\"" + EscapeAttribute(cadObject.typenGruppe_en)
+                                + "\" CAD_HANDLE=\"" + EscapeAttribute(cadObject.cadHandle)
+                                + "\" CAD_GUID=\"" + EscapeAttribute(cadObject.cadGUID)
+                                + "\" ObjectName=\"" + EscapeAttribute(cadObject.objectName) + "\">";
                             builder.Append(objectStart);
 
                             if (cadObject.parameters != null && cadObject.parameters.Length != 0)
@@ -468,12 +473,12 @@ namespace RevitTCPServerPlugin
                                 for (int index = 0; index < cadObject.parameters.Length; index++)
                                 {
                                     var field = cadObject.parameters[index];
-                                    string fieldXml = "<GInfoFeld CAD_PROPERTY=\"" + field.cadProperty
-                                        + "\" FELD=\"" + field.feld
-                                        + "\" FELDART=\"" + field.feldart
-                                        + "\" LAENGE=\"" + field.laenge
+                                    string fieldXml = "<GInfoFeld CAD_PROPERTY=\"" + EscapeAttribute(field.cadProperty)
+                                        + "\" FELD=\"" + EscapeAttribute(field.feld)
+                                        + "\" FELDART=\"" + EscapeAttribute(field.feldart)
+                                        + "\" LAENGE=\"" + EscapeAttribute(field.laenge)
                                         + "\" READONLY=\"" + field.readOnly.ToString()
-                                        + "\" VALUE=\"" + field.value + "\" />";
+                                        + "\" VALUE=\"" + EscapeAttribute(field.value) + "\" />";
                                     builder.Append(fieldXml);
                                 }
                             }
@@ -601,11 +606,14 @@ namespace RevitTCPServerPlugin
                 // handle is no longer held by a DC when Image.FromHbitmap reads it.
                 SelectObject(memoryDC, previousObject);
                 DeleteDC(memoryDC);
+                memoryDC = IntPtr.Zero;
                 ReleaseDC(WindowHandle, windowDC);
+                windowDC = IntPtr.Zero;
                 // Image.FromHbitmap makes a GDI+ copy, which is why the GDI bitmap can be deleted
                 // right after while the returned image stays valid.
                 System.Drawing.Image image = System.Drawing.Image.FromHbitmap(bitmapHandle);
                 DeleteObject(bitmapHandle);
+                bitmapHandle = IntPtr.Zero;
                 GC.Collect();
                 return image;
             }
@@ -616,9 +624,18 @@ namespace RevitTCPServerPlugin
             }
             finally
             {
-                DeleteDC(memoryDC);
-                ReleaseDC(WindowHandle, windowDC);
-                DeleteObject(bitmapHandle);
+                if (memoryDC != IntPtr.Zero)
+                {
+                    DeleteDC(memoryDC);
+                }
+                if (windowDC != IntPtr.Zero)
+                {
+                    ReleaseDC(WindowHandle, windowDC);
+                }
+                if (bitmapHandle != IntPtr.Zero)
+                {
+                    DeleteObject(bitmapHandle);
+                }
                 GC.Collect();
             }
         }
