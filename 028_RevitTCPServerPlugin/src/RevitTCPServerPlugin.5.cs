@@ -135,10 +135,10 @@ namespace RevitTCPServerPlugin
                 //begin calculating determinant - also used to calculate uCalc paramete
                 XYZ P = GetEndPoint(ray, 0).Subtract(GetEndPoint(ray, 1)).CrossProduct(v);
 
-                // When the ray points downward, P is rebuilt from the end point instead of the
-                // start-minus-end direction used above.
+                // When the ray points downward, P keeps the start-minus-end direction used above,
+                // which v_calc below uses as well.
                 if (GetEndPoint(ray, 1).Z < GetEndPoint(ray, 0).Z)
-                    P = GetEndPoint(ray, 1).Subtract(GetEndPoint(ray, 1)).CrossProduct(v); //if we intersect in the reverse direction
+                    P = GetEndPoint(ray, 0).Subtract(GetEndPoint(ray, 1)).CrossProduct(v); //if we intersect in the reverse direction
 
 
                 //if determinant is near zero, ray lies in plane of triangle
@@ -282,7 +282,7 @@ namespace RevitTCPServerPlugin
                     vertices.Add(app.Application.Create.NewXYZ(min.X, min.Y, max.Z));
                     vertices.Add(max);
                     vertices.Add(min);
-                    vertices.Add(app.Application.Create.NewXYZ(min.X, max.Y, max.Z));
+                    vertices.Add(app.Application.Create.NewXYZ(min.X, max.Y, min.Z));
                     vertices.Add(max);
 
                     alreadySetAxis = true;
