@@ -547,9 +547,8 @@ namespace RevitTCPServerPlugin
 
         public static System.Drawing.Color GetSystemColorFromRevitColor(Autodesk.Revit.DB.Color revitColor, int alphaInPercent)
         {
-            // Alpha is always 0 here, whatever alphaInPercent holds, so the result is fully
-            // transparent.
-            return System.Drawing.Color.FromArgb(0, revitColor.Red, revitColor.Green, revitColor.Blue);
+            // Alpha is taken from alphaInPercent, scaled from 0-100 to 0-255.
+            return System.Drawing.Color.FromArgb(alphaInPercent * 255 / 100, revitColor.Red, revitColor.Green, revitColor.Blue);
         }
 
 
