@@ -297,9 +297,9 @@ namespace RevitTCPServerPlugin
                 xSize_mm = xSize;
                 ySize_mm = ySize;
                 // Scale is pixels per model unit, chosen so the bounding-box diagonal spans the
-                // full width. Any outline then fits either way it is rotated. Example: a 20 ft
-                // diagonal at xSize 400 gives 20 px per ft.
-                factor = xSize_mm / lineCheckLength;
+                // shorter side of the image. Any outline then fits either way it is rotated.
+                // Example: a 20 ft diagonal with a 400 px shorter side gives 20 px per ft.
+                factor = Math.Min(xSize_mm, ySize_mm) / lineCheckLength;
                 // Offsets that centre the outline in the bitmap. Example: 400 px wide, 12 ft
                 // outline, factor 20 gives (400 - 240) / 2 = 80 px on each side.
                 int dx = (int)((xSize_mm - elemSizeX * factor) / 2);
