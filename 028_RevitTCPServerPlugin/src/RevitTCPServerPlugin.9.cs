@@ -49,10 +49,9 @@ namespace RevitTCPServerPlugin
 						{
 							if (IsSolidBoundary(boundElement))
 							{
-								// List.Contains uses reference equality on Element, so the same
-								// element fetched as two different wrapper objects could appear
-								// twice.
-								if (!ceilingsTouching.Contains(boundElement))
+								// Elements are compared by Id, since the same element may be
+								// fetched as two different wrapper objects.
+								if (!ceilingsTouching.Any(e => e.Id.Equals(boundElement.Id)))
 								{
 									ceilingsTouching.Add(boundElement);
 								}
@@ -293,10 +292,10 @@ namespace RevitTCPServerPlugin
 			List<PlanarFace> regions = new List<PlanarFace>();
 			if (Autodesk.Revit.DB.PartUtils.HasAssociatedParts(doc, wall.Id))
 			{
-				// The part query includes parts derived from parts and excludes the wall's own
-				// parts recursion through other originals, so subdivided parts are gathered as
+				// The part query includes parts derived from parts and excludes parts that were
+				// divided again, so subdivided parts are gathered as
 				// well.
-				var ids = Autodesk.Revit.DB.PartUtils.GetAssociatedParts(doc, wall.Id, true, false);
+				var ids = Autodesk.Revit.DB.PartUtils.GetAssociatedParts(doc, wall.Id, false, true);
 				foreach (ElementId id in ids)
 				{
 					Element element = GetElement(doc, id);
