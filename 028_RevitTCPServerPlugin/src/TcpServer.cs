@@ -76,6 +76,8 @@ namespace RevitTCPServerPlugin
                 // Clearing active makes both loops exit. StopThreads then waits for the client
                 // threads, polling every 500 ms.
                 active = false;
+                if (listener != null)
+                    listener.Stop();
                 StopThreads();
                 RevitTCPServerPlugin.Log("Server has been stopped.");
             }
@@ -159,6 +161,8 @@ namespace RevitTCPServerPlugin
                             // One call delivers up to bufferSize bytes; a message may be split
                             // over several calls or several messages joined in one, and this code
                             // does no framing.
+                            if (!client.Poll(500000, SelectMode.SelectRead))
+                                continue;
                             size = client.Receive(data, 0, bufferSize, SocketFlags.None, out error);
                         }
                         catch (SocketException e)
@@ -178,6 +182,11 @@ namespace RevitTCPServerPlugin
                                 OnDataReceived(client, receivedData);
                             }
                         }
+                        else if (error == SocketError.Success)
+                        {
+                            // Zero bytes with no error means the peer closed the connection.
+                            break;
+                        }
                         else
                         {
                             // A zero-length read or an error is followed by a 100 ms pause before
@@ -193,9 +202,16 @@ namespace RevitTCPServerPlugin
             }
             finally
             {
-                // Runs however the loop exits, so the socket is always shut down and closed when
-                // the thread ends.
-                client.Shutdown(SocketShutdown.Both);
+                // Runs however the loop exits, so the socket is always closed when the thread
+                // ends.
+                try
+                {
+                    client.Shutdown(SocketShutdown.Both);
+                }
+                catch (SocketException e)
+                {
+                    RevitTCPServerPlugin.Log("Error", e);
+                }
                 client.Close();
             }
         }
