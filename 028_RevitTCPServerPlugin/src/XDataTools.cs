@@ -94,9 +94,9 @@ namespace RevitTCPServerPlugin
             ElementId sourceId = XDataTools.GetSourceID(element);
             if (sourceId == ElementId.InvalidElementId) { return false; }
 
-            // True only when the stored ID equals the element's own ID, which is the state
-            // SetSourceId writes.
-            if (sourceId.IntegerValue == element.Id.IntegerValue) { return true; }
+            // True only when the stored ID differs from the element's own ID; SetSourceId writes the
+            // element's own ID, so a copy carries its original's ID.
+            if (sourceId.IntegerValue != element.Id.IntegerValue) { return true; }
             return false;
         }
 
