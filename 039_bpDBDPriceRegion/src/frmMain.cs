@@ -341,7 +341,10 @@ namespace bp_DBDPriceRegion
 		{
 			// Name holds the ID given as key to nodes.Add, so the caller receives the code, not
 			// the caption.
-			PriceRegion = TreeView1.SelectedNode.Name;
+			if (!Information.IsNothing(TreeView1.SelectedNode))
+			{
+				PriceRegion = TreeView1.SelectedNode.Name;
+			}
 			DialogResult = DialogResult.OK;
 		}
 
