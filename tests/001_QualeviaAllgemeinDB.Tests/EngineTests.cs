@@ -54,6 +54,17 @@ namespace QualeviaAllgemeinDB.Tests
         }
 
         [Fact]
+        public void LoadingARowThatIsNotThereClearsAKeyOfDigits()
+        {
+            string db = Database.NewFile();
+            new Notiz { FullDatabaseName = db, Kennung = "N1", Text = "Alt" }.Speichern();
+
+            Notiz notiz = new Notiz { FullDatabaseName = db, Kennung = "4711" };
+            notiz.Laden();
+            Assert.Equal("", notiz.Kennung);
+        }
+
+        [Fact]
         public void MissingTablesAndFieldsAreCreatedWhenAnObjectNeedsThem()
         {
             string db = Database.NewFile();

@@ -93,6 +93,28 @@ namespace QualeviaAllgemeinDB.Tests
         }
 
         [Fact]
+        public void SelectIntoInsertFromSelectAndHashSignsKeepTheirStatement()
+        {
+            Assert.Equal("SELECT NAME, PROJEKT.VID AS PROJEKT_VID INTO KOPIE FROM PROJEKT WHERE (ID = 1) AND PROJEKT.VID = 5",
+                Rewrite("SELECT Name INTO Kopie FROM Projekt WHERE ID = 1", Vid));
+            // A statement that AnalyzeSQL cannot take apart is passed on as written.
+            Assert.Equal("INSERT INTO Kopie SELECT * FROM Projekt", Rewrite("INSERT INTO Kopie SELECT * FROM Projekt", Vid));
+            Assert.Equal("INSERT INTO NOTIZ (KENNUNG, TEXT,VID) VALUES (\"NR. #5\", 'b',5)",
+                Rewrite("INSERT INTO Notiz (Kennung, Text) VALUES (\"Nr. #5\", 'b')", Vid));
+        }
+
+        [Fact]
+        public void JetFunctionsAndYesNoBecomeTheServersWords()
+        {
+            Assert.Equal("SELECT LTRIM(NAME) AS A, RTRIM(NAME) AS B, LTRIM(RTRIM(NAME)) AS C FROM PROJEKT WHERE ERLEDIGT <> 0",
+                Rewrite("SELECT LTRIM(Name) AS A, RTRIM(Name) AS B, TRIM(Name) AS C FROM Projekt WHERE Erledigt <> NO", NoVid));
+            Assert.Equal("SELECT SUBSTRING(NAME, 2, DATALENGTH(NAME)) AS A, LTRIM(RTRIM(SUBSTRING(NAME, 2, 3))) AS B, 'xxx' AS C FROM PROJEKT",
+                Rewrite("SELECT MID(Name, 2) AS A, TRIM(MID(Name, 2, 3)) AS B, STRING(3,'x') AS C FROM Projekt", NoVid));
+            Assert.Equal("SELECT (CASE WHEN LEN(NAME) > 3 THEN LEFT(NAME, 3) ELSE NAME END) AS A FROM PROJEKT",
+                Rewrite("SELECT IIF(LEN(Name) > 3, LEFT(Name, 3), Name) AS A FROM Projekt", NoVid));
+        }
+
+        [Fact]
         public void AtMarkedSqlAndAccessSqlPassUnchanged()
         {
             Assert.Equal("SELECT * FROM BPFiles WHERE Dateiname = 'x'", Rewrite("@SELECT * FROM BPFiles WHERE Dateiname = 'x'", Vid));
