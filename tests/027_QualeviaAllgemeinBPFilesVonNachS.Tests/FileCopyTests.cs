@@ -45,23 +45,25 @@ public class FileCopyTests
         return file;
     }
 
-    /// <summary>Answers the next message box; true if one was shown.</summary>
-    private static bool Answer(DialogResult answer, Action action)
+    /// <summary>Answers the next message boxes in turn; true if each answer met a box.</summary>
+    private static bool Answer(Action action, params DialogResult[] answers)
     {
-        bool shown = false;
+        int shown = 0;
+        Form answered = null;
         Timer timer = new Timer { Interval = 100 };
         timer.Tick += (s, e) =>
         {
             if (Application.OpenForms.Count == 0) return;
-            timer.Stop();
             Form box = Application.OpenForms[Application.OpenForms.Count - 1];
-            shown = true;
-            box.DialogResult = answer;
+            if (box == answered) return;
+            answered = box;
+            box.DialogResult = answers[shown++];
+            if (shown == answers.Length) timer.Stop();
         };
         timer.Start();
         action();
         timer.Dispose();
-        return shown;
+        return shown == answers.Length;
     }
 
     [Fact]
@@ -82,14 +84,18 @@ public class FileCopyTests
     {
         Copy("TOSQL", Write("a", "stored"));
         string target = Write("b", "local");
-        Assert.True(Answer(DialogResult.No, () => Copy("FROMSQL", target)));
+        Assert.True(Answer(() => Copy("FROMSQL", target), DialogResult.No));
         Assert.Equal("local", File.ReadAllText(target));
-        Assert.True(Answer(DialogResult.Yes, () => Copy("FROMSQL", target)));
+        Assert.True(Answer(() => Copy("FROMSQL", target), DialogResult.Yes));
         Assert.Equal("stored", File.ReadAllText(target));
         // A name that BPFiles does not hold is reported, and no file is written.
         string other = Path.Combine(dir, "b", "other.txt");
-        Assert.True(Answer(DialogResult.OK, () => Copy("FROMSQL", other)));
+        Assert.True(Answer(() => Copy("FROMSQL", other), DialogResult.OK));
         Assert.False(File.Exists(other));
+        // Nor is a local file of that name given up when the user agrees to overwrite it.
+        File.WriteAllText(other, "local");
+        Assert.True(Answer(() => Copy("FROMSQL", other), DialogResult.Yes, DialogResult.OK));
+        Assert.Equal("local", File.ReadAllText(other));
     }
 
     [Fact]
