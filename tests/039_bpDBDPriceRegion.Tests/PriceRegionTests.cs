@@ -36,6 +36,17 @@ namespace bpDBDPriceRegion.Tests
         }
 
         [Fact]
+        public void OkWithNoNodeSelectedClosesTheDialogWithoutARegion()
+        {
+            // As with a definition that has no price region, whose tree stays empty.
+            Assert.Null(Pick("DE-NW-R", (dialog, tree) =>
+            {
+                tree.SelectedNode = null;
+                ((Button)dialog.AcceptButton).PerformClick();
+            }));
+        }
+
+        [Fact]
         public void CancelKeepsTheDefault()
         {
             Assert.Equal("DE-BE-1", Pick("DE-BE-1", (dialog, tree) =>
