@@ -930,6 +930,23 @@ namespace bp_Pro {
         }
         
         public void Dispose() {
+            bool tookLock = default(bool);
+            try {
+                System.Threading.Monitor.Enter(this, ref tookLock);
+                if ((this.m_ConnectionPoint != null)) {
+                    foreach (bp_Pro.__bp_Projekt_SinkHelper sinkHelper in this.m_aEventSinkHelpers) {
+                        this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
+            finally {
+                if (tookLock) {
+                    System.Threading.Monitor.Exit(this);
+                }
+            }
             System.GC.SuppressFinalize(this);
         }
     }
