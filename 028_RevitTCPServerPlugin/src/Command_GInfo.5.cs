@@ -212,7 +212,7 @@ namespace RevitTCPServerPlugin
 				// once; a hidden copy is saved through the API, a visible one through the UI.
 				if(isDocumentOpenedInRevit)
 				{
-					foreach (Document doc in app.Application.Documents)
+					foreach (Document doc in app.Application.Documents.Cast<Document>().ToList())
 					{
 						if (doc.PathName.ToUpper() == RevitTCPServerPlugin.command.filePath.ToUpper())
 						{
