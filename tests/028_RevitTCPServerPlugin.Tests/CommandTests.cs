@@ -57,10 +57,29 @@ namespace RevitTCPServerPlugin.Tests
         public void LongRepliesArriveInChunksUnderOneByteCount()
         {
             // The whole model with all parameters is far beyond the 20000 characters of one send.
-            XElement reply = server.Command("GET_TREE");
+            Action<string> projectName = name =>
+            {
+                using (Transaction t = new Transaction(server.Document, "Name"))
+                {
+                    t.Start();
+                    server.Document.ProjectInformation.get_Parameter(BuiltInParameter.PROJECT_NAME).Set(name);
+                    t.Commit();
+                }
+            };
+            XElement reply;
+            projectName("R&D \"North\" <1>");
+            try
+            {
+                reply = server.Command("GET_TREE");
+            }
+            finally
+            {
+                projectName("Sample office");
+            }
             Assert.True(server.LastReplyLength >= 20000);
             Assert.Equal(0, Code(reply));
             XElement project = reply.Element("GInfoCADObject");
+            Assert.Equal("R&D \"North\" <1>", Field(project, "NAME"));
             Assert.Equal(new[] { "Level 0", "Level 1" }, project.Elements("GInfoCADObject").Select(o => (string)o.Attribute("ObjectName")).ToArray());
             Assert.Contains("Office", Names(reply));
         }
@@ -127,6 +146,9 @@ namespace RevitTCPServerPlugin.Tests
             File.WriteAllText(other, "");
             Assert.Equal(0, Code(server.Send("<RevitCommand Text=\"OPEN_FILE_HIDDEN\" FilePath=\"" + other + "\"/>")));
             Assert.Contains(server.Host.Application.Documents, d => d.PathName == other);
+            // Opened hidden again while it is open hidden: it is open once more.
+            Assert.Equal(0, Code(server.Send("<RevitCommand Text=\"OPEN_FILE_HIDDEN\" FilePath=\"" + other + "\"/>")));
+            Assert.Single(server.Host.Application.Documents, d => d.PathName == other);
             Assert.Equal(0, Code(server.Send("<RevitCommand Text=\"CLOSE_FILE_WITHOUT_SAVING\" FilePath=\"" + other + "\"/>")));
             Assert.DoesNotContain(server.Host.Application.Documents, d => d.PathName == other);
             Assert.Equal(-1, Code(server.Send("<RevitCommand Text=\"CLOSE_FILE_WITH_SAVING\" FilePath=\"" + other + "\"/>")));
@@ -190,6 +212,8 @@ namespace RevitTCPServerPlugin.Tests
             string mdb = Path.Combine(server.Folder, "GInfo.mdb");
             File.WriteAllBytes(mdb, new byte[0]);
             string udl = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + mdb;
+            // Without its tables nothing can be written, and the client is told so.
+            Assert.Equal(13, Code(server.Command("UDL_SYNC_FROM_REVIT_TO_DATABASE", "UDL=\"" + udl + "\"")));
             string tree = "fid LONG, gid TEXT(50), gid_handle TEXT(50), gid_object TEXT(50), drawing TEXT(255), parent LONG, gi_order LONG, user_created TEXT(50),"
                 + " date_created TEXT(50), gi_aks TEXT(255), beschreibung TEXT(255), bezeichnung TEXT(50)";
             Dictionary<string, string> tables = new Dictionary<string, string>
@@ -552,6 +576,27 @@ namespace RevitTCPServerPlugin.Tests
             Assert.True(blue("imageWithSelection"));
             Assert.False(blue("imageWithoutSelection"));
             Assert.True(SpinWait.SpinUntil(() => open() == null, 20000));
+        }
+
+        [Fact]
+        public void StoppedServerFreesItsPortAndDoesNotWaitForAnIdleClient()
+        {
+            System.Net.Sockets.TcpListener probe = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            probe.Start();
+            int port = ((System.Net.IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            TcpServer tcpServer = new TcpServer(port, 1024);
+            ManualResetEvent received = new ManualResetEvent(false);
+            tcpServer.OnDataReceived += (client, data) => received.Set();
+            tcpServer.Start(1);
+            using (System.Net.Sockets.TcpClient idle = new System.Net.Sockets.TcpClient("127.0.0.1", port))
+            {
+                // One byte, then nothing more.
+                idle.GetStream().WriteByte((byte)'1');
+                Assert.True(received.WaitOne(10000));
+                Assert.True(Task.Run(() => tcpServer.Stop()).Wait(10000));
+            }
+            Assert.Throws<System.Net.Sockets.SocketException>(() => new System.Net.Sockets.TcpClient("127.0.0.1", port));
         }
 
         [Fact]
