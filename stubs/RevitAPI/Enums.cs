@@ -96,7 +96,7 @@ namespace Autodesk.Revit.DB
         ROOM_FINISH_CEILING = -1100028,
         ROOM_FINISH_FLOOR = -1100029,
         ROOM_FINISH_WALL = -1100030,
-        ROOM_LEVEL_ID = -1100031,
+        ROOM_LEVEL_ID = -1006916,
         ROOM_LOWER_OFFSET = -1100032,
         ROOM_NAME = -1100033,
         ROOM_NUMBER = -1100034,
