@@ -244,7 +244,12 @@ namespace RevitTCPServerPlugin {
             Group grpOut = null;
             grpOut = GroupElements(doc, groupParts);
             SetGInfoRole(grpOut, stamp);
-            grpOut.GroupType.Name = RTCPS.mumStamp;
+            // The first stamp's group type takes the shared name; when that name is already in
+            // use, the type keeps its generated name.
+            try {
+                grpOut.GroupType.Name = RTCPS.mumStamp;
+            } catch (Autodesk.Revit.Exceptions.ArgumentException) {
+            }
             return grpOut;
         }
 
