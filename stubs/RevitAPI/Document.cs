@@ -81,6 +81,17 @@ namespace Autodesk.Revit.DB
     public partial class ElementType : Element
     {
         public string FamilyName { get; set; } = "";
+        // Revit refuses a type name that another type of the same kind (and family) already has.
+        public override string Name
+        {
+            get { return base.Name; }
+            set
+            {
+                if (Document != null && value != base.Name && Document.elements.Values.OfType<ElementType>().Any(t => t != this && t.GetType() == GetType() && t.FamilyName == FamilyName && t.Name == value))
+                    throw new Exceptions.ArgumentException("The name \"" + value + "\" is already in use.");
+                base.Name = value;
+            }
+        }
         public bool CanBeDeleted { get { return true; } }
     }
 
