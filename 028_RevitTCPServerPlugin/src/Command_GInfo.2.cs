@@ -393,6 +393,7 @@ namespace RevitTCPServerPlugin
                     else
                     {
                         List<Element> ginfoElements = new List<Element>();
+                        openRevitFile = false;
                         RevitTCPServerPlugin.SetStatusText(String.Format("CAD Group: {0}", cadParamGroup.cadObjectName));
                         switch (cadParamGroup.cadObjectName)
                         {
