@@ -600,6 +600,50 @@ namespace RevitTCPServerPlugin.Tests
         }
 
         [Fact]
+        public void RulesSelectByTheirOperator()
+        {
+            Func<string, string[]> marks = rule => server.Command("GET_FURNITURE_EQUIPMENT_BY_USER_PARAM", "UserParam=\"" + rule + "\"").Elements("GInfoCADObject")
+                .Select(o => server.Document.GetElement(new ElementId((int)o.Attribute("CAD_HANDLE"))).get_Parameter(BuiltInParameter.ALL_MODEL_MARK).AsString()).OrderBy(m => m).ToArray();
+            Assert.Equal(new[] { "D1", "F2", "M1" }, marks("[Mark!=F1]"));
+            Assert.Equal(new[] { "F1", "F2" }, marks(@"[Mark(REGEX)^F\d$]"));
+        }
+
+        [Fact]
+        public void ElementFieldsMeasureTheModel()
+        {
+            Func<string, string, XElement[]> query = (cadObject, parameters) => server.Command("GET_ELEMENTS_BY_TYPE", "", "<CADParamGroupList CadObjectName=\"" + cadObject + "\">"
+                + string.Concat(parameters.Split(',').Select(p => "<Parameter Name=\"" + p + "\"/>")) + "</CADParamGroupList>").Elements("GInfoCADObject").ToArray();
+            // Wall W2 (20 ft) meets W1 and W3 at right angles: half of each one's 0.656 ft off.
+            XElement w2 = query("REVITDBWALL", "WALLNUMBER,NET_LENGTH").Single(w => Field(w, "WALLNUMBER") == "W2");
+            Assert.Equal("5.8960512", Field(w2, "NET_LENGTH"));
+            // The desk's box is 3 ft along x and 1 ft along y, 7 ft high.
+            XElement desk = query("REVITDBEQUIPMENT", "WIDTH,HEIGHT").Single();
+            Assert.Equal(new[] { "0.9144", "0.3048" }, new[] { Field(desk, "WIDTH"), Field(desk, "HEIGHT") });
+            // The office's point (10, 10) ft lies 3.048 m north and east of the site.
+            Assert.Equal("0.00002742N / 0.00002742E / 0 m", Field(query("REVITDBROOM", "GPS").First(), "GPS"));
+            // A project in feet gets every length in feet.
+            Plugin.isMetric = false;
+            try
+            {
+                desk = query("REVITDBEQUIPMENT", "WIDTH,BBOX_HEIGHT").Single();
+                Assert.Equal(new[] { "3", "7" }, new[] { Field(desk, "WIDTH"), Field(desk, "BBOX_HEIGHT") });
+            }
+            finally
+            {
+                Plugin.isMetric = true;
+            }
+        }
+
+        [Fact]
+        public void EachObjectIsListedOnce()
+        {
+            // A level lists its rooms, and among its areas (spatial elements) no room again.
+            Assert.Single(Names(server.Command("GET_TREE")), n => n == "Office");
+            XElement byType = server.Command("GET_ELEMENTS_BY_TYPE", "", Group("REVITDBDESIGNOPTION") + Group("REVITDBROOM", "ROOMNAME"));
+            Assert.Equal(new[] { "REVITDBDESIGNOPTION", "REVITDBROOM", "REVITDBROOM" }, Cads(byType));
+        }
+
+        [Fact]
         public void ThinLinesAreSwitchedInRevitsToolbar()
         {
             Assert.Equal(0, Code(server.Command("SET_THIN_LINES", "ImageTargetFilePath=\"TRUE\"")));
