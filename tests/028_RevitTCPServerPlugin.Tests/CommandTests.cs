@@ -644,6 +644,26 @@ namespace RevitTCPServerPlugin.Tests
         }
 
         [Fact]
+        public void SyncFromRevitReadsTheRequestedFile()
+        {
+            string other = Path.Combine(server.Folder, "Hidden.rvt");
+            File.WriteAllText(other, "");
+            server.Send("<RevitCommand Text=\"OPEN_FILE_HIDDEN\" FilePath=\"" + other + "\"/>");
+            try
+            {
+                Document hidden = server.Host.Application.Documents.Cast<Document>().Single(d => d.PathName == other);
+                string level = new FilteredElementCollector(hidden).OfClass(typeof(Level)).First().Id.IntegerValue.ToString();
+                XElement reply = server.Send("<RevitCommand Text=\"SYNC_FROM_REVIT_TO_DATABASE\" FilePath=\"" + other + "\">" + Elements(level) + "</RevitCommand>");
+                XElement synced = reply.Elements("GInfoCADObject").First(o => (string)o.Attribute("CAD_HANDLE") == level);
+                Assert.Equal(new[] { "REVITDBLEVEL", "Level 0" }, new[] { (string)synced.Attribute("CAD_OBJECT"), (string)synced.Attribute("ObjectName") });
+            }
+            finally
+            {
+                server.Send("<RevitCommand Text=\"CLOSE_FILE_WITHOUT_SAVING\" FilePath=\"" + other + "\"/>");
+            }
+        }
+
+        [Fact]
         public void ThinLinesAreSwitchedInRevitsToolbar()
         {
             Assert.Equal(0, Code(server.Command("SET_THIN_LINES", "ImageTargetFilePath=\"TRUE\"")));
