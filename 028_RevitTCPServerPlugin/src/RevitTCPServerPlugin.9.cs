@@ -558,7 +558,8 @@ namespace RevitTCPServerPlugin
 		/// <summary>
 		/// Closed arcs and ellipses become single-curve loops. The other curves are chained into
 		/// groups using a 0.02 tolerance. Groups left with one curve are dropped, so isolated open
-		/// curves are lost. A curve that matches several groups is added to each of them.
+		/// curves are lost. A curve that matches several groups joins the first of them, and the
+		/// other groups it matches are merged into that one.
 		/// </summary>
 		public static CurveArrArray GetMiniWindows(Autodesk.Revit.UI.UIApplication app, ref List<Curve> unGroupedCurves)
 		{
@@ -575,13 +576,28 @@ namespace RevitTCPServerPlugin
 				else
 				{
 					bool createNew = false;
+					CurveGroup firstGroup = null;
+					List<CurveGroup> mergedGroups = new List<CurveGroup>();
 					foreach (CurveGroup cg in curveGroups)
 					{
 						if (cg.HasAppendingCurve(c))
 						{
-							cg.curves.Add(c);
+							if (firstGroup == null)
+							{
+								cg.curves.Add(c);
+								firstGroup = cg;
+							}
+							else
+							{
+								firstGroup.curves.AddRange(cg.curves);
+								mergedGroups.Add(cg);
+							}
 							createNew = true;
 						}
+					}
+					foreach (CurveGroup mergedGroup in mergedGroups)
+					{
+						curveGroups.Remove(mergedGroup);
 					}
 					if (createNew == false)
 					{
