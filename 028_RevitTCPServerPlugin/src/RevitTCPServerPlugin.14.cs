@@ -124,13 +124,13 @@ namespace RevitTCPServerPlugin {
                             var rotationLine = CreateLine(app, center, center.Add(app.Application.Create.NewXYZ(0, 0, 10)));
                             for (int i = 0; i <= divisions + 1; i++) {
                                 var angle = percent * i * Math.PI;
-                                // The rotation runs about +Z, so its sign follows the arc's
-                                // winding; otherwise the rotated lines would sweep away from the
-                                // arc and find no hits.
+                                // The rotation runs about the plane normal, so its sign follows
+                                // the arc's winding; otherwise the rotated lines would sweep away
+                                // from the arc and find no hits.
                                 if (!isClockwise(app, specificCurve)) {
                                     angle *= -1;
                                 }
-                                var trans = GetRotation(center, app.Application.Create.NewXYZ(0, 0, 1), angle);
+                                var trans = GetRotation(center, plane.Normal, angle);
                                 var st = GetTransformed(standardLine, trans);
 
                                 IntersectionResultArray results = new IntersectionResultArray();
@@ -145,7 +145,7 @@ namespace RevitTCPServerPlugin {
                             }
 
                             // If no rotated line hit the arc, it is sampled again with the
-                            // opposite angle about the plane normal instead of +Z.
+                            // opposite angle about the plane normal.
                             if (points.Count == 0) {
                                 for (int i = 0; i <= divisions + 1; i++) {
                                     var angle = -(percent * i) * Math.PI;
@@ -168,9 +168,10 @@ namespace RevitTCPServerPlugin {
                     }
                     else {
                         double step = (double)(1.0 / divisions);
-                        // The loop stops at divisions - 1 before the end point is added. Example:
-                        // divisions 4 gives parameters 0, 0.25, 0.5 and 1, and so three segments.
-                        for (int i = 0; i < divisions - 1; i++) {
+                        // The loop stops at divisions before the end point is added. Example:
+                        // divisions 4 gives parameters 0, 0.25, 0.5, 0.75 and 1, and so four
+                        // segments.
+                        for (int i = 0; i < divisions; i++) {
                             points.Add(c.Evaluate(i * step, true));
                         }
                         points.Add(c.Evaluate(1, true));
