@@ -43,7 +43,6 @@ namespace Qualevia.Allgemein.DB
             {
                 f_SQL = f_SQL + "ORDER BY " + parOrderBy;
             }
-            // 3243: Wechsel auf direktes MitAusWrapper-Benutzen
 
             int f_VID = 0;
             var f_Connection = getConnection(parFullDatabaseName, ref f_VID);
@@ -72,7 +71,7 @@ namespace Qualevia.Allgemein.DB
                     // Hier muss nun die Tabelle (in Access) angelegt werden
                     // Wenn nullte Zeile in TypedResult genutzt, darf DB nicht gelocked sein!
                     
-                    // F2504: Vorhandene Datenbank
+                    // Vorhandene Datenbank
                     // Prüfen, ob Tabelle in der Datenbank fehlt, dann Tabelle anlegen
                     if (!TableExist(parFullDatabaseName, f_Obj1.TabellenName))
                     {
@@ -168,11 +167,11 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
 
-                        // 2528 - NULL-Felder ignorieren bei Zuweisung (passiert z.B. bei Textbremse)
-                        // 3316: Somit wird meine Überprüfung par. hier nicht umgangen
+                        // NULL-Felder ignorieren bei Zuweisung (passiert z.B. bei Textbremse)
+                        // Somit wird meine Überprüfung par. hier nicht umgangen
                         if (!Information.IsDBNull(RuntimeHelpers.GetObjectValue(f_Reader[f_Name])))
                         {
-                            // (Altes) F2206: BLOB-Type von Feldern berücksichtigen
+                            // BLOB-Type von Feldern berücksichtigen
                             
                             if (prop.IsBLOB)
                             {
@@ -187,7 +186,7 @@ namespace Qualevia.Allgemein.DB
                                 {
                                     bool f_bConvLogicalDone = true;
 
-                                    // F2504: [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
+                                    // [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
                                     if (DBMode == 2)
                                     {
                                         if (dotNetTypToDBTypeString(prop).ToUpper() == "bit".ToUpper())
@@ -238,7 +237,7 @@ namespace Qualevia.Allgemein.DB
                     catch (Exception exf_5)
                     {
                         Exception ex = exf_5;
-                        // F2504: Bei Tabellenänderungen (DBBase) werden einfach die
+                        // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
                         {
@@ -338,7 +337,6 @@ namespace Qualevia.Allgemein.DB
             {
                 f_SQL = f_SQL + "ORDER BY " + parOrderBy;
             }
-            // 3243: Wechsel auf direktes MitAusWrapper-Benutzen
             
             int f_VID = 0;
             var f_Connection = getConnection(parFullDatabaseName, ref f_VID);
@@ -367,7 +365,7 @@ namespace Qualevia.Allgemein.DB
                     // Hier muss nun die Tabelle (in Access) angelegt werden
                     // Wenn nullte Zeile in TypedResult genutzt, darf DB nicht gelocked sein!
                     
-                    // F2504: Vorhandene Datenbank
+                    // Vorhandene Datenbank
                     // Prüfen, ob Tabelle in der Datenbank fehlt, dann Tabelle anlegen
                     if (!TableExist(parFullDatabaseName, innerObj.TabellenName))
                     {
@@ -465,11 +463,11 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
 
-                        // 2528 - NULL-Felder ignorieren bei Zuweisung (passiert z.B. bei Textbremse)
-                        // 3316: Somit wird meine Überprüfung par. hier nicht umgangen
+                        // NULL-Felder ignorieren bei Zuweisung (passiert z.B. bei Textbremse)
+                        // Somit wird meine Überprüfung par. hier nicht umgangen
                         if (!Information.IsDBNull(RuntimeHelpers.GetObjectValue(f_Reader[f_Name])))
                         {
-                            // F2206: BLOB-Type von Feldern berücksichtigen, keine GIF-Wegkonvertierung notwendig!
+                            // BLOB-Type von Feldern berücksichtigen, keine GIF-Wegkonvertierung notwendig!
                             
                             if (prop.IsBLOB)
                             {
@@ -484,7 +482,7 @@ namespace Qualevia.Allgemein.DB
                                 {
                                     bool f_bConvLogicalDone = true;
 
-                                    // F2504: [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
+                                    // [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
                                     if (DBMode == 2)
                                     {
                                         if (dotNetTypToDBTypeString(prop).ToUpper() == "bit".ToUpper())
@@ -535,7 +533,7 @@ namespace Qualevia.Allgemein.DB
                     catch (Exception exf_5)
                     {
                         Exception ex = exf_5;
-                        // F2504: Bei Tabellenänderungen (DBBase) werden einfach die
+                        // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
                         {
@@ -637,7 +635,6 @@ namespace Qualevia.Allgemein.DB
             {
                 f_SQL = f_SQL + "ORDER BY " + parOrderBy;
             }
-            // 3243: Wechsel auf direktes MitAusWrapper-Benutzen
             
             int f_VID = 0;
             var f_Connection = getConnection(parFullDatabaseName, ref f_VID);
@@ -664,7 +661,7 @@ namespace Qualevia.Allgemein.DB
                     // Hier muss nun die Tabelle (in Access) angelegt werden
                     // Wenn nullte Zeile in TypedResult genutzt, darf DB nicht gelocked sein!
                     
-                    // F2504: Vorhandene Datenbank
+                    // Vorhandene Datenbank
                     // Prüfen, ob Tabelle in der Datenbank fehlt, dann Tabelle anlegen
                     if (!TableExist(parFullDatabaseName, obj.TabellenName))
                     {
@@ -763,11 +760,11 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
                         
-                        // 2528 - NULL-Felder ignorieren bei Zuweisung (passiert z.B. bei Textbremse)
-                        // 3316: Somit wird meine Überprüfung par. hier nicht umgangen
+                        // NULL-Felder ignorieren bei Zuweisung (passiert z.B. bei Textbremse)
+                        // Somit wird meine Überprüfung par. hier nicht umgangen
                         if (!Information.IsDBNull(RuntimeHelpers.GetObjectValue(f_Reader[f_Name])))
                         {
-                            // F2206: BLOB-Type von Feldern berücksichtigen, keine GIF-Wegkonvertierung notwendig!
+                            // BLOB-Type von Feldern berücksichtigen, keine GIF-Wegkonvertierung notwendig!
                             
                             if (prop.IsBLOB)
                             {
@@ -782,7 +779,7 @@ namespace Qualevia.Allgemein.DB
                                 {
                                     bool f_bConvLogicalDone = true;
 
-                                    // F2504: [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
+                                    // [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
                                     if (DBMode == 2)
                                     {
                                         if (dotNetTypToDBTypeString(prop).ToUpper() == "bit".ToUpper())
@@ -836,7 +833,7 @@ namespace Qualevia.Allgemein.DB
                     {
                         Exception ex = exf_5;
 
-                        // F2504: Bei Tabellenänderungen (DBBase) werden einfach die
+                        // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
                         {
