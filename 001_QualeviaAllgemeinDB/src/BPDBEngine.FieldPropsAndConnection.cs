@@ -417,7 +417,6 @@ namespace Qualevia.Allgemein.DB
                     catch (Exception ex)
                     {
                         ProjectData.SetProjectError(ex);
-                        var ex1 = ex;
                         parVID = 0;
                         ProjectData.ClearProjectError();
                     }
@@ -474,7 +473,6 @@ namespace Qualevia.Allgemein.DB
                     catch (Exception ex)
                     {
                         ProjectData.SetProjectError(ex);
-                        var ex1 = ex;
                         exists = false;
                         ProjectData.ClearProjectError();
                     }
@@ -520,8 +518,7 @@ namespace Qualevia.Allgemein.DB
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    var ex1 = ex;
-                    Interaction.MsgBox("Datenbank nicht vorhanden!!!\r\n\"" + parDBName + "\"\r\n" + ex1.Message, MsgBoxStyle.Critical, "BPDBEngine -> getConnection");
+                    Interaction.MsgBox("Datenbank nicht vorhanden!!!\r\n\"" + parDBName + "\"\r\n" + ex.Message, MsgBoxStyle.Critical, "BPDBEngine -> getConnection");
                     functionReturnValue = null;
                     ProjectData.ClearProjectError();
                 }

@@ -29,10 +29,9 @@ namespace Qualevia.Allgemein.DB
             {
                 BPDBEngine.OpenConnection(tmpConn);
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(exception1);
-                Exception ex = exception1;
+                ProjectData.SetProjectError(ex);
                 // 800 reports a failed connection open. The method returns at once without a
                 // message, unlike the other failure paths.
                 parDBObj.LastBaseClass_LadenError = 800;
@@ -69,10 +68,9 @@ namespace Qualevia.Allgemein.DB
                             // expected to return no row.
                             BPDBEngine.Laden(parDBObj, parMsgIfNoRecordFound);
                         }
-                        catch (Exception exception3)
+                        catch (Exception ex)
                         {
-                            ProjectData.SetProjectError(exception3);
-                            Exception ex = exception3;
+                            ProjectData.SetProjectError(ex);
                             Interaction.MsgBox(ex.ToString());
                             Interaction.MsgBox("BPDBEngine.Laden: Tabelle '" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "' konnte nicht angelegt werden.");
                             ProjectData.ClearProjectError();
@@ -175,10 +173,9 @@ namespace Qualevia.Allgemein.DB
                                             tmpDBObjType.GetProperty(sFieldName).SetValue(parDBObj, RuntimeHelpers.GetObjectValue(oValue), null);
                                         }
                                     }
-                                    catch (ArgumentException exception4)
+                                    catch (ArgumentException ex)
                                     {
-                                        ProjectData.SetProjectError(exception4);
-                                        ArgumentException ex = exception4;
+                                        ProjectData.SetProjectError(ex);
                                         short sValue;
                                         // Fallback when SetValue rejects the value's type: an int
                                         // read for a SMALLINT field is narrowed to short and
@@ -199,10 +196,9 @@ namespace Qualevia.Allgemein.DB
                                     }
                                 }
                             }
-                            catch (Exception exception7)
+                            catch (Exception ex)
                             {
-                                ProjectData.SetProjectError(exception7);
-                                Exception ex = exception7;
+                                ProjectData.SetProjectError(ex);
                                 // Only a missing field (IndexOutOfRange) is created; any other error is reported below.
                                 if (BPDBEngine.DBMode == 1 && ex is IndexOutOfRangeException)
                                 {
@@ -220,10 +216,9 @@ namespace Qualevia.Allgemein.DB
                                         ProjectData.ClearProjectError();
                                         return;
                                     }
-                                    catch (Exception exception5)
+                                    catch (Exception ex2)
                                     {
-                                        ProjectData.SetProjectError(exception5);
-                                        Exception ex2 = exception5;
+                                        ProjectData.SetProjectError(ex2);
                                         Interaction.MsgBox(ex2.ToString());
                                         Interaction.MsgBox("BPDBEngine.Laden: Field '" + tmpDBFieldProp.Name + "' konnte in Table '" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "' nicht angelegt werden.");
                                         ProjectData.ClearProjectError();
@@ -278,20 +273,18 @@ namespace Qualevia.Allgemein.DB
                                         parDBObj.LastBaseClass_LadenError = 998;
                                         BPDBEngine.CreateField(parDBObj.FullDatabaseName, parDBObj.TabellenName, tmpDBFieldProp);
                                     }
-                                    catch (Exception exception8)
+                                    catch (Exception ex)
                                     {
-                                        ProjectData.SetProjectError(exception8);
-                                        Exception ex = exception8;
+                                        ProjectData.SetProjectError(ex);
                                         Interaction.MsgBox(ex.ToString());
                                         Interaction.MsgBox("BPDBEngine.Laden: Field '" + tmpDBFieldProp.Name + "' konnte in Table '" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "' nicht angelegt werden.", MsgBoxStyle.SystemModal, "Laden");
                                         ProjectData.ClearProjectError();
                                     }
                                 }
                             }
-                            catch (Exception exception9)
+                            catch (Exception ex)
                             {
-                                ProjectData.SetProjectError(exception9);
-                                Exception ex2 = exception9;
+                                ProjectData.SetProjectError(ex);
                                 // Failures from FieldExist are only surfaced in the debugger while
                                 // in design mode. Otherwise they are ignored and the next field is
                                 // checked.
@@ -448,10 +441,9 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
                     }
-                    catch (Exception exception10)
+                    catch (Exception ex)
                     {
-                        ProjectData.SetProjectError(exception10);
-                        Exception ex = exception10;
+                        ProjectData.SetProjectError(ex);
                         string dbaType = BPDBEngine.dotNetTypToDBTypeString(tmpDBFieldProp);
                         Interaction.MsgBox(ex.ToString());
                         Interaction.MsgBox("BPDBEngine.Laden: Field '" + tmpDBFieldProp.Name + "' nicht in Table '" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "'");
@@ -516,7 +508,6 @@ namespace Qualevia.Allgemein.DB
                 catch (DataException ex1)
                 {
                     ProjectData.SetProjectError(ex1);
-                    DataException ex = ex1;
                     ProjectData.ClearProjectError();
                 }
 

@@ -85,9 +85,8 @@ namespace Qualevia.Allgemein.DB
                             // Hier fangen Nachher restliche Indexer ab!
                             // Wird mittlerweile in den getObject... und getTyped... Methoden abgefangen
                         }
-                        catch (Exception exf_3)
+                        catch (Exception f_Ex)
                         {
-                            Exception f_Ex = exf_3;
 
                             Interaction.MsgBox(f_Ex.ToString(), MsgBoxStyle.OkOnly, null);
                             _ = Interaction.MsgBox("BPDBEngine.GetTypedResultList: Table '" +
@@ -209,9 +208,8 @@ namespace Qualevia.Allgemein.DB
                                         typeof(parType).GetProperty(f_Name).SetValue(firstWhile, RuntimeHelpers.GetObjectValue(f_Value));
                                     }
                                 }
-                                catch (Exception exf_4)
+                                catch (Exception ex)
                                 {
-                                    Exception ex = exf_4;
                                     if (dotNetTypToDBTypeString(prop).ToUpper() == "SMALLINT".ToUpper() && f_Value.GetType().Equals(typeof(int)))
                                     {
                                         typeof(parType).GetProperty(f_Name).SetValue(firstWhile, Conversions.ToShort(f_Value));
@@ -234,9 +232,8 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
                     }
-                    catch (Exception exf_5)
+                    catch (Exception ex)
                     {
-                        Exception ex = exf_5;
                         // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
@@ -263,9 +260,8 @@ namespace Qualevia.Allgemein.DB
                                 CreateField(parFullDatabaseName, f_TableName, prop);
                                 return GetTypedResultList<parType>(parFullDatabaseName, parWhere, parOrderBy, null, null);
                             }
-                            catch (Exception exf_6)
+                            catch (Exception f_Ex)
                             {
-                                Exception f_Ex = exf_6;
 
                                 Interaction.MsgBox(f_Ex.ToString(), MsgBoxStyle.OkOnly, null);
                                 _ = Interaction.MsgBox("BPDBEngine.GetTypedResultList: Field '" +
@@ -382,9 +378,8 @@ namespace Qualevia.Allgemein.DB
                             // Hier fangen Nachher restliche Indexer ab!
                             // Wird in den getObject... und getTyped... Methoden abgefangen
                         }
-                        catch (Exception exf_3)
+                        catch (Exception f_Ex)
                         {
-                            Exception f_Ex = exf_3;
 
                             Interaction.MsgBox(f_Ex.ToString(), MsgBoxStyle.OkOnly, null);
                             _ = Interaction.MsgBox("BPDBEngine.GetObjectResultList: Table '" +
@@ -505,9 +500,8 @@ namespace Qualevia.Allgemein.DB
                                         parType.GetProperty(f_Name).SetValue(firstWhile, RuntimeHelpers.GetObjectValue(f_Value));
                                     }
                                 }
-                                catch (Exception exf_4)
+                                catch (Exception ex)
                                 {
-                                    Exception ex = exf_4;
                                     if (dotNetTypToDBTypeString(prop).ToUpper() == "SMALLINT".ToUpper() && f_Value.GetType().Equals(typeof(int)))
                                     {
                                         parType.GetProperty(f_Name).SetValue(firstWhile, Conversions.ToShort(f_Value));
@@ -530,9 +524,8 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
                     }
-                    catch (Exception exf_5)
+                    catch (Exception ex)
                     {
-                        Exception ex = exf_5;
                         // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
                         if (DBMode == 1)
@@ -549,9 +542,8 @@ namespace Qualevia.Allgemein.DB
                                     CreateField(parFullDatabaseName, f_TableName, prop);
                                     return GetObjectResultList(parFullDatabaseName, parType, parWhere, parOrderBy, null, null);
                                 }
-                                catch (Exception exf_6)
+                                catch (Exception f_Ex)
                                 {
-                                    Exception f_Ex = exf_6;
 
                                     Interaction.MsgBox(f_Ex.ToString(), MsgBoxStyle.OkOnly, null);
                                     _ = Interaction.MsgBox("BPDBEngine.GetObjectResultList: Field '" +
@@ -675,9 +667,8 @@ namespace Qualevia.Allgemein.DB
                             // Hier fangen Nachher restliche Indexer ab!
                             // Wird in den getObject... und getTyped... Methoden abgefangen
                         }
-                        catch (Exception exf_3)
+                        catch (Exception f_Ex)
                         {
-                            Exception f_Ex = exf_3;
 
                             Interaction.MsgBox(f_Ex.ToString(), MsgBoxStyle.OkOnly, null);
                             _ = Interaction.MsgBox("BPDBEngine.GetObjectResultColl: Table '" +
@@ -802,9 +793,8 @@ namespace Qualevia.Allgemein.DB
                                         parType.GetProperty(f_Name).SetValue(firstWhile, RuntimeHelpers.GetObjectValue(f_Value));
                                     }
                                 }
-                                catch (Exception exf_4)
+                                catch (Exception ex)
                                 {
-                                    Exception ex = exf_4;
 
                                     if (dotNetTypToDBTypeString(prop).ToUpper() == "SMALLINT".ToUpper() && f_Value.GetType().Equals(typeof(int)))
                                     {
@@ -829,9 +819,8 @@ namespace Qualevia.Allgemein.DB
                             }
                         }
                     }
-                    catch (Exception exf_5)
+                    catch (Exception ex)
                     {
-                        Exception ex = exf_5;
 
                         // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
@@ -859,9 +848,8 @@ namespace Qualevia.Allgemein.DB
                                 CreateField(parFullDatabaseName, f_TableName, prop);
                                 return GetObjectResultColl(parFullDatabaseName, parType, parWhere, parOrderBy, null, null);
                             }
-                            catch (Exception exf_6)
+                            catch (Exception f_Ex)
                             {
-                                Exception f_Ex = exf_6;
 
                                 Interaction.MsgBox(f_Ex.ToString(), MsgBoxStyle.OkOnly, null);
                                 _ = Interaction.MsgBox("BPDBEngine.GetObjectResultColl: Field '" +

@@ -94,10 +94,9 @@ namespace Qualevia.Allgemein.DB
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
                 if (FunktionenNET.bIstEntwicklungNET())
                 {
-                    Interaction.MsgBox("BPDBEngine -> Server_SicherungLoeschen fehlgeschlagen: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_SicherungLoeschen");
+                    Interaction.MsgBox("BPDBEngine -> Server_SicherungLoeschen fehlgeschlagen: " + ex.Message, MsgBoxStyle.SystemModal, "Server_SicherungLoeschen");
                 }
 
                 ProjectData.ClearProjectError();
@@ -444,10 +443,9 @@ namespace Qualevia.Allgemein.DB
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
                 if (FunktionenNET.bIstEntwicklungNET())
                 {
-                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_Absolutly_All_TempTables: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_TempTables bIstEntwicklung");
+                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_Absolutly_All_TempTables: " + ex.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_TempTables bIstEntwicklung");
                 }
 
                 ProjectData.ClearProjectError();
@@ -537,10 +535,9 @@ namespace Qualevia.Allgemein.DB
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
                 if (FunktionenNET.bIstEntwicklungNET())
                 {
-                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_TempTables: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_TempTables bIstEntwicklung");
+                    Interaction.MsgBox("BPDBEngine -> Server_UnserKill_TempTables: " + ex.Message, MsgBoxStyle.SystemModal, "Server_UnserKill_TempTables bIstEntwicklung");
                 }
 
                 returnOK = false;
@@ -673,10 +670,9 @@ namespace Qualevia.Allgemein.DB
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
                 if (FunktionenNET.bIstEntwicklungNET())
                 {
-                    Interaction.MsgBox("BPDBEngine -> Server_CopyStruk fehlgeschlagen: " + ex2.Message, MsgBoxStyle.SystemModal, "Server_CopyStruk bIstEntwicklung");
+                    Interaction.MsgBox("BPDBEngine -> Server_CopyStruk fehlgeschlagen: " + ex.Message, MsgBoxStyle.SystemModal, "Server_CopyStruk bIstEntwicklung");
                 }
 
                 ProjectData.ClearProjectError();
@@ -702,7 +698,6 @@ namespace Qualevia.Allgemein.DB
             catch (ExceptionOpenConnectionFailed ex)
             {
                 ProjectData.SetProjectError(ex);
-                ExceptionOpenConnectionFailed ex2 = ex;
                 ProjectData.ClearProjectError();
                 return false;
             }

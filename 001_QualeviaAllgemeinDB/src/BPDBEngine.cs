@@ -149,7 +149,6 @@ namespace Qualevia.Allgemein.DB
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				// The table is created and the save retried only in Access mode, and only when the
 				// table does not exist. Every other fill error shows a message and returns without
 				// saving.
@@ -171,8 +170,7 @@ namespace Qualevia.Allgemein.DB
 						catch (Exception ex3)
 						{
 							ProjectData.SetProjectError(ex3);
-							Exception ex4 = ex3;
-							Interaction.MsgBox(ex4.ToString());
+							Interaction.MsgBox(ex3.ToString());
 							Interaction.MsgBox(string.Concat(new string[]
 							{
 								"BPDBEngine.Speichern: Table '",
@@ -329,7 +327,6 @@ namespace Qualevia.Allgemein.DB
 										catch (Exception ex5)
 										{
 											ProjectData.SetProjectError(ex5);
-											Exception ex6 = ex5;
 											if (FunktionenNET.bIstEntwicklungNET())
 											{
 												Interaction.MsgBox(string.Concat(new string[]
@@ -343,7 +340,7 @@ namespace Qualevia.Allgemein.DB
 													"' vorhanden oder Zuweisung von Wert: ",
 													Conversions.ToString(Interaction.IIf(objectValue == null, "Nothing", objectValue.ToString())),
 													" hat Exception ausgelöst!\r\n",
-													ex6.Message
+													ex5.Message
 												}), MsgBoxStyle.OkOnly, null);
 											}
 											ProjectData.ClearProjectError();
@@ -362,8 +359,7 @@ namespace Qualevia.Allgemein.DB
 					catch (Exception ex7)
 					{
 						ProjectData.SetProjectError(ex7);
-						Exception ex8 = ex7;
-						Interaction.MsgBox(ex8.Message, MsgBoxStyle.OkOnly, null);
+						Interaction.MsgBox(ex7.Message, MsgBoxStyle.OkOnly, null);
 						ProjectData.ClearProjectError();
 					}
 				}
@@ -465,7 +461,6 @@ namespace Qualevia.Allgemein.DB
 										catch (Exception ex9)
 										{
 											ProjectData.SetProjectError(ex9);
-											Exception ex10 = ex9;
 											if (FunktionenNET.bIstEntwicklungNET())
 											{
 												Interaction.MsgBox(string.Concat(new string[]
@@ -479,7 +474,7 @@ namespace Qualevia.Allgemein.DB
 													"' vorhanden oder Zuweisung von Wert: ",
 													Conversions.ToString(Interaction.IIf(objectValue == null, "Nothing", objectValue.ToString())),
 													" hat Exception ausgelöst!\r\n",
-													ex10.Message
+													ex9.Message
 												}), MsgBoxStyle.OkOnly, null);
 											}
 											ProjectData.ClearProjectError();
@@ -509,8 +504,7 @@ namespace Qualevia.Allgemein.DB
 			}
 			catch (DataException ex13)
 			{
-				DataException ex14 = ex13;
-				ProjectData.SetProjectError(ex14);
+				ProjectData.SetProjectError(ex13);
 				ProjectData.ClearProjectError();
 			}
 			finally
@@ -567,7 +561,6 @@ namespace Qualevia.Allgemein.DB
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
-						Exception ex2 = ex;
 						ProjectData.ClearProjectError();
 					}
 					if (parConnectionToOpen.State == ConnectionState.Open)
