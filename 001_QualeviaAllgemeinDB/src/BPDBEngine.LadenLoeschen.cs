@@ -251,7 +251,7 @@ namespace Qualevia.Allgemein.DB
                         if (tmpDBFieldProp.IsPrimeryKey)
                         {
                             // da kein Datensatz gefunden wurde muss aus Sicherheitsgründen (5.6.10) - wegen Auskommentieren von SchlüsselFeldern innerhalb von Ableitungen, bei der Neuanlage der Schlüssel auf 0 bzw "" gesetzt werden
-                            if (tmpDBObjType.GetProperty(tmpDBFieldProp.Name).PropertyType != typeof(string) && Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(RuntimeHelpers.GetObjectValue(tmpDBObjType.GetProperty(tmpDBFieldProp.Name).GetValue(parDBObj, null)))))
+                            if (tmpDBObjType.GetProperty(tmpDBFieldProp.Name).PropertyType != typeof(string) && Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(tmpDBObjType.GetProperty(tmpDBFieldProp.Name).GetValue(parDBObj, null))))
                             {
                                 tmpDBObjType.GetProperty(tmpDBFieldProp.Name).SetValue(parDBObj, Convert.ChangeType(0, tmpDBObjType.GetProperty(tmpDBFieldProp.Name).PropertyType), null);
                             }
