@@ -98,12 +98,12 @@ namespace Qualevia.Allgemein.DB
 			// counts as server mode for the connection string, but other branches test for exactly
 			// 1 or 2.
 			BPDBEngine.DBMode = Conversions.ToLong(ModBpIniNET.Bechwin_Eintrag(ref Section, ref Key, 1L).ToString());
-			bool flag = BPDBEngine.DBMode >= 2L;
-			Key = "Allg-Opts";
-			Section = "DB_Connectionstring";
+			bool bServerMode = BPDBEngine.DBMode >= 2L;
+			Section = "Allg-Opts";
+			Key = "DB_Connectionstring";
 			// The server connection string is read only in server mode. In Access mode it stays
 			// empty.
-			BPDBEngine.serverConnectionString = Conversions.ToString(Interaction.IIf(flag, ModBpIniNET.Bechwin_Eintrag(ref Key, ref Section, "").ToString(), ""));
+			BPDBEngine.serverConnectionString = Conversions.ToString(Interaction.IIf(bServerMode, ModBpIniNET.Bechwin_Eintrag(ref Section, ref Key, "").ToString(), ""));
 			// The global connection is built when the type is first used. It uses the connection
 			// string read just above, so this order must stay.
 			BPDBEngine.GlobalConnection = BPDBEngine.getServerConnection();
@@ -126,15 +126,15 @@ namespace Qualevia.Allgemein.DB
 			Hashtable dBFieldPropsCol = BPDBEngine.getDBFieldPropsCol(parDBObj);
 			ICollection values = dBFieldPropsCol.Values;
 			string sSQL = BPDBEngine.getSQLSelectForOneRecord(parDBObj, dBFieldPropsCol);
-			int num = 0;
-			// getConnection fills num with a VID. In server mode it is used to rewrite the SQL and
+			int iVID = 0;
+			// getConnection fills iVID with a VID. In server mode it is used to rewrite the SQL and
 			// is stored in the VID column.
-			OleDbConnection connection = BPDBEngine.getConnection(parDBObj.FullDatabaseName, ref num);
-			clsMistAusWrapper clsMistAusWrapper = new clsMistAusWrapper
+			OleDbConnection connection = BPDBEngine.getConnection(parDBObj.FullDatabaseName, ref iVID);
+			clsMistAusWrapper ocMSWrapper = new clsMistAusWrapper
 			{
-				VID = num
+				VID = iVID
 			};
-			sSQL = clsMistAusWrapper.ModifySQLForServer(sSQL);
+			sSQL = ocMSWrapper.ModifySQLForServer(sSQL);
 			OleDbCommand selectCommand = new OleDbCommand(sSQL, connection);
 			DataSet dataSet = new DataSet();
 			OleDbDataAdapter oleDbDataAdapter = new OleDbDataAdapter(selectCommand);
@@ -217,37 +217,37 @@ namespace Qualevia.Allgemein.DB
 			}
 			DataTable dataTable = dataSet.Tables[0];
 			Type type = parDBObj.GetType();
-			string text = "";
-			string text2 = "";
+			string sFieldName = "";
+			string sAutoIncFieldName = "";
 			// Exactly one row means update. Zero rows, or more than one, leads to an insert.
 			if (dataTable.Rows.Count == 1)
 			{
 				BPDBEngine.Workaround_ADO_mit_ACCESS(oleDbCommandBuilder, selectCommand, parDBObj.TabellenName);
 				DataRow dataRow = dataTable.Rows[0];
-				bool flag = parDBObj.CollOfExcludedFieldNames != null;
-				if (flag)
+				bool bUseCollOfExcludedFieldNames = parDBObj.CollOfExcludedFieldNames != null;
+				if (bUseCollOfExcludedFieldNames)
 				{
-					flag = (parDBObj.CollOfExcludedFieldNames.Count > 0);
+					bUseCollOfExcludedFieldNames = (parDBObj.CollOfExcludedFieldNames.Count > 0);
 				}
-				bool flag2 = false;
-				if (!flag)
+				bool bUseCollOfTakeFieldNames = false;
+				if (!bUseCollOfExcludedFieldNames)
 				{
-					flag2 = (parDBObj.CollOfTakeFieldNames != null);
-					if (flag2)
+					bUseCollOfTakeFieldNames = (parDBObj.CollOfTakeFieldNames != null);
+					if (bUseCollOfTakeFieldNames)
 					{
-						flag2 = (parDBObj.CollOfTakeFieldNames.Count > 0);
+						bUseCollOfTakeFieldNames = (parDBObj.CollOfTakeFieldNames.Count > 0);
 					}
 				}
 				foreach (DBFieldProp dBFieldProp in values)
 				{
 					try
 					{
-						text = dBFieldProp.Name;
+						sFieldName = dBFieldProp.Name;
 						// An exclude list that is not empty wins. The take list is checked only
 						// when no exclude list is given. Field names are compared in upper case.
-						if (!flag || !parDBObj.CollOfExcludedFieldNames.Contains(text.ToUpper()))
+						if (!bUseCollOfExcludedFieldNames || !parDBObj.CollOfExcludedFieldNames.Contains(sFieldName.ToUpper()))
 						{
-							if (!flag2 || parDBObj.CollOfTakeFieldNames.Contains(text.ToUpper()))
+							if (!bUseCollOfTakeFieldNames || parDBObj.CollOfTakeFieldNames.Contains(sFieldName.ToUpper()))
 							{
 								object objectValue = RuntimeHelpers.GetObjectValue(dBFieldProp.Value);
 								byte[] valueBLOB = dBFieldProp.ValueBLOB;
@@ -255,72 +255,72 @@ namespace Qualevia.Allgemein.DB
 								{
 									if (dBFieldProp.IsBLOB)
 									{
-										dataRow[text] = valueBLOB;
+										dataRow[sFieldName] = valueBLOB;
 									}
 									else
 									{
 										try
 										{
-											bool flag3 = true;
+											bool bNormal = true;
 											if (BPDBEngine.DBMode == 2L)
 											{
 												// In server mode the VID column always gets the
 												// connection's VID, whatever value the object holds.
-												if (Operators.CompareString(text.ToUpper(), "VID".ToUpper(), false) == 0)
+												if (Operators.CompareString(sFieldName.ToUpper(), "VID".ToUpper(), false) == 0)
 												{
-													dataRow[text] = num;
-													flag3 = false;
+													dataRow[sFieldName] = iVID;
+													bNormal = false;
 												}
 												else if (objectValue != null)
 												{
-													Type type2 = objectValue.GetType();
+													Type valueType = objectValue.GetType();
 													// In server mode a DateTime in year 1
 													// (DateTime.MinValue) is not written. Only
 													// AKTUALISIERUNG is replaced with the current time,
 													// and that time is also set on the object.
-													if (type2.Equals(typeof(DateTime)) && Conversions.ToDate(objectValue).Year == 1)
+													if (valueType.Equals(typeof(DateTime)) && Conversions.ToDate(objectValue).Year == 1)
 													{
-														if (Operators.CompareString(text.ToUpper(), "AKTUALISIERUNG", false) == 0)
+														if (Operators.CompareString(sFieldName.ToUpper(), "AKTUALISIERUNG", false) == 0)
 														{
 															DateTime dateTime = DateTime.Now;
-															dataRow[text] = dateTime;
-															type.GetProperty(text).SetValue(parDBObj, dateTime, null);
+															dataRow[sFieldName] = dateTime;
+															type.GetProperty(sFieldName).SetValue(parDBObj, dateTime, null);
 														}
-														flag3 = false;
+														bNormal = false;
 													}
-													if (type2.Equals(typeof(bool)))
+													if (valueType.Equals(typeof(bool)))
 													{
 														if (Conversions.ToBoolean(objectValue))
 														{
 															// Server mode stores booleans as -1 and 0, the way
 															// Access stores true and false.
-															dataRow[text] = -1;
+															dataRow[sFieldName] = -1;
 														}
 														else
 														{
-															dataRow[text] = 0;
+															dataRow[sFieldName] = 0;
 														}
-														flag3 = false;
+														bNormal = false;
 													}
 												}
 											}
-											if (flag3)
+											if (bNormal)
 											{
-												bool flag4 = false;
+												bool bAktualisierungGesetzt = false;
 												// In Access mode, and for values not handled above
 												// in server mode, AKTUALISIERUNG always gets the
 												// current time. The object is updated too, so it
 												// matches the row.
-												if (Operators.CompareString(text.ToUpper(), "AKTUALISIERUNG", false) == 0 && objectValue != null && objectValue.GetType().Equals(typeof(DateTime)))
+												if (Operators.CompareString(sFieldName.ToUpper(), "AKTUALISIERUNG", false) == 0 && objectValue != null && objectValue.GetType().Equals(typeof(DateTime)))
 												{
 													DateTime dateTime2 = DateTime.Now;
-													dataRow[text] = dateTime2;
-													type.GetProperty(text).SetValue(parDBObj, dateTime2, null);
-													flag4 = true;
+													dataRow[sFieldName] = dateTime2;
+													type.GetProperty(sFieldName).SetValue(parDBObj, dateTime2, null);
+													bAktualisierungGesetzt = true;
 												}
-												if (!flag4)
+												if (!bAktualisierungGesetzt)
 												{
-													dataRow[text] = (objectValue == null) ? DBNull.Value : RuntimeHelpers.GetObjectValue(objectValue);
+													dataRow[sFieldName] = (objectValue == null) ? DBNull.Value : RuntimeHelpers.GetObjectValue(objectValue);
 												}
 											}
 										}
@@ -332,7 +332,7 @@ namespace Qualevia.Allgemein.DB
 												Interaction.MsgBox(string.Concat(new string[]
 												{
 													"Speichern -> Feld: '",
-													text,
+													sFieldName,
 													"' nicht in Tabelle: '",
 													parDBObj.TabellenName,
 													"' von Datenbank: '",
@@ -351,7 +351,7 @@ namespace Qualevia.Allgemein.DB
 								{
 									// The auto-increment field is never written. Its name is kept
 									// so the generated key can be read back after Update.
-									text2 = text;
+									sAutoIncFieldName = sFieldName;
 								}
 							}
 						}
@@ -372,28 +372,28 @@ namespace Qualevia.Allgemein.DB
 					BPDBEngine.Workaround_ADO_mit_ACCESS(oleDbCommandBuilder, selectCommand, parDBObj.TabellenName);
 				}
 				DataRow dataRow = dataTable.NewRow();
-				bool flag5 = parDBObj.CollOfExcludedFieldNames != null;
-				if (flag5)
+				bool bUseCollOfExcludedFieldNames = parDBObj.CollOfExcludedFieldNames != null;
+				if (bUseCollOfExcludedFieldNames)
 				{
-					flag5 = (parDBObj.CollOfExcludedFieldNames.Count > 0);
+					bUseCollOfExcludedFieldNames = (parDBObj.CollOfExcludedFieldNames.Count > 0);
 				}
-				bool flag6 = false;
-				if (!flag5)
+				bool bUseCollOfTakeFieldNames = false;
+				if (!bUseCollOfExcludedFieldNames)
 				{
-					flag6 = (parDBObj.CollOfTakeFieldNames != null);
-					if (flag6)
+					bUseCollOfTakeFieldNames = (parDBObj.CollOfTakeFieldNames != null);
+					if (bUseCollOfTakeFieldNames)
 					{
-						flag6 = (parDBObj.CollOfTakeFieldNames.Count > 0);
+						bUseCollOfTakeFieldNames = (parDBObj.CollOfTakeFieldNames.Count > 0);
 					}
 				}
 				foreach (DBFieldProp dBFieldProp2 in values)
 				{
 					try
 					{
-						text = dBFieldProp2.Name;
-						if (!flag5 || !parDBObj.CollOfExcludedFieldNames.Contains(text.ToUpper()))
+						sFieldName = dBFieldProp2.Name;
+						if (!bUseCollOfExcludedFieldNames || !parDBObj.CollOfExcludedFieldNames.Contains(sFieldName.ToUpper()))
 						{
-							if (!flag6 || parDBObj.CollOfTakeFieldNames.Contains(text.ToUpper()))
+							if (!bUseCollOfTakeFieldNames || parDBObj.CollOfTakeFieldNames.Contains(sFieldName.ToUpper()))
 							{
 								object objectValue = RuntimeHelpers.GetObjectValue(dBFieldProp2.Value);
 								byte[] valueBLOB = dBFieldProp2.ValueBLOB;
@@ -401,60 +401,60 @@ namespace Qualevia.Allgemein.DB
 								{
 									if (dBFieldProp2.IsBLOB)
 									{
-										dataRow[text] = valueBLOB;
+										dataRow[sFieldName] = valueBLOB;
 									}
 									else
 									{
 										try
 										{
-											bool flag7 = true;
+											bool bNormal = true;
 											if (BPDBEngine.DBMode == 2L)
 											{
-												if (Operators.CompareString(text.ToUpper(), "VID".ToUpper(), false) == 0)
+												if (Operators.CompareString(sFieldName.ToUpper(), "VID".ToUpper(), false) == 0)
 												{
-													dataRow[text] = num;
-													flag7 = false;
+													dataRow[sFieldName] = iVID;
+													bNormal = false;
 												}
 												else if (objectValue != null)
 												{
-													Type type3 = objectValue.GetType();
-													if (type3.Equals(typeof(DateTime)) && Conversions.ToDate(objectValue).Year == 1)
+													Type valueType = objectValue.GetType();
+													if (valueType.Equals(typeof(DateTime)) && Conversions.ToDate(objectValue).Year == 1)
 													{
-														if (Operators.CompareString(text.ToUpper(), "AKTUALISIERUNG", false) == 0)
+														if (Operators.CompareString(sFieldName.ToUpper(), "AKTUALISIERUNG", false) == 0)
 														{
 															DateTime dateTime3 = DateTime.Now;
-															dataRow[text] = dateTime3;
-															type.GetProperty(text).SetValue(parDBObj, dateTime3, null);
+															dataRow[sFieldName] = dateTime3;
+															type.GetProperty(sFieldName).SetValue(parDBObj, dateTime3, null);
 														}
-														flag7 = false;
+														bNormal = false;
 													}
-													if (type3.Equals(typeof(bool)))
+													if (valueType.Equals(typeof(bool)))
 													{
 														if (Conversions.ToBoolean(objectValue))
 														{
-															dataRow[text] = -1;
+															dataRow[sFieldName] = -1;
 														}
 														else
 														{
-															dataRow[text] = 0;
+															dataRow[sFieldName] = 0;
 														}
-														flag7 = false;
+														bNormal = false;
 													}
 												}
 											}
-											if (flag7)
+											if (bNormal)
 											{
-												bool flag8 = false;
-												if (Operators.CompareString(text.ToUpper(), "AKTUALISIERUNG", false) == 0 && objectValue != null && objectValue.GetType().Equals(typeof(DateTime)))
+												bool bAktualisierungGesetzt = false;
+												if (Operators.CompareString(sFieldName.ToUpper(), "AKTUALISIERUNG", false) == 0 && objectValue != null && objectValue.GetType().Equals(typeof(DateTime)))
 												{
 													DateTime dateTime4 = DateTime.Now;
-													dataRow[text] = dateTime4;
-													type.GetProperty(text).SetValue(parDBObj, dateTime4, null);
-													flag8 = true;
+													dataRow[sFieldName] = dateTime4;
+													type.GetProperty(sFieldName).SetValue(parDBObj, dateTime4, null);
+													bAktualisierungGesetzt = true;
 												}
-												if (!flag8)
+												if (!bAktualisierungGesetzt)
 												{
-													dataRow[text] = RuntimeHelpers.GetObjectValue(objectValue);
+													dataRow[sFieldName] = RuntimeHelpers.GetObjectValue(objectValue);
 												}
 											}
 										}
@@ -466,7 +466,7 @@ namespace Qualevia.Allgemein.DB
 												Interaction.MsgBox(string.Concat(new string[]
 												{
 													"Speichern -> Feld: '",
-													text,
+													sFieldName,
 													"' nicht in Tabelle: '",
 													parDBObj.TabellenName,
 													"' von Datenbank: '",
@@ -483,7 +483,7 @@ namespace Qualevia.Allgemein.DB
 								}
 								else
 								{
-									text2 = text;
+									sAutoIncFieldName = sFieldName;
 								}
 							}
 						}
@@ -514,25 +514,25 @@ namespace Qualevia.Allgemein.DB
 				// is closed first because SetUpSELECT reads on its own.
 				if (sSQL.EndsWith("0 = 1"))
 				{
-					if (Operators.CompareString(text2, "", false) != 0)
+					if (Operators.CompareString(sAutoIncFieldName, "", false) != 0)
 					{
 						if (connection.State == ConnectionState.Open)
 						{
 							connection.Close();
 						}
-						string sSQL2 = "SELECT MAX(" + text2 + ") AS MAXID FROM " + parDBObj.TabellenName;
+						string sSQL2 = "SELECT MAX(" + sAutoIncFieldName + ") AS MAXID FROM " + parDBObj.TabellenName;
 						object objectValue = RuntimeHelpers.GetObjectValue(BPDBEngine.SetUpSELECT(parDBObj.FullDatabaseName, sSQL2)[0]["MAXID".ToUpper()]);
-						type.GetProperty(text2).SetValue(parDBObj, RuntimeHelpers.GetObjectValue(objectValue), null);
+						type.GetProperty(sAutoIncFieldName).SetValue(parDBObj, RuntimeHelpers.GetObjectValue(objectValue), null);
 					}
 				}
-				else if (Operators.CompareString(text2, "", false) != 0)
+				else if (Operators.CompareString(sAutoIncFieldName, "", false) != 0)
 				{
 					// Otherwise the SELECT is run again and reads back the key of the row it
 					// found. This needs the connection to still be open.
 					OleDbDataReader oleDbDataReader = selectCommand.ExecuteReader();
 					if (oleDbDataReader.Read())
 					{
-						type.GetProperty(text2).SetValue(parDBObj, RuntimeHelpers.GetObjectValue(oleDbDataReader[text2]), null);
+						type.GetProperty(sAutoIncFieldName).SetValue(parDBObj, RuntimeHelpers.GetObjectValue(oleDbDataReader[sAutoIncFieldName]), null);
 					}
 				}
 			}
@@ -549,7 +549,7 @@ namespace Qualevia.Allgemein.DB
 		/// </summary>
 		private static void OpenConnection(OleDbConnection parConnectionToOpen)
 		{
-			int num = 0;
+			int attempt = 0;
 			do
 			{
 				if (parConnectionToOpen.State != ConnectionState.Open)
@@ -571,9 +571,9 @@ namespace Qualevia.Allgemein.DB
 					// between attempts.
 					Thread.Sleep(0);
 				}
-				num++;
+				attempt++;
 			}
-			while (num <= 7);
+			while (attempt <= 7);
 			if (parConnectionToOpen.State != ConnectionState.Open)
 			{
 				if (FunktionenNET.bIstEntwicklungNET())
@@ -594,72 +594,72 @@ namespace Qualevia.Allgemein.DB
 			OleDbDataAdapter dataAdapter = parOleDBCommandBuilder.DataAdapter;
 			// Assumes the SELECT holds " WHERE " with spaces on both sides. Without it, IndexOf
 			// returns -1 and Substring throws.
-			string text = commandText.Substring(commandText.IndexOf(" WHERE "));
+			string sWhereClause = commandText.Substring(commandText.IndexOf(" WHERE "));
 			// Only the tables TEXTE, Tree_Filter and Tree_Sort get KEY put in brackets. The other
 			// tables pass through unchanged even when a column contains "KEY".
-			bool flag = Operators.CompareString(parTabellenName.ToUpper(), "TEXTE".ToUpper(), false) == 0 | Operators.CompareString(parTabellenName.ToUpper(), "Tree_Filter".ToUpper(), false) == 0 | Operators.CompareString(parTabellenName.ToUpper(), "Tree_Sort".ToUpper(), false) == 0;
-			if (flag && text.ToUpper().Contains("Key".ToUpper()))
+			bool bKeyTable = Operators.CompareString(parTabellenName.ToUpper(), "TEXTE".ToUpper(), false) == 0 | Operators.CompareString(parTabellenName.ToUpper(), "Tree_Filter".ToUpper(), false) == 0 | Operators.CompareString(parTabellenName.ToUpper(), "Tree_Sort".ToUpper(), false) == 0;
+			if (bKeyTable && sWhereClause.ToUpper().Contains("Key".ToUpper()))
 			{
 				// Upper-casing the whole clause also changes the case of any string literals in
 				// the WHERE clause. This matters if the database compares them case-sensitively.
-				text = text.ToUpper();
-				text = text.Replace("KEY =", "[KEY] =");
-				text = text.Replace("KEY=", "[KEY]=");
-				text = text.Replace("KEY LIKE", "[KEY] LIKE");
+				sWhereClause = sWhereClause.ToUpper();
+				sWhereClause = sWhereClause.Replace("KEY =", "[KEY] =");
+				sWhereClause = sWhereClause.Replace("KEY=", "[KEY]=");
+				sWhereClause = sWhereClause.Replace("KEY LIKE", "[KEY] LIKE");
 			}
-			string commandText2 = parOleDBCommandBuilder.GetInsertCommand().CommandText;
-			if (flag && commandText2.ToUpper().Contains("Key".ToUpper()))
+			string sInsertSQL = parOleDBCommandBuilder.GetInsertCommand().CommandText;
+			if (bKeyTable && sInsertSQL.ToUpper().Contains("Key".ToUpper()))
 			{
-				commandText2 = commandText2.ToUpper();
-				commandText2 = commandText2.Replace("KEY,", "[KEY],");
-				commandText2 = commandText2.Replace(" KEY ", " [KEY] ");
-				commandText2 = commandText2.Replace("KEY)", "[KEY])");
+				sInsertSQL = sInsertSQL.ToUpper();
+				sInsertSQL = sInsertSQL.Replace("KEY,", "[KEY],");
+				sInsertSQL = sInsertSQL.Replace(" KEY ", " [KEY] ");
+				sInsertSQL = sInsertSQL.Replace("KEY)", "[KEY])");
 			}
-			OleDbCommand insertCommand = new OleDbCommand(commandText2, connection);
+			OleDbCommand insertCommand = new OleDbCommand(sInsertSQL, connection);
 			foreach (OleDbParameter oleDbParameter in parOleDBCommandBuilder.GetInsertCommand().Parameters)
 			{
 				OleDbParameter value = new OleDbParameter(oleDbParameter.ParameterName, oleDbParameter.OleDbType, oleDbParameter.Size, oleDbParameter.Direction, oleDbParameter.IsNullable, oleDbParameter.Precision, oleDbParameter.Scale, oleDbParameter.SourceColumn, oleDbParameter.SourceVersion, RuntimeHelpers.GetObjectValue(oleDbParameter.Value));
 				insertCommand.Parameters.Add(value);
 			}
-			string commandText3 = parOleDBCommandBuilder.GetUpdateCommand().CommandText;
+			string sUpdateSQL = parOleDBCommandBuilder.GetUpdateCommand().CommandText;
 			// Cuts the builder's WHERE clause, which also drops that clause's parameters. The loop
 			// below copies only as many parameters as the kept part has '?' marks.
-			commandText3 = commandText3.Substring(0, commandText3.IndexOf(" WHERE "));
-			if (flag && commandText3.ToUpper().Contains("Key".ToUpper()))
+			sUpdateSQL = sUpdateSQL.Substring(0, sUpdateSQL.IndexOf(" WHERE "));
+			if (bKeyTable && sUpdateSQL.ToUpper().Contains("Key".ToUpper()))
 			{
-				commandText3 = commandText3.ToUpper();
-				commandText3 = commandText3.Replace("KEY =", "[KEY] =");
-				commandText3 = commandText3.Replace("KEY=", "[KEY]=");
+				sUpdateSQL = sUpdateSQL.ToUpper();
+				sUpdateSQL = sUpdateSQL.Replace("KEY =", "[KEY] =");
+				sUpdateSQL = sUpdateSQL.Replace("KEY=", "[KEY]=");
 			}
-			OleDbCommand updateCommand = new OleDbCommand(commandText3 + text, connection);
+			OleDbCommand updateCommand = new OleDbCommand(sUpdateSQL + sWhereClause, connection);
 			// Counts the placeholders left in the SET part. For example, three '?' in "UPDATE T
 			// SET A = ?, B = ?, C = ?" means only the first three parameters are copied.
-			int num = BPDBEngine.getAnzOfCharInStr(commandText3, '?');
-			int num2 = 1;
+			int paramCount = BPDBEngine.getAnzOfCharInStr(sUpdateSQL, '?');
+			int paramIndex = 1;
 			foreach (OleDbParameter oleDbParameter2 in parOleDBCommandBuilder.GetUpdateCommand().Parameters)
 			{
-				if (num2 > num)
+				if (paramIndex > paramCount)
 				{
 					break;
 				}
 				OleDbParameter value3 = new OleDbParameter(oleDbParameter2.ParameterName, oleDbParameter2.OleDbType, oleDbParameter2.Size, oleDbParameter2.Direction, oleDbParameter2.IsNullable, oleDbParameter2.Precision, oleDbParameter2.Scale, oleDbParameter2.SourceColumn, oleDbParameter2.SourceVersion, RuntimeHelpers.GetObjectValue(oleDbParameter2.Value));
 				updateCommand.Parameters.Add(value3);
-				num2++;
+				paramIndex++;
 			}
-			string commandText4 = parOleDBCommandBuilder.GetDeleteCommand().CommandText;
-			commandText4 = commandText4.Substring(0, commandText4.IndexOf(" WHERE "));
-			OleDbCommand deleteCommand = new OleDbCommand(commandText4 + text, connection);
-			num = BPDBEngine.getAnzOfCharInStr(commandText4, '?');
-			num2 = 1;
+			string sDeleteSQL = parOleDBCommandBuilder.GetDeleteCommand().CommandText;
+			sDeleteSQL = sDeleteSQL.Substring(0, sDeleteSQL.IndexOf(" WHERE "));
+			OleDbCommand deleteCommand = new OleDbCommand(sDeleteSQL + sWhereClause, connection);
+			paramCount = BPDBEngine.getAnzOfCharInStr(sDeleteSQL, '?');
+			paramIndex = 1;
 			foreach (OleDbParameter oleDbParameter3 in parOleDBCommandBuilder.GetDeleteCommand().Parameters)
 			{
-				if (num2 > num)
+				if (paramIndex > paramCount)
 				{
 					break;
 				}
 				OleDbParameter value2 = new OleDbParameter(oleDbParameter3.ParameterName, oleDbParameter3.OleDbType, oleDbParameter3.Size, oleDbParameter3.Direction, oleDbParameter3.IsNullable, oleDbParameter3.Precision, oleDbParameter3.Scale, oleDbParameter3.SourceColumn, oleDbParameter3.SourceVersion, RuntimeHelpers.GetObjectValue(oleDbParameter3.Value));
 				deleteCommand.Parameters.Add(value2);
-				num2++;
+				paramIndex++;
 			}
 			// The builder is detached before the commands are assigned. Otherwise the builder
 			// would go on generating its own commands for the adapter and replace these.
@@ -674,16 +674,16 @@ namespace Qualevia.Allgemein.DB
 		/// </summary>
 		private static int getAnzOfCharInStr(string parStr, char parChar)
 		{
-			int num = 0;
-			char[] array = parStr.ToCharArray();
-			for (int i = 0; i < array.Length; i++)
+			int anz = 0;
+			char[] chars = parStr.ToCharArray();
+			for (int i = 0; i < chars.Length; i++)
 			{
-				if (array[i] == parChar)
+				if (chars[i] == parChar)
 				{
-					num++;
+					anz++;
 				}
 			}
-			return num;
+			return anz;
 		}
 
 		/// <summary>
