@@ -34,9 +34,9 @@ namespace Qualevia.Allgemein.DB
             // NewRow gives correctly typed empty rows and the command builder can derive the
             // INSERT.
             string sql = "SELECT " + fieldList.Trim() + " FROM [" + firstObj.TabellenName + "] WHERE 0 = 1";
-            // counter1 is true only when an explicit field list was built; with "*" the exclude
+            // bFieldListGiven is true only when an explicit field list was built; with "*" the exclude
             // and take lists are not applied.
-            bool counter1 = fieldList.Trim() != "*";
+            bool bFieldListGiven = fieldList.Trim() != "*";
             int VID = 0;
 
             // VID is an out value from getConnection and is later written into any column named
@@ -96,21 +96,21 @@ namespace Qualevia.Allgemein.DB
 
             DataTable dataTable = dataSet.Tables[0];
             Type type = firstObj.GetType();
-            string counter2 = "";
-            string text = "";
-            // flag makes the property table be built only once, from the first object; its
+            string sFieldName = "";
+            string sAutoIncFieldName = "";
+            // bFirst makes the property table be built only once, from the first object; its
             // DBFieldProp entries are refilled with each object's values before use.
-            bool flag = true;
+            bool bFirst = true;
             Hashtable dbProps = null;
 
             try
             {
                 foreach (SingleDBObj parSingleDBObj in parSingleDBObjColl)
                 {
-                    if (flag)
+                    if (bFirst)
                     {
                         dbProps = getDBFieldPropsCol(parSingleDBObj);
-                        flag = false;
+                        bFirst = false;
                     }
                     fillValuesOfDBFieldPropsCol(dbProps, parSingleDBObj);
                     ICollection dbValues = dbProps.Values;
@@ -120,16 +120,16 @@ namespace Qualevia.Allgemein.DB
                     {
                         foreach (DBFieldProp dbProp in dbValues)
                         {
-                            // counter2 holds the current column name and is reused in the error
+                            // sFieldName holds the current column name and is reused in the error
                             // message for a failed assignment.
-                            counter2 = dbProp.Name;
-                            if (counter1)
+                            sFieldName = dbProp.Name;
+                            if (bFieldListGiven)
                             {
                                 // An exclude list takes precedence: when it is set, the take list
                                 // is ignored even if it is also set.
                                 if (firstObj.CollOfExcludedFieldNames != null)
                                 {
-                                    if (!firstObj.CollOfExcludedFieldNames.Contains(counter2.ToUpper()))
+                                    if (!firstObj.CollOfExcludedFieldNames.Contains(sFieldName.ToUpper()))
                                     {
                                         // fährt fort
                                     }
@@ -138,7 +138,7 @@ namespace Qualevia.Allgemein.DB
                                         continue;
                                     }
                                 }
-                                else if (firstObj.CollOfTakeFieldNames != null && !firstObj.CollOfTakeFieldNames.Contains(counter2.ToUpper()))
+                                else if (firstObj.CollOfTakeFieldNames != null && !firstObj.CollOfTakeFieldNames.Contains(sFieldName.ToUpper()))
                                 {
                                     continue;
                                 }
@@ -147,27 +147,27 @@ namespace Qualevia.Allgemein.DB
                             object value = dbProp.Value;
                             byte[] valueBLOB = dbProp.ValueBLOB;
                             // Auto-increment columns are never written; their name is remembered
-                            // in text so the generated keys can be read back after the update.
+                            // in sAutoIncFieldName so the generated keys can be read back after the update.
                             if (!dbProp.IsAutoIncrement)
                             {
                                 if (dbProp.IsBLOB)
                                 {
-                                    row[counter2] = valueBLOB;
+                                    row[sFieldName] = valueBLOB;
                                 }
                                 else
                                 {
                                     try
                                     {
-                                        bool flag2 = true;
+                                        bool bNormal = true;
                                         // DBMode 2 maps values for the server: VID is forced to
                                         // the connection's VID, DateTime with year 1 is treated as
                                         // unset, and bool becomes -1 or 0.
                                         if (DBMode == 2L)
                                         {
-                                            if (counter2.ToUpper() == "VID".ToUpper())
+                                            if (sFieldName.ToUpper() == "VID".ToUpper())
                                             {
-                                                row[counter2] = VID;
-                                                flag2 = false;
+                                                row[sFieldName] = VID;
+                                                bNormal = false;
                                             }
                                             else if (value != null && value.GetType().Equals(typeof(DateTime)))
                                             {
@@ -176,48 +176,48 @@ namespace Qualevia.Allgemein.DB
                                                 // AKTUALISIERUNG, which gets the current time.
                                                 if (((DateTime)value).Year == 1)
                                                 {
-                                                    if (counter2.ToUpper() == "AKTUALISIERUNG".ToUpper())
+                                                    if (sFieldName.ToUpper() == "AKTUALISIERUNG".ToUpper())
                                                     {
                                                         DateTime now = DateTime.Now;
-                                                        row[counter2] = now;
+                                                        row[sFieldName] = now;
                                                         // The timestamp is written back to the object as
                                                         // well, so the object and the stored row match after
                                                         // the insert.
-                                                        type.GetProperty(counter2).SetValue(parSingleDBObj, now, null);
+                                                        type.GetProperty(sFieldName).SetValue(parSingleDBObj, now, null);
                                                     }
-                                                    flag2 = false;
+                                                    bNormal = false;
                                                 }
                                             }
                                             else if (value != null && value.GetType().Equals(typeof(bool)))
                                             {
                                                 if ((bool)value)
                                                 {
-                                                    row[counter2] = -1;
+                                                    row[sFieldName] = -1;
                                                 }
                                                 else
                                                 {
-                                                    row[counter2] = 0;
+                                                    row[sFieldName] = 0;
                                                 }
-                                                flag2 = false;
+                                                bNormal = false;
                                             }
                                         }
 
-                                        if (flag2)
+                                        if (bNormal)
                                         {
-                                            bool flag3 = false;
+                                            bool bAktualisierungGesetzt = false;
                                             // AKTUALISIERUNG always receives the current time on
                                             // insert, whatever DateTime the object held.
-                                            if (counter2.ToUpper() == "AKTUALISIERUNG".ToUpper() && value != null && value.GetType().Equals(typeof(DateTime)))
+                                            if (sFieldName.ToUpper() == "AKTUALISIERUNG".ToUpper() && value != null && value.GetType().Equals(typeof(DateTime)))
                                             {
                                                 DateTime now2 = DateTime.Now;
-                                                row[counter2] = now2;
-                                                type.GetProperty(counter2).SetValue(parSingleDBObj, now2, null);
-                                                flag3 = true;
+                                                row[sFieldName] = now2;
+                                                type.GetProperty(sFieldName).SetValue(parSingleDBObj, now2, null);
+                                                bAktualisierungGesetzt = true;
                                             }
 
-                                            if (!flag3)
+                                            if (!bAktualisierungGesetzt)
                                             {
-                                                row[counter2] = value;
+                                                row[sFieldName] = value;
                                             }
                                         }
                                     }
@@ -228,14 +228,14 @@ namespace Qualevia.Allgemein.DB
                                         // appears only in development mode.
                                         if (FunktionenNET.bIstEntwicklungNET())
                                         {
-                                            Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.InsertSingleDBObjColl -> Feld: '" + counter2 + "' nicht in Tabelle: '" + parSingleDBObj.TabellenName + "' von Datenbank: '" + parSingleDBObj.FullDatabaseName + "' vorhanden oder Zuweisung von Wert: " + Microsoft.VisualBasic.Interaction.IIf(value == null, "Nothing", value) + " hat Exception ausgelöst!", MsgBoxStyle.OkOnly, null);
+                                            Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.InsertSingleDBObjColl -> Feld: '" + sFieldName + "' nicht in Tabelle: '" + parSingleDBObj.TabellenName + "' von Datenbank: '" + parSingleDBObj.FullDatabaseName + "' vorhanden oder Zuweisung von Wert: " + Microsoft.VisualBasic.Interaction.IIf(value == null, "Nothing", value) + " hat Exception ausgelöst!", MsgBoxStyle.OkOnly, null);
                                         }
                                     }
                                 }
                             }
                             else
                             {
-                                text = counter2;
+                                sAutoIncFieldName = sFieldName;
                             }
                         }
                     }
@@ -269,7 +269,7 @@ namespace Qualevia.Allgemein.DB
                 // Keys are read back only when an auto-increment column exists and the caller has
                 // not disabled it. This runs in finally, so it is attempted even after a failed
                 // update.
-                if ((text != "" & !parDoNotReadAutoIncWert))
+                if ((sAutoIncFieldName != "" & !parDoNotReadAutoIncWert))
                 {
                     try
                     {
@@ -296,7 +296,7 @@ namespace Qualevia.Allgemein.DB
                                 OleDbDataReader dataReader = command.ExecuteReader();
                                 if (dataReader.Read())
                                 {
-                                    type.GetProperty(text).SetValue(parSingleDBObj2, dataReader[text], null);
+                                    type.GetProperty(sAutoIncFieldName).SetValue(parSingleDBObj2, dataReader[sAutoIncFieldName], null);
                                 }
                             }
                         }
@@ -334,11 +334,11 @@ namespace Qualevia.Allgemein.DB
                 return result;
             }
 
-            SingleDBObj key = (SingleDBObj)parSingleDBObjColl[1];
-            Type type = key.GetType();
-            Hashtable col = getDBFieldPropsCol(key);
+            SingleDBObj firstObj = (SingleDBObj)parSingleDBObjColl[1];
+            Type type = firstObj.GetType();
+            Hashtable col = getDBFieldPropsCol(firstObj);
             _ = col.Values;
-            string text = "";
+            string sqlWhere = "";
             Microsoft.VisualBasic.Collection collOfPrimeryKeyDBFieldProps = getCollOfPrimeryKeyDBFieldProps(col);
             // Without strict primary keys the secondary key fields identify the rows instead.
             if (!parPrimaryKeyIsFilledStrict)
@@ -362,25 +362,25 @@ namespace Qualevia.Allgemein.DB
             {
                 try
                 {
-                    foreach (SingleDBObj value in parSingleDBObjColl)
+                    foreach (SingleDBObj singleDBObj in parSingleDBObjColl)
                     {
                         try
                         {
-                            foreach (DBFieldProp item in collOfPrimeryKeyDBFieldProps)
+                            foreach (DBFieldProp keyProp in collOfPrimeryKeyDBFieldProps)
                             {
-                                item.Value = type.GetProperty(item.Name).GetValue(value, null);
-                                string value2 = "";
+                                keyProp.Value = type.GetProperty(keyProp.Name).GetValue(singleDBObj, null);
+                                string sValue = "";
                                 // mitHochkomma decides whether the value is quoted; null key
                                 // values fail at ToString and the exception propagates.
-                                if (mitHochkomma(item.Value))
+                                if (mitHochkomma(keyProp.Value))
                                 {
-                                    value2 = QuoteForSql(item.Value.ToString());
+                                    sValue = QuoteForSql(keyProp.Value.ToString());
                                 }
                                 else
                                 {
-                                    value2 = item.Value.ToString();
+                                    sValue = keyProp.Value.ToString();
                                 }
-                                text = text + value2 + ",";
+                                sqlWhere = sqlWhere + sValue + ",";
                             }
                         }
                         finally
@@ -392,11 +392,11 @@ namespace Qualevia.Allgemein.DB
                 {
                 }
 
-                if (text.EndsWith(","))
+                if (sqlWhere.EndsWith(","))
                 {
-                    text = text.Substring(0, text.Length - 1);
+                    sqlWhere = sqlWhere.Substring(0, sqlWhere.Length - 1);
                 }
-                text = " " + ((DBFieldProp)collOfPrimeryKeyDBFieldProps[1]).Name + " IN (" + text + ") ";
+                sqlWhere = " " + ((DBFieldProp)collOfPrimeryKeyDBFieldProps[1]).Name + " IN (" + sqlWhere + ") ";
             }
             else
             {
@@ -404,53 +404,53 @@ namespace Qualevia.Allgemein.DB
                 // Example: "(A = 1 AND B = 'x') OR (A = 2 AND B = 'y')".
                 try
                 {
-                    foreach (SingleDBObj value3 in parSingleDBObjColl)
+                    foreach (SingleDBObj singleDBObj in parSingleDBObjColl)
                     {
-                        string text2 = "";
+                        string sKeyCondition = "";
                         try
                         {
-                            foreach (DBFieldProp item2 in collOfPrimeryKeyDBFieldProps)
+                            foreach (DBFieldProp keyProp in collOfPrimeryKeyDBFieldProps)
                             {
-                                item2.Value = type.GetProperty(item2.Name).GetValue(value3, null);
-                                string value3Str = "";
-                                if (mitHochkomma(item2.Value))
+                                keyProp.Value = type.GetProperty(keyProp.Name).GetValue(singleDBObj, null);
+                                string sValue = "";
+                                if (mitHochkomma(keyProp.Value))
                                 {
-                                    value3Str = QuoteForSql(item2.Value.ToString());
+                                    sValue = QuoteForSql(keyProp.Value.ToString());
                                 }
                                 else
                                 {
-                                    value3Str = item2.Value.ToString();
+                                    sValue = keyProp.Value.ToString();
                                 }
-                                text2 = text2 + item2.Name + " = " + value3Str + " AND ";
+                                sKeyCondition = sKeyCondition + keyProp.Name + " = " + sValue + " AND ";
                             }
                         }
                         finally
                         {
                         }
 
-                        if (text2.EndsWith(" AND "))
+                        if (sKeyCondition.EndsWith(" AND "))
                         {
-                            text2 = text2.Substring(0, text2.Length - " AND ".Length);
+                            sKeyCondition = sKeyCondition.Substring(0, sKeyCondition.Length - " AND ".Length);
                         }
-                        text = text + "(" + text2 + ") OR ";
+                        sqlWhere = sqlWhere + "(" + sKeyCondition + ") OR ";
                     }
                 }
                 finally
                 {
                 }
 
-                if (text.EndsWith(" OR "))
+                if (sqlWhere.EndsWith(" OR "))
                 {
-                    text = text.Substring(0, text.Length - " OR ".Length);
+                    sqlWhere = sqlWhere.Substring(0, sqlWhere.Length - " OR ".Length);
                 }
             }
 
-            string SQL = "DELETE FROM [" + key.TabellenName + "] WHERE " + text;
+            string SQL = "DELETE FROM [" + firstObj.TabellenName + "] WHERE " + sqlWhere;
             OleDbConnection connection = null;
             try
             {
                 int VID = 0;
-                connection = getConnection(key.FullDatabaseName, ref VID);
+                connection = getConnection(firstObj.FullDatabaseName, ref VID);
                 // The DELETE is adjusted for the connected server and VID before execution.
                 SQL = new clsMistAusWrapper { VID = VID }.ModifySQLForServerNONSelect(SQL, "");
                 OleDbCommand command = new OleDbCommand(SQL, connection);
@@ -523,9 +523,9 @@ namespace Qualevia.Allgemein.DB
                 return -2;
             }
 
-            SingleDBObj key = (SingleDBObj)parSingleDBObjColl[1];
-            Type type = key.GetType();
-            Hashtable dbProps = getDBFieldPropsCol(key);
+            SingleDBObj firstObj = (SingleDBObj)parSingleDBObjColl[1];
+            Type type = firstObj.GetType();
+            Hashtable dbProps = getDBFieldPropsCol(firstObj);
             ICollection otherProps = dbProps.Values;
             string sqlWhere = "";
             Microsoft.VisualBasic.Collection collOfPrimeryKeyDBFieldProps = getCollOfPrimeryKeyDBFieldProps(dbProps);
@@ -547,23 +547,23 @@ namespace Qualevia.Allgemein.DB
             {
                 try
                 {
-                    foreach (SingleDBObj item in parSingleDBObjColl)
+                    foreach (SingleDBObj singleDBObj in parSingleDBObjColl)
                     {
                         try
                         {
-                            foreach (DBFieldProp item2 in collOfPrimeryKeyDBFieldProps)
+                            foreach (DBFieldProp keyProp in collOfPrimeryKeyDBFieldProps)
                             {
-                                item2.Value = type.GetProperty(item2.Name).GetValue(item, null);
-                                string value = "";
-                                if (mitHochkomma(item2.Value))
+                                keyProp.Value = type.GetProperty(keyProp.Name).GetValue(singleDBObj, null);
+                                string sValue = "";
+                                if (mitHochkomma(keyProp.Value))
                                 {
-                                    value = QuoteForSql(item2.Value.ToString());
+                                    sValue = QuoteForSql(keyProp.Value.ToString());
                                 }
                                 else
                                 {
-                                    value = item2.Value.ToString();
+                                    sValue = keyProp.Value.ToString();
                                 }
-                                sqlWhere = sqlWhere + value + ",";
+                                sqlWhere = sqlWhere + sValue + ",";
                             }
                         }
                         finally
@@ -586,34 +586,34 @@ namespace Qualevia.Allgemein.DB
             {
                 try
                 {
-                    foreach (SingleDBObj item3 in parSingleDBObjColl)
+                    foreach (SingleDBObj singleDBObj in parSingleDBObjColl)
                     {
-                        string text = "";
+                        string sKeyCondition = "";
                         try
                         {
-                            foreach (DBFieldProp item4 in collOfPrimeryKeyDBFieldProps)
+                            foreach (DBFieldProp keyProp in collOfPrimeryKeyDBFieldProps)
                             {
-                                item4.Value = type.GetProperty(item4.Name).GetValue(item3, null);
-                                string value2 = "";
-                                if (mitHochkomma(item4.Value))
+                                keyProp.Value = type.GetProperty(keyProp.Name).GetValue(singleDBObj, null);
+                                string sValue = "";
+                                if (mitHochkomma(keyProp.Value))
                                 {
-                                    value2 = QuoteForSql(item4.Value.ToString());
+                                    sValue = QuoteForSql(keyProp.Value.ToString());
                                 }
                                 else
                                 {
-                                    value2 = item4.Value.ToString();
+                                    sValue = keyProp.Value.ToString();
                                 }
-                                text = text + item4.Name + " = " + value2 + " AND ";
+                                sKeyCondition = sKeyCondition + keyProp.Name + " = " + sValue + " AND ";
                             }
                         }
                         finally
                         {
                         }
-                        if (text.EndsWith(" AND "))
+                        if (sKeyCondition.EndsWith(" AND "))
                         {
-                            text = text.Substring(0, text.Length - " AND ".Length);
+                            sKeyCondition = sKeyCondition.Substring(0, sKeyCondition.Length - " AND ".Length);
                         }
-                        sqlWhere = sqlWhere + "(" + text + ") OR ";
+                        sqlWhere = sqlWhere + "(" + sKeyCondition + ") OR ";
                     }
                 }
                 finally
@@ -628,12 +628,12 @@ namespace Qualevia.Allgemein.DB
 
             // The single-record SELECT is reused for its column list; its WHERE part is cut off
             // and replaced by the clause for all keys.
-            string sql = getSQLSelectForOneRecord(key, dbProps);
-            int num = sql.ToUpper().IndexOf(" WHERE ");
-            sql = sql.Substring(0, num);
+            string sql = getSQLSelectForOneRecord(firstObj, dbProps);
+            int posWhere = sql.ToUpper().IndexOf(" WHERE ");
+            sql = sql.Substring(0, posWhere);
             sql = sql + " WHERE " + sqlWhere;
             int VID = 0;
-            OleDbConnection connection = getConnection(key.FullDatabaseName, ref VID);
+            OleDbConnection connection = getConnection(firstObj.FullDatabaseName, ref VID);
             sql = new clsMistAusWrapper { VID = VID }.ModifySQLForServer(sql);
             OleDbCommand command = new OleDbCommand(sql, connection);
             DataSet dataSet = new DataSet();
@@ -651,35 +651,35 @@ namespace Qualevia.Allgemein.DB
             {
                 if (DBMode == 1L)
                 {
-                    if (!TableExist(key.FullDatabaseName, key.TabellenName))
+                    if (!TableExist(firstObj.FullDatabaseName, firstObj.TabellenName))
                     {
                         try
                         {
                             // In DBMode 1 a missing table is only created and 0 returned; nothing
                             // is updated.
                             connection.Close();
-                            CreateTable(key.FullDatabaseName, key.TabellenName, otherProps);
+                            CreateTable(firstObj.FullDatabaseName, firstObj.TabellenName, otherProps);
                             return 0;
                         }
                         catch (Exception exception2)
                         {
                             Microsoft.VisualBasic.Interaction.MsgBox(exception2.ToString(), MsgBoxStyle.OkOnly, null);
-                            Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.UpdateSingleDBObjColl: Table '" + key.TabellenName + "' von Datenbank '" + key.FullDatabaseName + "' konnte nicht angelegt werden.", MsgBoxStyle.SystemModal, "ACCESS-Version");
+                            Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.UpdateSingleDBObjColl: Table '" + firstObj.TabellenName + "' von Datenbank '" + firstObj.FullDatabaseName + "' konnte nicht angelegt werden.", MsgBoxStyle.SystemModal, "ACCESS-Version");
                         }
                     }
 
-                    Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.UpdateSingleDBObjColl: Tabelle'" + key.TabellenName + "' von Datenbank '" + key.FullDatabaseName + "' SQL '" + sql + "' fehlgeschlagen! Hier sollte Exception ausgelöst werden!!!", MsgBoxStyle.SystemModal, "ACCESS-Version");
+                    Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.UpdateSingleDBObjColl: Tabelle'" + firstObj.TabellenName + "' von Datenbank '" + firstObj.FullDatabaseName + "' SQL '" + sql + "' fehlgeschlagen! Hier sollte Exception ausgelöst werden!!!", MsgBoxStyle.SystemModal, "ACCESS-Version");
                 }
                 else
                 {
-                    Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.UpdateSingleDBObjColl: Tabelle'" + key.TabellenName + "' von Datenbank '" + key.FullDatabaseName + "' SQL '" + sql + "' fehlgeschlagen! Hier sollte Exception ausgelöst werden!!!", MsgBoxStyle.SystemModal, "SERVER-Version");
+                    Microsoft.VisualBasic.Interaction.MsgBox("BPDBEngine.UpdateSingleDBObjColl: Tabelle'" + firstObj.TabellenName + "' von Datenbank '" + firstObj.FullDatabaseName + "' SQL '" + sql + "' fehlgeschlagen! Hier sollte Exception ausgelöst werden!!!", MsgBoxStyle.SystemModal, "SERVER-Version");
                 }
                 return 0;
             }
 
             DataTable dataTable = dataSet.Tables[0];
-            string text2 = "";
-            bool flag = true;
+            string sFieldName = "";
+            bool bFirst = true;
             Hashtable dbProps2 = null;
 
             try
@@ -688,32 +688,32 @@ namespace Qualevia.Allgemein.DB
                 // key fields; the first matching object wins.
                 foreach (DataRow row in dataTable.Rows)
                 {
-                    if (flag)
+                    if (bFirst)
                     {
-                        dbProps2 = getDBFieldPropsCol(key);
-                        flag = false;
+                        dbProps2 = getDBFieldPropsCol(firstObj);
+                        bFirst = false;
                     }
                     SingleDBObj singleDBObj = null;
-                    bool flag2 = true;
+                    bool bKeysMatch = true;
                     try
                     {
                         foreach (SingleDBObj parSingleDBObj in parSingleDBObjColl)
                         {
                             fillValuesOfDBFieldPropsCol(dbProps2, parSingleDBObj);
-                            flag2 = true;
+                            bKeysMatch = true;
                             try
                             {
-                                foreach (DBFieldProp item5 in collOfPrimeryKeyDBFieldProps)
+                                foreach (DBFieldProp keyProp in collOfPrimeryKeyDBFieldProps)
                                 {
-                                    string name = item5.Name;
-                                    object obj = null;
+                                    string name = keyProp.Name;
+                                    object keyValue = null;
                                     try
                                     {
-                                        foreach (DBFieldProp item6 in dbProps2.Values)
+                                        foreach (DBFieldProp fieldProp in dbProps2.Values)
                                         {
-                                            if (item6.Name == name)
+                                            if (fieldProp.Name == name)
                                             {
-                                                obj = item6.Value;
+                                                keyValue = fieldProp.Value;
                                                 break;
                                             }
                                         }
@@ -724,9 +724,9 @@ namespace Qualevia.Allgemein.DB
 
                                     // A key value of null in the object throws here, which leaves
                                     // the surrounding loops.
-                                    if (row[name].ToString() != obj.ToString())
+                                    if (row[name].ToString() != keyValue.ToString())
                                     {
-                                        flag2 = false;
+                                        bKeysMatch = false;
                                         break;
                                     }
                                 }
@@ -735,7 +735,7 @@ namespace Qualevia.Allgemein.DB
                             {
                             }
 
-                            if (flag2)
+                            if (bKeysMatch)
                             {
                                 singleDBObj = parSingleDBObj;
                                 break;
@@ -754,47 +754,47 @@ namespace Qualevia.Allgemein.DB
                         ICollection dbValues = dbProps2.Values;
                         // The exclude list is applied only if it has entries; the take list is
                         // considered only when there is no non-empty exclude list.
-                        bool flag3 = (object)key.CollOfExcludedFieldNames != null;
-                        if (flag3)
+                        bool bUseCollOfExcludedFieldNames = (object)firstObj.CollOfExcludedFieldNames != null;
+                        if (bUseCollOfExcludedFieldNames)
                         {
-                            flag3 = key.CollOfExcludedFieldNames.Count > 0;
+                            bUseCollOfExcludedFieldNames = firstObj.CollOfExcludedFieldNames.Count > 0;
                         }
-                        bool flag4 = false;
-                        if (!flag3)
+                        bool bUseCollOfTakeFieldNames = false;
+                        if (!bUseCollOfExcludedFieldNames)
                         {
-                            flag4 = (object)key.CollOfTakeFieldNames != null;
-                            if (flag4)
+                            bUseCollOfTakeFieldNames = (object)firstObj.CollOfTakeFieldNames != null;
+                            if (bUseCollOfTakeFieldNames)
                             {
-                                flag4 = key.CollOfTakeFieldNames.Count > 0;
+                                bUseCollOfTakeFieldNames = firstObj.CollOfTakeFieldNames.Count > 0;
                             }
                         }
 
                         try
                         {
-                            foreach (DBFieldProp item7 in dbValues)
+                            foreach (DBFieldProp fieldProp in dbValues)
                             {
                                 try
                                 {
-                                    text2 = item7.Name;
-                                    if (flag3 && key.CollOfExcludedFieldNames.Contains(text2.ToUpper()))
+                                    sFieldName = fieldProp.Name;
+                                    if (bUseCollOfExcludedFieldNames && firstObj.CollOfExcludedFieldNames.Contains(sFieldName.ToUpper()))
                                     {
                                         continue;
                                     }
-                                    if (flag4 && !key.CollOfTakeFieldNames.Contains(text2.ToUpper()))
+                                    if (bUseCollOfTakeFieldNames && !firstObj.CollOfTakeFieldNames.Contains(sFieldName.ToUpper()))
                                     {
                                         continue;
                                     }
-                                    object value3 = item7.Value;
-                                    byte[] valueBLOB = item7.ValueBLOB;
-                                    if (!item7.IsAutoIncrement)
+                                    object value = fieldProp.Value;
+                                    byte[] valueBLOB = fieldProp.ValueBLOB;
+                                    if (!fieldProp.IsAutoIncrement)
                                     {
-                                        if (item7.IsBLOB)
+                                        if (fieldProp.IsBLOB)
                                         {
-                                            row[text2] = valueBLOB;
+                                            row[sFieldName] = valueBLOB;
                                         }
                                         else
                                         {
-                                            row[text2] = value3;
+                                            row[sFieldName] = value;
                                         }
                                     }
                                 }
