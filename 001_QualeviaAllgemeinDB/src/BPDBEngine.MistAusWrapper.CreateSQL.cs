@@ -27,32 +27,32 @@ namespace Qualevia.Allgemein.DB
                     // characters.
                     int i = Strings.InStr(Strings.UCase(sSQL), "IN (SELECT ", CompareMethod.Binary) + 3;
                     sSQLOuterLeft = Left(sSQL, i);
-                    string text = Strings.Mid(sSQL, i + 1);
-                    sSQLInner = text;
-                    long num = 1L;
-                    // num is the parenthesis depth and starts at 1 for the opening "(" already
+                    string sRest = Strings.Mid(sSQL, i + 1);
+                    sSQLInner = sRest;
+                    long depth = 1L;
+                    // The parenthesis depth starts at 1 for the opening "(" already
                     // consumed. Each pass jumps past the next "(" or ")", whichever comes first.
-                    // The loop stops when the matching ")" has been passed, so text then holds
+                    // The loop stops when the matching ")" has been passed, so sRest then holds
                     // what follows it.
-                    while (true && num > 0)
+                    while (true && depth > 0)
                     {
-                        int num2 = Strings.InStr(text, "(", CompareMethod.Binary);
-                        int num3 = Strings.InStr(text, ")", CompareMethod.Binary);
-                        if (num2 > 0 & num2 < num3)
+                        int posOpen = Strings.InStr(sRest, "(", CompareMethod.Binary);
+                        int posClose = Strings.InStr(sRest, ")", CompareMethod.Binary);
+                        if (posOpen > 0 & posOpen < posClose)
                         {
-                            num++;
-                            text = Strings.Mid(text, num2 + 1);
+                            depth++;
+                            sRest = Strings.Mid(sRest, posOpen + 1);
                         }
                         else
                         {
-                            num--;
-                            text = Strings.Mid(text, num3 + 1);
+                            depth--;
+                            sRest = Strings.Mid(sRest, posClose + 1);
                         }
                     }
-                    sSQLOuterRight = ")" + Left(text, Strings.Len(text));
+                    sSQLOuterRight = ")" + Left(sRest, Strings.Len(sRest));
                     // The -1 removes the closing parenthesis from the inner part. It is carried
                     // instead by the ")" prefix of the right part.
-                    sSQLInner = Left(sSQLInner, Strings.Len(sSQLInner) - Strings.Len(text) - 1);
+                    sSQLInner = Left(sSQLInner, Strings.Len(sSQLInner) - Strings.Len(sRest) - 1);
                 }
                 catch (Exception projectError)
                 {
@@ -214,133 +214,133 @@ namespace Qualevia.Allgemein.DB
                 // spellings are handled.
                 mvarOutBedingungen = Strings.Replace(mvarOutBedingungen, "<> NULL", "is not NULL", 1, -1, CompareMethod.Binary);
                 mvarOutBedingungen = Strings.Replace(mvarOutBedingungen, "<>NULL", "is not NULL", 1, -1, CompareMethod.Binary);
-                string text = "";
+                string sSQL = "";
                 switch (mvarTyp)
                 {
                     case 1L:
-                        text = "SELECT " + mvarOutFelder;
+                        sSQL = "SELECT " + mvarOutFelder;
                         if (Operators.CompareString(mvarOutIntoTabellen, "", false) != 0)
                         {
-                            text = text + " Into " + mvarOutIntoTabellen;
+                            sSQL = sSQL + " Into " + mvarOutIntoTabellen;
                         }
-                        text = text + " FROM " + mvarOutTabellen;
+                        sSQL = sSQL + " FROM " + mvarOutTabellen;
                         if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
                         {
-                            text = text + " WHERE " + mvarOutBedingungen;
+                            sSQL = sSQL + " WHERE " + mvarOutBedingungen;
                         }
                         // The presence checks use the raw grouping and sorting values, while the
                         // clause text uses the Out values.
                         if (Operators.CompareString(mvarGruppierung, "", false) != 0)
                         {
-                            text = text + " GROUP BY " + mvarOutGruppierung;
+                            sSQL = sSQL + " GROUP BY " + mvarOutGruppierung;
                         }
                         if (Operators.CompareString(mvarSortierung, "", false) != 0)
                         {
-                            text = text + " ORDER BY " + mvarOutSortierung;
+                            sSQL = sSQL + " ORDER BY " + mvarOutSortierung;
                         }
                         break;
                     case 2L:
-                        text = "INSERT INTO " + mvarOutTabellen;
-                        text = text + " (" + mvarOutFelder + ") ";
-                        text = text + " VALUES (" + mvarOutWerte + ") ";
+                        sSQL = "INSERT INTO " + mvarOutTabellen;
+                        sSQL = sSQL + " (" + mvarOutFelder + ") ";
+                        sSQL = sSQL + " VALUES (" + mvarOutWerte + ") ";
                         break;
                     case 3L:
-                        text = "UPDATE " + mvarOutTabellen;
-                        text = text + " SET " + mvarOutFelder;
+                        sSQL = "UPDATE " + mvarOutTabellen;
+                        sSQL = sSQL + " SET " + mvarOutFelder;
                         if (Operators.CompareString(mvarOutJoins, "", false) != 0)
                         {
-                            text = text + " FROM " + mvarOutJoins;
+                            sSQL = sSQL + " FROM " + mvarOutJoins;
                         }
                         if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
                         {
-                            text = text + " WHERE " + mvarOutBedingungen;
+                            sSQL = sSQL + " WHERE " + mvarOutBedingungen;
                         }
                         break;
                     case 4L:
-                        text = "DELETE FROM " + mvarOutTabellen;
+                        sSQL = "DELETE FROM " + mvarOutTabellen;
                         if (Operators.CompareString(mvarOutBedingungen, "", false) != 0)
                         {
-                            text = text + " WHERE " + mvarOutBedingungen;
+                            sSQL = sSQL + " WHERE " + mvarOutBedingungen;
                         }
                         break;
                 }
-                text = SmartUcase(text);
+                sSQL = SmartUcase(sSQL);
                 // A ")" is appended so patterns ending in ")" also match a keyword at the very end
                 // of the statement. It is removed again on the later Left(..., Len - 1).
-                text += ")";
-                text = Strings.Replace(text, " DISTINCTROW ", " DISTINCT ", 1, -1, CompareMethod.Binary);
+                sSQL += ")";
+                sSQL = Strings.Replace(sSQL, " DISTINCTROW ", " DISTINCT ", 1, -1, CompareMethod.Binary);
                 // Yes/no and true/false are turned into -1 and 0. The "=" forms run before the
                 // space-led forms so "=YES " is not left as "=-1" with a stray space variant.
                 // Literals are expected to be hidden by ExtractLiterals beforehand so quoted words
                 // are not changed.
-                text = Strings.Replace(text, "=YES ", "=-1 ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=YES)", "=-1)", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " YES ", " -1 ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " YES)", " -1)", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=NO ", "=0 ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=NO)", "=0)", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " NO ", " 0 ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " NO)", " 0)", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=TRUE ", "=-1 ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=TRUE)", "=-1)", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " TRUE", " -1", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=FALSE ", "=0 ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "=FALSE)", "=0)", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " FALSE", " 0", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=YES ", "=-1 ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=YES)", "=-1)", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " YES ", " -1 ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " YES)", " -1)", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=NO ", "=0 ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=NO)", "=0)", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " NO ", " 0 ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " NO)", " 0)", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=TRUE ", "=-1 ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=TRUE)", "=-1)", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " TRUE", " -1", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=FALSE ", "=0 ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "=FALSE)", "=0)", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " FALSE", " 0", 1, -1, CompareMethod.Binary);
                 // Reserved words used as table or column names are bracketed. They are matched
                 // only next to ".", ",", ")" or a space.
-                text = Strings.Replace(text, " USER.", " [USER].", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " TOP.", " [TOP].", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " LEFT.", " [LEFT].", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, ".KEY ", ".[KEY] ", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " KEY)", " [KEY])", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, ".KEY,", ".[KEY],", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, " KEY,", " [KEY],", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, ",KEY,", ",[KEY],", 1, -1, CompareMethod.Binary);
-                text = Strings.Replace(text, "UCASE(", "Upper(", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " USER.", " [USER].", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " TOP.", " [TOP].", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " LEFT.", " [LEFT].", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, ".KEY ", ".[KEY] ", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " KEY)", " [KEY])", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, ".KEY,", ".[KEY],", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, " KEY,", " [KEY],", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, ",KEY,", ",[KEY],", 1, -1, CompareMethod.Binary);
+                sSQL = Strings.Replace(sSQL, "UCASE(", "Upper(", 1, -1, CompareMethod.Binary);
                 // TRIM becomes LTRIM(RTRIM(...)); existing LTRIM and RTRIM calls are kept.
-                text = TrimToServer(text);
+                sSQL = TrimToServer(sSQL);
                 // Clears a trailing comma before a closing parenthesis, including the one added
                 // above.
-                text = Strings.Replace(text, ",)", ")", 1, -1, CompareMethod.Binary);
-                text = Left(text, Strings.Len(text) - 1);
+                sSQL = Strings.Replace(sSQL, ",)", ")", 1, -1, CompareMethod.Binary);
+                sSQL = Left(sSQL, Strings.Len(sSQL) - 1);
                 // Only the first LIKE pattern is converted. The text up to the next quote has "*"
                 // replaced by "%".
-                if (Strings.InStr(text, "LIKE '", CompareMethod.Binary) > 0)
+                if (Strings.InStr(sSQL, "LIKE '", CompareMethod.Binary) > 0)
                 {
-                    string text2 = Left(text, Strings.InStr(text, "LIKE '", CompareMethod.Binary) + 5);
-                    string text3 = Strings.Mid(text, Strings.InStr(text, "LIKE '", CompareMethod.Binary) + 6);
-                    string text4 = Strings.Mid(text3, Strings.InStr(text3, "'", CompareMethod.Binary));
-                    text3 = Left(text3, Strings.InStr(text3, "'", CompareMethod.Binary) - 1);
-                    text3 = Strings.Replace(text3, "*", "%", 1, -1, CompareMethod.Binary);
-                    text = text2 + text3 + text4;
+                    string sBefore = Left(sSQL, Strings.InStr(sSQL, "LIKE '", CompareMethod.Binary) + 5);
+                    string sInner = Strings.Mid(sSQL, Strings.InStr(sSQL, "LIKE '", CompareMethod.Binary) + 6);
+                    string sAfter = Strings.Mid(sInner, Strings.InStr(sInner, "'", CompareMethod.Binary));
+                    sInner = Left(sInner, Strings.InStr(sInner, "'", CompareMethod.Binary) - 1);
+                    sInner = Strings.Replace(sInner, "*", "%", 1, -1, CompareMethod.Binary);
+                    sSQL = sBefore + sInner + sAfter;
                 }
                 // Turns IIF(c,a,b) into (CASE WHEN c THEN a ELSE b END). The arguments run to the
                 // matching ")" and are split at the commas outside parentheses. Each pass removes
                 // one "IIF(", so the loop ends.
-                while (Strings.InStr(text, "IIF(", CompareMethod.Binary) > 0)
+                while (Strings.InStr(sSQL, "IIF(", CompareMethod.Binary) > 0)
                 {
-                    string text2 = Left(text, Strings.InStr(text, "IIF(", CompareMethod.Binary) - 1);
-                    string text3 = Strings.Mid(text, Strings.InStr(text, "IIF(", CompareMethod.Binary) + 4);
-                    string text4 = Strings.Mid(text3, IndexOfClosingParen(text3) + 2);
-                    text3 = Left(text3, IndexOfClosingParen(text3));
-                    string[] array4 = SplitTopLevel(text3);
-                    text = text2 + "(CASE WHEN " + array4[0] + " THEN " + array4[1] + " ELSE " + array4[2] + " END)" + text4;
+                    string sBefore = Left(sSQL, Strings.InStr(sSQL, "IIF(", CompareMethod.Binary) - 1);
+                    string sInner = Strings.Mid(sSQL, Strings.InStr(sSQL, "IIF(", CompareMethod.Binary) + 4);
+                    string sAfter = Strings.Mid(sInner, IndexOfClosingParen(sInner) + 2);
+                    sInner = Left(sInner, IndexOfClosingParen(sInner));
+                    string[] args = SplitTopLevel(sInner);
+                    sSQL = sBefore + "(CASE WHEN " + args[0] + " THEN " + args[1] + " ELSE " + args[2] + " END)" + sAfter;
                 }
                 // Expands STRING(n,'c') into a literal. The quotes of the second argument are
                 // stripped, so STRING(3,'x') becomes 'xxx'. The count must convert to an integer.
-                while (Strings.InStr(text, "STRING(", CompareMethod.Binary) > 0)
+                while (Strings.InStr(sSQL, "STRING(", CompareMethod.Binary) > 0)
                 {
-                    string text2 = Left(text, Strings.InStr(text, "STRING(", CompareMethod.Binary) - 1);
-                    string text3 = Strings.Mid(text, Strings.InStr(text, "STRING(", CompareMethod.Binary) + 7);
-                    string text4 = Strings.Mid(text3, Strings.InStr(text3, ")", CompareMethod.Binary) + 1);
-                    text3 = Left(text3, Strings.InStr(text3, ")", CompareMethod.Binary) - 1);
-                    string[] array5 = Strings.Split(text3, ",", -1, CompareMethod.Binary);
-                    text = text2 + "'" + DupString(Conversions.ToInteger(array5[0]), Strings.Mid(array5[1], 2, Strings.Len(array5[1]) - 2)) + "'" + text4;
+                    string sBefore = Left(sSQL, Strings.InStr(sSQL, "STRING(", CompareMethod.Binary) - 1);
+                    string sInner = Strings.Mid(sSQL, Strings.InStr(sSQL, "STRING(", CompareMethod.Binary) + 7);
+                    string sAfter = Strings.Mid(sInner, Strings.InStr(sInner, ")", CompareMethod.Binary) + 1);
+                    sInner = Left(sInner, Strings.InStr(sInner, ")", CompareMethod.Binary) - 1);
+                    string[] args = Strings.Split(sInner, ",", -1, CompareMethod.Binary);
+                    sSQL = sBefore + "'" + DupString(Conversions.ToInteger(args[0]), Strings.Mid(args[1], 2, Strings.Len(args[1]) - 2)) + "'" + sAfter;
                 }
                 // MID becomes SUBSTRING only now, so the STRING( search above cannot meet it.
-                text = FixMidForSQLServer(text);
-                return text;
+                sSQL = FixMidForSQLServer(sSQL);
+                return sSQL;
             }
             /// <summary>
             /// Returns the string repeated the given number of times. Zero or a negative count
@@ -348,15 +348,14 @@ namespace Qualevia.Allgemein.DB
             /// </summary>
             private string DupString(int parHowManyTimes, string parStrToDuplicate)
             {
-                string text = "";
-                int num = parHowManyTimes;
+                string sResult = "";
                 checked
                 {
-                    for (int i = 1; i <= num; i++)
+                    for (int i = 1; i <= parHowManyTimes; i++)
                     {
-                        text += parStrToDuplicate;
+                        sResult += parStrToDuplicate;
                     }
-                    return text;
+                    return sResult;
                 }
             }
             /// <summary>
@@ -371,28 +370,28 @@ namespace Qualevia.Allgemein.DB
                 Literals = new Collection();
                 if (Strings.InStr(s, "'", CompareMethod.Binary) > 0)
                 {
-                    string[] array = Strings.Split(s, "'", -1, CompareMethod.Binary);
-                    string text = "";
-                    int num = 0;
-                    int num2 = Information.UBound(array, 1);
-                    for (int i = 0; i <= num2; i++)
+                    string[] teile = Strings.Split(s, "'", -1, CompareMethod.Binary);
+                    string sOut = "";
+                    int nLiteral = 0;
+                    int nLast = Information.UBound(teile, 1);
+                    for (int i = 0; i <= nLast; i++)
                     {
                         if (i > 0)
                         {
-                            text += "'";
+                            sOut += "'";
                         }
                         if (i % 2 != 0)
                         {
-                            Literals.Add(array[i], null, null, null);
-                            num = checked(num + 1);
-                            text = text + LiteralEnclosing + Conversions.ToString(num) + LiteralEnclosing;
+                            Literals.Add(teile[i], null, null, null);
+                            nLiteral = checked(nLiteral + 1);
+                            sOut = sOut + LiteralEnclosing + Conversions.ToString(nLiteral) + LiteralEnclosing;
                         }
                         else
                         {
-                            text += array[i];
+                            sOut += teile[i];
                         }
                     }
-                    s = text;
+                    s = sOut;
                 }
                 return s;
             }
@@ -412,18 +411,18 @@ namespace Qualevia.Allgemein.DB
             /// </summary>
             private string RestoreLiterals(string s)
             {
-                string text = s;
+                string sOut = s;
                 checked
                 {
                     if (Literals != null)
                     {
                         long count = Literals.Count;
-                        for (long num = 1L; num <= count; num += 1L)
+                        for (long nLiteral = 1L; nLiteral <= count; nLiteral += 1L)
                         {
-                            text = Strings.Replace(text, LiteralEnclosing + Conversions.ToString(num) + LiteralEnclosing, Literals[(object)num].ToString(), 1, -1, CompareMethod.Binary);
+                            sOut = Strings.Replace(sOut, LiteralEnclosing + Conversions.ToString(nLiteral) + LiteralEnclosing, Literals[(object)nLiteral].ToString(), 1, -1, CompareMethod.Binary);
                         }
                     }
-                    return text;
+                    return sOut;
                 }
             }
             /// <summary>
@@ -433,29 +432,29 @@ namespace Qualevia.Allgemein.DB
             /// </summary>
             private string GetAllColumns()
             {
-                string[] array = Strings.Split(mvarFelder, ",", -1, CompareMethod.Binary);
-                string text = "";
-                int num = Information.UBound(array, 1);
-                for (int i = 0; i <= num; i++)
+                string[] felder = Strings.Split(mvarFelder, ",", -1, CompareMethod.Binary);
+                string sColumns = "";
+                int nLast = Information.UBound(felder, 1);
+                for (int i = 0; i <= nLast; i++)
                 {
-                    if (Operators.CompareString(text, "", false) != 0)
+                    if (Operators.CompareString(sColumns, "", false) != 0)
                     {
-                        text += ", ";
+                        sColumns += ", ";
                     }
-                    if (Strings.InStr(Strings.UCase(array[i]), " AS ", CompareMethod.Binary) > 0)
+                    if (Strings.InStr(Strings.UCase(felder[i]), " AS ", CompareMethod.Binary) > 0)
                     {
-                        text += Strings.Mid(array[i], Strings.InStr(Strings.UCase(array[i]), " AS ", CompareMethod.Binary) + 4);
+                        sColumns += Strings.Mid(felder[i], Strings.InStr(Strings.UCase(felder[i]), " AS ", CompareMethod.Binary) + 4);
                     }
                     else
                     {
-                        if (Strings.InStr(Strings.Trim(array[i]), " ", CompareMethod.Binary) > 0)
+                        if (Strings.InStr(Strings.Trim(felder[i]), " ", CompareMethod.Binary) > 0)
                         {
-                            array[i] = Strings.Mid(Strings.Trim(array[i]), Strings.InStr(Strings.Trim(array[i]), " ", CompareMethod.Binary) + 1);
+                            felder[i] = Strings.Mid(Strings.Trim(felder[i]), Strings.InStr(Strings.Trim(felder[i]), " ", CompareMethod.Binary) + 1);
                         }
-                        text += array[i];
+                        sColumns += felder[i];
                     }
                 }
-                return text;
+                return sColumns;
             }
         }
         /// <summary>TRIM(x) becomes LTRIM(RTRIM(x)) for the server; LTRIM and RTRIM calls stay as they are.</summary>
