@@ -46,47 +46,47 @@ namespace Qualevia.Allgemein.DB
                     return false;
                 }
 
-                string Update;
+                string strSql;
 
                 // A "*" in the backup name becomes the SQL "%" wildcard, and the Vorlagen delete
                 // then uses LIKE instead of equality.
                 if (Strings.InStr(parSicherungsName, "*", CompareMethod.Binary) > 0)
                 {
                     parSicherungsName = Strings.Replace(parSicherungsName, "*", "%");
-                    Update = "@DELETE FROM Vorlagen WHERE Filename LIKE '" + SqlText(parSicherungsName) + "' AND Typ = '" + SqlText(parTyp) + "'";
+                    strSql = "@DELETE FROM Vorlagen WHERE Filename LIKE '" + SqlText(parSicherungsName) + "' AND Typ = '" + SqlText(parTyp) + "'";
                     // The return value reflects only the Vorlagen row count. Deletes from the
                     // per-table SAV tables do not affect it.
-                    deleted = SetUpNonSELECT("DUMMY.BP3DB", Update) > 0L;
-                    Update = "SELECT * FROM SavTables WHERE Kennung = '" + SqlText(parTyp) + "'";
-                    List<Hashtable> record3 = SetUpSELECT("DUMMY.BP3DB", Update);
+                    deleted = SetUpNonSELECT("DUMMY.BP3DB", strSql) > 0L;
+                    strSql = "SELECT * FROM SavTables WHERE Kennung = '" + SqlText(parTyp) + "'";
+                    List<Hashtable> savTables = SetUpSELECT("DUMMY.BP3DB", strSql);
 
-                    if (record3.Count > 0)
+                    if (savTables.Count > 0)
                     {
-                        foreach (Hashtable x in record3)
+                        foreach (Hashtable savTable in savTables)
                         {
                             // Each table listed in SavTables for this type is stored as
                             // SAV<type>__<TabName>. SqlName brackets the name so that odd
                             // characters cannot break the statement.
-                            Update = "@DELETE FROM " + SqlName("SAV" + parTyp + "__" + x["TabName".ToUpper()].ToString()) + " WHERE SicherungsName LIKE '" + SqlText(parSicherungsName) + "'";
-                            SetUpNonSELECT("DUMMY.BP3DB", Update);
+                            strSql = "@DELETE FROM " + SqlName("SAV" + parTyp + "__" + savTable["TabName".ToUpper()].ToString()) + " WHERE SicherungsName LIKE '" + SqlText(parSicherungsName) + "'";
+                            SetUpNonSELECT("DUMMY.BP3DB", strSql);
                         }
                     }
                 }
                 else
                 {
-                    Update = "@DELETE FROM Vorlagen WHERE Filename = '" + SqlText(parSicherungsName) + "' AND Typ = '" + SqlText(parTyp) + "'";
-                    deleted = SetUpNonSELECT("DUMMY.BP3DB", Update) > 0L;
-                    Update = "SELECT * FROM SavTables where Kennung = '" + SqlText(parTyp) + "'";
-                    List<Hashtable> record5 = SetUpSELECT("DUMMY.BP3DB", Update);
+                    strSql = "@DELETE FROM Vorlagen WHERE Filename = '" + SqlText(parSicherungsName) + "' AND Typ = '" + SqlText(parTyp) + "'";
+                    deleted = SetUpNonSELECT("DUMMY.BP3DB", strSql) > 0L;
+                    strSql = "SELECT * FROM SavTables where Kennung = '" + SqlText(parTyp) + "'";
+                    List<Hashtable> savTables = SetUpSELECT("DUMMY.BP3DB", strSql);
 
-                    if (record5.Count > 0)
+                    if (savTables.Count > 0)
                     {
-                        foreach (Hashtable x in record5)
+                        foreach (Hashtable savTable in savTables)
                         {
                             // This delete uses LIKE even without a wildcard. Unescaped "%" or "_"
                             // characters in the name still act as patterns here.
-                            Update = "@DELETE FROM " + SqlName("SAV" + parTyp + "__" + x["TabName".ToUpper()].ToString()) + " WHERE SicherungsName LIKE '" + SqlText(parSicherungsName) + "'";
-                            SetUpNonSELECT("DUMMY.BP3DB", Update);
+                            strSql = "@DELETE FROM " + SqlName("SAV" + parTyp + "__" + savTable["TabName".ToUpper()].ToString()) + " WHERE SicherungsName LIKE '" + SqlText(parSicherungsName) + "'";
+                            SetUpNonSELECT("DUMMY.BP3DB", strSql);
                         }
                     }
                 }
@@ -110,19 +110,19 @@ namespace Qualevia.Allgemein.DB
         /// </summary>
         private static string GetTablesRef_4SQL(string parDatei)
         {
-            string text = Path.GetExtension(parDatei);
-            if (text.StartsWith("."))
+            string extension = Path.GetExtension(parDatei);
+            if (extension.StartsWith("."))
             {
-                text = text.Substring(1);
+                extension = extension.Substring(1);
             }
 
             string result;
-            string a = "." + Strings.UCase(text);
-            if (Operators.CompareString(a, ".BP3LV", false) == 0)
+            string dotExtension = "." + Strings.UCase(extension);
+            if (Operators.CompareString(dotExtension, ".BP3LV", false) == 0)
             {
                 result = "LV";
             }
-            else if (Operators.CompareString(a, ".BP3LB", false) == 0)
+            else if (Operators.CompareString(dotExtension, ".BP3LB", false) == 0)
             {
                 result = "LB";
             }
@@ -140,65 +140,65 @@ namespace Qualevia.Allgemein.DB
         /// </summary>
         private static string GetTables_4SQL(string parDatei, ref string parKenn4bpFiles)
         {
-            var text = "";
+            var baseName = "";
             var tablenamesString = "";
-            var extensioninUcase = "";
-            text = Path.GetFileNameWithoutExtension(parDatei);
+            var baseNameInUcase = "";
+            baseName = Path.GetFileNameWithoutExtension(parDatei);
             string extension = Path.GetExtension(parDatei);
             if (extension.StartsWith("."))
             {
                 extension = extension.Substring(1);
             }
 
-            string a = extension.ToUpper();
-            if (Operators.CompareString(a, "BP3LV", false) == 0)
+            string extensionUpper = extension.ToUpper();
+            if (Operators.CompareString(extensionUpper, "BP3LV", false) == 0)
             {
                 tablenamesString = "Abschlag;AbschlagZus;AufmassBlatt;Bieter;LV;LV_Preisteile;Notiz;Preis;PreisRP;Rahmenvertrag;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;ZeitDoku;";
             }
-            else if (Operators.CompareString(a, "BP3AT", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3AT", false) == 0)
             {
                 parKenn4bpFiles = "ATX";
             }
-            else if (Operators.CompareString(a, "BP3ET", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3ET", false) == 0)
             {
                 parKenn4bpFiles = "ETX";
             }
-            else if (Operators.CompareString(a, "BP3BR", false) == 0 | Operators.CompareString(a, "DOC", false) == 0 | Operators.CompareString(a, "PDF", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3BR", false) == 0 | Operators.CompareString(extensionUpper, "DOC", false) == 0 | Operators.CompareString(extensionUpper, "PDF", false) == 0)
             {
                 parKenn4bpFiles = "TEXTE";
             }
-            else if (Operators.CompareString(a, "BP3OB", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3OB", false) == 0)
             {
                 tablenamesString = "tblAbz;tblAufAdr;tblAuftrag;tblBank;tblBelast;tblBTAKS;tblBTDin06;tblBTDin81;tblBTDin93;tblBTLB;tblBTZahlAKS;tblBTZahlDIN06;tblBTZahlDIN81;tblBTZahlDIN93;tblBTZahlLB;tblEinbehalte;tblKTAuf;tblLeistMeld;tblLimit;tblNachtrag;tblQuickHeader;tblRechWeg;tblZahlAktiv;tblZahlung;tblZahlungKT;tblZusatzkosten;";
             }
-            else if (Operators.CompareString(a, "BP3RB", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3RB", false) == 0)
             {
                 tablenamesString = "AufmassBlatt;Rb;RbFl;RbLbs;RbPos;TabMasFormel;TabMasHead;TabMasInfo;ZeitDoku;TabMassen;";
             }
-            else if (Operators.CompareString(a, "BP3LB", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3LB", false) == 0)
             {
                 tablenamesString = "Texte;PreisNamen;Preise;LBInfo;LB_Preisteile;einfuegefelder;";
             }
-            else if (Operators.CompareString(a, "BP3EK", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3EK", false) == 0)
             {
                 tablenamesString = "Elprj_Header;Kalk_Ele;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;";
             }
-            else if (Operators.CompareString(a, "BP3KS", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3KS", false) == 0)
             {
                 tablenamesString = "Aufmassblatt;BKBNetDetail;BKBNetKenngroessen;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;";
             }
-            else if (Operators.CompareString(a, "BP3KO", false) == 0 | Operators.CompareString(a, "BP3AB", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3KO", false) == 0 | Operators.CompareString(extensionUpper, "BP3AB", false) == 0)
             {
                 tablenamesString = "NachAKS;NachAKS_Flaechen;NachAKS_Original;NachDIN06;NachDIN06_Flaechen;NachDIN06_Original;NachDin81;NachDin81_Flaechen;NachDin81_Original;NachDin93;NachDin93_Flaechen;NachDin93_Original;NachLB;NachLB_Flaechen;NachLB_Original;TabMasFormel;TabMasHead;TabMasInfo;TabMassen;";
             }
-            else if (Operators.CompareString(a, "BP3DB", false) == 0)
+            else if (Operators.CompareString(extensionUpper, "BP3DB", false) == 0)
             {
-                extensioninUcase = Strings.UCase(text);
-                if (Operators.CompareString(extensioninUcase, "LBINHALT", false) == 0)
+                baseNameInUcase = Strings.UCase(baseName);
+                if (Operators.CompareString(baseNameInUcase, "LBINHALT", false) == 0)
                 {
                     tablenamesString = "Untertitel;LBTabelle;CAD_Verweis;";
                 }
-                else if (Operators.CompareString(extensioninUcase, "ELKAT", false) == 0)
+                else if (Operators.CompareString(baseNameInUcase, "ELKAT", false) == 0)
                 {
                     tablenamesString = "Ele_Hierarchie;Ele_Inhalte;Elkat_Elemente;Elkat_Header;LB_Bezeichnungen;";
                 }
@@ -240,20 +240,20 @@ namespace Qualevia.Allgemein.DB
         /// </summary>
         private static string AddDBExtension2MassenSQL(string parDbName, string parSQL)
         {
-            string text = "";
+            string whereDazu = "";
             if (Strings.InStr(Strings.UCase(parSQL), "AUFMASSBLATT", CompareMethod.Binary) > 0 | Strings.InStr(Strings.UCase(parSQL), "TABMASINFO", CompareMethod.Binary) > 0)
             {
-                string text2 = Path.GetExtension(parDbName);
-                text2 = Strings.UCase(Strings.Trim(text2));
-                if (Operators.CompareString(ModBpIniNET.Left(text2, 1), ".", false) != 0)
+                string extension = Path.GetExtension(parDbName);
+                extension = Strings.UCase(Strings.Trim(extension));
+                if (Operators.CompareString(ModBpIniNET.Left(extension, 1), ".", false) != 0)
                 {
-                    text2 = "." + text2;
+                    extension = "." + extension;
                 }
 
-                text = "WHERE DBExtension = '" + text2 + "' ";
+                whereDazu = "WHERE DBExtension = '" + extension + "' ";
             }
 
-            return sWhereSQL(parSQL, text);
+            return sWhereSQL(parSQL, whereDazu);
         }
 
         /// <summary>
@@ -262,65 +262,64 @@ namespace Qualevia.Allgemein.DB
         /// </summary>
         private static string AddKennvon2MassenSQL(string parDbName, string parSQL)
         {
-            string text = "";
+            string wheredazu = "";
             if (Strings.InStr(Strings.UCase(parSQL), "TABMASSEN", CompareMethod.Binary) > 0 | Strings.InStr(Strings.UCase(parSQL), "TABMASHEAD", CompareMethod.Binary) > 0)
             {
-                bool parBeideTabellen;
+                bool bBeideTabellen;
                 if (Strings.InStr(Strings.UCase(parSQL), "TABMASSEN", CompareMethod.Binary) > 0 & Strings.InStr(Strings.UCase(parSQL), "TABMASHEAD", CompareMethod.Binary) > 0)
                 {
-                    parBeideTabellen = true;
+                    bBeideTabellen = true;
                 }
                 else
                 {
-                    parBeideTabellen = false;
+                    bBeideTabellen = false;
                 }
                 // Only the last six characters of the database name are compared, the length of
                 // ".BP3LV". Example: "Projekt.bp3rb" gives ".BP3RB".
-                string x = Strings.UCase(ModBpIniNET.Right(parDbName, Strings.Len(".BP3LV")));
-                if (Operators.CompareString(x, ".BP3LV", false) != 0)
+                string extension = Strings.UCase(ModBpIniNET.Right(parDbName, Strings.Len(".BP3LV")));
+                if (Operators.CompareString(extension, ".BP3LV", false) != 0)
                 {
-                    if (Operators.CompareString(x, ".BP3RB", false) == 0)
+                    if (Operators.CompareString(extension, ".BP3RB", false) == 0)
                     {
-                        text = " WHERE (KennVon = 'RB_F' OR KennVon = 'RB_P') ";
+                        wheredazu = " WHERE (KennVon = 'RB_F' OR KennVon = 'RB_P') ";
                         // When both TabMasHead and TabMassen appear, each condition is qualified
                         // with its table name. This avoids an ambiguous KennVon column in a join.
-                        if (parBeideTabellen)
+                        if (bBeideTabellen)
                         {
-                            text = " WHERE (TabMasHead.KennVon = 'RB_F' OR TabMasHead.KennVon = 'RB_P') AND ";
-                            text += "(TabMassen.KennVon = 'RB_F' OR TabMassen.KennVon = 'RB_P')";
+                            wheredazu = " WHERE (TabMasHead.KennVon = 'RB_F' OR TabMasHead.KennVon = 'RB_P') AND ";
+                            wheredazu += "(TabMassen.KennVon = 'RB_F' OR TabMassen.KennVon = 'RB_P')";
                         }
                     }
-                    else if (Operators.CompareString(x, ".BP3EK", false) == 0)
+                    else if (Operators.CompareString(extension, ".BP3EK", false) == 0)
                     {
-                        text = " WHERE (KennVon = 'EKM' OR KennVon = 'EKF') ";
-                        if (parBeideTabellen)
+                        wheredazu = " WHERE (KennVon = 'EKM' OR KennVon = 'EKF') ";
+                        if (bBeideTabellen)
                         {
-                            text = " WHERE (TabMasHead.KennVon = 'EKM' OR TabMasHead.KennVon = 'EKF') AND ";
-                            text += "(TabMassen.KennVon = 'EKM' OR TabMassen.KennVon = 'EKF')";
+                            wheredazu = " WHERE (TabMasHead.KennVon = 'EKM' OR TabMasHead.KennVon = 'EKF') AND ";
+                            wheredazu += "(TabMassen.KennVon = 'EKM' OR TabMassen.KennVon = 'EKF')";
                         }
                     }
-                    else if (Operators.CompareString(x, ".BP3KS", false) == 0)
+                    else if (Operators.CompareString(extension, ".BP3KS", false) == 0)
                     {
-                        text = " WHERE (KennVon = 'KSDETAIL' OR KennVon = 'KSPARAM') ";
-                        if (parBeideTabellen)
+                        wheredazu = " WHERE (KennVon = 'KSDETAIL' OR KennVon = 'KSPARAM') ";
+                        if (bBeideTabellen)
                         {
-                            text = " WHERE (TabMasHead.KennVon = 'KSDETAIL' OR TabMasHead.KennVon = 'KSPARAM') AND ";
-                            text += "(TabMassen.KennVon = 'KSDETAIL' OR TabMassen.KennVon = 'KSPARAM')";
+                            wheredazu = " WHERE (TabMasHead.KennVon = 'KSDETAIL' OR TabMasHead.KennVon = 'KSPARAM') AND ";
+                            wheredazu += "(TabMassen.KennVon = 'KSDETAIL' OR TabMassen.KennVon = 'KSPARAM')";
                         }
                     }
                 }
                 else
                 {
-                    text = " WHERE (KennVon = 'LV' OR KennVon = 'RP' OR KennVon = 'RPA') ";
-                    if (parBeideTabellen)
+                    wheredazu = " WHERE (KennVon = 'LV' OR KennVon = 'RP' OR KennVon = 'RPA') ";
+                    if (bBeideTabellen)
                     {
-                        text = " WHERE (TabMasHead.KennVon = 'LV' OR TabMasHead.KennVon = 'RP' OR TabMasHead.KennVon = 'RPA') AND ";
-                        text += "(TabMassen.KennVon = 'LV' OR TabMassen.KennVon = 'RP' OR TabMassen.KennVon = 'RPA')";
+                        wheredazu = " WHERE (TabMasHead.KennVon = 'LV' OR TabMasHead.KennVon = 'RP' OR TabMasHead.KennVon = 'RPA') AND ";
+                        wheredazu += "(TabMassen.KennVon = 'LV' OR TabMassen.KennVon = 'RP' OR TabMassen.KennVon = 'RPA')";
                     }
                 }
             }
 
-            string wheredazu = text;
             return sWhereSQL(parSQL, wheredazu);
         }
 
@@ -331,40 +330,40 @@ namespace Qualevia.Allgemein.DB
         private static string sWhereSQL(string parSQL, string parWhereDazu)
         {
             string returnSQL;
-            var text = "";
+            var newSQL = "";
             // An empty filter returns the SQL unchanged. An empty SQL returns the filter alone.
             if (Operators.CompareString(parWhereDazu, "", false) == 0)
             {
-                text = parSQL;
-                returnSQL = text;
+                newSQL = parSQL;
+                returnSQL = newSQL;
             }
             else if (Operators.CompareString(parSQL, "", false) == 0)
             {
-                text = parWhereDazu;
-                returnSQL = text;
+                newSQL = parWhereDazu;
+                returnSQL = newSQL;
             }
             else
             {
                 // Strips a trailing ORDER BY and then GROUP BY so the filter can be inserted
                 // before them. The search runs on the upper-cased text, but the cut is made by
                 // length on the original text, so the caller's casing is kept.
-                string text2 = FunktionenNET.ParseStringRueck(0, Strings.UCase(parSQL), " ORDER BY ", true, false);
+                string orderByPart = FunktionenNET.ParseStringRueck(0, Strings.UCase(parSQL), " ORDER BY ", true, false);
                 string lastgroupbystring;
-                if (Operators.CompareString(text2, "", false) != 0)
+                if (Operators.CompareString(orderByPart, "", false) != 0)
                 {
-                    text2 = " ORDER BY " + text2;
-                    lastgroupbystring = Strings.Mid(parSQL, 1, checked(Strings.Len(parSQL) - Strings.Len(text2)));
+                    orderByPart = " ORDER BY " + orderByPart;
+                    lastgroupbystring = Strings.Mid(parSQL, 1, checked(Strings.Len(parSQL) - Strings.Len(orderByPart)));
                 }
                 else
                 {
                     lastgroupbystring = parSQL;
                 }
 
-                string text3 = FunktionenNET.ParseStringRueck(0, Strings.UCase(lastgroupbystring), " GROUP BY ", true, false);
-                if (Operators.CompareString(text3, "", false) != 0)
+                string groupByPart = FunktionenNET.ParseStringRueck(0, Strings.UCase(lastgroupbystring), " GROUP BY ", true, false);
+                if (Operators.CompareString(groupByPart, "", false) != 0)
                 {
-                    text3 = " GROUP BY " + text3;
-                    lastgroupbystring = Strings.Mid(lastgroupbystring, 1, checked(Strings.Len(lastgroupbystring) - Strings.Len(text3)));
+                    groupByPart = " GROUP BY " + groupByPart;
+                    lastgroupbystring = Strings.Mid(lastgroupbystring, 1, checked(Strings.Len(lastgroupbystring) - Strings.Len(groupByPart)));
                 }
 
                 // Takes the text after "WHERE " in the upper-cased filter. A leading "AND" is then
@@ -380,15 +379,14 @@ namespace Qualevia.Allgemein.DB
                 // Otherwise it becomes the WHERE clause.
                 if (Strings.InStr(" " + Strings.UCase(lastgroupbystring), " WHERE ", CompareMethod.Binary) > 0)
                 {
-                    text = lastgroupbystring + " AND " + wherein + " " + text3 + text2;
+                    newSQL = lastgroupbystring + " AND " + wherein + " " + groupByPart + orderByPart;
                 }
                 else
                 {
-                    text = lastgroupbystring + " WHERE " + wherein + " " + text3 + text2;
+                    newSQL = lastgroupbystring + " WHERE " + wherein + " " + groupByPart + orderByPart;
                 }
 
-                string returnSQL2 = text;
-                returnSQL = returnSQL2;
+                returnSQL = newSQL;
             }
 
             return returnSQL;
@@ -398,7 +396,7 @@ namespace Qualevia.Allgemein.DB
         {
             int returnAnzahl = 0;
             string tableList = "";
-            string x = "";
+            string tableName = "";
             string mySQL = "";
             try
             {
@@ -406,15 +404,15 @@ namespace Qualevia.Allgemein.DB
                 List<Hashtable> record = SetUpSELECT("DUMMY.BP3DB", mySQL);
                 foreach (Hashtable hashTable in record)
                 {
-                    x = hashTable["TABLE_NAME".ToUpper()].ToString();
+                    tableName = hashTable["TABLE_NAME".ToUpper()].ToString();
                     // Keeps only BEC tables whose characters 4 to 9 are numeric, for example
                     // "BEC240101_X". This check is repeated because LIKE matching may ignore case
                     // and other patterns.
-                    if (Operators.CompareString(ModBpIniNET.Left(Strings.UCase(x), 3), "BEC", false) == 0)
+                    if (Operators.CompareString(ModBpIniNET.Left(Strings.UCase(tableName), 3), "BEC", false) == 0)
                     {
-                        if (Versioned.IsNumeric(Strings.Mid(x, 4, 6)))
+                        if (Versioned.IsNumeric(Strings.Mid(tableName, 4, 6)))
                         {
-                            tableList = tableList + x + ",";
+                            tableList = tableList + tableName + ",";
                         }
                     }
                 }
@@ -429,13 +427,13 @@ namespace Qualevia.Allgemein.DB
                     tableList = tableList.Substring(0, checked(tableList.Length - 1));
                 }
 
-                string[] array = tableList.Split(',');
+                string[] tables = tableList.Split(',');
                 // Each table is dropped by its unbracketed name. The count is incremented even if
                 // a drop has no effect.
-                for (int i = 0; i < array.Length; i++)
+                for (int i = 0; i < tables.Length; i++)
                 {
-                    string x2 = array[i];
-                    mySQL = "@DROP TABLE " + x2;
+                    string table = tables[i];
+                    mySQL = "@DROP TABLE " + table;
                     SetUpNonSELECT("DUMMY.BP3DB", mySQL);
                     returnAnzahl = checked(returnAnzahl + 1);
                 }
@@ -457,7 +455,7 @@ namespace Qualevia.Allgemein.DB
         public static bool Server_UnserKill_TempTables(string parFileName)
         {
             string tableList = "";
-            string x = "";
+            string tableName = "";
             int num = 0;
             string mySQL = "";
             string strEineName = "";
@@ -497,17 +495,17 @@ namespace Qualevia.Allgemein.DB
 
                 foreach (Hashtable hashTable in record)
                 {
-                    x = hashTable["TABLE_NAME".ToUpper()].ToString();
+                    tableName = hashTable["TABLE_NAME".ToUpper()].ToString();
                     if (Operators.CompareString(strEineName, "BP_LEICHEN", false) != 0)
                     {
-                        if (Operators.CompareString(Strings.UCase(strEineName) + "_", ModBpIniNET.Left(Strings.UCase(x), num), false) == 0)
+                        if (Operators.CompareString(Strings.UCase(strEineName) + "_", ModBpIniNET.Left(Strings.UCase(tableName), num), false) == 0)
                         {
-                            tableList = tableList + x + ",";
+                            tableList = tableList + tableName + ",";
                         }
                     }
-                    else if (Operators.CompareString(ModBpIniNET.Left(Strings.UCase(x), 3), "BEC", false) == 0 && Operators.CompareString(Strings.Mid(x, 4, 6), saveDate, false) < 0)
+                    else if (Operators.CompareString(ModBpIniNET.Left(Strings.UCase(tableName), 3), "BEC", false) == 0 && Operators.CompareString(Strings.Mid(tableName, 4, 6), saveDate, false) < 0)
                     {
-                        tableList = tableList + x + ",";
+                        tableList = tableList + tableName + ",";
                     }
                 }
 
@@ -521,11 +519,11 @@ namespace Qualevia.Allgemein.DB
                     tableList = tableList.Substring(0, checked(tableList.Length - 1));
                 }
 
-                string[] array = tableList.Split(',');
-                for (int i = 0; i < array.Length; i++)
+                string[] tables = tableList.Split(',');
+                for (int i = 0; i < tables.Length; i++)
                 {
-                    string x2 = array[i];
-                    mySQL = "@DROP TABLE " + x2;
+                    string table = tables[i];
+                    mySQL = "@DROP TABLE " + table;
                     SetUpNonSELECT("DUMMY.BP3DB", mySQL);
                     // Reports true once at least one drop statement has been issued. It stays
                     // false when nothing matches.
@@ -689,8 +687,8 @@ namespace Qualevia.Allgemein.DB
                 return true;
             }
 
-            int num = 0;
-            OleDbConnection connection = getConnection("DUMMY.BP3DB", ref num);
+            int iVID = 0;
+            OleDbConnection connection = getConnection("DUMMY.BP3DB", ref iVID);
             try
             {
                 OpenConnection(connection);
