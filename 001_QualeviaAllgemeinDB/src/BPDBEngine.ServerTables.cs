@@ -740,10 +740,10 @@ namespace Qualevia.Allgemein.DB
                 string result;
                 if (Strings.InStr(s, "'", CompareMethod.Binary) > 0)
                 {
-                    string[] array = Strings.Split(s, "'");
+                    string[] teile = Strings.Split(s, "'");
                     var strSmartOut = "";
-                    int num = Information.UBound(array, 1);
-                    for (int i = 0; i <= num; i = checked(i + 1))
+                    int nLast = Information.UBound(teile, 1);
+                    for (int i = 0; i <= nLast; i = checked(i + 1))
                     {
                         if (i > 0)
                         {
@@ -752,16 +752,15 @@ namespace Qualevia.Allgemein.DB
 
                         if (i % 2 != 0)
                         {
-                            strSmartOut += array[i];
+                            strSmartOut += teile[i];
                         }
                         else
                         {
-                            strSmartOut += Strings.UCase(array[i]);
+                            strSmartOut += Strings.UCase(teile[i]);
                         }
                     }
 
-                    string strSmartOut2 = strSmartOut;
-                    result = strSmartOut2;
+                    result = strSmartOut;
                 }
                 else
                 {
@@ -776,10 +775,10 @@ namespace Qualevia.Allgemein.DB
                 string result;
                 if (Strings.InStr(s, "'", CompareMethod.Binary) > 0)
                 {
-                    string[] array = Strings.Split(s, "'");
+                    string[] teile = Strings.Split(s, "'");
                     var strSmartOut = "";
-                    int num = Information.UBound(array, 1);
-                    for (int i = 0; i <= num; i = checked(i + 1))
+                    int nLast = Information.UBound(teile, 1);
+                    for (int i = 0; i <= nLast; i = checked(i + 1))
                     {
                         if (i > 0)
                         {
@@ -788,18 +787,17 @@ namespace Qualevia.Allgemein.DB
 
                         if (i % 2 != 0)
                         {
-                            strSmartOut += array[i];
+                            strSmartOut += teile[i];
                         }
                         else
                         {
                             // Replaces double spaces twice outside quotes. Runs of up to four
                             // spaces collapse to one, and longer runs are only shortened.
-                            strSmartOut += Strings.Replace(Strings.Replace(array[i], "  ", " "), "  ", " ");
+                            strSmartOut += Strings.Replace(Strings.Replace(teile[i], "  ", " "), "  ", " ");
                         }
                     }
 
-                    string strSmartOut2 = strSmartOut;
-                    result = strSmartOut2;
+                    result = strSmartOut;
                 }
                 else
                 {
