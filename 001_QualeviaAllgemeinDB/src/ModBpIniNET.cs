@@ -22,28 +22,28 @@ namespace Qualevia.Allgemein.DB;
 		/// </summary>
 		public static string Bechwin_Eintrag(ref string sAppGruppenname, ref string sAppKey, object vSetDefault)
 		{
-			string text;
-			int num;
-			string text2;
+			string sAppWert;
+			int nAppLen;
+			string sAppInifile;
 			string result = "";
 			try
 			{
-				text2 = "AldeTra.INI";
-				text = new string('\0', 2000);
-				string text3 = "Entry Not Found";
+				sAppInifile = "AldeTra.INI";
+				sAppWert = new string('\0', 2000);
+				string sAppNichtGefunden = "Entry Not Found";
 				// The buffer holds 2000 characters and is passed as its own size, so a longer
-				// value comes back cut short; num is the count of characters copied.
-				num = KonstantenNET.GetPrivateProfileString(ref sAppGruppenname, ref sAppKey, ref text3, ref text, Strings.Len(text), ref text2);
+				// value comes back cut short; nAppLen is the count of characters copied.
+				nAppLen = KonstantenNET.GetPrivateProfileString(ref sAppGruppenname, ref sAppKey, ref sAppNichtGefunden, ref sAppWert, Strings.Len(sAppWert), ref sAppInifile);
 				// The placeholder text is returned when the key is missing, so both a zero count
 				// and the placeholder count as absent.
-				if (num == 0 | Operators.CompareString(ModBpIniNET.Left(text, num), "Entry Not Found", false) == 0)
+				if (nAppLen == 0 | Operators.CompareString(ModBpIniNET.Left(sAppWert, nAppLen), "Entry Not Found", false) == 0)
 				{
 					// A non-empty default is written back to the file, so the next read finds the
 					// key; an empty default writes nothing.
 					if (Operators.CompareString(vSetDefault.ToString(), "", false) != 0)
 					{
 						result = vSetDefault.ToString();
-						num = ModBpIniNET.Bechwin_Schreiben(ref sAppGruppenname, ref sAppKey, RuntimeHelpers.GetObjectValue(vSetDefault));
+						nAppLen = ModBpIniNET.Bechwin_Schreiben(ref sAppGruppenname, ref sAppKey, RuntimeHelpers.GetObjectValue(vSetDefault));
 					}
 					else
 					{
@@ -52,15 +52,14 @@ namespace Qualevia.Allgemein.DB;
 				}
 				else
 				{
-					text = ModBpIniNET.Left(text, num);
-					result = text;
+					sAppWert = ModBpIniNET.Left(sAppWert, nAppLen);
+					result = sAppWert;
 				}
 			}
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				string text3 = "ModBpININET.Bechwin_Eintrag -> Exception: " + ex.Message;
-				Interaction.MsgBox(text3, MsgBoxStyle.OkOnly, null);
+				Interaction.MsgBox("ModBpININET.Bechwin_Eintrag -> Exception: " + ex.Message, MsgBoxStyle.OkOnly, null);
 				ProjectData.ClearProjectError();
 			}
 			return result;
@@ -72,25 +71,24 @@ namespace Qualevia.Allgemein.DB;
 		/// </summary>
 		public static int Bechwin_Schreiben(ref string sAppGruppenname, ref string sAppKey, object vToSet)
 		{
-			string text2;
-			int num2 = 0;
+			string sAppInifile;
+			int result = 0;
 			try
 			{
-				text2 = "AldeTra.INI";
+				sAppInifile = "AldeTra.INI";
 				if (vToSet != null)
 				{
-					string text = vToSet.ToString();
-					num2 = KonstantenNET.WritePrivateProfileString(ref sAppGruppenname, ref sAppKey, ref text, ref text2);
+					string sWert = vToSet.ToString();
+					result = KonstantenNET.WritePrivateProfileString(ref sAppGruppenname, ref sAppKey, ref sWert, ref sAppInifile);
 				}
 			}
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				string text = "ModBpININET.Bechwin_Schreiben -> Exception: " + ex.Message;
-				Interaction.MsgBox(text, MsgBoxStyle.OkOnly, null);
+				Interaction.MsgBox("ModBpININET.Bechwin_Schreiben -> Exception: " + ex.Message, MsgBoxStyle.OkOnly, null);
 				ProjectData.ClearProjectError();
 			}
-			return num2;
+			return result;
 		}
 
 		/// <summary>
@@ -148,43 +146,43 @@ namespace Qualevia.Allgemein.DB;
 
 		public static string sGetTempFileName(bool parDontUseWrapper = false, string parTeilName4Sql = "")
 		{
-			string text = new string('\0', 255);
-			string text2 = Interaction.Environ("tmp");
-			string text3 = "~Bec";
-			KonstantenNET.GetWinApiTempFileName(ref text2, ref text3, 0, ref text);
+			string sTempFileName = new string('\0', 255);
+			string sTempPfad = Interaction.Environ("tmp");
+			string sPrefix = "~Bec";
+			KonstantenNET.GetWinApiTempFileName(ref sTempPfad, ref sPrefix, 0, ref sTempFileName);
 			checked
 			{
 				// The API fills a 255-character buffer of nulls, so the name is cut at the first
 				// null.
-				if (Strings.InStr(text, "\0", CompareMethod.Binary) > 0)
+				if (Strings.InStr(sTempFileName, "\0", CompareMethod.Binary) > 0)
 				{
-					text = ModBpIniNET.Left(text, Strings.InStr(text, "\0", CompareMethod.Binary) - 1);
+					sTempFileName = ModBpIniNET.Left(sTempFileName, Strings.InStr(sTempFileName, "\0", CompareMethod.Binary) - 1);
 				}
 				// In DB modes above 1, unless the wrapper is refused, the API name is replaced by
 				// a self-built one in the temp folder.
 				if (BPDBEngine.GETDBMode() > 1L & !parDontUseWrapper)
 				{
 					VBMath.Randomize();
-					text = Interaction.Environ("tmp");
-					if (Operators.CompareString(ModBpIniNET.Right(text, 1), "\\", false) != 0)
+					sTempFileName = Interaction.Environ("tmp");
+					if (Operators.CompareString(ModBpIniNET.Right(sTempFileName, 1), "\\", false) != 0)
 					{
-						text += "\\";
+						sTempFileName += "\\";
 					}
 					// The name carries the current time to the second, e.g. "~Bec240131142530"
 					// followed by the part name or a random number.
-					text = text + "~Bec" + Strings.Format(DateAndTime.Now, "yyMMddHHmmss");
+					sTempFileName = sTempFileName + "~Bec" + Strings.Format(DateAndTime.Now, "yyMMddHHmmss");
 					if (Operators.CompareString(parTeilName4Sql, "", false) != 0)
 					{
-						text = text + parTeilName4Sql + ".tmp";
+						sTempFileName = sTempFileName + parTeilName4Sql + ".tmp";
 					}
 					else
 					{
 						// Rnd() * 10000 gives 0 to 9999; two calls in the same second can still
 						// draw the same number.
-						text = text + Strings.Format(VBMath.Rnd() * 10000f, "#####") + ".tmp";
+						sTempFileName = sTempFileName + Strings.Format(VBMath.Rnd() * 10000f, "#####") + ".tmp";
 					}
 				}
-				return text;
+				return sTempFileName;
 			}
 		}
 
@@ -192,9 +190,9 @@ namespace Qualevia.Allgemein.DB;
 		{
 			System.Windows.Forms.Screen[] allScreens = System.Windows.Forms.Screen.AllScreens;
 			// True as soon as any screen's working area overlaps the rectangle, even by one pixel.
-			for (int num = 0; num < allScreens.Length; num = checked(num + 1))
+			for (int i = 0; i < allScreens.Length; i = checked(i + 1))
 			{
-				if (allScreens[num].WorkingArea.IntersectsWith(Rect))
+				if (allScreens[i].WorkingArea.IntersectsWith(Rect))
 				{
 					return true;
 				}
