@@ -273,14 +273,14 @@ namespace bp_DBDPriceRegion
 				PriceRegionDefinitionPriceRegionState state = GetState((PriceRegionDefinition)_Data);
 				if (!Information.IsNothing(state))
 				{
-					TreeNode treeNode = nodes.Add(state.ID, state.Caption);
+					TreeNode stateNode = nodes.Add(state.ID, state.Caption);
 					// Ordinal, case-sensitive match; when several nodes share the default ID, the
 					// last one added is preselected.
 					if (Operators.CompareString(state.ID, _DefaultRegion, TextCompare: false) == 0)
 					{
-						_SelectedNode = treeNode;
+						_SelectedNode = stateNode;
 					}
-					AddNodes(treeNode.Nodes, state);
+					AddNodes(stateNode.Nodes, state);
 				}
 			}
 			if (_Data is PriceRegionDefinitionPriceRegionState)
@@ -289,15 +289,15 @@ namespace bp_DBDPriceRegion
 				// keeps caption order afterwards, which also changes the order modUtils searches
 				// it.
 				Array.Sort(((PriceRegionDefinitionPriceRegionState)_Data).Country, (PriceRegionDefinitionPriceRegionStateCountry a0, PriceRegionDefinitionPriceRegionStateCountry a1) => Conversions.ToInteger(CountryComparer(a0, a1)));
-				PriceRegionDefinitionPriceRegionStateCountry[] country = ((PriceRegionDefinitionPriceRegionState)_Data).Country;
-				foreach (PriceRegionDefinitionPriceRegionStateCountry country2 in country)
+				PriceRegionDefinitionPriceRegionStateCountry[] countries = ((PriceRegionDefinitionPriceRegionState)_Data).Country;
+				foreach (PriceRegionDefinitionPriceRegionStateCountry country in countries)
 				{
-					TreeNode treeNode2 = nodes.Add(country2.ID, country2.Caption);
-					if (Operators.CompareString(country2.ID, _DefaultRegion, TextCompare: false) == 0)
+					TreeNode countryNode = nodes.Add(country.ID, country.Caption);
+					if (Operators.CompareString(country.ID, _DefaultRegion, TextCompare: false) == 0)
 					{
-						_SelectedNode = treeNode2;
+						_SelectedNode = countryNode;
 					}
-					AddNodes(treeNode2.Nodes, country2);
+					AddNodes(countryNode.Nodes, country);
 				}
 			}
 			// Regions are leaves; nothing below a country recurses further.
@@ -307,13 +307,13 @@ namespace bp_DBDPriceRegion
 			}
 			// Same in-place caption sort, applied to the regions.
 			Array.Sort(((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region, (PriceRegionDefinitionPriceRegionStateCountryRegion a0, PriceRegionDefinitionPriceRegionStateCountryRegion a1) => Conversions.ToInteger(RegionComparer(a0, a1)));
-			PriceRegionDefinitionPriceRegionStateCountryRegion[] region = ((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region;
-			foreach (PriceRegionDefinitionPriceRegionStateCountryRegion priceRegionDefinitionPriceRegionStateCountryRegion in region)
+			PriceRegionDefinitionPriceRegionStateCountryRegion[] regions = ((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region;
+			foreach (PriceRegionDefinitionPriceRegionStateCountryRegion region in regions)
 			{
-				TreeNode treeNode3 = nodes.Add(priceRegionDefinitionPriceRegionStateCountryRegion.ID, priceRegionDefinitionPriceRegionStateCountryRegion.Caption);
-				if (Operators.CompareString(priceRegionDefinitionPriceRegionStateCountryRegion.ID, _DefaultRegion, TextCompare: false) == 0)
+				TreeNode regionNode = nodes.Add(region.ID, region.Caption);
+				if (Operators.CompareString(region.ID, _DefaultRegion, TextCompare: false) == 0)
 				{
-					_SelectedNode = treeNode3;
+					_SelectedNode = regionNode;
 				}
 			}
 		}

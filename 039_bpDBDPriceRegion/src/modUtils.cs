@@ -47,7 +47,7 @@ namespace bp_DBDPriceRegion
 		/// </summary>
 		private static string GetCodeForCaption(object _Data, string ACaption)
 		{
-			string text = string.Empty;
+			string code = string.Empty;
 			if (_Data is PriceRegionDefinition)
 			{
 				PriceRegionDefinitionPriceRegionState state = GetState((PriceRegionDefinition)_Data);
@@ -58,43 +58,43 @@ namespace bp_DBDPriceRegion
 					{
 						return state.ID;
 					}
-					text = GetCodeForCaption(state, ACaption);
+					code = GetCodeForCaption(state, ACaption);
 					// A match whose ID is empty counts as not found, so the search goes on.
-					if (!string.IsNullOrEmpty(text))
+					if (!string.IsNullOrEmpty(code))
 					{
-						return text;
+						return code;
 					}
 				}
 			}
 			// The type checks are separate ifs, but any one argument matches only one of them.
 			if (_Data is PriceRegionDefinitionPriceRegionState)
 			{
-				PriceRegionDefinitionPriceRegionStateCountry[] country = ((PriceRegionDefinitionPriceRegionState)_Data).Country;
-				foreach (PriceRegionDefinitionPriceRegionStateCountry priceRegionDefinitionPriceRegionStateCountry in country)
+				PriceRegionDefinitionPriceRegionStateCountry[] countries = ((PriceRegionDefinitionPriceRegionState)_Data).Country;
+				foreach (PriceRegionDefinitionPriceRegionStateCountry country in countries)
 				{
-					if (Operators.CompareString(priceRegionDefinitionPriceRegionStateCountry.Caption, ACaption, TextCompare: false) == 0)
+					if (Operators.CompareString(country.Caption, ACaption, TextCompare: false) == 0)
 					{
-						return priceRegionDefinitionPriceRegionStateCountry.ID;
+						return country.ID;
 					}
-					text = GetCodeForCaption(priceRegionDefinitionPriceRegionStateCountry, ACaption);
-					if (!string.IsNullOrEmpty(text))
+					code = GetCodeForCaption(country, ACaption);
+					if (!string.IsNullOrEmpty(code))
 					{
-						return text;
+						return code;
 					}
 				}
 			}
 			if (_Data is PriceRegionDefinitionPriceRegionStateCountry)
 			{
-				PriceRegionDefinitionPriceRegionStateCountryRegion[] region = ((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region;
-				foreach (PriceRegionDefinitionPriceRegionStateCountryRegion priceRegionDefinitionPriceRegionStateCountryRegion in region)
+				PriceRegionDefinitionPriceRegionStateCountryRegion[] regions = ((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region;
+				foreach (PriceRegionDefinitionPriceRegionStateCountryRegion region in regions)
 				{
-					if (Operators.CompareString(priceRegionDefinitionPriceRegionStateCountryRegion.Caption, ACaption, TextCompare: false) == 0)
+					if (Operators.CompareString(region.Caption, ACaption, TextCompare: false) == 0)
 					{
-						return priceRegionDefinitionPriceRegionStateCountryRegion.ID;
+						return region.ID;
 					}
 				}
 			}
-			return text;
+			return code;
 		}
 
 		/// <summary>
@@ -103,7 +103,7 @@ namespace bp_DBDPriceRegion
 		/// </summary>
 		private static string GetCaptionForCode(object _Data, string ACode)
 		{
-			string text = string.Empty;
+			string caption = string.Empty;
 			if (_Data is PriceRegionDefinition)
 			{
 				PriceRegionDefinitionPriceRegionState state = GetState((PriceRegionDefinition)_Data);
@@ -113,41 +113,41 @@ namespace bp_DBDPriceRegion
 					{
 						return state.Caption;
 					}
-					text = GetCaptionForCode(state, ACode);
-					if (!string.IsNullOrEmpty(text))
+					caption = GetCaptionForCode(state, ACode);
+					if (!string.IsNullOrEmpty(caption))
 					{
-						return text;
+						return caption;
 					}
 				}
 			}
 			if (_Data is PriceRegionDefinitionPriceRegionState)
 			{
-				PriceRegionDefinitionPriceRegionStateCountry[] country = ((PriceRegionDefinitionPriceRegionState)_Data).Country;
-				foreach (PriceRegionDefinitionPriceRegionStateCountry priceRegionDefinitionPriceRegionStateCountry in country)
+				PriceRegionDefinitionPriceRegionStateCountry[] countries = ((PriceRegionDefinitionPriceRegionState)_Data).Country;
+				foreach (PriceRegionDefinitionPriceRegionStateCountry country in countries)
 				{
-					if (Operators.CompareString(priceRegionDefinitionPriceRegionStateCountry.ID, ACode, TextCompare: false) == 0)
+					if (Operators.CompareString(country.ID, ACode, TextCompare: false) == 0)
 					{
-						return priceRegionDefinitionPriceRegionStateCountry.Caption;
+						return country.Caption;
 					}
-					text = GetCaptionForCode(priceRegionDefinitionPriceRegionStateCountry, ACode);
-					if (!string.IsNullOrEmpty(text))
+					caption = GetCaptionForCode(country, ACode);
+					if (!string.IsNullOrEmpty(caption))
 					{
-						return text;
+						return caption;
 					}
 				}
 			}
 			if (_Data is PriceRegionDefinitionPriceRegionStateCountry)
 			{
-				PriceRegionDefinitionPriceRegionStateCountryRegion[] region = ((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region;
-				foreach (PriceRegionDefinitionPriceRegionStateCountryRegion priceRegionDefinitionPriceRegionStateCountryRegion in region)
+				PriceRegionDefinitionPriceRegionStateCountryRegion[] regions = ((PriceRegionDefinitionPriceRegionStateCountry)_Data).Region;
+				foreach (PriceRegionDefinitionPriceRegionStateCountryRegion region in regions)
 				{
-					if (Operators.CompareString(priceRegionDefinitionPriceRegionStateCountryRegion.ID, ACode, TextCompare: false) == 0)
+					if (Operators.CompareString(region.ID, ACode, TextCompare: false) == 0)
 					{
-						return priceRegionDefinitionPriceRegionStateCountryRegion.Caption;
+						return region.Caption;
 					}
 				}
 			}
-			return text;
+			return caption;
 		}
 	}
 }
