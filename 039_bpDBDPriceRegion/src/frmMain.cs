@@ -328,7 +328,7 @@ namespace bp_DBDPriceRegion
 			object[] items = _Data.Items;
 			foreach (object objectValue in items)
 			{
-				if (RuntimeHelpers.GetObjectValue(objectValue) is PriceRegionDefinitionPriceRegion)
+				if (objectValue is PriceRegionDefinitionPriceRegion)
 				{
 					result = ((PriceRegionDefinitionPriceRegion)objectValue).State.First();
 					break;
