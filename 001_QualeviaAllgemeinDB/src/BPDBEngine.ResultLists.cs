@@ -134,11 +134,11 @@ namespace Qualevia.Allgemein.DB
             bool f_Led = true;
             while (f_Reader.Read())
             {
-                var firstWhile = (parType)Activator.CreateInstance(typeof(parType));
-                firstWhile.FullDatabaseName = parFullDatabaseName;
+                var f_RowObj = (parType)Activator.CreateInstance(typeof(parType));
+                f_RowObj.FullDatabaseName = parFullDatabaseName;
 
-                firstWhile.CollOfExcludedFieldNames = parCollOfExcludedFieldNames;
-                firstWhile.CollOfTakeFieldNames = parCollOfTakeFieldNames;
+                f_RowObj.CollOfExcludedFieldNames = parCollOfExcludedFieldNames;
+                f_RowObj.CollOfTakeFieldNames = parCollOfTakeFieldNames;
 
                 foreach (DBFieldProp prop in f_FieldPropColl)
                 {
@@ -175,7 +175,7 @@ namespace Qualevia.Allgemein.DB
                             if (prop.IsBLOB)
                             {
                                 f_BuffByte = (byte[])f_Reader[f_Name];
-                                typeof(parType).GetProperty(f_Name).SetValue(firstWhile, f_BuffByte);
+                                typeof(parType).GetProperty(f_Name).SetValue(f_RowObj, f_BuffByte);
                             }
                             else
                             {
@@ -192,11 +192,11 @@ namespace Qualevia.Allgemein.DB
                                         {
                                             if (Conversions.ToInteger(f_Value) != 0)
                                             {
-                                                typeof(parType).GetProperty(f_Name).SetValue(firstWhile, true);
+                                                typeof(parType).GetProperty(f_Name).SetValue(f_RowObj, true);
                                             }
                                             else
                                             {
-                                                typeof(parType).GetProperty(f_Name).SetValue(firstWhile, false);
+                                                typeof(parType).GetProperty(f_Name).SetValue(f_RowObj, false);
                                             }
 
                                             f_bConvLogicalDone = false;
@@ -205,23 +205,23 @@ namespace Qualevia.Allgemein.DB
 
                                     if (f_bConvLogicalDone)
                                     {
-                                        typeof(parType).GetProperty(f_Name).SetValue(firstWhile, RuntimeHelpers.GetObjectValue(f_Value));
+                                        typeof(parType).GetProperty(f_Name).SetValue(f_RowObj, RuntimeHelpers.GetObjectValue(f_Value));
                                     }
                                 }
                                 catch (Exception ex)
                                 {
                                     if (dotNetTypToDBTypeString(prop).ToUpper() == "SMALLINT".ToUpper() && f_Value.GetType().Equals(typeof(int)))
                                     {
-                                        typeof(parType).GetProperty(f_Name).SetValue(firstWhile, Conversions.ToShort(f_Value));
+                                        typeof(parType).GetProperty(f_Name).SetValue(f_RowObj, Conversions.ToShort(f_Value));
                                     }
 
                                     if (FunktionenNET.bIstEntwicklungNET() & f_Led)
                                     {
                                         f_Led = false;
                                         _ = Interaction.MsgBox("Im GetTypedResultList() ist ein Zuweisungsfehler aufgetreten!!! Database: " +
-                                            firstWhile.FullDatabaseName +
+                                            f_RowObj.FullDatabaseName +
                                             " Tabelle: " +
-                                            firstWhile.TabellenName +
+                                            f_RowObj.TabellenName +
                                             " Feld: " +
                                             f_Name +
                                             " Vermutlich stimmen Datenbanktyp und BaseKlassenPropertyTyp nicht überein!\r\n" +
@@ -242,7 +242,7 @@ namespace Qualevia.Allgemein.DB
                             if (!(ex is IndexOutOfRangeException))
                             {
                                 _ = Interaction.MsgBox("BPDBEngine.GetTypedResultList: Fehler in Tabelle'" +
-                                    firstWhile.TabellenName +
+                                    f_RowObj.TabellenName +
                                     "' von Datenbank '" +
                                     parFullDatabaseName +
                                     "' Fehlermeldung: " +
@@ -267,9 +267,9 @@ namespace Qualevia.Allgemein.DB
                                 _ = Interaction.MsgBox("BPDBEngine.GetTypedResultList: Field '" +
                                     prop.Name +
                                     "' konnte in Table '" +
-                                    firstWhile.TabellenName +
+                                    f_RowObj.TabellenName +
                                     "' von Datenbank '" +
-                                    firstWhile.FullDatabaseName +
+                                    f_RowObj.FullDatabaseName +
                                     "' nicht angelegt werden.",
                                     MsgBoxStyle.SystemModal, "GetObjectResultList");
                                 return null;
@@ -278,9 +278,9 @@ namespace Qualevia.Allgemein.DB
                         else
                         {
                             _ = Interaction.MsgBox("Im Laden() ist ein Zuweisungsfehler aufgetreten!!! Database: " +
-                                firstWhile.FullDatabaseName +
+                                f_RowObj.FullDatabaseName +
                                 " Tabelle: " +
-                                firstWhile.TabellenName +
+                                f_RowObj.TabellenName +
                                 " Feld: " +
                                 prop.Name +
                                 " Vermutlich stimmen Datenbanktyp und BaseKlassenPropertyTyp nicht überein! Oder das Feld fehlt in der Tabelle!\r\n" +
@@ -290,7 +290,7 @@ namespace Qualevia.Allgemein.DB
                     }
                 }
                 
-                f_Liste.Add(firstWhile);
+                f_Liste.Add(f_RowObj);
             }
 
             f_Connection.Close();
@@ -426,11 +426,11 @@ namespace Qualevia.Allgemein.DB
             bool f_Led = true;
             while (f_Reader.Read())
             {
-                var firstWhile = (SingleDBObj)Activator.CreateInstance(parType);
-                firstWhile.FullDatabaseName = parFullDatabaseName;
+                var f_RowObj = (SingleDBObj)Activator.CreateInstance(parType);
+                f_RowObj.FullDatabaseName = parFullDatabaseName;
                 
-                firstWhile.CollOfExcludedFieldNames = parCollOfExcludedFieldNames;
-                firstWhile.CollOfTakeFieldNames = parCollOfTakeFieldNames;
+                f_RowObj.CollOfExcludedFieldNames = parCollOfExcludedFieldNames;
+                f_RowObj.CollOfTakeFieldNames = parCollOfTakeFieldNames;
                 
                 foreach (DBFieldProp prop in f_FieldPropColl)
                 {
@@ -467,7 +467,7 @@ namespace Qualevia.Allgemein.DB
                             if (prop.IsBLOB)
                             {
                                 f_BuffByte = (byte[])f_Reader[f_Name];
-                                parType.GetProperty(f_Name).SetValue(firstWhile, f_BuffByte);
+                                parType.GetProperty(f_Name).SetValue(f_RowObj, f_BuffByte);
                             }
                             else
                             {
@@ -484,11 +484,11 @@ namespace Qualevia.Allgemein.DB
                                         {
                                             if (Conversions.ToInteger(f_Value) != 0)
                                             {
-                                                parType.GetProperty(f_Name).SetValue(firstWhile, true);
+                                                parType.GetProperty(f_Name).SetValue(f_RowObj, true);
                                             }
                                             else
                                             {
-                                                parType.GetProperty(f_Name).SetValue(firstWhile, false);
+                                                parType.GetProperty(f_Name).SetValue(f_RowObj, false);
                                             }
 
                                             f_bConvLogicalDone = false;
@@ -497,23 +497,23 @@ namespace Qualevia.Allgemein.DB
 
                                     if (f_bConvLogicalDone)
                                     {
-                                        parType.GetProperty(f_Name).SetValue(firstWhile, RuntimeHelpers.GetObjectValue(f_Value));
+                                        parType.GetProperty(f_Name).SetValue(f_RowObj, RuntimeHelpers.GetObjectValue(f_Value));
                                     }
                                 }
                                 catch (Exception ex)
                                 {
                                     if (dotNetTypToDBTypeString(prop).ToUpper() == "SMALLINT".ToUpper() && f_Value.GetType().Equals(typeof(int)))
                                     {
-                                        parType.GetProperty(f_Name).SetValue(firstWhile, Conversions.ToShort(f_Value));
+                                        parType.GetProperty(f_Name).SetValue(f_RowObj, Conversions.ToShort(f_Value));
                                     }
 
                                     if (FunktionenNET.bIstEntwicklungNET() & f_Led)
                                     {
                                         f_Led = false;
                                         _ = Interaction.MsgBox("Im GetObjektResultList() ist ein Zuweisungsfehler aufgetreten!!! Database: " +
-                                            firstWhile.FullDatabaseName +
+                                            f_RowObj.FullDatabaseName +
                                             " Tabelle: " +
-                                            firstWhile.TabellenName +
+                                            f_RowObj.TabellenName +
                                             " Feld: " +
                                             f_Name +
                                             " Vermutlich stimmen Datenbanktyp und BaseKlassenPropertyTyp nicht überein!\r\n" +
@@ -549,9 +549,9 @@ namespace Qualevia.Allgemein.DB
                                     _ = Interaction.MsgBox("BPDBEngine.GetObjectResultList: Field '" +
                                         prop.Name +
                                         "' konnte in Table '" +
-                                        firstWhile.TabellenName +
+                                        f_RowObj.TabellenName +
                                         "' von Datenbank '" +
-                                        firstWhile.FullDatabaseName +
+                                        f_RowObj.FullDatabaseName +
                                         "' nicht angelegt werden.",
                                         MsgBoxStyle.SystemModal, "GetObjectResultList");
                                     return null;
@@ -560,7 +560,7 @@ namespace Qualevia.Allgemein.DB
                             else
                             {
                                 _ = Interaction.MsgBox("BPDBEngine.GetObjectResultList: Fehler in Tabelle'" +
-                                    firstWhile.TabellenName +
+                                    f_RowObj.TabellenName +
                                     "' von Datenbank '" +
                                     parFullDatabaseName +
                                     "' Fehlermeldung: " +
@@ -572,9 +572,9 @@ namespace Qualevia.Allgemein.DB
                         else
                         {
                             _ = Interaction.MsgBox("Im Laden() ist ein Zuweisungsfehler aufgetreten!!! Database: " +
-                                firstWhile.FullDatabaseName +
+                                f_RowObj.FullDatabaseName +
                                 " Tabelle: " +
-                                firstWhile.TabellenName +
+                                f_RowObj.TabellenName +
                                 " Feld: " +
                                 prop.Name +
                                 " Vermutlich stimmen Datenbanktyp und BaseKlassenPropertyTyp nicht überein! Oder das Feld fehlt in der Tabelle!\r\n" +
@@ -584,7 +584,7 @@ namespace Qualevia.Allgemein.DB
                     }
                 }
                 
-                f_Liste.Add(firstWhile);
+                f_Liste.Add(f_RowObj);
             }
 
             f_Connection.Close();
@@ -717,11 +717,11 @@ namespace Qualevia.Allgemein.DB
             bool f_Led = true;
             while (f_Reader.Read())
             {
-                var firstWhile = (SingleDBObj)Activator.CreateInstance(parType);
-                firstWhile.FullDatabaseName = parFullDatabaseName;
+                var f_RowObj = (SingleDBObj)Activator.CreateInstance(parType);
+                f_RowObj.FullDatabaseName = parFullDatabaseName;
                 
-                firstWhile.CollOfExcludedFieldNames = parCollOfExcludedFieldNames;
-                firstWhile.CollOfTakeFieldNames = parCollOfTakeFieldNames;
+                f_RowObj.CollOfExcludedFieldNames = parCollOfExcludedFieldNames;
+                f_RowObj.CollOfTakeFieldNames = parCollOfTakeFieldNames;
                 
                 // Objekt zuweisen (aus der Datenbank auslesen)
                 // Assigning Object(out of the Database)
@@ -760,7 +760,7 @@ namespace Qualevia.Allgemein.DB
                             if (prop.IsBLOB)
                             {
                                 f_BuffByte = (byte[])f_Reader[f_Name];
-                                parType.GetProperty(f_Name).SetValue(firstWhile, f_BuffByte);
+                                parType.GetProperty(f_Name).SetValue(f_RowObj, f_BuffByte);
                             }
                             else
                             {
@@ -777,11 +777,11 @@ namespace Qualevia.Allgemein.DB
                                         {
                                             if (Conversions.ToInteger(f_Value) != 0)
                                             {
-                                                parType.GetProperty(f_Name).SetValue(firstWhile, true);
+                                                parType.GetProperty(f_Name).SetValue(f_RowObj, true);
                                             }
                                             else
                                             {
-                                                parType.GetProperty(f_Name).SetValue(firstWhile, false);
+                                                parType.GetProperty(f_Name).SetValue(f_RowObj, false);
                                             }
 
                                             f_bConvLogicalDone = false;
@@ -790,7 +790,7 @@ namespace Qualevia.Allgemein.DB
 
                                     if (f_bConvLogicalDone)
                                     {
-                                        parType.GetProperty(f_Name).SetValue(firstWhile, RuntimeHelpers.GetObjectValue(f_Value));
+                                        parType.GetProperty(f_Name).SetValue(f_RowObj, RuntimeHelpers.GetObjectValue(f_Value));
                                     }
                                 }
                                 catch (Exception ex)
@@ -798,7 +798,7 @@ namespace Qualevia.Allgemein.DB
 
                                     if (dotNetTypToDBTypeString(prop).ToUpper() == "SMALLINT".ToUpper() && f_Value.GetType().Equals(typeof(int)))
                                     {
-                                        parType.GetProperty(f_Name).SetValue(firstWhile, Conversions.ToShort(f_Value));
+                                        parType.GetProperty(f_Name).SetValue(f_RowObj, Conversions.ToShort(f_Value));
                                     }
 
                                     // Zum Aufspüren, von Fehlern in den Feldinhalten!!!
@@ -806,9 +806,9 @@ namespace Qualevia.Allgemein.DB
                                     {
                                         f_Led = false;
                                         _ = Interaction.MsgBox("Im GetObjektResultColl() ist ein Zuweisungsfehler aufgetreten!!! Database: " +
-                                            firstWhile.FullDatabaseName +
+                                            f_RowObj.FullDatabaseName +
                                             " Tabelle: " +
-                                            firstWhile.TabellenName +
+                                            f_RowObj.TabellenName +
                                             " Feld: " +
                                             f_Name +
                                             " Vermutlich stimmen Datenbanktyp und BaseKlassenPropertyTyp nicht überein!\r\n" +
@@ -830,7 +830,7 @@ namespace Qualevia.Allgemein.DB
                             if (!(ex is IndexOutOfRangeException))
                             {
                                 _ = Interaction.MsgBox("BPDBEngine.GetObjectResultColl: Fehler in Tabelle'" +
-                                    firstWhile.TabellenName +
+                                    f_RowObj.TabellenName +
                                     "' von Datenbank '" +
                                     parFullDatabaseName +
                                     "' Fehlermeldung: " +
@@ -855,9 +855,9 @@ namespace Qualevia.Allgemein.DB
                                 _ = Interaction.MsgBox("BPDBEngine.GetObjectResultColl: Field '" +
                                     prop.Name +
                                     "' konnte in Table '" +
-                                    firstWhile.TabellenName +
+                                    f_RowObj.TabellenName +
                                     "' von Datenbank '" +
-                                    firstWhile.FullDatabaseName +
+                                    f_RowObj.FullDatabaseName +
                                     "' nicht angelegt werden.",
                                     MsgBoxStyle.OkOnly, null);
                                 return null;
@@ -866,9 +866,9 @@ namespace Qualevia.Allgemein.DB
                         else
                         {
                             _ = Interaction.MsgBox("Im Laden() ist ein Zuweisungsfehler aufgetreten!!! Database: " +
-                                firstWhile.FullDatabaseName +
+                                f_RowObj.FullDatabaseName +
                                 " Tabelle: " +
-                                firstWhile.TabellenName +
+                                f_RowObj.TabellenName +
                                 " Feld: " +
                                 prop.Name +
                                 " Vermutlich stimmen Datenbanktyp und BaseKlassenPropertyTyp nicht überein! Oder das Feld fehlt in der Tabelle!\r\n" +
@@ -878,7 +878,7 @@ namespace Qualevia.Allgemein.DB
                     }
                 }
                 
-                f_Liste.Add( firstWhile);
+                f_Liste.Add( f_RowObj);
             }
 
             f_Connection.Close();
