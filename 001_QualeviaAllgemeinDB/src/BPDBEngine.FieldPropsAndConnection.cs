@@ -253,7 +253,7 @@ namespace Qualevia.Allgemein.DB
 
             // The shared builder state is reset on every call, so the previous statement's
             // fragments must not be relied on after this.
-            if (DBMode >= 2L)
+            if (DBMode >= DBSERVER_MSSQL)
             {
                 mvarFelder = "";
                 mvarTabellen = "";

@@ -56,7 +56,7 @@ namespace Qualevia.Allgemein.DB
                 // The connection is closed before TableExist and CreateTable run, so those calls
                 // and the recursive load do not share this connection.
                 tmpConn.Close();
-                if (BPDBEngine.DBMode == 1)
+                if (BPDBEngine.DBMode == DBACCESS)
                 {
                     if (!BPDBEngine.TableExist(parDBObj.FullDatabaseName, parDBObj.TabellenName))
                     {
@@ -156,7 +156,7 @@ namespace Qualevia.Allgemein.DB
                                         bool bNormal = true;
                                         // nur in Access werden die meist mit 0 und 1 gefüllten int Felder als bit dargestellt
                                         // in Server können da alle vorkommen wegen BP_SPez_LV_der_Blatts, die das in Server gehaltene Array vorher umsetzen
-                                        if (BPDBEngine.DBMode == 2 && Operators.CompareString(BPDBEngine.dotNetTypToDBTypeString(tmpDBFieldProp).ToUpper(), "bit".ToUpper(), false) == 0)
+                                        if (BPDBEngine.DBMode == DBSERVER_MSSQL && Operators.CompareString(BPDBEngine.dotNetTypToDBTypeString(tmpDBFieldProp).ToUpper(), "bit".ToUpper(), false) == 0)
                                         {
                                             if (Conversions.ToInteger(RuntimeHelpers.GetObjectValue(oValue)) != 0)
                                             {
@@ -200,7 +200,7 @@ namespace Qualevia.Allgemein.DB
                             {
                                 ProjectData.SetProjectError(ex);
                                 // Only a missing field (IndexOutOfRange) is created; any other error is reported below.
-                                if (BPDBEngine.DBMode == 1 && ex is IndexOutOfRangeException)
+                                if (BPDBEngine.DBMode == DBACCESS && ex is IndexOutOfRangeException)
                                 {
                                     try
                                     {
@@ -260,7 +260,7 @@ namespace Qualevia.Allgemein.DB
                                 tmpDBObjType.GetProperty(tmpDBFieldProp.Name).SetValue(parDBObj, "", null);
                             }
                         }
-                        else if (BPDBEngine.DBMode == 1)
+                        else if (BPDBEngine.DBMode == DBACCESS)
                         {
                             try
                             {

@@ -75,7 +75,7 @@ namespace Qualevia.Allgemein.DB
                 {
                     return Strings.Mid(sSQL, 2);
                 }
-                if (DBMode < 2L)
+                if (DBMode < DBSERVER_MSSQL)
                 {
                     return sSQL;
                 }

@@ -66,7 +66,7 @@ namespace Qualevia.Allgemein.DB
                 // Kommt bei eigentlich genullten Klassen zum Anlegen von neuen Tabellen schon beim ersten GetTypedResultList()
                 
                 var f_Obj1 = (parType)Activator.CreateInstance(typeof(parType));
-                if (DBMode == 1)
+                if (DBMode == DBACCESS)
                 {
                     // Hier muss nun die Tabelle (in Access) angelegt werden
                     // Wenn nullte Zeile in TypedResult genutzt, darf DB nicht gelocked sein!
@@ -186,7 +186,7 @@ namespace Qualevia.Allgemein.DB
                                     bool f_bConvLogicalDone = true;
 
                                     // [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
-                                    if (DBMode == 2)
+                                    if (DBMode == DBSERVER_MSSQL)
                                     {
                                         if (dotNetTypToDBTypeString(prop).ToUpper() == "bit".ToUpper())
                                         {
@@ -236,7 +236,7 @@ namespace Qualevia.Allgemein.DB
                     {
                         // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
-                        if (DBMode == 1)
+                        if (DBMode == DBACCESS)
                         {
                             // Nur bei IndexOutOfRange fehlt das Feld, sonst Fehler melden
                             if (!(ex is IndexOutOfRangeException))
@@ -356,7 +356,7 @@ namespace Qualevia.Allgemein.DB
                 // Kommt bei eigentlich genullten Klassen zum Anlegen von neuen Tabellen schon beim ersten GetTypedResultList()
                 
                 var innerObj = (SingleDBObj)Activator.CreateInstance(parType);
-                if (DBMode == 1)
+                if (DBMode == DBACCESS)
                 {
                     // Hier muss nun die Tabelle (in Access) angelegt werden
                     // Wenn nullte Zeile in TypedResult genutzt, darf DB nicht gelocked sein!
@@ -478,7 +478,7 @@ namespace Qualevia.Allgemein.DB
                                     bool f_bConvLogicalDone = true;
 
                                     // [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
-                                    if (DBMode == 2)
+                                    if (DBMode == DBSERVER_MSSQL)
                                     {
                                         if (dotNetTypToDBTypeString(prop).ToUpper() == "bit".ToUpper())
                                         {
@@ -528,7 +528,7 @@ namespace Qualevia.Allgemein.DB
                     {
                         // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
-                        if (DBMode == 1)
+                        if (DBMode == DBACCESS)
                         {
                             // F3.04.25: Bei Field-Exceptions die Exception auf
                             // IndexOutOfRange prüfen, dann Felder hinzufügen
@@ -648,7 +648,7 @@ namespace Qualevia.Allgemein.DB
             if (f_Reader is null)
             {
                 var obj = (SingleDBObj)Activator.CreateInstance(parType);
-                if (DBMode == 1)
+                if (DBMode == DBACCESS)
                 {
                     // Hier muss nun die Tabelle (in Access) angelegt werden
                     // Wenn nullte Zeile in TypedResult genutzt, darf DB nicht gelocked sein!
@@ -771,7 +771,7 @@ namespace Qualevia.Allgemein.DB
                                     bool f_bConvLogicalDone = true;
 
                                     // [bit]-Type muss bei Serververbindung auf [bool!] convertiert werden, sonst knallts!!!
-                                    if (DBMode == 2)
+                                    if (DBMode == DBSERVER_MSSQL)
                                     {
                                         if (dotNetTypToDBTypeString(prop).ToUpper() == "bit".ToUpper())
                                         {
@@ -824,7 +824,7 @@ namespace Qualevia.Allgemein.DB
 
                         // Bei Tabellenänderungen (DBBase) werden einfach die
                         // Felder angelegt und der SQL erneut über die Routine aufgerufen
-                        if (DBMode == 1)
+                        if (DBMode == DBACCESS)
                         {
                             // Nur bei IndexOutOfRange fehlt das Feld, sonst Fehler melden
                             if (!(ex is IndexOutOfRangeException))

@@ -222,7 +222,7 @@ namespace Qualevia.Allgemein.DB
 
 			try
 			{
-				if (DBMode != 1L)
+				if (DBMode != DBACCESS)
 				{
 					if (!System.IO.File.Exists(parDateiname))
 					{
@@ -318,7 +318,7 @@ namespace Qualevia.Allgemein.DB
 			string strFinalSize = "";
 			string strSql;
 
-			if (DBMode != 1L)
+			if (DBMode != DBACCESS)
 			{
 				try
 				{
@@ -363,7 +363,7 @@ namespace Qualevia.Allgemein.DB
 
 			// This check requires DBMode above 1, unlike the other methods here, which only
 			// exclude 1.
-			if (DBMode > 1L)
+			if (DBMode > DBACCESS)
 			{
 				if (FunktionenNET.bIstEntwicklungNET() && Operators.CompareString(parDateiTyp.Trim(), "", false) == 0)
 					Interaction.MsgBox("Server_FileExistsInBPFiles - Dateityp ist leer!", MsgBoxStyle.SystemModal, "bIstEntwicklungNET");
@@ -647,7 +647,7 @@ namespace Qualevia.Allgemein.DB
 			bool functionReturnValue = false;
 			try
 			{
-				if (GETDBMode() > 1L)
+				if (GETDBMode() > DBACCESS)
 				{
 					strSql = "SELECT * FROM Vorlagen WHERE Filename = '" + EscapeSqlText(parSicherungsName) + "'";
 					if (SetUpSELECT("DUMMY.BP3DB", strSql).Count > 0)

@@ -41,7 +41,7 @@ namespace Qualevia.Allgemein.DB
             try
             {
 
-                if (GETDBMode() == 1L)
+                if (GETDBMode() == DBACCESS)
                 {
                     return false;
                 }
@@ -557,7 +557,7 @@ namespace Qualevia.Allgemein.DB
             OleDbConnection conn = null;
             try
             {
-                if (GETDBMode() == 1L)
+                if (GETDBMode() == DBACCESS)
                 {
                     return false;
                 }
@@ -634,7 +634,7 @@ namespace Qualevia.Allgemein.DB
         {
             try
             {
-                if (GETDBMode() == 1L)
+                if (GETDBMode() == DBACCESS)
                 {
                     return false;
                 }
@@ -682,7 +682,7 @@ namespace Qualevia.Allgemein.DB
         public static bool IsServerReachable()
         {
             // Mode 1 is treated as reachable without a connection attempt.
-            if (DBMode == 1L)
+            if (DBMode == DBACCESS)
             {
                 return true;
             }

@@ -180,7 +180,7 @@ namespace Qualevia.Allgemein.DB
             var FeldInhaltStr = parFeldinhalt;
             FeldInhaltStr = FeldInhaltStr.Replace("\0", "");
             string result;
-            if ((DBMode > 1L))
+            if ((DBMode > DBACCESS))
             {
                 FeldInhaltStr = FeldInhaltStr.Replace("'", Conversions.ToString(Strings.Chr(158)) + "§");
                 FeldInhaltStr = FeldInhaltStr.Replace(Conversions.ToString(Strings.Chr(158)) + "§", "''");
@@ -217,7 +217,7 @@ namespace Qualevia.Allgemein.DB
         }
         public static void CreateField(string parFullDatabaseName, string parTablename, DBFieldProp parDBField)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("CreateField sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName +
                     " Tabelle: " + parTablename + " Field: " + parDBField.Name, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
@@ -255,7 +255,7 @@ namespace Qualevia.Allgemein.DB
         }
         public static void CreateTable(string parFullDatabaseName, string parTablename, ICollection parDBFieldCol)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("CreateTable sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName + 
                     " Tabellenname: " + parTablename, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
@@ -334,7 +334,7 @@ namespace Qualevia.Allgemein.DB
         }
         public static void CreateField(string parFullDatabaseName, string parTablename, string parFieldname, string parTypeName, object parDefaultValue, bool parIsRequired, bool parIndex, bool parUnique)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("CreateField sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName + " Tabelle: " + parTablename + " Field: " + parFieldname + " TypeName: " + parTypeName, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
             }
@@ -403,7 +403,7 @@ namespace Qualevia.Allgemein.DB
         }
         public static void CreateIndex(string parFullDatabaseName, string parTablename, string parFields, string parIdxName, bool parUnique)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("CreateIndex sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName + " Tabelle: " + parTablename + " Fields: " + parFields, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
             }
@@ -437,7 +437,7 @@ namespace Qualevia.Allgemein.DB
         }
         public static bool TableExist(string parFullDatabaseName, string parTablename)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("TableExist sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName + 
                     " Tabelle: " + parTablename, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
@@ -470,7 +470,7 @@ namespace Qualevia.Allgemein.DB
         }
         private static bool FieldExistAlt(string parFullDatabaseName, string parTablename, string parFieldname)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("FieldExistAlt sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName + " Tabelle: " + parTablename + " Fields: " + parFieldname, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
             }
@@ -515,7 +515,7 @@ namespace Qualevia.Allgemein.DB
         }
         public static bool FieldExist(string parFullDatabaseName, string parTablename, string parFieldname)
         {
-            if ((DBMode != 1L))
+            if ((DBMode != DBACCESS))
             {
                 Interaction.MsgBox("FieldExist sollte im SERVER-Mode nicht durchlaufen werden!!! DB: " + parFullDatabaseName + " Tabelle: " + parTablename + " Fields: " + parFieldname, MsgBoxStyle.SystemModal, "JONAS Bescheid geben");
             }
@@ -554,13 +554,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "YESNO";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "bit";
                         break;
@@ -580,13 +580,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "DateTime";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "datetime";
                         break;
@@ -606,13 +606,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "Long";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "int";
                         break;
@@ -632,13 +632,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "SMALLINT";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "smallint";
                         break;
@@ -660,13 +660,13 @@ namespace Qualevia.Allgemein.DB
                 {
                     switch (DBMode)
                     {
-                        case 1L:
+                        case DBACCESS:
                         {
                             result = "Memo";
                             break;
                         }
 
-                        case 2L:
+                        case DBSERVER_MSSQL:
                         {
                             result = "ntext";
                             break;
@@ -684,13 +684,13 @@ namespace Qualevia.Allgemein.DB
                 {
                     switch (DBMode)
                     {
-                        case 1L:
+                        case DBACCESS:
                         {
                             result = "Text(" + Conversions.ToString(parDBFieldProp.LenText) + ")";
                             break;
                         }
 
-                        case 2L:
+                        case DBSERVER_MSSQL:
                         {
                             result = "nvarchar(" + Conversions.ToString(parDBFieldProp.LenText) + ")";
                             break;
@@ -711,13 +711,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "Text(" + Conversions.ToString(1) + ")";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "nvarchar(" + Conversions.ToString(1) + ")";
                         break;
@@ -737,13 +737,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "Currency";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "money";
                         break;
@@ -763,13 +763,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "Single";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "real";
                         break;
@@ -789,13 +789,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "Double";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "float";
                         break;
@@ -814,13 +814,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "Byte";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "tinyint";
                         break;
@@ -839,13 +839,13 @@ namespace Qualevia.Allgemein.DB
             {
                 switch (DBMode)
                 {
-                    case 1L:
+                    case DBACCESS:
                     {
                         result = "OLEObject";
                         break;
                     }
 
-                    case 2L:
+                    case DBSERVER_MSSQL:
                     {
                         result = "image";
                         break;

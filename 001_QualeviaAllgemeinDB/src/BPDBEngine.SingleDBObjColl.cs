@@ -60,7 +60,7 @@ namespace Qualevia.Allgemein.DB
                 // Only in DBMode 1 is a missing table created on the fly. After creating it, the
                 // method calls itself once with the same arguments and returns 0, so the inner
                 // call's result is discarded.
-                if (DBMode == 1L)
+                if (DBMode == DBACCESS)
                 {
                     // Prüfen, ob Tabelle existiert
                     if (!TableExist(firstObj.FullDatabaseName, firstObj.TabellenName))
@@ -162,7 +162,7 @@ namespace Qualevia.Allgemein.DB
                                         // DBMode 2 maps values for the server: VID is forced to
                                         // the connection's VID, DateTime with year 1 is treated as
                                         // unset, and bool becomes -1 or 0.
-                                        if (DBMode == 2L)
+                                        if (DBMode == DBSERVER_MSSQL)
                                         {
                                             if (sFieldName.ToUpper() == "VID".ToUpper())
                                             {
@@ -649,7 +649,7 @@ namespace Qualevia.Allgemein.DB
             }
             catch (Exception exception)
             {
-                if (DBMode == 1L)
+                if (DBMode == DBACCESS)
                 {
                     if (!TableExist(firstObj.FullDatabaseName, firstObj.TabellenName))
                     {

@@ -97,8 +97,8 @@ namespace Qualevia.Allgemein.DB
 			// DB_Mode comes from the ini file and defaults to 1 (DBACCESS). Any value of 2 or more
 			// counts as server mode for the connection string, but other branches test for exactly
 			// 1 or 2.
-			BPDBEngine.DBMode = Conversions.ToLong(ModBpIniNET.Bechwin_Eintrag(ref Section, ref Key, 1L).ToString());
-			bool bServerMode = BPDBEngine.DBMode >= 2L;
+			BPDBEngine.DBMode = Conversions.ToLong(ModBpIniNET.Bechwin_Eintrag(ref Section, ref Key, DBACCESS).ToString());
+			bool bServerMode = BPDBEngine.DBMode >= DBSERVER_MSSQL;
 			Section = "Allg-Opts";
 			Key = "DB_Connectionstring";
 			// The server connection string is read only in server mode. In Access mode it stays
@@ -152,7 +152,7 @@ namespace Qualevia.Allgemein.DB
 				// The table is created and the save retried only in Access mode, and only when the
 				// table does not exist. Every other fill error shows a message and returns without
 				// saving.
-				if (BPDBEngine.DBMode == 1L)
+				if (BPDBEngine.DBMode == DBACCESS)
 				{
 					if (!BPDBEngine.TableExist(parDBObj.FullDatabaseName, parDBObj.TabellenName))
 					{
@@ -262,7 +262,7 @@ namespace Qualevia.Allgemein.DB
 										try
 										{
 											bool bNormal = true;
-											if (BPDBEngine.DBMode == 2L)
+											if (BPDBEngine.DBMode == DBSERVER_MSSQL)
 											{
 												// In server mode the VID column always gets the
 												// connection's VID, whatever value the object holds.
@@ -408,7 +408,7 @@ namespace Qualevia.Allgemein.DB
 										try
 										{
 											bool bNormal = true;
-											if (BPDBEngine.DBMode == 2L)
+											if (BPDBEngine.DBMode == DBSERVER_MSSQL)
 											{
 												if (Operators.CompareString(sFieldName.ToUpper(), "VID".ToUpper(), false) == 0)
 												{

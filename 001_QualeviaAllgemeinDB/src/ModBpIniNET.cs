@@ -160,7 +160,7 @@ namespace Qualevia.Allgemein.DB;
 				}
 				// In DB modes above 1, unless the wrapper is refused, the API name is replaced by
 				// a self-built one in the temp folder.
-				if (BPDBEngine.GETDBMode() > 1L & !parDontUseWrapper)
+				if (BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS & !parDontUseWrapper)
 				{
 					VBMath.Randomize();
 					sTempFileName = Interaction.Environ("tmp");
