@@ -411,8 +411,7 @@ namespace Qualevia.Allgemein.DB
                         // parVID 0.
                         RS = Cmd.ExecuteReader(CommandBehavior.SingleRow);
                         RS.Read();
-                        object IDO = RS["ID"];
-                        parVID = Conversions.ToInteger(IDO);
+                        parVID = Conversions.ToInteger(RS["ID"]);
                     }
                     catch (Exception ex)
                     {
