@@ -71,10 +71,10 @@ namespace bp_DBDPriceRegion
 		public string GetPriceRegion(string ADefault)
 		{
 			string priceRegion = ADefault;
-			frmMain frmMain = new frmMain(_Data, ADefault);
-			if (frmMain.ShowDialog() == DialogResult.OK)
+			frmMain dialog = new frmMain(_Data, ADefault);
+			if (dialog.ShowDialog() == DialogResult.OK)
 			{
-				priceRegion = frmMain.PriceRegion;
+				priceRegion = dialog.PriceRegion;
 			}
 			return priceRegion;
 		}
