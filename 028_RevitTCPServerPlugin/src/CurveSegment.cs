@@ -184,21 +184,21 @@ namespace RevitTCPServerPlugin
         {
             CurveArray curveArray = new CurveArray();
             double length1 = 5000;
-            bool flag = false;
+            bool addExtensions = false;
 
             if (isMissing)
             {
                 if (isMembraneMember)
                 {
-                    flag = true;
+                    addExtensions = true;
                 }
             }
             else
             {
-                flag = true;
+                addExtensions = true;
             }
 
-            if (flag)
+            if (addExtensions)
             {
                 if (isInner)
                 {
@@ -479,13 +479,13 @@ namespace RevitTCPServerPlugin
         /// </summary>
         public bool IsIdentical(Curve c1, Curve c2)
         {
-            bool flag = RevitTCPServerPlugin.AlmostEqual(c1.Evaluate(0.5, true), c2.Evaluate(0.5, true));
+            bool midpointsMatch = RevitTCPServerPlugin.AlmostEqual(c1.Evaluate(0.5, true), c2.Evaluate(0.5, true));
 
-            if ((RevitTCPServerPlugin.GetEndPoint(c1, 0).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 0)) && RevitTCPServerPlugin.GetEndPoint(c1, 1).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 1))) && flag)
+            if ((RevitTCPServerPlugin.GetEndPoint(c1, 0).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 0)) && RevitTCPServerPlugin.GetEndPoint(c1, 1).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 1))) && midpointsMatch)
 
                 return true;
             else
-                return RevitTCPServerPlugin.GetEndPoint(c1, 0).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 1)) && RevitTCPServerPlugin.GetEndPoint(c1, 1).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 0)) && flag;
+                return RevitTCPServerPlugin.GetEndPoint(c1, 0).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 1)) && RevitTCPServerPlugin.GetEndPoint(c1, 1).IsAlmostEqualTo(RevitTCPServerPlugin.GetEndPoint(c2, 0)) && midpointsMatch;
         }
 
         /// <summary>

@@ -59,12 +59,12 @@ namespace RevitTCPServerPlugin
         /// </summary>
         public List<XYZ> GetTerrainPointsWithoutPeaks(UV bereich)
         {
-            double num = 0.1;
+            double Offset = 0.1;
             List<XYZ> xyzList1 = new List<XYZ>();
             List<XYZ> xyzList2 = new List<XYZ>();
             foreach (Line contourLine in this.contourLines)
             {
-                if (RevitTCPServerPlugin.GetEndPoint(contourLine, 0).Z + num >= bereich.U && RevitTCPServerPlugin.GetEndPoint(contourLine, 0).Z - num <= bereich.V)
+                if (RevitTCPServerPlugin.GetEndPoint(contourLine, 0).Z + Offset >= bereich.U && RevitTCPServerPlugin.GetEndPoint(contourLine, 0).Z - Offset <= bereich.V)
                 {
                     xyzList1.Add(RevitTCPServerPlugin.GetEndPoint(contourLine, 0));
                     xyzList1.Add(RevitTCPServerPlugin.GetEndPoint(contourLine, 1));

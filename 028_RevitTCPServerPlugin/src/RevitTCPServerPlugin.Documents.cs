@@ -500,8 +500,8 @@ namespace RevitTCPServerPlugin
 
         public static void SetActiveViewWithoutSending()
         {
-            String num = RTCPS.schedule;
-            num = num.ToUpper();
+            String scheduleText = RTCPS.schedule;
+            scheduleText = scheduleText.ToUpper();
             string fileName = Path.GetFileName(command.filePath).ToUpper();
             WindowHandle mainWin = new WindowHandle(GetMainWindowHandle(m_revit));
             if (mainWin != null)
@@ -524,7 +524,7 @@ namespace RevitTCPServerPlugin
                         foreach (var j in childList3)
                         {
                             String windowText = GetText(j).ToUpper();
-                            if (!windowText.Contains(num) && windowText.Contains(fileName))
+                            if (!windowText.Contains(scheduleText) && windowText.Contains(fileName))
                             {
                                 // minimize, then maximize to bring the view to the front
                                 ShowWindow(j, 2);
@@ -540,8 +540,8 @@ namespace RevitTCPServerPlugin
         
         public static void SetActiveView()
         {
-            String num = RTCPS.schedule;
-            num = num.ToUpper();
+            String scheduleText = RTCPS.schedule;
+            scheduleText = scheduleText.ToUpper();
             string fileName = Path.GetFileName(command.filePath).ToUpper();
             WindowHandle mainWin = new WindowHandle(GetMainWindowHandle(m_revit));
             if (mainWin != null)
@@ -564,7 +564,7 @@ namespace RevitTCPServerPlugin
                         foreach (var j in childList3)
                         {
                             String windowText = GetText(j).ToUpper();
-                            if (!windowText.Contains(num) && windowText.Contains(fileName))
+                            if (!windowText.Contains(scheduleText) && windowText.Contains(fileName))
                             {
                                 // minimize, then maximize to bring the view to the front
                                 ShowWindow(j, 2);

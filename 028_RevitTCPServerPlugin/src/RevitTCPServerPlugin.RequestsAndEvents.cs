@@ -828,29 +828,29 @@ namespace RevitTCPServerPlugin
             if (hWndRevit != null)
             {
                 List<IntPtr> directChildren = GetDirectChildWindows(hWndRevit.Handle);
-                foreach (IntPtr item in directChildren)
+                foreach (IntPtr mdiChild in directChildren)
                 { 
                     // viewPlanMuMScaleDefault is used both as the buffer capacity for the class
                     // name and as the maximum length passed to GetClass.
                     System.Text.StringBuilder sbClass = new System.Text.StringBuilder(viewPlanMuMScaleDefault);
-                    int lenClass = GetClass(item, sbClass, viewPlanMuMScaleDefault);
+                    int lenClass = GetClass(mdiChild, sbClass, viewPlanMuMScaleDefault);
                     if (sbClass.ToString().Contains("MDIClient"))
                     {
-                        List<IntPtr> viewWindows = GetDirectChildWindows(item);
+                        List<IntPtr> viewWindows = GetDirectChildWindows(mdiChild);
                         List<IntPtr> viewWindowsWithText = new List<IntPtr>();
-                        foreach (IntPtr item2 in viewWindows)
+                        foreach (IntPtr viewWindow in viewWindows)
                         {
                             // Windows whose titles are three characters or shorter are skipped and
                             // not counted as view windows.
-                            if (GetWindowTextLength(item2) > 3)
+                            if (GetWindowTextLength(viewWindow) > 3)
                             {
-                                viewWindowsWithText.Add(item2);
+                                viewWindowsWithText.Add(viewWindow);
                             }
                         }
-                        foreach (IntPtr item2 in viewWindowsWithText)
+                        foreach (IntPtr viewWindow in viewWindowsWithText)
                         {
-                            IntPtr topWindow = GetTopWindow(item);
-                            if (topWindow.ToInt32() == item2.ToInt32())
+                            IntPtr topWindow = GetTopWindow(mdiChild);
+                            if (topWindow.ToInt32() == viewWindow.ToInt32())
                             {
                                 result = topWindow;
                                 return result;
@@ -872,18 +872,18 @@ namespace RevitTCPServerPlugin
             if (hWndRevit != null)
             {
                 List<IntPtr> directChildren = GetDirectChildWindows(hWndRevit.Handle);
-                foreach (IntPtr item in directChildren)
+                foreach (IntPtr mdiChild in directChildren)
                 {
                     System.Text.StringBuilder sbClass = new System.Text.StringBuilder(viewPlanMuMScaleDefault);
-                    int lenClass = GetClass(item, sbClass, viewPlanMuMScaleDefault);
+                    int lenClass = GetClass(mdiChild, sbClass, viewPlanMuMScaleDefault);
                     if (sbClass.ToString().Contains("MDIClient"))
                     {
-                        List<IntPtr> viewWindows = GetDirectChildWindows(item);
-                        foreach (IntPtr item2 in viewWindows)
+                        List<IntPtr> viewWindows = GetDirectChildWindows(mdiChild);
+                        foreach (IntPtr viewWindow in viewWindows)
                         {
-                            if (GetWindowTextLength(item2) > 3)
+                            if (GetWindowTextLength(viewWindow) > 3)
                             {
-                                result.Add(item2);
+                                result.Add(viewWindow);
                             }
                         }
                     }

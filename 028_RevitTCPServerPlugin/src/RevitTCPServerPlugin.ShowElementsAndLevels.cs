@@ -10,15 +10,15 @@ namespace RevitTCPServerPlugin
         /// </summary>
         private static Autodesk.Revit.DB.XYZ GetCenterOfArea(Autodesk.Revit.UI.UIApplication app, Autodesk.Revit.DB.Area area)
         {
-            System.Collections.Generic.List<Autodesk.Revit.DB.XYZ> list = new System.Collections.Generic.List<Autodesk.Revit.DB.XYZ>();
+            System.Collections.Generic.List<Autodesk.Revit.DB.XYZ> boundaryPoints = new System.Collections.Generic.List<Autodesk.Revit.DB.XYZ>();
             // Min bounds start at 100000 and max bounds at -100000. The box is only correct when
             // every boundary coordinate lies inside that range.
-            double num = 100000.0;
-            double num2 = 100000.0;
-            double num3 = 100000.0;
-            double num4 = -100000.0;
-            double num5 = -100000.0;
-            double num6 = -100000.0;
+            double minX = 100000.0;
+            double minY = 100000.0;
+            double minZ = 100000.0;
+            double maxX = -100000.0;
+            double maxY = -100000.0;
+            double maxZ = -100000.0;
             Autodesk.Revit.DB.SpatialElementBoundaryOptions spatialElementBoundaryOptions = new Autodesk.Revit.DB.SpatialElementBoundaryOptions();
             // Boundaries are taken at the finish face, so the box follows the finish-face
             // boundary.
@@ -29,33 +29,33 @@ namespace RevitTCPServerPlugin
 
             if (boundarySegments != null)
             {
-                foreach (System.Collections.Generic.IList<Autodesk.Revit.DB.BoundarySegment> item in boundarySegments)
+                foreach (System.Collections.Generic.IList<Autodesk.Revit.DB.BoundarySegment> boundaryLoop in boundarySegments)
                 {
-                    foreach (Autodesk.Revit.DB.BoundarySegment item2 in item)
+                    foreach (Autodesk.Revit.DB.BoundarySegment segment in boundaryLoop)
                     {
-                        Autodesk.Revit.DB.Curve boundCurve = GetBoundCurve(item2);
+                        Autodesk.Revit.DB.Curve boundCurve = GetBoundCurve(segment);
                         // Only the start point of each segment is collected. Segments form closed
                         // loops, so the start points already cover every vertex.
-                        list.Add(GetEndPoint(boundCurve, 0));
+                        boundaryPoints.Add(GetEndPoint(boundCurve, 0));
                     }
                 }
             }
-            foreach (Autodesk.Revit.DB.XYZ item3 in list)
+            foreach (Autodesk.Revit.DB.XYZ point in boundaryPoints)
             {
-                num = System.Math.Min(num, item3.X);
-                num2 = System.Math.Min(num2, item3.Y);
-                num3 = System.Math.Min(num3, item3.Z);
-                num4 = System.Math.Max(num4, item3.X);
-                num5 = System.Math.Max(num5, item3.Y);
-                num6 = System.Math.Max(num6, item3.Z);
+                minX = System.Math.Min(minX, point.X);
+                minY = System.Math.Min(minY, point.Y);
+                minZ = System.Math.Min(minZ, point.Z);
+                maxX = System.Math.Max(maxX, point.X);
+                maxY = System.Math.Max(maxY, point.Y);
+                maxZ = System.Math.Max(maxZ, point.Z);
             }
             // An unplaced or unbounded area yields no points. Null is returned then, so callers do
             // not get a centre built from the sentinel bounds.
-            if (list.Count > 0)
+            if (boundaryPoints.Count > 0)
             {
                 // Each axis uses min + (max - min) / 2. For example, X from 0 to 10 and Y from 4
                 // to 8 give (5, 6).
-                Autodesk.Revit.DB.XYZ result = app.ActiveUIDocument.Application.Application.Create.NewXYZ(num + (num4 - num) / 2.0, num2 + (num5 - num2) / 2.0, num3 + (num6 - num3) / 2.0);
+                Autodesk.Revit.DB.XYZ result = app.ActiveUIDocument.Application.Application.Create.NewXYZ(minX + (maxX - minX) / 2.0, minY + (maxY - minY) / 2.0, minZ + (maxZ - minZ) / 2.0);
                 return result;
             }
             return null;
@@ -291,8 +291,8 @@ namespace RevitTCPServerPlugin
         /// </summary>
         public static void ShowElements(Autodesk.Revit.UI.UIApplication app, Autodesk.Revit.DB.Document doc)
         {
-            bool flag = false;
-            bool flag2 = false;
+            bool noLevelGroups = false;
+            bool hasInvisibleDesignOption = false;
             System.Collections.Generic.List<Autodesk.Revit.DB.Element> elementsNotTypes = GetElementsNotTypes(doc, (Autodesk.Revit.DB.BuiltInCategory) (- 2006114));
             Autodesk.Revit.DB.ElementId activeDesignOptionId = Autodesk.Revit.DB.DesignOption.GetActiveDesignOptionId(doc);
             if (app.ActiveUIDocument != null)
@@ -313,22 +313,22 @@ namespace RevitTCPServerPlugin
                             // This prevents the same element from being selected and shown twice.
                             if (command.RevitElementToBeChangedList.Length > 1)
                             {
-                                System.Collections.Generic.List<RevitObjects.RevitElementToBeChangedOrShown> list2 = new System.Collections.Generic.List<RevitObjects.RevitElementToBeChangedOrShown>();
-                                System.Collections.Generic.List<int> list3 = new System.Collections.Generic.List<int>();
+                                System.Collections.Generic.List<RevitObjects.RevitElementToBeChangedOrShown> uniqueElements = new System.Collections.Generic.List<RevitObjects.RevitElementToBeChangedOrShown>();
+                                System.Collections.Generic.List<int> uniqueIds = new System.Collections.Generic.List<int>();
                                 for (int i = 0; i < command.RevitElementToBeChangedList.Length; i++)
                                 {
-                                    if (!list3.Contains(command.RevitElementToBeChangedList[i].ID))
+                                    if (!uniqueIds.Contains(command.RevitElementToBeChangedList[i].ID))
                                     {
-                                        list3.Add(command.RevitElementToBeChangedList[i].ID);
-                                        list2.Add(command.RevitElementToBeChangedList[i]);
+                                        uniqueIds.Add(command.RevitElementToBeChangedList[i].ID);
+                                        uniqueElements.Add(command.RevitElementToBeChangedList[i]);
                                     }
                                 }
-                                if (list2.Count > 0)
+                                if (uniqueElements.Count > 0)
                                 {
                                     // The array is replaced outright. The first allocation is
                                     // overwritten by ToArray on the next line.
-                                    command.RevitElementToBeChangedList = new RevitObjects.RevitElementToBeChangedOrShown[list2.Count];
-                                    command.RevitElementToBeChangedList = list2.ToArray();
+                                    command.RevitElementToBeChangedList = new RevitObjects.RevitElementToBeChangedOrShown[uniqueElements.Count];
+                                    command.RevitElementToBeChangedList = uniqueElements.ToArray();
                                 }
                             }
                             System.Collections.Generic.List<Autodesk.Revit.DB.Level> levels = GetLevels(doc);
@@ -336,13 +336,13 @@ namespace RevitTCPServerPlugin
                             // viewsWithLevels is shared state filled here and cleared at the end
                             // of the method. Matching is by level name, so levels sharing a name
                             // map to each other's plans.
-                            foreach (Autodesk.Revit.DB.Level item in levels)
+                            foreach (Autodesk.Revit.DB.Level level in levels)
                             {
-                                foreach (Autodesk.Revit.DB.ViewPlan item2 in viewsPlans)
+                                foreach (Autodesk.Revit.DB.ViewPlan viewPlan in viewsPlans)
                                 {
-                                    if (item2.GenLevel != null && item2.GenLevel.Name == item.Name)
+                                    if (viewPlan.GenLevel != null && viewPlan.GenLevel.Name == level.Name)
                                     {
-                                        viewsWithLevels.Add(new LevelView(item, item2));
+                                        viewsWithLevels.Add(new LevelView(level, viewPlan));
                                     }
                                 }
                             }
@@ -351,34 +351,34 @@ namespace RevitTCPServerPlugin
                             // An empty grouping also results when an abstract element or
                             // ProjectInfo was requested, because GetSortedElementsPerLevel then
                             // empties the whole list.
-                            flag = (sortedElementsPerLevel.Count == 0);
-                            foreach (LevelGroup item3 in sortedElementsPerLevel)
+                            noLevelGroups = (sortedElementsPerLevel.Count == 0);
+                            foreach (LevelGroup levelGroup in sortedElementsPerLevel)
                             {
                                 // One element in an option hidden by the active option blocks
                                 // showing the whole request.
-                                if (item3.atLeastOneElementHasAnInvisibleDesignOption(activeDesignOptionId.IntegerValue))
+                                if (levelGroup.atLeastOneElementHasAnInvisibleDesignOption(activeDesignOptionId.IntegerValue))
                                 {
-                                    flag2 = true;
+                                    hasInvisibleDesignOption = true;
                                     break;
                                 }
                             }
                             // Levels are processed in list order, and each SetSelection replaces
                             // the previous one. The selection left at the end belongs to the last
                             // level group.
-                            if (!flag && !flag2)
+                            if (!noLevelGroups && !hasInvisibleDesignOption)
                             {
-                                foreach (LevelGroup item4 in sortedElementsPerLevel)
+                                foreach (LevelGroup levelGroup in sortedElementsPerLevel)
                                 {
-                                    System.Collections.Generic.List<Autodesk.Revit.DB.Element> list4 = new System.Collections.Generic.List<Autodesk.Revit.DB.Element>();
+                                    System.Collections.Generic.List<Autodesk.Revit.DB.Element> levelElements = new System.Collections.Generic.List<Autodesk.Revit.DB.Element>();
                                     Autodesk.Revit.DB.ElementSet elementSet = new Autodesk.Revit.DB.ElementSet();
-                                    foreach (Autodesk.Revit.DB.Element elementsPerLevel in item4.elementsPerLevel)
+                                    foreach (Autodesk.Revit.DB.Element groupElement in levelGroup.elementsPerLevel)
                                     {
-                                        elementSet.Insert(elementsPerLevel);
-                                        list4.Add(elementsPerLevel);
+                                        elementSet.Insert(groupElement);
+                                        levelElements.Add(groupElement);
                                     }
-                                    if (item4.elementsPerLevel.Count > 0)
+                                    if (levelGroup.elementsPerLevel.Count > 0)
                                     {
-                                        SetSelection(app.ActiveUIDocument, list4);
+                                        SetSelection(app.ActiveUIDocument, levelElements);
                                         app.ActiveUIDocument.ShowElements(elementSet);
                                     }
                                 }
@@ -386,7 +386,7 @@ namespace RevitTCPServerPlugin
                         }
                     }
                     // The error result carries code 11 and the info result carries code 0.
-                    if (flag || flag2)
+                    if (noLevelGroups || hasInvisibleDesignOption)
                     {
                         result = new RevitObjects.RevitObjects("REVIT_ERROR", "At least one element is abstract and can therefore not be shown, or at least one element has an design option that is currently invisible.", revitVersion, revitFlavour, revitBuild, pluginVersion, GetPluginPath(), 11);
                         result.IsCompleted = true;
@@ -451,8 +451,8 @@ namespace RevitTCPServerPlugin
         /// </summary>
         private static System.Collections.Generic.List<LevelGroup> GetSortedElementsPerLevel(Autodesk.Revit.DB.Document doc)
         {
-            bool flag = false;
-            System.Collections.Generic.List<LevelGroup> list = new System.Collections.Generic.List<LevelGroup>();
+            bool hasUnshowableElement = false;
+            System.Collections.Generic.List<LevelGroup> levelGroups = new System.Collections.Generic.List<LevelGroup>();
             RevitObjects.RevitElementToBeChangedOrShown[] revitElementToBeChangedList = command.RevitElementToBeChangedList;
             foreach (RevitObjects.RevitElementToBeChangedOrShown revitElementToBeChangedOrShown in revitElementToBeChangedList)
             {
@@ -466,51 +466,51 @@ namespace RevitTCPServerPlugin
                 // whole result to be discarded at the end, not just that element.
                 if (element is Autodesk.Revit.DB.ProjectInfo)
                 {
-                    flag = true;
+                    hasUnshowableElement = true;
                 }
                 if (isAbstract(element))
                 {
-                    flag = true;
+                    hasUnshowableElement = true;
                 }
-                bool flag2 = false;
-                foreach (LevelGroup item in list)
+                bool addedToGroup = false;
+                foreach (LevelGroup levelGroup in levelGroups)
                 {
                     // The loop does not stop at the first match, so an element whose level matches
                     // several groups is added to each of them.
-                    if (item.isOnSameLevel(element))
+                    if (levelGroup.isOnSameLevel(element))
                     {
-                        bool flag3 = false;
-                        foreach (Autodesk.Revit.DB.Element elementsPerLevel in item.elementsPerLevel)
+                        bool alreadyInGroup = false;
+                        foreach (Autodesk.Revit.DB.Element groupElement in levelGroup.elementsPerLevel)
                         {
-                            if (element.Id.IntegerValue == elementsPerLevel.Id.IntegerValue)
+                            if (element.Id.IntegerValue == groupElement.Id.IntegerValue)
                             {
-                                flag3 = true;
+                                alreadyInGroup = true;
                             }
                         }
-                        if (!flag3)
+                        if (!alreadyInGroup)
                         {
-                            item.elementsPerLevel.Add(element);
-                            flag2 = true;
+                            levelGroup.elementsPerLevel.Add(element);
+                            addedToGroup = true;
                         }
                     }
                 }
                 // A new group is only created when no existing group took the element.
-                if (flag2)
+                if (addedToGroup)
                 {
                     continue;
                 }
                 Autodesk.Revit.DB.Level level = GetLevel(element);
                 if (level != null)
                 {
-                    list.Add(new LevelGroup(level, element));
+                    levelGroups.Add(new LevelGroup(level, element));
                 }
             }
             // An empty list tells ShowElements to report the error result.
-            if (flag)
+            if (hasUnshowableElement)
             {
-                list = new System.Collections.Generic.List<LevelGroup>();
+                levelGroups = new System.Collections.Generic.List<LevelGroup>();
             }
-            return list;
+            return levelGroups;
         }
 
         /// <summary>
