@@ -524,7 +524,7 @@ namespace RevitTCPServerPlugin
             System.Collections.Generic.ICollection<Autodesk.Revit.DB.Element> collection = filteredElementCollector.OfClass(typeof(Autodesk.Revit.DB.View)).ToElements();
             foreach (Autodesk.Revit.DB.Element item in collection)
             {
-                if (item is Autodesk.Revit.DB.View && item is Autodesk.Revit.DB.View view && IsValidView(view) && preferredType != Autodesk.Revit.DB.ViewType.Internal && view.ViewType == preferredType && !view.IsTemplate)
+                if (item is Autodesk.Revit.DB.View view && IsValidView(view) && preferredType != Autodesk.Revit.DB.ViewType.Internal && view.ViewType == preferredType && !view.IsTemplate)
                 {
                     result.Add(view);
                 }
@@ -543,7 +543,7 @@ namespace RevitTCPServerPlugin
             System.Collections.Generic.ICollection<Autodesk.Revit.DB.Element> collection = filteredElementCollector.OfClass(typeof(Autodesk.Revit.DB.ViewPlan)).ToElements();
             foreach (Autodesk.Revit.DB.Element item in collection)
             {
-                if (item is Autodesk.Revit.DB.ViewPlan && item is Autodesk.Revit.DB.ViewPlan viewPlan && !viewPlan.IsTemplate && viewPlan.ViewType == Autodesk.Revit.DB.ViewType.FloorPlan)
+                if (item is Autodesk.Revit.DB.ViewPlan viewPlan && !viewPlan.IsTemplate && viewPlan.ViewType == Autodesk.Revit.DB.ViewType.FloorPlan)
                 {
                     result.Add(viewPlan);
                 }
@@ -558,7 +558,7 @@ namespace RevitTCPServerPlugin
             System.Collections.Generic.ICollection<Autodesk.Revit.DB.Element> collection = filteredElementCollector.OfClass(typeof(Autodesk.Revit.DB.Level)).ToElements();
             foreach (Autodesk.Revit.DB.Element item in collection)
             {
-                if (item is Autodesk.Revit.DB.Level && item is Autodesk.Revit.DB.Level level && level.Location != null)
+                if (item is Autodesk.Revit.DB.Level level && level.Location != null)
                 {
                     result.Add(level);
                 }
@@ -577,7 +577,7 @@ namespace RevitTCPServerPlugin
             System.Collections.Generic.ICollection<Autodesk.Revit.DB.Element> collection = filteredElementCollector.OfClass(typeof(Autodesk.Revit.DB.Level)).ToElements();
             foreach (Autodesk.Revit.DB.Element item in collection)
             {
-                if (item is Autodesk.Revit.DB.Level && item is Autodesk.Revit.DB.Level level && level.Location != null)
+                if (item is Autodesk.Revit.DB.Level level && level.Location != null)
                 {
                     list.Add(level);
                 }
