@@ -350,7 +350,7 @@ namespace RevitTCPServerPlugin
                     case BuiltInCategory.OST_Rooms:
                     case BuiltInCategory.OST_Areas:
                     case BuiltInCategory.OST_MEPSpaces:
-                        biNumber = (BuiltInParameter)(-1006916);
+                        biNumber = BuiltInParameter.ROOM_LEVEL_ID;
                         break;
                     case BuiltInCategory.OST_StructuralFraming:
                         biNumber = (BuiltInParameter)(-1001383);

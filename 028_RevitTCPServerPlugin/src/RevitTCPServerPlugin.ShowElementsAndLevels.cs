@@ -178,11 +178,11 @@ namespace RevitTCPServerPlugin
             }
             if (type.Name == typeof(Autodesk.Revit.DB.Architecture.Room).Name)
             {
-                builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+                builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             }
             if (type.Name == typeof(Autodesk.Revit.DB.Area).Name)
             {
-                builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+                builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             }
             // Failures while reading parameters are logged and not rethrown, so the owner-view
             // fallback below still runs.
@@ -650,11 +650,11 @@ namespace RevitTCPServerPlugin
             }
             if (type.Name == typeof(Autodesk.Revit.DB.Architecture.Room).Name)
             {
-                builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+                builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             }
             if (type.Name == typeof(Autodesk.Revit.DB.Area).Name)
             {
-                builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+                builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             }
             // Elements lacking the chosen parameter fail the rule and are left out.
             Autodesk.Revit.DB.ParameterValueProvider parameterValueProvider = new Autodesk.Revit.DB.ParameterValueProvider(new Autodesk.Revit.DB.ElementId(builtInParameter));
@@ -719,11 +719,11 @@ namespace RevitTCPServerPlugin
             }
             if (bic == Autodesk.Revit.DB.BuiltInCategory.OST_Rooms)
             {
-                builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+                builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             }
             if (bic == Autodesk.Revit.DB.BuiltInCategory.OST_Areas)
             {
-                builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+                builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             }
             Autodesk.Revit.DB.ParameterValueProvider parameterValueProvider = new Autodesk.Revit.DB.ParameterValueProvider(new Autodesk.Revit.DB.ElementId(builtInParameter));
             Autodesk.Revit.DB.FilterNumericRuleEvaluator filterNumericRuleEvaluator = new Autodesk.Revit.DB.FilterNumericEquals();
@@ -754,7 +754,7 @@ namespace RevitTCPServerPlugin
             System.Collections.Generic.List<Autodesk.Revit.DB.Element> list = new System.Collections.Generic.List<Autodesk.Revit.DB.Element>();
             Autodesk.Revit.DB.FilteredElementCollector filteredElementCollector = new Autodesk.Revit.DB.FilteredElementCollector(doc);
             filteredElementCollector.OfClass(GetEquivalentType(typeof(Autodesk.Revit.DB.Architecture.Room)));
-            Autodesk.Revit.DB.BuiltInParameter builtInParameter = (Autodesk.Revit.DB.BuiltInParameter) (-1006916);
+            Autodesk.Revit.DB.BuiltInParameter builtInParameter = Autodesk.Revit.DB.BuiltInParameter.ROOM_LEVEL_ID;
             Autodesk.Revit.DB.ParameterValueProvider parameterValueProvider = new Autodesk.Revit.DB.ParameterValueProvider(new Autodesk.Revit.DB.ElementId(builtInParameter));
             Autodesk.Revit.DB.FilterNumericRuleEvaluator filterNumericRuleEvaluator = new Autodesk.Revit.DB.FilterNumericEquals();
             Autodesk.Revit.DB.ElementId elementId = level.Id;
