@@ -138,9 +138,7 @@ Partial Public Class frmStart
 
 #End Region
 
-#Region "Left to [P012B] and [P012C]"
-
-    ' Declared so that their callers compile; the jobs of the two issues write them.
+#Region "Drop, project filter, imports, quantities and standard texts"
 
     ''' <summary>
     ''' Drops rows of this or another estimate (the KPLDragAndDrop payload of a drag or of a paste)

@@ -129,7 +129,7 @@ EndProc:
 
         Dim lAktKey As String = ""
 
-        '#144 Geschwindigkeit verbessern
+        'Geschwindigkeit verbessern
         RemoveHandler tvProjekte.BeforeSelect, AddressOf tvProjekte_BeforeSelect
         tvProjekte.Nodes.Clear()
         AddHandler tvProjekte.BeforeSelect, AddressOf tvProjekte_BeforeSelect
