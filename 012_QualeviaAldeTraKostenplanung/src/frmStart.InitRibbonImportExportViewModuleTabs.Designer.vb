@@ -7,357 +7,357 @@ Partial Public Class frmStart
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponentPart6()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmStart))
-        CType(Me.RibbonButtonDimBearbDatenDienste, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonDimBearbDatenDienste"
-        CType(Me.RibbonButtonDimBearbDatenDienste, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonDimBearbDatenDienste.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonDimBearbDatenDienste.Name = "RibbonButtonDimBearbDatenDienste"
+        Me.RibbonButtonDimBearbDatenDienste.SmallImage = CType(resources.GetObject("RibbonButtonDimBearbDatenDienste.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonDimBearbDatenDienste.Text = "Dimensionen bearbeiten"
-        CType(Me.RibbonButtonDimBearbDatenDienste, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Bearbeiten des Dimensions-POOLs."
-        CType(Me.RibbonButtonKGAnlegenSchaetzungBearbeiten, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonKGAnlegenSchaetzungBearbeiten.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonKGAnlegenSchaetzungBearbeiten, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonKGAnlegenSchaetzungBearbeiten"
+        Me.RibbonButtonDimBearbDatenDienste.ToolTip = "Bearbeiten des Dimensions-POOLs."
+        Me.RibbonButtonKGAnlegenSchaetzungBearbeiten.LargeImage = CType(resources.GetObject("RibbonButtonKGAnlegenSchaetzungBearbeiten.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonKGAnlegenSchaetzungBearbeiten.Name = "RibbonButtonKGAnlegenSchaetzungBearbeiten"
         Me.RibbonButtonKGAnlegenSchaetzungBearbeiten.Text = "KG/LB anlegen bzw. bearbeiten"
-        CType(Me.RibbonButtonKGAnlegenSchaetzungBearbeiten, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Kostengruppen bzw. Leistungsbereiche<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "anlegen oder bearbeiten.<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Auch freie Kostengruppen können<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "angelegt werden."
-        CType(Me.RibbonButtonCADDefDienste, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonCADDefDienste.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonCADDefDienste, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonCADDefDienste"
-        CType(Me.RibbonButtonCADDefDienste, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonCADDefDienste.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonKGAnlegenSchaetzungBearbeiten.ToolTip = "Kostengruppen bzw. Leistungsbereiche<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "anlegen oder bearbeiten.<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Auch freie Kostengruppen können<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "angelegt werden."
+        Me.RibbonButtonCADDefDienste.LargeImage = CType(resources.GetObject("RibbonButtonCADDefDienste.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonCADDefDienste.Name = "RibbonButtonCADDefDienste"
+        Me.RibbonButtonCADDefDienste.SmallImage = CType(resources.GetObject("RibbonButtonCADDefDienste.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonCADDefDienste.Text = "CAD definieren"
         Me.RibbonTabImport.Groups.Add(Me.RibbonGroupSicherungEinspielenImport)
         Me.RibbonTabImport.Groups.Add(Me.RibbonGroupIntSchnittstellenImport)
         Me.RibbonTabImport.Groups.Add(Me.RibbonGroupExtSchnittstellenImport)
         Me.RibbonTabImport.Name = "RibbonTabImport"
         Me.RibbonTabImport.Text = "Import"
-        CType(Me.RibbonGroupSicherungEinspielenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonZurueckSichKPLTeilImportSicherung)
-        CType(Me.RibbonGroupSicherungEinspielenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonZurueckSichKPLImportSicherung)
-        CType(Me.RibbonGroupSicherungEinspielenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonZurueckSichProImportSicherung)
-        CType(Me.RibbonGroupSicherungEinspielenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonZuruecksichernELEKAT)
+        Me.RibbonGroupSicherungEinspielenImport.Items.Add(Me.RibbonButtonZurueckSichKPLTeilImportSicherung)
+        Me.RibbonGroupSicherungEinspielenImport.Items.Add(Me.RibbonButtonZurueckSichKPLImportSicherung)
+        Me.RibbonGroupSicherungEinspielenImport.Items.Add(Me.RibbonButtonZurueckSichProImportSicherung)
+        Me.RibbonGroupSicherungEinspielenImport.Items.Add(Me.RibbonButtonZuruecksichernELEKAT)
         Me.RibbonGroupSicherungEinspielenImport.Name = "RibbonGroupSicherungEinspielenImport"
         Me.RibbonGroupSicherungEinspielenImport.Text = "Sicherungen einspielen"
-        CType(Me.RibbonButtonZurueckSichKPLTeilImportSicherung, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonZurueckSichKPLTeilImportSicherung.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonZurueckSichKPLTeilImportSicherung, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonZurueckSichKPLTeilImportSicherung"
+        Me.RibbonButtonZurueckSichKPLTeilImportSicherung.LargeImage = CType(resources.GetObject("RibbonButtonZurueckSichKPLTeilImportSicherung.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonZurueckSichKPLTeilImportSicherung.Name = "RibbonButtonZurueckSichKPLTeilImportSicherung"
         Me.RibbonButtonZurueckSichKPLTeilImportSicherung.Text = "Zurücksichern Kostenplanung (Teil)"
-        CType(Me.RibbonButtonZurueckSichKPLTeilImportSicherung, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Teilrücksicherung einzelner Schätzungen zu einem Projekt."
-        CType(Me.RibbonButtonZurueckSichKPLImportSicherung, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonZurueckSichKPLImportSicherung.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonZurueckSichKPLImportSicherung, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonZurueckSichKPLImportSicherung"
+        Me.RibbonButtonZurueckSichKPLTeilImportSicherung.ToolTip = "Teilrücksicherung einzelner Schätzungen zu einem Projekt."
+        Me.RibbonButtonZurueckSichKPLImportSicherung.LargeImage = CType(resources.GetObject("RibbonButtonZurueckSichKPLImportSicherung.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonZurueckSichKPLImportSicherung.Name = "RibbonButtonZurueckSichKPLImportSicherung"
         Me.RibbonButtonZurueckSichKPLImportSicherung.Text = "Zurücksichern Kostenplanung (Projekt)"
-        CType(Me.RibbonButtonZurueckSichKPLImportSicherung, C1.Win.C1Ribbon.RibbonButton).ToolTip = resources.GetString("RibbonButtonZurueckSichKPLImportSicherung.ToolTip")
-        CType(Me.RibbonButtonZurueckSichProImportSicherung, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonZurueckSichProImportSicherung.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonZurueckSichProImportSicherung, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonZurueckSichProImportSicherung"
+        Me.RibbonButtonZurueckSichKPLImportSicherung.ToolTip = resources.GetString("RibbonButtonZurueckSichKPLImportSicherung.ToolTip")
+        Me.RibbonButtonZurueckSichProImportSicherung.LargeImage = CType(resources.GetObject("RibbonButtonZurueckSichProImportSicherung.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonZurueckSichProImportSicherung.Name = "RibbonButtonZurueckSichProImportSicherung"
         Me.RibbonButtonZurueckSichProImportSicherung.Text = "Zurücksichern Projekt(e)"
-        CType(Me.RibbonButtonZurueckSichProImportSicherung, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Zurücksichern von Projekten modulüberegreifend."
-        CType(Me.RibbonButtonZuruecksichernELEKAT, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonZuruecksichernELEKAT.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonZuruecksichernELEKAT, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonZuruecksichernELEKAT"
+        Me.RibbonButtonZurueckSichProImportSicherung.ToolTip = "Zurücksichern von Projekten modulüberegreifend."
+        Me.RibbonButtonZuruecksichernELEKAT.LargeImage = CType(resources.GetObject("RibbonButtonZuruecksichernELEKAT.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonZuruecksichernELEKAT.Name = "RibbonButtonZuruecksichernELEKAT"
         Me.RibbonButtonZuruecksichernELEKAT.Text = "Zurücksichern Elementkatalog"
-        CType(Me.RibbonGroupIntSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt)
-        CType(Me.RibbonGroupIntSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonProLVsImportIntSchnitt)
-        CType(Me.RibbonGroupIntSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonKostenschaetzungAltImportIntSchnitt)
-        CType(Me.RibbonGroupIntSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonKalkulationAltImportIntSchnitt)
+        Me.RibbonGroupIntSchnittstellenImport.Items.Add(Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt)
+        Me.RibbonGroupIntSchnittstellenImport.Items.Add(Me.RibbonButtonProLVsImportIntSchnitt)
+        Me.RibbonGroupIntSchnittstellenImport.Items.Add(Me.RibbonButtonKostenschaetzungAltImportIntSchnitt)
+        Me.RibbonGroupIntSchnittstellenImport.Items.Add(Me.RibbonButtonKalkulationAltImportIntSchnitt)
         Me.RibbonGroupIntSchnittstellenImport.Name = "RibbonGroupIntSchnittstellenImport"
         Me.RibbonGroupIntSchnittstellenImport.Text = "Interne Schnittstellen"
-        CType(Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonEigenemEXCELFormatImportIntSchnitt"
-        CType(Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonEigenemEXCELFormatImportIntSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt.Name = "RibbonButtonEigenemEXCELFormatImportIntSchnitt"
+        Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonEigenemEXCELFormatImportIntSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt.Text = "Eigenes EXCEL-Format importieren"
-        CType(Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Import von aus Kostenplanung exportierten EXCEL-Dateien."
-        CType(Me.RibbonButtonProLVsImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonProLVsImportIntSchnitt"
+        Me.RibbonButtonEigenemEXCELFormatImportIntSchnitt.ToolTip = "Import von aus Kostenplanung exportierten EXCEL-Dateien."
+        Me.RibbonButtonProLVsImportIntSchnitt.Name = "RibbonButtonProLVsImportIntSchnitt"
         Me.RibbonButtonProLVsImportIntSchnitt.Text = "Projekt / LVs importieren"
-        CType(Me.RibbonButtonProLVsImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Erstellen einer Schätzung aus den LVs eines Projektes."
-        CType(Me.RibbonButtonKostenschaetzungAltImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonKostenschaetzungAltImportIntSchnitt"
+        Me.RibbonButtonProLVsImportIntSchnitt.ToolTip = "Erstellen einer Schätzung aus den LVs eines Projektes."
+        Me.RibbonButtonKostenschaetzungAltImportIntSchnitt.Name = "RibbonButtonKostenschaetzungAltImportIntSchnitt"
         Me.RibbonButtonKostenschaetzungAltImportIntSchnitt.Text = "AldeTra Kostenschätzung importieren"
-        CType(Me.RibbonButtonKostenschaetzungAltImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Import von Schätzungen aus früherer AldeTra-Kostenschätzung."
-        CType(Me.RibbonButtonKalkulationAltImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonKalkulationAltImportIntSchnitt"
+        Me.RibbonButtonKostenschaetzungAltImportIntSchnitt.ToolTip = "Import von Schätzungen aus früherer AldeTra-Kostenschätzung."
+        Me.RibbonButtonKalkulationAltImportIntSchnitt.Name = "RibbonButtonKalkulationAltImportIntSchnitt"
         Me.RibbonButtonKalkulationAltImportIntSchnitt.Text = "Kalkulation v4.x importieren"
-        CType(Me.RibbonButtonKalkulationAltImportIntSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Import von Kalkulationen aus früherer AldeTra-Elementkalkulation v4.x"
-        CType(Me.RibbonGroupExtSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonBKIXMLImportExtSchnitt)
-        CType(Me.RibbonGroupExtSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonAMADEUSDatexImportExtSchnitt)
-        CType(Me.RibbonGroupExtSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSIRADOSMDIImportExtSchnitt)
-        CType(Me.RibbonGroupExtSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSAPImportEXtSchnitt)
-        CType(Me.RibbonGroupExtSchnittstellenImport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonCADEinlesenExtSchnitt)
+        Me.RibbonButtonKalkulationAltImportIntSchnitt.ToolTip = "Import von Kalkulationen aus früherer AldeTra-Elementkalkulation v4.x"
+        Me.RibbonGroupExtSchnittstellenImport.Items.Add(Me.RibbonButtonBKIXMLImportExtSchnitt)
+        Me.RibbonGroupExtSchnittstellenImport.Items.Add(Me.RibbonButtonAMADEUSDatexImportExtSchnitt)
+        Me.RibbonGroupExtSchnittstellenImport.Items.Add(Me.RibbonButtonSIRADOSMDIImportExtSchnitt)
+        Me.RibbonGroupExtSchnittstellenImport.Items.Add(Me.RibbonButtonSAPImportEXtSchnitt)
+        Me.RibbonGroupExtSchnittstellenImport.Items.Add(Me.RibbonButtonCADEinlesenExtSchnitt)
         Me.RibbonGroupExtSchnittstellenImport.Name = "RibbonGroupExtSchnittstellenImport"
         Me.RibbonGroupExtSchnittstellenImport.Text = "Externe Schnittstellen"
-        CType(Me.RibbonButtonBKIXMLImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonBKIXMLImportExtSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonBKIXMLImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonBKIXMLImportExtSchnitt"
-        CType(Me.RibbonButtonBKIXMLImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonBKIXMLImportExtSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonBKIXMLImportExtSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonBKIXMLImportExtSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonBKIXMLImportExtSchnitt.Name = "RibbonButtonBKIXMLImportExtSchnitt"
+        Me.RibbonButtonBKIXMLImportExtSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonBKIXMLImportExtSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonBKIXMLImportExtSchnitt.Text = "BKI (XML) importieren"
-        CType(Me.RibbonButtonBKIXMLImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Importieren von Schätzungen die aus dem BKI-Kostenplaner exportiert wurden."
-        CType(Me.RibbonButtonAMADEUSDatexImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonAMADEUSDatexImportExtSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonAMADEUSDatexImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonAMADEUSDatexImportExtSchnitt"
-        CType(Me.RibbonButtonAMADEUSDatexImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonAMADEUSDatexImportExtSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonBKIXMLImportExtSchnitt.ToolTip = "Importieren von Schätzungen die aus dem BKI-Kostenplaner exportiert wurden."
+        Me.RibbonButtonAMADEUSDatexImportExtSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonAMADEUSDatexImportExtSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonAMADEUSDatexImportExtSchnitt.Name = "RibbonButtonAMADEUSDatexImportExtSchnitt"
+        Me.RibbonButtonAMADEUSDatexImportExtSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonAMADEUSDatexImportExtSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonAMADEUSDatexImportExtSchnitt.Text = "AMADEUS (Datex) importieren"
-        CType(Me.RibbonButtonAMADEUSDatexImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Aus AMADEUS (Datex) exportierte Daten als Schätzung importieren."
-        CType(Me.RibbonButtonSIRADOSMDIImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonSIRADOSMDIImportExtSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonSIRADOSMDIImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSIRADOSMDIImportExtSchnitt"
-        CType(Me.RibbonButtonSIRADOSMDIImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonSIRADOSMDIImportExtSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonAMADEUSDatexImportExtSchnitt.ToolTip = "Aus AMADEUS (Datex) exportierte Daten als Schätzung importieren."
+        Me.RibbonButtonSIRADOSMDIImportExtSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonSIRADOSMDIImportExtSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonSIRADOSMDIImportExtSchnitt.Name = "RibbonButtonSIRADOSMDIImportExtSchnitt"
+        Me.RibbonButtonSIRADOSMDIImportExtSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonSIRADOSMDIImportExtSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonSIRADOSMDIImportExtSchnitt.Text = "sirAdos (MDI)  importieren"
-        CType(Me.RibbonButtonSIRADOSMDIImportExtSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Aus sirAdos exportierte Daten als Schätzung importieren."
-        CType(Me.RibbonButtonSAPImportEXtSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonSAPImportEXtSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonSAPImportEXtSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSAPImportEXtSchnitt"
-        CType(Me.RibbonButtonSAPImportEXtSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonSAPImportEXtSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSIRADOSMDIImportExtSchnitt.ToolTip = "Aus sirAdos exportierte Daten als Schätzung importieren."
+        Me.RibbonButtonSAPImportEXtSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonSAPImportEXtSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonSAPImportEXtSchnitt.Name = "RibbonButtonSAPImportEXtSchnitt"
+        Me.RibbonButtonSAPImportEXtSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonSAPImportEXtSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonSAPImportEXtSchnitt.Text = "SAP importieren"
-        CType(Me.RibbonButtonSAPImportEXtSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = resources.GetString("RibbonButtonSAPImportEXtSchnitt.ToolTip")
-        CType(Me.RibbonButtonCADEinlesenExtSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonCADEinlesenExtSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonCADEinlesenExtSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonCADEinlesenExtSchnitt"
-        CType(Me.RibbonButtonCADEinlesenExtSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonCADEinlesenExtSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSAPImportEXtSchnitt.ToolTip = resources.GetString("RibbonButtonSAPImportEXtSchnitt.ToolTip")
+        Me.RibbonButtonCADEinlesenExtSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonCADEinlesenExtSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonCADEinlesenExtSchnitt.Name = "RibbonButtonCADEinlesenExtSchnitt"
+        Me.RibbonButtonCADEinlesenExtSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonCADEinlesenExtSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonCADEinlesenExtSchnitt.Text = "CAD importieren"
         Me.RibbonTabExport.Groups.Add(Me.RibbonGroupDatensicherungExport)
         Me.RibbonTabExport.Groups.Add(Me.RibbonGroupScnittstellenExport)
         Me.RibbonTabExport.Name = "RibbonTabExport"
         Me.RibbonTabExport.Text = "Export"
-        CType(Me.RibbonGroupDatensicherungExport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSichKPLTeilExportDatensich)
-        CType(Me.RibbonGroupDatensicherungExport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSichKPLExportDatensich)
-        CType(Me.RibbonGroupDatensicherungExport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSichProExportDatensich)
-        CType(Me.RibbonGroupDatensicherungExport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSichernELEKAT)
+        Me.RibbonGroupDatensicherungExport.Items.Add(Me.RibbonButtonSichKPLTeilExportDatensich)
+        Me.RibbonGroupDatensicherungExport.Items.Add(Me.RibbonButtonSichKPLExportDatensich)
+        Me.RibbonGroupDatensicherungExport.Items.Add(Me.RibbonButtonSichProExportDatensich)
+        Me.RibbonGroupDatensicherungExport.Items.Add(Me.RibbonButtonSichernELEKAT)
         Me.RibbonGroupDatensicherungExport.Name = "RibbonGroupDatensicherungExport"
         Me.RibbonGroupDatensicherungExport.Text = "Datensicherung"
-        CType(Me.RibbonButtonSichKPLTeilExportDatensich, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSichKPLTeilExportDatensich"
-        CType(Me.RibbonButtonSichKPLTeilExportDatensich, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonSichKPLTeilExportDatensich.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSichKPLTeilExportDatensich.Name = "RibbonButtonSichKPLTeilExportDatensich"
+        Me.RibbonButtonSichKPLTeilExportDatensich.SmallImage = CType(resources.GetObject("RibbonButtonSichKPLTeilExportDatensich.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonSichKPLTeilExportDatensich.Text = "Sichern Kostenplanung (Teil)"
-        CType(Me.RibbonButtonSichKPLTeilExportDatensich, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Teilsicherung einzelner Schätzungen"
-        CType(Me.RibbonButtonSichKPLExportDatensich, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSichKPLExportDatensich"
-        CType(Me.RibbonButtonSichKPLExportDatensich, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonSichKPLExportDatensich.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSichKPLTeilExportDatensich.ToolTip = "Teilsicherung einzelner Schätzungen"
+        Me.RibbonButtonSichKPLExportDatensich.Name = "RibbonButtonSichKPLExportDatensich"
+        Me.RibbonButtonSichKPLExportDatensich.SmallImage = CType(resources.GetObject("RibbonButtonSichKPLExportDatensich.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonSichKPLExportDatensich.Text = "Sichern Kostenplanung (Projekt)"
-        CType(Me.RibbonButtonSichKPLExportDatensich, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Komplettsicherung des Kostenplanungprojektes"
-        CType(Me.RibbonButtonSichProExportDatensich, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSichProExportDatensich"
-        CType(Me.RibbonButtonSichProExportDatensich, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonSichProExportDatensich.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSichKPLExportDatensich.ToolTip = "Komplettsicherung des Kostenplanungprojektes"
+        Me.RibbonButtonSichProExportDatensich.Name = "RibbonButtonSichProExportDatensich"
+        Me.RibbonButtonSichProExportDatensich.SmallImage = CType(resources.GetObject("RibbonButtonSichProExportDatensich.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonSichProExportDatensich.Text = "Sichern Projekt(e)"
-        CType(Me.RibbonButtonSichProExportDatensich, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Sichern von Projekten modulübergreifend"
-        CType(Me.RibbonButtonSichernELEKAT, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonSichernELEKAT.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonSichernELEKAT, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSichernELEKAT"
+        Me.RibbonButtonSichProExportDatensich.ToolTip = "Sichern von Projekten modulübergreifend"
+        Me.RibbonButtonSichernELEKAT.LargeImage = CType(resources.GetObject("RibbonButtonSichernELEKAT.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonSichernELEKAT.Name = "RibbonButtonSichernELEKAT"
         Me.RibbonButtonSichernELEKAT.Text = "Sichern Elementkatalog"
-        CType(Me.RibbonGroupScnittstellenExport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonExpNachExportSchnitt)
-        CType(Me.RibbonGroupScnittstellenExport.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonLVErstellenExportSchnitt)
+        Me.RibbonGroupScnittstellenExport.Items.Add(Me.RibbonButtonExpNachExportSchnitt)
+        Me.RibbonGroupScnittstellenExport.Items.Add(Me.RibbonButtonLVErstellenExportSchnitt)
         Me.RibbonGroupScnittstellenExport.Name = "RibbonGroupScnittstellenExport"
         Me.RibbonGroupScnittstellenExport.Text = "Schnittstellen"
-        CType(Me.RibbonButtonExpNachExportSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonExpNachExportSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonExpNachExportSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonExpNachExportSchnitt"
-        CType(Me.RibbonButtonExpNachExportSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonExpNachExportSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonExpNachExportSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonExpNachExportSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonExpNachExportSchnitt.Name = "RibbonButtonExpNachExportSchnitt"
+        Me.RibbonButtonExpNachExportSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonExpNachExportSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonExpNachExportSchnitt.Text = "Exportieren nach"
-        CType(Me.RibbonButtonExpNachExportSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Exportieren einer Tabelle in verschiedene Formate"
-        CType(Me.RibbonButtonLVErstellenExportSchnitt, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonLVErstellenExportSchnitt.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonLVErstellenExportSchnitt, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonLVErstellenExportSchnitt"
-        CType(Me.RibbonButtonLVErstellenExportSchnitt, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonLVErstellenExportSchnitt.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonExpNachExportSchnitt.ToolTip = "Exportieren einer Tabelle in verschiedene Formate"
+        Me.RibbonButtonLVErstellenExportSchnitt.LargeImage = CType(resources.GetObject("RibbonButtonLVErstellenExportSchnitt.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonLVErstellenExportSchnitt.Name = "RibbonButtonLVErstellenExportSchnitt"
+        Me.RibbonButtonLVErstellenExportSchnitt.SmallImage = CType(resources.GetObject("RibbonButtonLVErstellenExportSchnitt.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonLVErstellenExportSchnitt.Text = "LV für AVA erstellen"
-        CType(Me.RibbonButtonLVErstellenExportSchnitt, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Erstellen eines Leistungsverzeichnisses aus einer Schätzung."
+        Me.RibbonButtonLVErstellenExportSchnitt.ToolTip = "Erstellen eines Leistungsverzeichnisses aus einer Schätzung."
         Me.RibbonTabAnsicht.Groups.Add(Me.RibbonGroupFensterelemente)
         Me.RibbonTabAnsicht.Groups.Add(Me.RibbonGroupSchaetzungstabelleAnsicht)
         Me.RibbonTabAnsicht.Groups.Add(Me.RibbonGroupAktualisierenAnsicht)
         Me.RibbonTabAnsicht.Name = "RibbonTabAnsicht"
         Me.RibbonTabAnsicht.Text = "Ansicht"
-        CType(Me.RibbonGroupFensterelemente.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonCheckBoxZusfassAnsichtFensterelemente)
-        CType(Me.RibbonGroupFensterelemente.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente)
-        CType(Me.RibbonGroupFensterelemente.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonCheckBoxProBaumAnsichtFensterelemente)
+        Me.RibbonGroupFensterelemente.Items.Add(Me.RibbonCheckBoxZusfassAnsichtFensterelemente)
+        Me.RibbonGroupFensterelemente.Items.Add(Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente)
+        Me.RibbonGroupFensterelemente.Items.Add(Me.RibbonCheckBoxProBaumAnsichtFensterelemente)
         Me.RibbonGroupFensterelemente.Name = "RibbonGroupFensterelemente"
         Me.RibbonGroupFensterelemente.Text = "Fensterelemente"
-        CType(Me.RibbonCheckBoxZusfassAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonCheckBoxZusfassAnsichtFensterelemente"
-        CType(Me.RibbonCheckBoxZusfassAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonButton).Text = "Zusammenfassung anzeigen"
-        CType(Me.RibbonCheckBoxZusfassAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonItem).ToolTip = resources.GetString("RibbonCheckBoxZusfassAnsichtFensterelemente.ToolTip")
-        CType(Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonCheckBoxBudgetpufferAnsichtFensterelemente"
-        CType(Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonButton).Text = "Budgetpuffer anzeigen"
-        CType(Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonItem).ToolTip = resources.GetString("RibbonCheckBoxBudgetpufferAnsichtFensterelemente.ToolTip")
-        CType(Me.RibbonCheckBoxProBaumAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonCheckBoxProBaumAnsichtFensterelemente"
-        CType(Me.RibbonCheckBoxProBaumAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonButton).Text = "Projektbaum anzeigen"
-        CType(Me.RibbonCheckBoxProBaumAnsichtFensterelemente, C1.Win.C1Ribbon.RibbonItem).ToolTip = "Projektbaum ein-/ausblenden.<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Ausblenden schafft Platz für mehr Spalten,<br" & _
+        Me.RibbonCheckBoxZusfassAnsichtFensterelemente.Name = "RibbonCheckBoxZusfassAnsichtFensterelemente"
+        Me.RibbonCheckBoxZusfassAnsichtFensterelemente.Text = "Zusammenfassung anzeigen"
+        Me.RibbonCheckBoxZusfassAnsichtFensterelemente.ToolTip = resources.GetString("RibbonCheckBoxZusfassAnsichtFensterelemente.ToolTip")
+        Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente.Name = "RibbonCheckBoxBudgetpufferAnsichtFensterelemente"
+        Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente.Text = "Budgetpuffer anzeigen"
+        Me.RibbonCheckBoxBudgetpufferAnsichtFensterelemente.ToolTip = resources.GetString("RibbonCheckBoxBudgetpufferAnsichtFensterelemente.ToolTip")
+        Me.RibbonCheckBoxProBaumAnsichtFensterelemente.Name = "RibbonCheckBoxProBaumAnsichtFensterelemente"
+        Me.RibbonCheckBoxProBaumAnsichtFensterelemente.Text = "Projektbaum anzeigen"
+        Me.RibbonCheckBoxProBaumAnsichtFensterelemente.ToolTip = "Projektbaum ein-/ausblenden.<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Ausblenden schafft Platz für mehr Spalten,<br" & _
                                                                             ">" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "wenn man an einer speziellen Schätzung<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "arbeitet."
-        CType(Me.RibbonGroupSchaetzungstabelleAnsicht.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab)
-        CType(Me.RibbonGroupSchaetzungstabelleAnsicht.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab)
+        Me.RibbonGroupSchaetzungstabelleAnsicht.Items.Add(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab)
+        Me.RibbonGroupSchaetzungstabelleAnsicht.Items.Add(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab)
         Me.RibbonGroupSchaetzungstabelleAnsicht.Name = "RibbonGroupSchaetzungstabelleAnsicht"
         Me.RibbonGroupSchaetzungstabelleAnsicht.Text = "Schätzungstabelle"
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonToggleButtonAnsicht1AnsichtSchaetzungstab)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonToggleButtonAnsicht2AnsichtSchaetzungstab)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonToggleButtonAnsicht3AnsichtSchaetzungstab)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonToggleButtonAnsicht4AnsichtSchaetzungstab)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonToggleButtonAnsicht5AnsichtSchaetzungstab)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonSeparator9)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonStandardansichtAnsichtSchaetzungstabelle)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).LargeImage = CType(resources.GetObject("RibbonMenuAnsichtenAnsichtSchaetzungstab.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonMenuAnsichtenAnsichtSchaetzungstab"
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonToggleButtonAnsicht1AnsichtSchaetzungstab)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonToggleButtonAnsicht2AnsichtSchaetzungstab)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonToggleButtonAnsicht3AnsichtSchaetzungstab)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonToggleButtonAnsicht4AnsichtSchaetzungstab)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonToggleButtonAnsicht5AnsichtSchaetzungstab)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonSeparator9)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonStandardansichtAnsichtSchaetzungstabelle)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.LargeImage = CType(resources.GetObject("RibbonMenuAnsichtenAnsichtSchaetzungstab.LargeImage"), System.Drawing.Image)
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Name = "RibbonMenuAnsichtenAnsichtSchaetzungstab"
         Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.Text = "Ansichten"
-        CType(Me.RibbonMenuAnsichtenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).ToolTip = "Verschiedene Schätzungsansichten einstellen."
-        CType(Me.RibbonToggleButtonAnsicht1AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonToggleButtonAnsicht1AnsichtSchaetzungstab"
-        CType(Me.RibbonToggleButtonAnsicht1AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonButton).Text = "Tabellenansicht 1"
-        CType(Me.RibbonToggleButtonAnsicht2AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonToggleButtonAnsicht2AnsichtSchaetzungstab"
-        CType(Me.RibbonToggleButtonAnsicht2AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonButton).Text = "Tabellenansicht 2"
-        CType(Me.RibbonToggleButtonAnsicht3AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonToggleButtonAnsicht3AnsichtSchaetzungstab"
-        CType(Me.RibbonToggleButtonAnsicht3AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonButton).Text = "Tabellenansicht 3"
-        CType(Me.RibbonToggleButtonAnsicht4AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonToggleButtonAnsicht4AnsichtSchaetzungstab"
-        CType(Me.RibbonToggleButtonAnsicht4AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonButton).Text = "Tabellenansicht 4"
-        CType(Me.RibbonToggleButtonAnsicht5AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonToggleButtonAnsicht5AnsichtSchaetzungstab"
-        CType(Me.RibbonToggleButtonAnsicht5AnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonButton).Text = "Tabellenansicht 5"
-        CType(Me.RibbonSeparator9, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonSeparator9"
-        CType(Me.RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle"
+        Me.RibbonMenuAnsichtenAnsichtSchaetzungstab.ToolTip = "Verschiedene Schätzungsansichten einstellen."
+        Me.RibbonToggleButtonAnsicht1AnsichtSchaetzungstab.Name = "RibbonToggleButtonAnsicht1AnsichtSchaetzungstab"
+        Me.RibbonToggleButtonAnsicht1AnsichtSchaetzungstab.Text = "Tabellenansicht 1"
+        Me.RibbonToggleButtonAnsicht2AnsichtSchaetzungstab.Name = "RibbonToggleButtonAnsicht2AnsichtSchaetzungstab"
+        Me.RibbonToggleButtonAnsicht2AnsichtSchaetzungstab.Text = "Tabellenansicht 2"
+        Me.RibbonToggleButtonAnsicht3AnsichtSchaetzungstab.Name = "RibbonToggleButtonAnsicht3AnsichtSchaetzungstab"
+        Me.RibbonToggleButtonAnsicht3AnsichtSchaetzungstab.Text = "Tabellenansicht 3"
+        Me.RibbonToggleButtonAnsicht4AnsichtSchaetzungstab.Name = "RibbonToggleButtonAnsicht4AnsichtSchaetzungstab"
+        Me.RibbonToggleButtonAnsicht4AnsichtSchaetzungstab.Text = "Tabellenansicht 4"
+        Me.RibbonToggleButtonAnsicht5AnsichtSchaetzungstab.Name = "RibbonToggleButtonAnsicht5AnsichtSchaetzungstab"
+        Me.RibbonToggleButtonAnsicht5AnsichtSchaetzungstab.Text = "Tabellenansicht 5"
+        Me.RibbonSeparator9.Name = "RibbonSeparator9"
+        Me.RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle.Name = "RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle"
         Me.RibbonButtonAnsichtenVerwaltenAnsichtSchaetzungstabelle.Text = "Ansichten Verwalten"
-        CType(Me.RibbonButtonStandardansichtAnsichtSchaetzungstabelle, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonStandardansichtAnsichtSchaetzungstabelle"
+        Me.RibbonButtonStandardansichtAnsichtSchaetzungstabelle.Name = "RibbonButtonStandardansichtAnsichtSchaetzungstabelle"
         Me.RibbonButtonStandardansichtAnsichtSchaetzungstabelle.Text = "Auf Standardansicht zurücksetzen"
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonSeparatorFarbeSetzen1)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonDropDownBase).Items.Add(Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).LargeImage = CType(resources.GetObject("RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab"
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonSeparatorFarbeSetzen1)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Items.Add(Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.LargeImage = CType(resources.GetObject("RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.LargeImage"), System.Drawing.Image)
+        Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Name = "RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab"
         Me.RibbonMenuFarbmerkerSetzenAnsichtSchaetzungstab.Text = "Farbmerker setzen"
-        CType(Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Tag = "255;0;0"
+        Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab.Name = "RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab.Tag = "255;0;0"
         Me.RibbonButtonFarbeSetzenRotAnsichtSchaetzungstab.Text = "Rot"
-        CType(Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Tag = "255;255;0"
+        Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab.Name = "RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab.Tag = "255;255;0"
         Me.RibbonButtonFarbeSetzenGelbAnsichtSchaetzungstab.Text = "Gelb"
-        CType(Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Tag = "30;227;51"
+        Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab.Name = "RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab.Tag = "30;227;51"
         Me.RibbonButtonFarbeSetzenGruenAnsichtSchaetzungstab.Text = "Grün"
-        CType(Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Tag = "118;183;255"
+        Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab.Name = "RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab.Tag = "118;183;255"
         Me.RibbonButtonFarbeSetzenBlauAnsichtSchaetzungstab.Text = "Blau"
-        CType(Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Tag = "255;171;0"
+        Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab.Name = "RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab.Tag = "255;171;0"
         Me.RibbonButtonFarbeSetzenOrangeAnsichtSchaetzungstab.Text = "Orange"
-        CType(Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeLoeschenAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeLoeschenAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab.Name = "RibbonButtonFarbeLoeschenAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeLoeschenAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonFarbeLoeschenAnsichtSchaetzungstab.Text = "Farbmerker löschen"
-        CType(Me.RibbonSeparatorFarbeSetzen1, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonSeparatorFarbeSetzen1"
-        CType(Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab"
-        CType(Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab, C1.Win.C1Ribbon.RibbonItem).SmallImage = CType(resources.GetObject("RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
+        Me.RibbonSeparatorFarbeSetzen1.Name = "RibbonSeparatorFarbeSetzen1"
+        Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab.Name = "RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab"
+        Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab.SmallImage = CType(resources.GetObject("RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonFarbeLoeschenAlleAnsichtSchaetzungstab.Text = "alle Farbmerker löschen"
-        CType(Me.RibbonGroupAktualisierenAnsicht.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonSchaetzungAktualisierenAnsicht)
-        CType(Me.RibbonGroupAktualisierenAnsicht.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonProjektBaumAktualisierenAnsicht)
+        Me.RibbonGroupAktualisierenAnsicht.Items.Add(Me.RibbonButtonSchaetzungAktualisierenAnsicht)
+        Me.RibbonGroupAktualisierenAnsicht.Items.Add(Me.RibbonButtonProjektBaumAktualisierenAnsicht)
         Me.RibbonGroupAktualisierenAnsicht.Name = "RibbonGroupAktualisierenAnsicht"
         Me.RibbonGroupAktualisierenAnsicht.Text = "Aktualisieren"
-        CType(Me.RibbonButtonSchaetzungAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonSchaetzungAktualisierenAnsicht.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonSchaetzungAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonSchaetzungAktualisierenAnsicht"
-        CType(Me.RibbonButtonSchaetzungAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonSchaetzungAktualisierenAnsicht.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSchaetzungAktualisierenAnsicht.LargeImage = CType(resources.GetObject("RibbonButtonSchaetzungAktualisierenAnsicht.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonSchaetzungAktualisierenAnsicht.Name = "RibbonButtonSchaetzungAktualisierenAnsicht"
+        Me.RibbonButtonSchaetzungAktualisierenAnsicht.SmallImage = CType(resources.GetObject("RibbonButtonSchaetzungAktualisierenAnsicht.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonSchaetzungAktualisierenAnsicht.Text = "Schätzung aktualisieren"
-        CType(Me.RibbonButtonSchaetzungAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Neueinlesen der Schätzungsdaten mit Neuberechnung<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "der Schätzwerte."
-        CType(Me.RibbonButtonProjektBaumAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonProjektBaumAktualisierenAnsicht.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonProjektBaumAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonProjektBaumAktualisierenAnsicht"
-        CType(Me.RibbonButtonProjektBaumAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonProjektBaumAktualisierenAnsicht.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonSchaetzungAktualisierenAnsicht.ToolTip = "Neueinlesen der Schätzungsdaten mit Neuberechnung<br>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "der Schätzwerte."
+        Me.RibbonButtonProjektBaumAktualisierenAnsicht.LargeImage = CType(resources.GetObject("RibbonButtonProjektBaumAktualisierenAnsicht.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonProjektBaumAktualisierenAnsicht.Name = "RibbonButtonProjektBaumAktualisierenAnsicht"
+        Me.RibbonButtonProjektBaumAktualisierenAnsicht.SmallImage = CType(resources.GetObject("RibbonButtonProjektBaumAktualisierenAnsicht.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonProjektBaumAktualisierenAnsicht.Text = "Projektbaum aktualisieren"
-        CType(Me.RibbonButtonProjektBaumAktualisierenAnsicht, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Neueinlesen der Projektdaten."
+        Me.RibbonButtonProjektBaumAktualisierenAnsicht.ToolTip = "Neueinlesen der Projektdaten."
         Me.RibbonTabModule.Groups.Add(Me.RibbonGroupModulstartModule)
         Me.RibbonTabModule.Groups.Add(Me.RibbonGroupExtrasModule)
         Me.RibbonTabModule.Groups.Add(Me.RibbonGroupHomeModule)
         Me.RibbonTabModule.Name = "RibbonTabModule"
         Me.RibbonTabModule.Text = "Module"
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonProjektorganisationModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonAVAModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonKostenmanagerModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonRaumbuchModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonKostenplanungModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonProkosauswertungModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonDokumanagerModuleModulstart)
-        CType(Me.RibbonGroupModulstartModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonDatanormModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonProjektorganisationModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonAVAModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonKostenmanagerModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonRaumbuchModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonKostenplanungModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonProkosauswertungModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonDokumanagerModuleModulstart)
+        Me.RibbonGroupModulstartModule.Items.Add(Me.RibbonButtonDatanormModuleModulstart)
         Me.RibbonGroupModulstartModule.Name = "RibbonGroupModulstartModule"
         Me.RibbonGroupModulstartModule.Text = "Modulstart"
-        CType(Me.RibbonButtonProjektorganisationModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonProjektorganisationModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonProjektorganisationModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonProjektorganisationModuleModulstart"
-        CType(Me.RibbonButtonProjektorganisationModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "PROORG"
+        Me.RibbonButtonProjektorganisationModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonProjektorganisationModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonProjektorganisationModuleModulstart.Name = "RibbonButtonProjektorganisationModuleModulstart"
+        Me.RibbonButtonProjektorganisationModuleModulstart.Tag = "PROORG"
         Me.RibbonButtonProjektorganisationModuleModulstart.Text = "Projekt- organisation"
-        CType(Me.RibbonButtonProjektorganisationModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Projektorganisation"
-        CType(Me.RibbonButtonAVAModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonAVAModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonAVAModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonAVAModuleModulstart"
-        CType(Me.RibbonButtonAVAModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "AVA"
+        Me.RibbonButtonProjektorganisationModuleModulstart.ToolTip = "Startet Modul Projektorganisation"
+        Me.RibbonButtonAVAModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonAVAModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonAVAModuleModulstart.Name = "RibbonButtonAVAModuleModulstart"
+        Me.RibbonButtonAVAModuleModulstart.Tag = "AVA"
         Me.RibbonButtonAVAModuleModulstart.Text = "AVA"
-        CType(Me.RibbonButtonAVAModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Ausschreibung"
-        CType(Me.RibbonButtonKostenmanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonKostenmanagerModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonKostenmanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonKostenmanagerModuleModulstart"
-        CType(Me.RibbonButtonKostenmanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "KOMA"
+        Me.RibbonButtonAVAModuleModulstart.ToolTip = "Startet Modul Ausschreibung"
+        Me.RibbonButtonKostenmanagerModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonKostenmanagerModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonKostenmanagerModuleModulstart.Name = "RibbonButtonKostenmanagerModuleModulstart"
+        Me.RibbonButtonKostenmanagerModuleModulstart.Tag = "KOMA"
         Me.RibbonButtonKostenmanagerModuleModulstart.Text = "Kosten- management"
-        CType(Me.RibbonButtonKostenmanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Kostenmanagement"
-        CType(Me.RibbonButtonRaumbuchModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonRaumbuchModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonRaumbuchModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonRaumbuchModuleModulstart"
-        CType(Me.RibbonButtonRaumbuchModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "RAUMBUCH"
+        Me.RibbonButtonKostenmanagerModuleModulstart.ToolTip = "Startet Modul Kostenmanagement"
+        Me.RibbonButtonRaumbuchModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonRaumbuchModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonRaumbuchModuleModulstart.Name = "RibbonButtonRaumbuchModuleModulstart"
+        Me.RibbonButtonRaumbuchModuleModulstart.Tag = "RAUMBUCH"
         Me.RibbonButtonRaumbuchModuleModulstart.Text = "Raumbuch"
-        CType(Me.RibbonButtonRaumbuchModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Raumbuch"
-        CType(Me.RibbonButtonKostenplanungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonKostenplanungModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonKostenplanungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonKostenplanungModuleModulstart"
-        CType(Me.RibbonButtonKostenplanungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "KPL"
+        Me.RibbonButtonRaumbuchModuleModulstart.ToolTip = "Startet Modul Raumbuch"
+        Me.RibbonButtonKostenplanungModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonKostenplanungModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonKostenplanungModuleModulstart.Name = "RibbonButtonKostenplanungModuleModulstart"
+        Me.RibbonButtonKostenplanungModuleModulstart.Tag = "KPL"
         Me.RibbonButtonKostenplanungModuleModulstart.Text = "Kosten- planung"
-        CType(Me.RibbonButtonKostenplanungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet eine weitere Instanz des Modul Kostenplanung"
-        CType(Me.RibbonButtonProkosauswertungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonProkosauswertungModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonProkosauswertungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonProkosauswertungModuleModulstart"
-        CType(Me.RibbonButtonProkosauswertungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "PROKOS"
+        Me.RibbonButtonKostenplanungModuleModulstart.ToolTip = "Startet eine weitere Instanz des Modul Kostenplanung"
+        Me.RibbonButtonProkosauswertungModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonProkosauswertungModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonProkosauswertungModuleModulstart.Name = "RibbonButtonProkosauswertungModuleModulstart"
+        Me.RibbonButtonProkosauswertungModuleModulstart.Tag = "PROKOS"
         Me.RibbonButtonProkosauswertungModuleModulstart.Text = "Projektkosten- auswertung"
-        CType(Me.RibbonButtonProkosauswertungModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Projektkostenauswertung"
-        CType(Me.RibbonButtonDokumanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonDokumanagerModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonDokumanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonDokumanagerModuleModulstart"
-        CType(Me.RibbonButtonDokumanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "DOKU"
+        Me.RibbonButtonProkosauswertungModuleModulstart.ToolTip = "Startet Modul Projektkostenauswertung"
+        Me.RibbonButtonDokumanagerModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonDokumanagerModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonDokumanagerModuleModulstart.Name = "RibbonButtonDokumanagerModuleModulstart"
+        Me.RibbonButtonDokumanagerModuleModulstart.Tag = "DOKU"
         Me.RibbonButtonDokumanagerModuleModulstart.Text = "Dokumanager"
-        CType(Me.RibbonButtonDokumanagerModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Dokumentenmanagement"
-        CType(Me.RibbonButtonDatanormModuleModulstart, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonDatanormModuleModulstart.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonDatanormModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonDatanormModuleModulstart"
-        CType(Me.RibbonButtonDatanormModuleModulstart, C1.Win.C1Ribbon.RibbonButton).Tag = "DATANORM"
+        Me.RibbonButtonDokumanagerModuleModulstart.ToolTip = "Startet Modul Dokumentenmanagement"
+        Me.RibbonButtonDatanormModuleModulstart.LargeImage = CType(resources.GetObject("RibbonButtonDatanormModuleModulstart.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonDatanormModuleModulstart.Name = "RibbonButtonDatanormModuleModulstart"
+        Me.RibbonButtonDatanormModuleModulstart.Tag = "DATANORM"
         Me.RibbonButtonDatanormModuleModulstart.Text = "Datanorm"
-        CType(Me.RibbonButtonDatanormModuleModulstart, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Modul Datanorm"
-        CType(Me.RibbonGroupExtrasModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonAdressenModuleExtras)
-        CType(Me.RibbonGroupExtrasModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonListengeneratorModuleExtras)
-        CType(Me.RibbonGroupExtrasModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonStammtexteModuleExtras)
-        CType(Me.RibbonGroupExtrasModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonElementkatalogModuleExtras)
+        Me.RibbonButtonDatanormModuleModulstart.ToolTip = "Startet Modul Datanorm"
+        Me.RibbonGroupExtrasModule.Items.Add(Me.RibbonButtonAdressenModuleExtras)
+        Me.RibbonGroupExtrasModule.Items.Add(Me.RibbonButtonListengeneratorModuleExtras)
+        Me.RibbonGroupExtrasModule.Items.Add(Me.RibbonButtonStammtexteModuleExtras)
+        Me.RibbonGroupExtrasModule.Items.Add(Me.RibbonButtonElementkatalogModuleExtras)
         Me.RibbonGroupExtrasModule.Name = "RibbonGroupExtrasModule"
         Me.RibbonGroupExtrasModule.Text = "Extras"
-        CType(Me.RibbonButtonAdressenModuleExtras, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonAdressenModuleExtras.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonAdressenModuleExtras, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonAdressenModuleExtras"
-        CType(Me.RibbonButtonAdressenModuleExtras, C1.Win.C1Ribbon.RibbonButton).Tag = "ADR"
+        Me.RibbonButtonAdressenModuleExtras.LargeImage = CType(resources.GetObject("RibbonButtonAdressenModuleExtras.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonAdressenModuleExtras.Name = "RibbonButtonAdressenModuleExtras"
+        Me.RibbonButtonAdressenModuleExtras.Tag = "ADR"
         Me.RibbonButtonAdressenModuleExtras.Text = "Adressen"
-        CType(Me.RibbonButtonAdressenModuleExtras, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Adressverwaltung"
-        CType(Me.RibbonButtonListengeneratorModuleExtras, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonListengeneratorModuleExtras.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonListengeneratorModuleExtras, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonListengeneratorModuleExtras"
-        CType(Me.RibbonButtonListengeneratorModuleExtras, C1.Win.C1Ribbon.RibbonButton).Tag = "DESGEN"
+        Me.RibbonButtonAdressenModuleExtras.ToolTip = "Startet Adressverwaltung"
+        Me.RibbonButtonListengeneratorModuleExtras.LargeImage = CType(resources.GetObject("RibbonButtonListengeneratorModuleExtras.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonListengeneratorModuleExtras.Name = "RibbonButtonListengeneratorModuleExtras"
+        Me.RibbonButtonListengeneratorModuleExtras.Tag = "DESGEN"
         Me.RibbonButtonListengeneratorModuleExtras.Text = "Listen- generator"
-        CType(Me.RibbonButtonListengeneratorModuleExtras, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Drucklistengenerator"
-        CType(Me.RibbonButtonStammtexteModuleExtras, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonStammtexteModuleExtras.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonStammtexteModuleExtras, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonStammtexteModuleExtras"
+        Me.RibbonButtonListengeneratorModuleExtras.ToolTip = "Startet Drucklistengenerator"
+        Me.RibbonButtonStammtexteModuleExtras.LargeImage = CType(resources.GetObject("RibbonButtonStammtexteModuleExtras.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonStammtexteModuleExtras.Name = "RibbonButtonStammtexteModuleExtras"
         Me.RibbonButtonStammtexteModuleExtras.Text = "Stammtexte"
-        CType(Me.RibbonButtonStammtexteModuleExtras, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Stammtexte"
-        CType(Me.RibbonButtonElementkatalogModuleExtras, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonElementkatalogModuleExtras.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonElementkatalogModuleExtras, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonElementkatalogModuleExtras"
+        Me.RibbonButtonStammtexteModuleExtras.ToolTip = "Startet Stammtexte"
+        Me.RibbonButtonElementkatalogModuleExtras.LargeImage = CType(resources.GetObject("RibbonButtonElementkatalogModuleExtras.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonElementkatalogModuleExtras.Name = "RibbonButtonElementkatalogModuleExtras"
         Me.RibbonButtonElementkatalogModuleExtras.Text = "Elementkatalog"
-        CType(Me.RibbonButtonElementkatalogModuleExtras, C1.Win.C1Ribbon.RibbonButton).ToolTip = "Startet Elementkatalog"
-        CType(Me.RibbonGroupHomeModule.Items, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonButtonStartmenueModuleHome)
+        Me.RibbonButtonElementkatalogModuleExtras.ToolTip = "Startet Elementkatalog"
+        Me.RibbonGroupHomeModule.Items.Add(Me.RibbonButtonStartmenueModuleHome)
         Me.RibbonGroupHomeModule.Name = "RibbonGroupHomeModule"
         Me.RibbonGroupHomeModule.Text = "Home"
-        CType(Me.RibbonButtonStartmenueModuleHome, C1.Win.C1Ribbon.RibbonButton).LargeImage = CType(resources.GetObject("RibbonButtonStartmenueModuleHome.LargeImage"), System.Drawing.Image)
-        CType(Me.RibbonButtonStartmenueModuleHome, C1.Win.C1Ribbon.RibbonButton).Name = "RibbonButtonStartmenueModuleHome"
-        CType(Me.RibbonButtonStartmenueModuleHome, C1.Win.C1Ribbon.RibbonButton).SmallImage = CType(resources.GetObject("RibbonButtonStartmenueModuleHome.SmallImage"), System.Drawing.Image)
+        Me.RibbonButtonStartmenueModuleHome.LargeImage = CType(resources.GetObject("RibbonButtonStartmenueModuleHome.LargeImage"), System.Drawing.Image)
+        Me.RibbonButtonStartmenueModuleHome.Name = "RibbonButtonStartmenueModuleHome"
+        Me.RibbonButtonStartmenueModuleHome.SmallImage = CType(resources.GetObject("RibbonButtonStartmenueModuleHome.SmallImage"), System.Drawing.Image)
         Me.RibbonButtonStartmenueModuleHome.Text = "Startmenü"
-        CType(Me.RibbonTopToolBar1, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonTopToolBar1"
+        Me.RibbonTopToolBar1.Name = "RibbonTopToolBar1"
         CType(Me.C1StatusBar, C1.Framework.XView).AutoSizeElement = C1.Framework.AutoSizeElement.Width
-        CType(Me.C1StatusBar.LeftPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonPBFortschritt)
-        CType(Me.C1StatusBar.LeftPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonLabelAktDetailAnz)
+        Me.C1StatusBar.LeftPaneItems.Add(Me.RibbonPBFortschritt)
+        Me.C1StatusBar.LeftPaneItems.Add(Me.RibbonLabelAktDetailAnz)
         Me.C1StatusBar.Location = New System.Drawing.Point(0, 657)
         Me.C1StatusBar.Name = "C1StatusBar"
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonLabelBruttoNetto)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonSeparatorBruttoNetto)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonLabelAktiveSchaetzung)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonSeparatorAktiveSchaetzung)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonLabelPhaseSchaetzung)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonSeparatorPhaseSchaetzung)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonLabelLesestatus)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonSeparatorLesestatus)
-        CType(Me.C1StatusBar.RightPaneItems, C1.Win.C1Ribbon.RibbonItemCollectionBase).Add(Me.RibbonLabelPosition)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonLabelBruttoNetto)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonSeparatorBruttoNetto)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonLabelAktiveSchaetzung)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonSeparatorAktiveSchaetzung)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonLabelPhaseSchaetzung)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonSeparatorPhaseSchaetzung)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonLabelLesestatus)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonSeparatorLesestatus)
+        Me.C1StatusBar.RightPaneItems.Add(Me.RibbonLabelPosition)
         Me.C1StatusBar.Size = New System.Drawing.Size(1036, 22)
         Me.C1ThemeController1.SetTheme(Me.C1StatusBar, "(default)")
-        CType(Me.RibbonPBFortschritt, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonPBFortschritt"
+        Me.RibbonPBFortschritt.Name = "RibbonPBFortschritt"
         Me.RibbonPBFortschritt.Step = 1
-        CType(Me.RibbonLabelAktDetailAnz, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonLabelAktDetailAnz"
+        Me.RibbonLabelAktDetailAnz.Name = "RibbonLabelAktDetailAnz"
         Me.RibbonLabelAktDetailAnz.Text = "RibbonLabelAktDetailAnz"
-        CType(Me.RibbonLabelBruttoNetto, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonLabelBruttoNetto"
+        Me.RibbonLabelBruttoNetto.Name = "RibbonLabelBruttoNetto"
         Me.RibbonLabelBruttoNetto.Text = "RibbonLabelBruttoNetto"
-        CType(Me.RibbonSeparatorBruttoNetto, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonSeparatorBruttoNetto"
-        CType(Me.RibbonLabelAktiveSchaetzung, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonLabelAktiveSchaetzung"
+        Me.RibbonSeparatorBruttoNetto.Name = "RibbonSeparatorBruttoNetto"
+        Me.RibbonLabelAktiveSchaetzung.Name = "RibbonLabelAktiveSchaetzung"
         Me.RibbonLabelAktiveSchaetzung.Text = "RibbonLabelAktiveSchaetzung"
-        CType(Me.RibbonSeparatorAktiveSchaetzung, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonSeparatorAktiveSchaetzung"
-        CType(Me.RibbonLabelPhaseSchaetzung, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonLabelPhaseSchaetzung"
+        Me.RibbonSeparatorAktiveSchaetzung.Name = "RibbonSeparatorAktiveSchaetzung"
+        Me.RibbonLabelPhaseSchaetzung.Name = "RibbonLabelPhaseSchaetzung"
         Me.RibbonLabelPhaseSchaetzung.Text = "RibbonLabelPhaseSchaetzung"
-        CType(Me.RibbonSeparatorPhaseSchaetzung, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonSeparatorPhaseSchaetzung"
-        CType(Me.RibbonLabelLesestatus, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonLabelLesestatus"
+        Me.RibbonSeparatorPhaseSchaetzung.Name = "RibbonSeparatorPhaseSchaetzung"
+        Me.RibbonLabelLesestatus.Name = "RibbonLabelLesestatus"
         Me.RibbonLabelLesestatus.Text = "RibbonLabelLesestatus"
-        CType(Me.RibbonSeparatorLesestatus, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonSeparatorLesestatus"
-        CType(Me.RibbonLabelPosition, C1.Win.C1Ribbon.RibbonItem).Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        CType(Me.RibbonLabelPosition, C1.Win.C1Ribbon.RibbonItem).Name = "RibbonLabelPosition"
+        Me.RibbonSeparatorLesestatus.Name = "RibbonSeparatorLesestatus"
+        Me.RibbonLabelPosition.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RibbonLabelPosition.Name = "RibbonLabelPosition"
         Me.RibbonLabelPosition.Text = "RibbonLabelPosition"
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
