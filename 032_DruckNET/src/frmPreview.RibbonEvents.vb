@@ -312,7 +312,7 @@ Partial Public Class frmPreview
             Try
                 ' Assemblies without an AssemblyFileVersionAttribute fail on index 0 and are
                 ' listed with an empty file version.
-                av = CType(CType(a.GetCustomAttributes(GetType(AssemblyFileVersionAttribute), False)(0), AssemblyFileVersionAttribute), AssemblyFileVersionAttribute).Version
+                av = CType(a.GetCustomAttributes(GetType(AssemblyFileVersionAttribute), False)(0), AssemblyFileVersionAttribute).Version
             Catch ex As Exception
                 av = ""
             End Try
