@@ -246,16 +246,16 @@ namespace bp_Runtime
             try
             {
                 __bp_Post_SinkHelper helper;
-                int num;
+                int cookie;
                 Monitor.Enter(this, ref lockTaken);
                 if (this.m_ConnectionPoint == null)
                 {
                     this.Init();
                 }
                 helper = new __bp_Post_SinkHelper();
-                num = 0;
-                this.m_ConnectionPoint.Advise(helper, out num);
-                helper.m_dwCookie = num;
+                cookie = 0;
+                this.m_ConnectionPoint.Advise(helper, out cookie);
+                helper.m_dwCookie = cookie;
                 helper.m_PostReceiveDelegate = handler;
                 this.m_aEventSinkHelpers.Add(helper);
             }
@@ -274,26 +274,26 @@ namespace bp_Runtime
         /// </summary>
         public void remove_PostReceive(__bp_Post_PostReceiveEventHandler handler)
         {
-            int num;
-            int num2;
+            int count;
+            int index;
             bool lockTaken = false;
             try
             {
                 Monitor.Enter(this, ref lockTaken);
                 if (this.m_aEventSinkHelpers != null)
                 {
-                    num = this.m_aEventSinkHelpers.Count;
-                    num2 = 0;
-                    if (0 < num)
+                    count = this.m_aEventSinkHelpers.Count;
+                    index = 0;
+                    if (0 < count)
                     {
                         while (true)
                         {
-                            __bp_Post_SinkHelper helper = (__bp_Post_SinkHelper) this.m_aEventSinkHelpers[num2];
+                            __bp_Post_SinkHelper helper = (__bp_Post_SinkHelper) this.m_aEventSinkHelpers[index];
                             if ((helper.m_PostReceiveDelegate != null) && helper.m_PostReceiveDelegate.Equals(handler))
                             {
-                                this.m_aEventSinkHelpers.RemoveAt(num2);
+                                this.m_aEventSinkHelpers.RemoveAt(index);
                                 this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                if (num <= 1)
+                                if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                     this.m_ConnectionPoint = null;
@@ -301,8 +301,8 @@ namespace bp_Runtime
                                 }
                                 break;
                             }
-                            num2++;
-                            if (num2 >= num)
+                            index++;
+                            if (index >= count)
                             {
                                 break;
                             }
@@ -404,16 +404,16 @@ namespace bp_Runtime
             try
             {
                 __bp_Meter_SinkHelper helper;
-                int num;
+                int cookie;
                 Monitor.Enter(this, ref lockTaken);
                 if (this.m_ConnectionPoint == null)
                 {
                     this.Init();
                 }
                 helper = new __bp_Meter_SinkHelper();
-                num = 0;
-                this.m_ConnectionPoint.Advise(helper, out num);
-                helper.m_dwCookie = num;
+                cookie = 0;
+                this.m_ConnectionPoint.Advise(helper, out cookie);
+                helper.m_dwCookie = cookie;
                 helper.m_AbbruchDelegate = handler;
                 this.m_aEventSinkHelpers.Add(helper);
             }
@@ -431,26 +431,26 @@ namespace bp_Runtime
         /// </summary>
         public void remove_Abbruch(__bp_Meter_AbbruchEventHandler handler)
         {
-            int num;
-            int num2;
+            int count;
+            int index;
             bool lockTaken = false;
             try
             {
                 Monitor.Enter(this, ref lockTaken);
                 if (this.m_aEventSinkHelpers != null)
                 {
-                    num = this.m_aEventSinkHelpers.Count;
-                    num2 = 0;
-                    if (0 < num)
+                    count = this.m_aEventSinkHelpers.Count;
+                    index = 0;
+                    if (0 < count)
                     {
                         while (true)
                         {
-                            __bp_Meter_SinkHelper helper = (__bp_Meter_SinkHelper) this.m_aEventSinkHelpers[num2];
+                            __bp_Meter_SinkHelper helper = (__bp_Meter_SinkHelper) this.m_aEventSinkHelpers[index];
                             if ((helper.m_AbbruchDelegate != null) && helper.m_AbbruchDelegate.Equals(handler))
                             {
-                                this.m_aEventSinkHelpers.RemoveAt(num2);
+                                this.m_aEventSinkHelpers.RemoveAt(index);
                                 this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
-                                if (num <= 1)
+                                if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                     this.m_ConnectionPoint = null;
@@ -458,8 +458,8 @@ namespace bp_Runtime
                                 }
                                 break;
                             }
-                            num2++;
-                            if (num2 >= num)
+                            index++;
+                            if (index >= count)
                             {
                                 break;
                             }
