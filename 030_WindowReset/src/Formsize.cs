@@ -39,7 +39,7 @@ namespace WindowReset
             // and will not match the pattern.
             string[] DatenSections = Strings.Split(Daten, "\0");
             {
-                var lastIndex = Information.UBound((Array)DatenSections, 1);
+                var lastIndex = Information.UBound(DatenSections, 1);
                 long i = 0L;
                 while (i <= lastIndex)
                 {
@@ -69,7 +69,7 @@ namespace WindowReset
             string[] sKeys;
             string[] DatenSections = Strings.Split(Daten, "\0");
             {
-                var lastIndex = Information.UBound((Array)DatenSections, 1);
+                var lastIndex = Information.UBound(DatenSections, 1);
                 long i = 0L;
                 while (i <= lastIndex)
                 {

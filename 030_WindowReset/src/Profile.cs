@@ -62,7 +62,7 @@ namespace WindowReset
             Daten = Daten.Trim(' ');
             string[] DatenSections = Strings.Split(Daten, "\0");
             {
-                var lastIndex = Information.UBound((Array)DatenSections, 1);
+                var lastIndex = Information.UBound(DatenSections, 1);
                 long i = 0L;
                 while (i <= lastIndex)
                 {
@@ -97,7 +97,7 @@ namespace WindowReset
             Daten = Daten.Trim(' ');
             string[] DatenSections = Strings.Split(Daten, "\0");
             {
-                var lastIndex = Information.UBound((Array)DatenSections, 1);
+                var lastIndex = Information.UBound(DatenSections, 1);
                 long i = 0L;
                 while (i <= lastIndex)
                 {
