@@ -25,7 +25,7 @@ namespace WindowReset
         [STAThread()]
         public static void Main()
         {
-            var obj_System = new Formsize();
+            var obj_Formsize = new Formsize();
             var obj_Profile = new Profile();
             var obj_Help = new Help();
             // Element 0 is the program path, so user arguments start at index 1 and at most four
@@ -46,7 +46,7 @@ namespace WindowReset
                     // Only the switch is upper-cased; "/?" below is compared exactly.
                     if (Operators.CompareString(CmdArgs[1], null, false) != 0 & Operators.CompareString(Strings.UCase(CmdArgs[1]), "/FORMSIZE", false) == 0)
                     {
-                        obj_System.Size();
+                        obj_Formsize.Size();
                     }
 
                     else if (Operators.CompareString(CmdArgs[1], null, false) != 0 & Operators.CompareString(CmdArgs[1], "/?", false) == 0)
