@@ -47,7 +47,7 @@ namespace GXMLMerger
             System.String[] sLines = Strings.Split(AText, "\r\n");
             System.String[] sCols;
             clsMergeInfoItem iItem;
-            clsMergeItemComplement iComplement2;
+            clsMergeItemComplement iComplement;
             for (int i = 0, loopTo = sLines.Length - 1; i <= loopTo; i++)
             {
                 sCols = Strings.Split(sLines[i], "|");
@@ -64,15 +64,15 @@ namespace GXMLMerger
                         iItem.ID = sCols[0];
                         _Dict.Add(sCols[0], iItem);
                     }
-                    iComplement2 = new clsMergeItemComplement();
-                    iComplement2.ComplBodyDec = sCols[3];
+                    iComplement = new clsMergeItemComplement();
+                    iComplement.ComplBodyDec = sCols[3];
                     // Throws if the property id column is not an integer, which aborts the whole
                     // parse.
-                    iComplement2.PropertyID = Conversions.ToInteger(sCols[1]);
+                    iComplement.PropertyID = Conversions.ToInteger(sCols[1]);
                     // Only the exact string "-1" marks a value as numeric; "1", "true" or "-1 " do
                     // not.
-                    iComplement2.IsNumeric = Operators.CompareString(sCols[2], "-1", false) == 0;
-                    iItem.Complements.Add(iComplement2);
+                    iComplement.IsNumeric = Operators.CompareString(sCols[2], "-1", false) == 0;
+                    iItem.Complements.Add(iComplement);
                 }
             }
 
