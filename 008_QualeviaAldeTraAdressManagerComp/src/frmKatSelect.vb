@@ -226,16 +226,16 @@ Public Class frmKatSelect
         Dim strEnterCheck As String = ""
         ' Enter copies the current row into the boxes. A second Enter, when the description no
         ' longer changes, moves focus to OK.
-        If (e.KeyCode = 13) And (fg.Row > 0) Then
+        If (e.KeyCode = Keys.Enter) And (fg.Row > 0) Then
             strEnterCheck = txtBox_Bez.Text
             currentGridSelectionToTextBoxCopyFunc.Invoke()
             If txtBox_Bez.Text <> "" And strEnterCheck = txtBox_Bez.Text Then
                 'double hit @ return => jump to OK-Button
                 btn_OK.Focus()
             End If
-        ElseIf (e.KeyCode = 9) And (sender.ToString <> "") And (fg.Row > 0) Then
+        ElseIf (e.KeyCode = Keys.Tab) And (sender.ToString <> "") And (fg.Row > 0) Then
             currentGridSelectionToTextBoxCopyFunc.Invoke()
-        ElseIf (e.KeyCode = 38) Or (e.KeyCode = 40) Then
+        ElseIf (e.KeyCode = Keys.Up) Or (e.KeyCode = Keys.Down) Then
             bTakeOverSelection = True
         Else
             bTakeOverSelection = False
