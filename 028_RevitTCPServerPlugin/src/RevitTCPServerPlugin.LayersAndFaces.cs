@@ -575,30 +575,7 @@ namespace RevitTCPServerPlugin
 				}
 				else
 				{
-					bool createNew = false;
-					CurveGroup firstGroup = null;
-					List<CurveGroup> mergedGroups = new List<CurveGroup>();
-					foreach (CurveGroup cg in curveGroups)
-					{
-						if (cg.HasAppendingCurve(c))
-						{
-							if (firstGroup == null)
-							{
-								cg.curves.Add(c);
-								firstGroup = cg;
-							}
-							else
-							{
-								firstGroup.curves.AddRange(cg.curves);
-								mergedGroups.Add(cg);
-							}
-							createNew = true;
-						}
-					}
-					foreach (CurveGroup mergedGroup in mergedGroups)
-					{
-						curveGroups.Remove(mergedGroup);
-					}
+					bool createNew = JoinCurveToGroups(curveGroups, c, cg => cg.HasAppendingCurve(c));
 					if (createNew == false)
 					{
 						curveGroups.Add(new CurveGroup(app, c, 0.02));

@@ -666,6 +666,29 @@ namespace RevitTCPServerPlugin
         }
 
         /// <summary>
+        /// Adds the curve to the first group that it reaches and merges every other group that it
+        /// reaches into that one. Returns false when it reaches no group.
+        /// </summary>
+        private static bool JoinCurveToGroups(List<CurveGroup> curveGroups, Curve c, Func<CurveGroup, bool> reaches)
+        {
+            CurveGroup firstGroup = null;
+            foreach (CurveGroup group in curveGroups.Where(reaches).ToList())
+            {
+                if (firstGroup == null)
+                {
+                    group.curves.Add(c);
+                    firstGroup = group;
+                }
+                else
+                {
+                    firstGroup.curves.AddRange(group.curves);
+                    curveGroups.Remove(group);
+                }
+            }
+            return firstGroup != null;
+        }
+
+        /// <summary>
         /// Identifies the inserted curves and creates groups out of them, where any curve is logically met to be closed.
         /// 
         /// Here you have the chance to provide loops also, where students could insert more than one closed cycle.
@@ -680,38 +703,9 @@ namespace RevitTCPServerPlugin
 
             foreach (Curve c in unGroupedCurves)
             {
-                bool hasAppended = false;
-                CurveGroup firstGroup = null;
-                List<CurveGroup> mergedGroups = new List<CurveGroup>();
-                foreach (CurveGroup group in curveGroups)
-                {
-                    // A curve that reaches several groups joins the first of them, and the other
-                    // groups it reaches are merged into that one.
-                    if (group.HasAppendingCurve(c))
-                    {
-                        if (firstGroup == null)
-                        {
-                            group.curves.Add(c);
-                            firstGroup = group;
-                        }
-                        else
-                        {
-                            foreach (Curve mergedCurve in group.curves)
-                            {
-                                firstGroup.curves.Add(mergedCurve);
-                            }
-
-                            mergedGroups.Add(group);
-                        }
-
-                        hasAppended = true;
-                    }
-                }
-
-                foreach (CurveGroup mergedGroup in mergedGroups)
-                {
-                    curveGroups.Remove(mergedGroup);
-                }
+                // A curve that reaches several groups joins the first of them, and the other
+                // groups it reaches are merged into that one.
+                bool hasAppended = JoinCurveToGroups(curveGroups, c, group => group.HasAppendingCurve(c));
 
                 if (!hasAppended)
                 {
@@ -758,36 +752,7 @@ namespace RevitTCPServerPlugin
 
             foreach (Curve c in unGroupedCurves)
             {
-                bool hasAppended = false;
-                CurveGroup firstGroup = null;
-                List<CurveGroup> mergedGroups = new List<CurveGroup>();
-                foreach (CurveGroup group in curveGroups)
-                {
-                    if (group.HasAppendingCurve(c))
-                    {
-                        if (firstGroup == null)
-                        {
-                            group.curves.Add(c);
-                            firstGroup = group;
-                        }
-                        else
-                        {
-                            foreach (Curve mergedCurve in group.curves)
-                            {
-                                firstGroup.curves.Add(mergedCurve);
-                            }
-
-                            mergedGroups.Add(group);
-                        }
-
-                        hasAppended = true;
-                    }
-                }
-
-                foreach (CurveGroup mergedGroup in mergedGroups)
-                {
-                    curveGroups.Remove(mergedGroup);
-                }
+                bool hasAppended = JoinCurveToGroups(curveGroups, c, group => group.HasAppendingCurve(c));
 
                 if (!hasAppended)
                 {
@@ -830,38 +795,9 @@ namespace RevitTCPServerPlugin
 
             foreach (Curve c in unGroupedCurves)
             {
-                bool hasAppended = false;
-                CurveGroup firstGroup = null;
-                List<CurveGroup> mergedGroups = new List<CurveGroup>();
-                foreach (CurveGroup group in curveGroups)
-                {
-                    // The intersection point is passed along so that a curve which only reaches
-                    // the crossing point can still join a group.
-                    if (group.HasAppendingCurve(c, intersectionPoint))
-                    {
-                        if (firstGroup == null)
-                        {
-                            group.curves.Add(c);
-                            firstGroup = group;
-                        }
-                        else
-                        {
-                            foreach (Curve mergedCurve in group.curves)
-                            {
-                                firstGroup.curves.Add(mergedCurve);
-                            }
-
-                            mergedGroups.Add(group);
-                        }
-
-                        hasAppended = true;
-                    }
-                }
-
-                foreach (CurveGroup mergedGroup in mergedGroups)
-                {
-                    curveGroups.Remove(mergedGroup);
-                }
+                // The intersection point is passed along so that a curve which only reaches
+                // the crossing point can still join a group.
+                bool hasAppended = JoinCurveToGroups(curveGroups, c, group => group.HasAppendingCurve(c, intersectionPoint));
 
                 if (!hasAppended)
                 {
