@@ -124,6 +124,7 @@ Imports Qualevia.Allgemein.Base
             parOUTSaveData = frmBIMLogin.DatenMerken
             bRet = True
         End If
+        frmBIMLogin.Dispose()
 
         Return bRet
     End Function
@@ -289,6 +290,7 @@ Imports Qualevia.Allgemein.Base
             ' Opened read-only under the local machine hive; if the key is missing the method
             ' returns True without changing any field.
             clsReg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(myKey)
+            Using clsReg
             If Not clsReg Is Nothing Then
                 Dim names As String() = clsReg.GetSubKeyNames()
                 'Read all the subkey names
@@ -300,6 +302,7 @@ Imports Qualevia.Allgemein.Base
                         If name.Trim() <> "" Then
                             Dim clsReg1 As Microsoft.Win32.RegistryKey = Nothing
                             clsReg1 = clsReg.OpenSubKey(name)
+                            Using clsReg1
                             If Not clsReg1 Is Nothing Then
                                 Dim mystandard As Object = ""
                                 Dim myCaption As Object = ""
@@ -334,10 +337,12 @@ Imports Qualevia.Allgemein.Base
                                     End If
                                 End If
                             End If
+                            End Using
                         End If
                     Next
                 End If
             End If
+            End Using
 
 
         Catch ex As Exception

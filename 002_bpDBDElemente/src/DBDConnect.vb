@@ -435,6 +435,7 @@ End Property
                     askVarForm.FormTitle = "Eingabevariable für DBD-Element: " & bauteil.Caption()
                     askVarForm.TopMost = True
                     askVarForm.ShowDialog()
+                    askVarForm.Dispose()
                 End If
 
                 Attr = setVarDocument.CreateAttribute("Value")
@@ -483,6 +484,7 @@ End Property
                     askVarForm.FormTitle = "Mengeneingabe für DBD-BIM Element " & bauteil.Caption()
                     askVarForm.TopMost = True
                     askVarForm.ShowDialog()
+                    askVarForm.Dispose()
                 End If
             Next
             rV = True
