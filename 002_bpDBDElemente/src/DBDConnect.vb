@@ -386,11 +386,12 @@ End Property
     End Sub
 
     ''' <summary>
-    ''' The product list is fetched and connected at most once. After a product has been chosen,
-    ''' later calls return at once and keep the connection.
+    ''' The product list is fetched at most once. After a product has been chosen,
+    ''' later calls only reconnect to it if the connection was closed.
     ''' </summary>
     Private Sub GetKatalog()
         If Not CurrentProduct Is Nothing Then
+            Connect(CurrentProduct.GUID)
             Exit Sub
         End If
 
@@ -523,7 +524,7 @@ End Property
 
                 ' An unparsable value falls back to 1, the same default the variables get
                 ' without a preset.
-                If Not Decimal.TryParse(wertasstring.ToString, tmpDBDVar.Wert) Then
+                If Not Decimal.TryParse(wertasstring.ToString, Globalization.NumberStyles.Number, New Globalization.CultureInfo("de-DE"), tmpDBDVar.Wert) Then
                     tmpDBDVar.Wert = 1
                 End If
 
@@ -552,6 +553,7 @@ End Property
             Dim PositionElements As XmlNodeList = PosDocument.SelectNodes("/ns:GAEB/ns:Award/ns:BoQ/ns:BoQBody/ns:Itemlist/ns:Item", PosManager)
             For Each PositionElement As XmlElement In PositionElements
                 Dim Pos As New DBDPosition
+                Try
 
                 ' The outline text sits either directly under Description or under
                 ' CompleteText.
@@ -561,8 +563,8 @@ End Property
                 End If
 
 
-                ' A missing required node throws here or below and ends the loop. Positions
-                ' added before stay on the element, and later ones are dropped silently.
+                ' A missing required node throws here or below, and only this position is
+                ' skipped.
                 Pos.DescriptionText = TextElement.InnerText
                 Pos.Qty = PositionElement.SelectSingleNode("ns:Qty", PosManager).InnerText
                 Pos.QU = PositionElement.SelectSingleNode("ns:QU", PosManager).InnerText
@@ -607,6 +609,8 @@ End Property
                     Pos.StlbBauIdent.Add(STLBBauIdent)
                 Next
                 bauteil.Positions.Add(Pos)
+                Catch posEx As Exception
+                End Try
             Next
         Catch ex As Exception
         End Try
@@ -909,9 +913,9 @@ End Property
                             Optional ByVal parAskForVariablen As Boolean = False) As DBDElement
         Dim rV As DBDElement = Nothing
 
-        ' Only the DBD interface is served here. With "BIM" the result is Nothing.
-        If _WhatInterface = "DBD" Then 'Interface zu KIOS-Elemententool, alter Bestand
-            ' This connects on the first call only, once a current product exists.
+        ' Only the DBD interface is served here. With "BIM" or without browser objects the result is Nothing.
+        If _WhatInterface = "DBD" AndAlso Not HTMLBrowserUI Is Nothing AndAlso Not ProductBrowserUI Is Nothing Then 'Interface zu KIOS-Elemententool, alter Bestand
+            ' This connects once a current product exists, and reconnects after a Disconnect.
             Call GetKatalog()
 
             Dim xmlBTInRequest As String = My.Resources.xmlBTInRequestValue
@@ -973,7 +977,7 @@ End Property
         End If
 
         ' Browser objects are created only for "DBD". If WhatInterface is switched to "DBD"
-        ' later, they stay Nothing, and GetKatalog then has no ProductBrowserUI.
+        ' later, they stay Nothing, and EditBT then returns Nothing.
         If Not _WhatInterface = "BIM" Then 'Interface zu KIOS-Elemententool, alter Bestand
             Try
                 HTMLBrowserUI = New THTMLBrowserUIExt
@@ -1036,8 +1040,8 @@ End Property
             HTMLBrowserUI.Connect(aProductGUID)
 
         ElseIf WhatInterface = "BIM" Then 'DBD-BIM Katalogverbindung in Sicherheit bringen
-            ' Any running BIM session is ended first. Disconnect also drops the proxy, so
-            ' BIMProxy creates a fresh one before the login data is set.
+            ' Any running BIM session is ended first. Disconnect also drops a proxy with a session,
+            ' so BIMProxy then creates a fresh one before the login data is set.
             Me.Disconnect()
 
             ' Login, bzw. Zugang zu DBD-BIM testen
@@ -1150,7 +1154,7 @@ End Property
             If Not HTMLBrowserUI Is Nothing Then HTMLBrowserUI.Disconnect()
         End If
         ' DBD-BIM: bestehende Session beenden
-        If Not _BIMProxy Is Nothing AndAlso Not _BIMProxy.SessionID.Trim = "" Then
+        If Not _BIMProxy Is Nothing AndAlso Not _BIMProxy.SessionID Is Nothing AndAlso Not _BIMProxy.SessionID.Trim = "" Then
             Dim bbb As Boolean = False
             bbb = _BIMProxy.EndSession()
             ' Dropping the proxy forces the next BIMProxy access to build a new instance
@@ -1183,7 +1187,7 @@ End Property
                     ' error keeps the default "STLB BAU ONLINE".
                     If Not tmpa.Length < 12 Then
                         Dim tmp1 As String = tmpa(11)
-                        Dim tmp2 As String = tmpa(12)
+                        Dim tmp2 As String = If(tmpa.Length > 12, tmpa(12), "")
                         If Not tmp1 Is Nothing Then
                             rV = tmp1
                         End If

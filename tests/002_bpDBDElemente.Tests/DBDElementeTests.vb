@@ -25,8 +25,8 @@ Public Class DBDElementeTests
         File.WriteAllText("nsHTMLBrowserFramework.xml", If(change Is Nothing, text, change(text)))
     End Sub
 
-    Private Shared Function OpenDBD(dbdIdent As String, preset As String, Optional answer As String = Nothing) As DBDElement
-        Dim dbd As New DBDConnect("DBD")
+    Private Shared Function OpenDBD(dbdIdent As String, preset As String, Optional answer As String = Nothing, Optional dbd As DBDConnect = Nothing) As DBDElement
+        If dbd Is Nothing Then dbd = New DBDConnect("DBD")
         Dim taken As DBDElement = Nothing
         Dim raised As Integer = 0
         AddHandler dbd.DBDElementeDataAvailable, Sub(element)
@@ -67,9 +67,13 @@ Public Class DBDElementeTests
     <Fact>
     Public Sub AskedVariableTakesTheUsersValueAndWithoutIdentTheBrowsersChoice()
         Catalogue()
-        Dim element = OpenDBD("", "", "4")
+        Dim dbd As New DBDConnect("DBD")
+        Dim element = OpenDBD("", "", "4", dbd)
         Assert.Equal("E-4711", element.ID)
         Assert.Equal({"4.2", "8"}, element.Positions.Cast(Of DBDPosition).Select(Function(p) p.Qty).ToArray())
+        ' After its Disconnect the same connection takes the next element; a mistyped value keeps the variable's 1.
+        element = OpenDBD("", "", "abc", dbd)
+        Assert.Equal({"1.05", "2"}, element.Positions.Cast(Of DBDPosition).Select(Function(p) p.Qty).ToArray())
     End Sub
 
     <Fact>
