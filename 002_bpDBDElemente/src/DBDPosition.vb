@@ -301,8 +301,12 @@ Public Class DBDPosition
         bopStlbKey = bopStlbKey.Substring(0, bopStlbKey.Length - "||".Length)
       End If
       Dim ypos As Integer = bopStlbKey.IndexOf("||")
-      stlbGrpID = bopStlbKey.Substring(0, ypos)
-      identRumpf = bopStlbKey.Substring(ypos + 2)
+      If ypos < 0 Then
+        stlbGrpID = bopStlbKey
+      Else
+        stlbGrpID = bopStlbKey.Substring(0, ypos)
+        identRumpf = bopStlbKey.Substring(ypos + 2)
+      End If
       artChrIdentLiTextergaenzung = bopTextGaenzungsteile(1).Trim
       ' Sections 2, 5 and 6 are not trimmed, so leading and trailing spaces of the inserted text
       ' survive.
@@ -489,10 +493,13 @@ Public Class DBDPosition
           aStlbBauIdent.STLBTextPartItemValue = stlbTextZeileValuesLi(i)
           aStlbBauIdent.TextAfterTextergaenzung = textAfterTextergaenzungsLi(i)
           aStlbBauIdent.TextPartItemType = textPartItemsLi(i)
+          If stlbIdentsOhneTextergaenzung Is Nothing Then
+            stlbIdentsOhneTextergaenzung = New Collection
+          End If
           stlbIdentsOhneTextergaenzung.Add(aStlbBauIdent)
         End If
       Next
-    Else
+    ElseIf Not stlbIdentsOhneTextergaenzung Is Nothing Then
       For Each subPart As DBDStlbBauIdent In stlbIdentsOhneTextergaenzung
 
         subPart.StartPosTextergaenzung = ""
