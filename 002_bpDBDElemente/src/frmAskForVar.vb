@@ -27,10 +27,11 @@ Public Class frmAskForVar
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If _MyDBDVar IsNot Nothing Then
             If txtVariblenWert.Text <> "" Then
-                ' Wert is passed ByRef as a property, so it is written back even when parsing
-                ' fails: text such as "abc" sets Wert to 0. Parsing uses the current culture,
+                ' Wert is only written back when parsing succeeds, so text such as "abc" keeps
+                ' the previous value. Parsing uses the current culture,
                 ' matching the ToString in Shown.
-                Decimal.TryParse(txtVariblenWert.Text, _MyDBDVar.Wert)
+                Dim parsedWert As Decimal
+                If Decimal.TryParse(txtVariblenWert.Text, parsedWert) Then _MyDBDVar.Wert = parsedWert
             End If
         End If
         Me.Close()
