@@ -567,7 +567,9 @@ Public Class FilterTree
                         dict_SFF_Parent_Nodes.Add(FilterFeld.ToUpper, dbEntry.ID)
                     End If
                 End If
-                cDbLogic.dbLogic.DbInsertFilterEntry(dlg.Filter.dbEntry)
+                If Not cDbLogic.dbLogic.DbInsertFilterEntry(dlg.Filter.dbEntry) Then
+                    MsgBox(Trt("SFF_AddFilter ERROR!"), MsgBoxStyle.Critical)
+                End If
             End If
         End Using
     End Sub
@@ -628,7 +630,9 @@ Public Class FilterTree
                     End If
                     ' The entry already exists, so it is updated, not inserted. Any new
                     ' ParentID is set above before this call.
-                    cDbLogic.dbLogic.DbUpdateFilterEntry(dlg.Filter.dbEntry)
+                    If Not cDbLogic.dbLogic.DbUpdateFilterEntry(dlg.Filter.dbEntry) Then
+                        MsgBox(Trt("SFF_EditFilter ERROR!"), MsgBoxStyle.Critical)
+                    End If
                 End If
             End If
         End Using
@@ -800,7 +804,7 @@ Public Class FilterTree
             End If
         ElseIf e.KeyCode = Keys.F4 Then
             If Me.SelectedNode IsNot Nothing Then
-                If Me.SelectedNode.Tag IsNot Nothing Then
+                If TypeOf Me.SelectedNode.Tag Is cFilterBase Then
                     Dim aFilter As cFilterBase = CType(Me.SelectedNode.Tag, cFilterBase)
                     Using fm As New Form
                         fm.Size = New System.Drawing.Size(1500, 100)

@@ -93,6 +93,9 @@ Public Class FilterTreeTests
         Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(Datei(DbPath.DatabaseEnum.DB_ADRESSEN), "INSERT INTO Tree_Filter ([ParentID],[Key],[Text],[Tag]) VALUES (3,'tFilter_Beton','Beton','')")
         Starte()
         Klick(Knoten("Beton"))
+        ' F4 on a search word, whose tag is its key, shows no SQL.
+        tree.SelectedNode = Knoten("Beton")
+        Ereignis(tree, "OnKeyDown", New KeyEventArgs(Keys.F4))
         Menue(Knoten("LANGTEXT_FILTERS"), "Filter hinzufügen")
         Dim unexpected = MitAntworten(Sub() Menue(Knoten("Beton"), "Filter löschen"), Ja())
 
