@@ -39,7 +39,7 @@ Friend MustInherit Class cFeldFilterBase
 	''' <returns></returns>
 	''' <remarks></remarks>
 	Private Function GetSqlWhereExpression() As String
-		Dim strFilter = dbEntry.Tag.Split(CChar(";"))
+		Dim strFilter = dbEntry.Tag.Split(New Char() {CChar(";")}, 3)
 		If strFilter.Length > 2 Then
 			Return strFilter(2)
 		Else

@@ -185,6 +185,7 @@ Public Class FilterTreeTests
     <InlineData(2, "-Filter;;( KAT.KAT_HauptKat = 'Handwerk' ) AND ( ADR.PLZ LIKE '8*' )", "1,5")>
     <InlineData(2, "-Filter;;( KAT.KAT_HauptKat = 'Handwerk' ) AND ( SB.SB_Name NOT LIKE 'Eva*' )", "1")>
     <InlineData(2, "-Filter;;(( ADR.Ort = 'München' ) OR ( ADR.Ort = 'Augsburg' )) AND ( ADR.Farbkennung <> 'R' )", "3,5")>
+    <InlineData(1, "-Filter;10;ADR.Ort <> 'Nürnberg; Fürth'", "1,2,3,4,5")>
     Public Sub Filter_sql_joins_the_tables_of_its_fields(root As Integer, tag As String, addresses As String)
         Dim rootID As Integer = If(root = 1, 1, 2)
         Dim parent As Integer = rootID
