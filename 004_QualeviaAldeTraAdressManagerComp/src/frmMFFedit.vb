@@ -23,6 +23,8 @@ Friend Class frmMFFedit
 
     Private sExpressionOriginal As String
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub btn_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_OK.Click
         Dim sExpressionNew As String
 
@@ -63,7 +65,9 @@ Friend Class frmMFFedit
         Dim cb As ComboBox
         Dim alFilterEntries As List(Of String())
 
-        Me.Icon = System.Drawing.Icon.FromHandle(My.Resources.FILTER.GetHicon)
+        Dim hIcon As IntPtr = My.Resources.FILTER.GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
         Me.ListBoxFelder.Items.AddRange(cDbFields.DbFields)
 
@@ -148,7 +152,7 @@ Friend Class frmMFFedit
 
         If Me.fg.Rows.Count > 1 Then
             'last row -> reset "and/or"...
-            If Me.fg.Row = Me.fg.Rows.Count - 1 Then
+            If Me.fg.Row = Me.fg.Rows.Count - 1 AndAlso Me.fg.Rows.Count > 2 Then
                 Me.fg.Item(Me.fg.Rows.Count - 2, "AndOr") = String.Empty
             End If
 

@@ -7,6 +7,8 @@ Imports System.Xml
 <ComClass("8fe1efbf-ddc0-4f5c-8ae5-a2f3a93dcb3e", "92fc9927-8c22-49e3-b31d-beee447825a7", _
 "7dbea33b-3ff0-4750-807c-9e0edd79b38f")> Public Class XMLBauZ
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 #Region "Interface-Definition"
 
     '-- Dim Pointer to Class for calling functions
@@ -238,7 +240,9 @@ Imports System.Xml
 
                 locSymbol = New Bitmap(KatalogAktuell.KatIconPath)
                 myForm = New frmKatalogWahl
-                locIcon = Icon.FromHandle(locSymbol.GetHicon())
+                Dim hIcon As IntPtr = locSymbol.GetHicon()
+                locIcon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+                DestroyIcon(hIcon)
                 myForm.Icon = locIcon
                 ' Fill the combobox with the available DBD-catalogs
                 For Each loc_Katalog In locKatalogs.Items

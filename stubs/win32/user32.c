@@ -7,6 +7,7 @@
  * ones the caller set.
  */
 #define _GNU_SOURCE
+#include <dlfcn.h>
 #include <stdint.h>
 #include <string.h>
 #include <unistd.h>
@@ -213,3 +214,13 @@ intptr_t GetDC(intptr_t hWnd) { return find_window(hWnd) ? hWnd : 0; }
 int ReleaseDC(intptr_t hWnd, intptr_t hDC) { (void)hWnd; (void)hDC; return 1; }
 intptr_t GetWindowLongPtrA(intptr_t hWnd, int nIndex) { (void)hWnd; (void)nIndex; return 0; }
 intptr_t GetWindowLongPtrW(intptr_t hWnd, int nIndex) { (void)hWnd; (void)nIndex; return 0; }
+
+/* Under Mono an icon handle from Bitmap.GetHicon is a GDI+ image of libgdiplus, which DestroyIcon frees. */
+int DestroyIcon(intptr_t hIcon)
+{
+    static void *library;
+    int (*dispose)(void *);
+    if (!library) library = dlopen("libgdiplus.so.0", RTLD_LAZY);
+    dispose = library ? (int (*)(void *))dlsym(library, "GdipDisposeImage") : 0;
+    return hIcon && dispose && dispose((void *)hIcon) == 0;
+}
