@@ -514,7 +514,7 @@ Public Class AdeApi
         ' The catalog name is only added when it is non-empty. Without it the service receives
         ' location/catalog with no name.
         If Not String.IsNullOrEmpty(catalogName) Then
-            param.Add(New KeyValuePair(Of String, String)(mParamCatalogName, catalogName))
+            param.Add(New KeyValuePair(Of String, String)(mParamCatalogName, Uri.EscapeDataString(catalogName)))
         End If
 
         Return BuildUri(mMethodRedirect, param)
@@ -604,7 +604,7 @@ Public Class AdeApi
             param.Add(New KeyValuePair(Of String, String)(mParamLocation, mLocationStartPage))
         ElseIf startlocation = AdeStartLocation.Catalog AndAlso Not String.IsNullOrEmpty(catalogName) Then
             param.Add(New KeyValuePair(Of String, String)(mParamLocation, mLocationCatalog))
-            param.Add(New KeyValuePair(Of String, String)(mParamCatalogName, catalogName))
+            param.Add(New KeyValuePair(Of String, String)(mParamCatalogName, Uri.EscapeDataString(catalogName)))
         Else
             param.Add(New KeyValuePair(Of String, String)(mParamLocation, mLocationStartPage))
         End If
