@@ -43,6 +43,7 @@ Public Class ClassAdeApi
         ' so the check below builds a fresh API object.
         If mWebBrowserForm IsNot Nothing Then
             mWebBrowserForm.Close()
+            If mWebBrowserForm IsNot Nothing Then Return
         End If
 
         modDebugProg.ProgDebugOut("Ausschreiben.de-Protokol bp_AdeApi.dll -> ClassAdeApi.StartAde -> 2nd Command in StartAde", False)
@@ -97,10 +98,13 @@ Public Class ClassAdeApi
                         ' Cleared before the handlers are called, so the Closing handler skips its
                         ' disconnect branch, the only branch that touches its event args, which
                         ' are Nothing here.
+                        Dim frmInit As WebBrowserForm = mWebBrowserForm
+                        If mAdeApi.IsConnected Then mAdeApi.Disconnect()
                         mAdeApi = Nothing
                         ReleaseBpPost()
                         WebbrowserForm_Closing(Nothing, Nothing)
                         WebbrowserForm_Closed(Nothing, Nothing)
+                        frmInit.Dispose()
                     End If
                     modDebugProg.ProgDebugOut("Ausschreiben.de-Protokol bp_AdeApi.dll -> ClassAdeApi.StartAde -> 9th Command in StartAde", False)
                 End If
@@ -116,11 +120,13 @@ Public Class ClassAdeApi
                     If Not mAdeApi Is Nothing AndAlso mAdeApi.IsConnected Then
                         mWebBrowserForm.Show()
                     Else
+                        Dim frmUnused As WebBrowserForm = mWebBrowserForm
                         mAdeApi = Nothing
                         ReleaseBpPost()
                         WebbrowserForm_Closing(Nothing, Nothing)
                         WebbrowserForm_Closed(Nothing, Nothing)
                         mWebBrowserForm = Nothing
+                        frmUnused.Dispose()
                         Return
                     End If
                     modDebugProg.ProgDebugOut("Ausschreiben.de-Protokol bp_AdeApi.dll -> ClassAdeApi.StartAde -> 11th Command in StartAde", False)
@@ -219,12 +225,14 @@ Public Class ClassAdeApi
                     XM.gSetSerialNumber("XXXX-XXXX-XXXX-XXXX-XXXX")
                     XM.gRead(tFn)
                     s = XM.gOuterXml
+                    XM.Dispose()
                     XM = Nothing
                     FunktionenNET.UnserKillNET(tFn, False, False, True)
                     bcTmp = True
                 End If
             Catch ex As Exception
                 MsgBox("Fehler in bp_AdeApi.dll beim Wandeln von GAEBDAXML-Format zu GAEB2000-Format")
+                If bcTmp Then FunktionenNET.UnserKillNET(tFn, False, False, True)
                 bcTmp = False
             Finally
                 If Not XM Is Nothing Then
