@@ -7,7 +7,7 @@ Public Class ClassSettings
     Public Property DragDropMode As CopyModes
     Public Property CopyMode As CopyModes
     Public Sub Laden()
-        Dim res As String = ModBpIniNET.Bechwin_Eintrag("NetELEKat ", "Options", "")
+        Dim res As String = ModBpIniNET.Bechwin_Eintrag("NetELEKat", "Options", "")
         DeserializeFromString(res)
     End Sub
     Public Sub Speichern()

@@ -64,7 +64,7 @@ Public Class FormCopyWindow
         Me.ComboBoxElementtyp.SelectedIndex = 0
 
         ' Postions- und Filter-Einstellungen wieder herstellen
-        Einstellungen = ModBpIniNET.Bechwin_Eintrag("NetELEKat ", " CopyWindow ", "")
+        Einstellungen = ModBpIniNET.Bechwin_Eintrag("NetELEKat", "CopyWindow", "")
         ModBpIniNET.LoadSettingStringToForm(Me, Einstellungen)
 
         TranslateComboBoxItems(Me.ComboBoxElementtyp)
