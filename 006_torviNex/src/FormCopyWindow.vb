@@ -117,8 +117,8 @@ Public Class FormCopyWindow
                 Me.c1CommandFilterToggle.Checked = False
             Else
                 ' Filter setzen und Daten updaten
-                Filter2Set = UCase(Me.Mapping_Array(Me.ComboBoxElementtyp.SelectedIndex).ToString)
-                If Me.ComboBoxElementtyp.SelectedIndex < 1 Then Filter2Set = ""
+                Filter2Set = ""
+                If Me.ComboBoxElementtyp.SelectedIndex >= 1 Then Filter2Set = UCase(Me.Mapping_Array(Me.ComboBoxElementtyp.SelectedIndex).ToString)
                 Me.EleTreeGrid1.FillFilter(Filter2Set, Me.TextBoxSearch.Text)
             End If
         Else

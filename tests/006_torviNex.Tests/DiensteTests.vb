@@ -142,6 +142,10 @@ Public Class DiensteTests
             TestSetup.SelectRow(copyTree, TestSetup.RowOf(copyTree, "1012.100"))
             TestSetup.Invoke(copyWindow, "C1CommandTake_Click", Nothing, Nothing)
             Assert.Equal({"1012.100"}, TestSetup.Loaded().StartElement.Item.Children.First(Function(c) c.Kurztext = "Eigene").Item.Children.Select(Function(c) c.Nummer))
+            ' A search text with Enter filters its tree, with no element type chosen.
+            TestSetup.Field(copyWindow, "TextBoxSearch").Text = "porenbeton"
+            TestSetup.Invoke(copyWindow, "TextBoxSearch_KeyUp", copyWindow, New KeyEventArgs(Keys.Enter))
+            Assert.Equal({"", "1012.120 Porenbeton 24 cm", "_DummyNode_"}, TestSetup.Rows(copyTree))
             ' Closing only hides it while the catalogue is open; the catalogue closes it for good.
             copyWindow.Close()
             Assert.False(copyWindow.IsDisposed)
