@@ -153,7 +153,7 @@ Partial Public Class FormElementKatalog
             bppost.PostSend(bp_Runtime.enumPOST_SenderType.enumPOST_Sender_ApplicationExe, STR_ELEMENTENET, 0, bp_Runtime.enumPOST_ReceiverType.enumPOST_Receiver_ApplicationExe, _ReceiverName, 0, bp_Runtime.enumPOST_MessageType.enumPOST_Message_info, 0, False, Nothing, Nothing, XMLString, 0, False, False)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
