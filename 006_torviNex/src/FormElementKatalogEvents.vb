@@ -227,7 +227,7 @@ Partial Public Class FormElementKatalog
             PositionstypToolStripMenuItem.Enabled = False
         End If
         ' Creating or inserting elements is disabled while the tree selection is a FeinElement.
-        If BechFlexTree.SelectedElement.Typ <> ClassElementSubTyp.FeinElement Then
+        If BechFlexTree.SelectedElement IsNot Nothing AndAlso BechFlexTree.SelectedElement.Typ <> ClassElementSubTyp.FeinElement Then
             Me.ElementErfassenToolStripMenuItem.Enabled = True
             Me.ElementEinfügenToolStripMenuItem.Enabled = True
         Else
@@ -282,7 +282,7 @@ Partial Public Class FormElementKatalog
 
 
     Private Sub RibbonButtonTake_Click(sender As System.Object, e As System.EventArgs) Handles RibbonButtonTake.Click
-        EleKat.SerializeElementToXML(GetCurrentElement(BechFlexTree).Item)
+        If GetCurrentElement(BechFlexTree) IsNot Nothing Then EleKat.SerializeElementToXML(GetCurrentElement(BechFlexTree).Item)
         take_it()
     End Sub
 
@@ -428,6 +428,7 @@ Partial Public Class FormElementKatalog
                 End If
                 fillDetails(BechFlexTree.GetElement(BechFlexTree.Row).GUID)
             End If
+            frmNeuesElement.Dispose()
             frmNeuesElement = Nothing
         End If
 
@@ -456,6 +457,7 @@ Partial Public Class FormElementKatalog
 
             BechFlexDetail.AddElement(eeItem)
         End If
+        frmNeuesElement.Dispose()
         frmNeuesElement = Nothing
     End Sub
 
@@ -505,7 +507,7 @@ Partial Public Class FormElementKatalog
         Try
             If TypeOf (BechFlexDetail.GetElement(e.NewRange.r1)).Item Is ClassInnerPosition Then
                 TabControlDetail.SelectedTab = TabPagePositionLangtext
-            ElseIf TypeOf (BechFlexDetail.GetElement(e.NewRange.r1)).Item Is ClassInnerPosition Then
+            ElseIf TypeOf (BechFlexDetail.GetElement(e.NewRange.r1)).Item Is ClassInnerElement Then
                 TabControlDetail.SelectedTab = TabPageDetailElement
 
             End If
@@ -603,7 +605,7 @@ Partial Public Class FormElementKatalog
 
     Private Sub LoadSetting_FRMStartLocationSize()
         Dim std As String
-        std = Bechwin_Eintrag("NetELEKat ", " FRMMain ", "")
+        std = Bechwin_Eintrag("NetELEKat", "FRMMain", "")
         LoadSettingStringToForm(Me, std)
     End Sub
 
@@ -677,12 +679,14 @@ Partial Public Class FormElementKatalog
                 Dim aSkizze As New FormSkizze
                 aSkizze.LoadSkizze(GetCurrentElement(BechFlexDetail).Datei1)
                 aSkizze.ShowDialog()
+                aSkizze.Dispose()
             End If
         ElseIf GetCurrentElement(BechFlexTree) IsNot Nothing Then
             If GetCurrentElement(BechFlexTree).Datei1 > "" Then
                 Dim aSkizze As New FormSkizze
                 aSkizze.LoadSkizze(GetCurrentElement(BechFlexTree).Datei1)
                 aSkizze.ShowDialog()
+                aSkizze.Dispose()
             End If
         End If
     End Sub
@@ -696,12 +700,14 @@ Partial Public Class FormElementKatalog
                 Dim aLangtext As New FormLangtext
                 aLangtext.LoadLangtext(GetCurrentElement(BechFlexDetail))
                 aLangtext.ShowDialog()
+                aLangtext.Dispose()
             End If
         ElseIf GetCurrentElement(BechFlexTree) IsNot Nothing Then
             If GetCurrentElement(BechFlexTree).StammTextquelle > "" Then
                 Dim aLangtext As New FormLangtext
                 aLangtext.LoadLangtext(GetCurrentElement(BechFlexTree))
                 aLangtext.ShowDialog()
+                aLangtext.Dispose()
             End If
 
         End If
