@@ -80,9 +80,8 @@ Partial Class FormKatalogpreise
         '
         'grbAnwendenAuf
         '
-        Me.grbAnwendenAuf.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                    Or System.Windows.Forms.AnchorStyles.Left) _
-                    Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+        Me.grbAnwendenAuf.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.grbAnwendenAuf.Controls.Add(Me.RadioButtonMarkierteZeilen)
         Me.grbAnwendenAuf.Controls.Add(Me.RadioButtonGesamt)
         Me.grbAnwendenAuf.Location = New System.Drawing.Point(16, 39)
