@@ -85,6 +85,7 @@ Public Class FormKatalogpreise
         frm.txtBezugsdatumGrund.Text = _BezugsDatumGrund
         ' The base date changes only when the dialog returns OK.
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then _BezugsDatumGrund = frm.txtBezugsdatumGrund.Text
+        frm.Dispose()
     End Sub
 
     Private Sub FormKatalogpreise_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
