@@ -12,6 +12,9 @@ Public Class PictureBoxSkizze
         End Get
         Set(ByVal Value As String)
             _skizzenDatei = Value
+            Dim altesBild As Image = Me.Image
+            Me.Image = Nothing
+            If altesBild IsNot Nothing Then altesBild.Dispose()
             ' Nothing compares as an empty string, so it also clears the image.
             If _skizzenDatei > "" Then
                 Me.LoadSkizze(_skizzenDatei)
