@@ -320,8 +320,8 @@ Public Module KonstantenNET
 
   ' Windows 32 API
   Public Declare Sub SetWindowPosAPI Lib "user32" Alias "SetWindowPos" _
-      (ByVal hwnd As Long, ByVal hWndInsertAfter As Long, ByVal x As Long, ByVal y As Long, ByVal cx As Long, ByVal cy As Long, _
-      ByVal wFlags As Long)
+      (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, _
+      ByVal wFlags As Integer)
 
   Public Declare Function BringWindowToTop Lib "user32" (ByVal hwnd As IntPtr) As Integer
   Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
