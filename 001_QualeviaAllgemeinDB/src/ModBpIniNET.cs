@@ -162,6 +162,7 @@ namespace Qualevia.Allgemein.DB;
 				// a self-built one in the temp folder.
 				if (BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS & !parDontUseWrapper)
 				{
+					if (File.Exists(sTempFileName)) File.Delete(sTempFileName);
 					VBMath.Randomize();
 					sTempFileName = Interaction.Environ("tmp");
 					if (Operators.CompareString(ModBpIniNET.Right(sTempFileName, 1), "\\", false) != 0)

@@ -160,6 +160,7 @@ Public Module ModBpIniNET
         '13.10.2020
         Dim mode As Long = Qualevia.Allgemein.DB.BPDBEngine.GETDBMode()
         If mode > 1 And parDontUseWrapper = False Then
+            If IO.File.Exists(sRC) Then IO.File.Delete(sRC)
             Randomize()
             sRC = Environ$(cSTRTEMP)
             If Right(sRC, 1) <> "\" Then

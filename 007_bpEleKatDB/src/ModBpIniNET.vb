@@ -166,6 +166,7 @@ Public Module ModBpIniNET
         End If
 
         If BPDBEngine.GETDBMode > 1 And parDontUseWrapper = False Then
+            If IO.File.Exists(sName) Then IO.File.Delete(sName)
             ' Seeds Rnd from the timer so the random suffix differs between runs.
             Randomize()
             sPre = Environ("tmp")

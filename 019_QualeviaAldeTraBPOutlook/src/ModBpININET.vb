@@ -169,6 +169,7 @@ Public Module ModBpIniNET
 		End If
 
 		If (BPDBEngine.GETDBMode() > 1) And (Not parDontUseWrapper) Then
+			If IO.File.Exists(myTempPath) Then IO.File.Delete(myTempPath)
 
 			Randomize()
 			myTempPath = Environ("tmp") 'API macht durch Leer String Fehler

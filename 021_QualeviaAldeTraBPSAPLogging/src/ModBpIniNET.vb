@@ -180,6 +180,7 @@ Public Module ModBpIniNET
         ' instead: %tmp%\~Bec, then a yyMMddHHmmss stamp, then the part name or a random
         ' number, then ".tmp".
         If Qualevia.Allgemein.DB.BPDBEngine.GETDBMode > 1 And parDontUseWrapper = False Then
+            If IO.File.Exists(TempPath) Then IO.File.Delete(TempPath)
             Randomize()
             TempPath = Environ("tmp")
             If Right(TempPath, 1) <> "\" Then

@@ -158,6 +158,7 @@ Public Module ModBpIniNET
 
 
         If BPDBEngine.GETDBMode() > 1 And parDontUseWrapper = False Then
+            If IO.File.Exists(strpfad) Then IO.File.Delete(strpfad)
             'WICHTIG: im WRAPPER die GETTEMPFILENAME-Ersatzfunktion gebraucht.
             Randomize()
             strpfad = Environ("tmp")

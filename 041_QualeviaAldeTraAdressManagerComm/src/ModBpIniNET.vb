@@ -165,6 +165,7 @@ Module ModBpIniNET
         ' In DB modes above 1 the API name is replaced by TEMP\~Bec plus a 12-digit yyMMddHHmmss
         ' stamp, then the part name or a random number, then ".tmp".
         If Qualevia.Allgemein.DB.BPDBEngine.GETDBMode() > 1 And Not parDontUseWrapper Then
+            If IO.File.Exists(sTemplate) Then IO.File.Delete(sTemplate)
 
             Randomize()
 

@@ -149,6 +149,7 @@ Public Module ModBpIniNET
         If InStr(retVal, vbNullChar) > 0 Then retVal = Left(retVal, InStr(retVal, vbNullChar) - 1)
 
         If DB.BPDBEngine.GETDBMode() > 1 And Not parDontUseWrapper Then
+            If IO.File.Exists(retVal) Then IO.File.Delete(retVal)
             'from BPDBwrapper... own customize, dont use outher gettempname!
             Call Randomize()
 

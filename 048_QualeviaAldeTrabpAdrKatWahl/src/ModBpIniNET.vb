@@ -159,6 +159,7 @@ Public Module ModBpIniNET
         ' yyMMddHHmmss + the part name or a random number + ".tmp". Two calls in the same second
         ' with the same part name get the same name.
         If BPDBEngine.GETDBMode > 1 And Not parDontUseWrapper Then
+            If IO.File.Exists(sRet) Then IO.File.Delete(sRet)
             ' Seeds Rnd from the timer so the random part differs between runs.
             Randomize()
             sRet = Environ("tmp")
