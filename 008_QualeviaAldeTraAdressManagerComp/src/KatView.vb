@@ -104,7 +104,7 @@ Public Class KatTree
 	Private Sub TreeView_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
 		Dim hitNode As TreeNode
 		If e.Button = Windows.Forms.MouseButtons.Right And Not bNoCtxMenu Then
-			If Not Me.SelectedNode.IsEditing Then
+			If Me.SelectedNode Is Nothing OrElse Not Me.SelectedNode.IsEditing Then
 				hitNode = Me.GetNodeAt(e.Location)
 				If hitNode IsNot Nothing Then
 					Me.SelectedNode = hitNode
@@ -283,6 +283,7 @@ Public Class KatTree
 		' An empty name reopens the editor, so a new node cannot be left without a name.
 		If String.IsNullOrEmpty(e.Label) Then
 			e.Node.BeginEdit()
+			Exit Sub
 		ElseIf bExists Then
 			' Cancelling would restore the old (empty) text. Putting the typed text back lets the
 			' user correct it in the reopened editor.
@@ -290,6 +291,7 @@ Public Class KatTree
 			MsgBox(Trt("Kategorie bereits zugeordnet!"), MsgBoxStyle.Information, Trt("Kategorie-Zuordnung"))
 			e.Node.Text = e.Label
 			e.Node.BeginEdit()
+			Exit Sub
 		Else
 			' Name is the key that Find and ContainsKey match on, used by CategoryExists and
 			' InsertUnterKAT.
@@ -399,6 +401,7 @@ Public Class KatTree
 				' Creates the missing "LB" main node with the name, text and image keys set in one
 				' call, so later lookups by Find succeed.
 				parentNode = Me.rootNode.Nodes.Add("LB", "LB", "HauptKategorie", "HauptKategorie")
+				nodeLB = parentNode
 				parentNodes = {parentNode}
 			Else
 				Exit Sub
