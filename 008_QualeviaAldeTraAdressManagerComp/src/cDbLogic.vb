@@ -166,7 +166,7 @@ Public Class cDbLogic
         If ID > 0 And HauptKAT.Length > 0 And UnterKAT.Length > 0 Then
             Dim sSQL As String
             Dim lRows As List(Of Hashtable)
-            sSQL = "SELECT KAT_ID FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND KAT_UnterKat<>'" & SqlText(UnterKAT) & "'"
+            sSQL = "SELECT KAT_ID FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND (KAT_UnterKat<>'" & SqlText(UnterKAT) & "' OR KAT_UnterKat IS NULL)"
             lRows = InterfaceDB.ExecuteSelectSQL(DbPath.GetDbPath(DbPath.DatabaseEnum.DB_ADRESSEN), sSQL)
             If lRows.Count > 0 Then
                 sSQL = "DELETE FROM KAT WHERE KAT_AdrID=" & ID.ToString & " AND KAT_HauptKat='" & SqlText(HauptKAT) & "' AND KAT_UnterKat='" & SqlText(UnterKAT) & "'"

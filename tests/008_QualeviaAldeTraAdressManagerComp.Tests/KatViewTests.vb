@@ -62,6 +62,10 @@ Public Class KatViewTests
         Assert.Equal({"Büro/", "Büro/Statik", "Planer/"}, Kategorien(3))
         Assert.Equal({"", "Statik"}, Werte(DbPath.DatabaseEnum.DB_AdrVorgabe, "SELECT UnterKat FROM Kategorien WHERE HauptKat='Büro'"))
         Assert.NotNull(Knoten("Büro", "Statik"))
+        ' Removing the one sub category leaves the main category's own row, once.
+        Tree.SelectedNode = Knoten("Büro", "Statik")
+        Tree.MenuItem_RemoveKAT_Click(Nothing, Nothing)
+        Assert.Equal({"Büro/", "Planer/"}, Kategorien(3))
     End Sub
 
     <Fact>
