@@ -154,6 +154,8 @@ Public Class frmKatSelect
                 If Not Integer.TryParse(sKategorieText.Substring(0, i + 1), iLenCounter) Then
                     iLenCounter = i
                     Exit For
+                ElseIf i = sKategorieText.Length - 1 Then
+                    iLenCounter = i + 2
                 End If
             Next
         End If
