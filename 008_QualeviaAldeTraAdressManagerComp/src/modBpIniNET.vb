@@ -201,6 +201,7 @@ Public Module ModBpIniNET
 
 
         If Qualevia.Allgemein.DB.BPDBEngine.GETDBMode() > 1 And parDontUseWrapper = False Then
+            If IO.File.Exists(sTempFile) Then IO.File.Delete(sTempFile)
             Randomize()
             sTempFile = Environ("tmp")
             If Right(sTempFile, 1) <> "\" Then sTempFile = sTempFile & "\"
