@@ -68,10 +68,11 @@ Public Class TFormatBPBIMDescription
         ' The RichTextBox only builds the RTF. Each SelectedText assignment inserts at the
         ' caret using the current Selection formatting, so formatting must be set before the
         ' text it applies to.
-        Dim LMessage As RichTextBox = New RichTextBox
-        LMessage.SelectionBullet = True
-        AddDescriptionToRtf(ARtf:=LMessage, AData:=LData, ALevel:=0)
-        GetAsRtf = LMessage.Rtf
+        Using LMessage As RichTextBox = New RichTextBox
+            LMessage.SelectionBullet = True
+            AddDescriptionToRtf(ARtf:=LMessage, AData:=LData, ALevel:=0)
+            GetAsRtf = LMessage.Rtf
+        End Using
     End Function
     Private Sub AddDescriptionToString(ABuilder As StringBuilder, AData As IBPBIMElementDescription, ALevel As Integer)
 
