@@ -4,6 +4,7 @@ Friend Class TfrmGUI
     Private _Data As TBPBIMSetData
 
     Private _Count As Integer = 0
+    Private _InitTask As Task = Nothing
     Public Delegate Sub SetUrlDelegate(ByVal NewUrl As String)
 
     Public Sub New(ASender As TBIMProxyFriend, AData As TBPBIMSetData)
@@ -56,7 +57,11 @@ Friend Class TfrmGUI
         If Me.WebView21.InvokeRequired Then
             Me.WebView21.BeginInvoke(New SetUrlDelegate(AddressOf ShowHome), New Object() {NewUrl})
         Else
-            Me.WebView21.Source = New Uri(NewUrl)
+            If Not IsNothing(_InitTask) AndAlso Not _InitTask.IsCompleted Then
+                _InitTask.ContinueWith(Sub(t) ShowHome(NewUrl), TaskScheduler.FromCurrentSynchronizationContext())
+            Else
+                Me.WebView21.Source = New Uri(NewUrl)
+            End If
         End If
         If _Sender.Online Then
             Me.Text = "DBD-BIM Online"
@@ -139,7 +144,8 @@ Friend Class TfrmGUI
         userDataFolder = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData), "QUALEVIA Software")
         userDataFolder = System.IO.Path.Combine(userDataFolder, System.Reflection.Assembly.GetExecutingAssembly().GetName.Name)
 
-        Await InitializeCoreWebView2Async(userDataFolder)
+        _InitTask = InitializeCoreWebView2Async(userDataFolder)
+        Await _InitTask
     End Sub
 
     ''' <summary>
