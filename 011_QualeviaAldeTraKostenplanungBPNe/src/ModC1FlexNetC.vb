@@ -269,9 +269,9 @@ Public Module ModC1FlexNetC
                     lRow = lRow + 1
                     If .RowHidden(lRow) = False AndAlso .RowIsVisible(lRow) = True AndAlso Flex_RowIsHiddenByCollapsed(parFlex, lRow, lStoreParentRow, False) = False Then
                         lCol = .FixedCols
-                        ' The first scrollable column is accepted as soon as its color is not the
-                        ' locked color.
-                        If .Cell(CellPropertySettings.flexcpBackColor, lRow, lCol).Equals(sperrFarbeFlex) = False Then Exit Do
+                        ' The first scrollable column is accepted as soon as it is not hidden and
+                        ' its color is not the locked color.
+                        If .ColHidden(lCol) = False AndAlso .Cell(CellPropertySettings.flexcpBackColor, lRow, lCol).Equals(sperrFarbeFlex) = False Then Exit Do
                         ' Passes lCol - 1 because GetNextEditableColInRow starts one column to the
                         ' right.
                         lCol = GetNextEditableColInRow(parFlex, lRow, lCol - 1)
@@ -394,7 +394,7 @@ Public Module ModC1FlexNetC
                 If i <> 0 Then
                     If Not parC1Flex.RowHidden(i) Then
                         For j = parC1Flex.Col To parC1Flex.ColSel
-                            If Not (parC1Flex.ColHidden(j) Or parC1Flex.ColWidth(j) = 0) Then Flex_2_Clip = Flex_2_Clip & parC1Flex.Cell(CellPropertySettings.flexcpData, i, j).ToString() & vbTab ' untere Grenze
+                            If Not (parC1Flex.ColHidden(j) Or parC1Flex.ColWidth(j) = 0) Then Flex_2_Clip = Flex_2_Clip & Convert.ToString(parC1Flex.Cell(CellPropertySettings.flexcpData, i, j)) & vbTab ' untere Grenze
                         Next j
                         If Flex_2_Clip <> "" Then Flex_2_Clip = Left(Flex_2_Clip, Len(Flex_2_Clip) - 1) & vbCrLf
                     End If
@@ -416,7 +416,7 @@ Public Module ModC1FlexNetC
                     Exit Function
                 Else
                     For j = von To parC1Flex.Cols - 1
-                        If parC1Flex.ColHidden(j) = False Then Flex_2_Clip = Flex_2_Clip & parC1Flex.Cell(CellPropertySettings.flexcpData, parC1Flex.SelectedRow(i), j).ToString() & vbTab
+                        If parC1Flex.ColHidden(j) = False Then Flex_2_Clip = Flex_2_Clip & Convert.ToString(parC1Flex.Cell(CellPropertySettings.flexcpData, parC1Flex.SelectedRow(i), j)) & vbTab
                     Next j
                     If Flex_2_Clip <> "" Then Flex_2_Clip = Left(Flex_2_Clip, Len(Flex_2_Clip) - 1) & vbCrLf
                 End If
