@@ -21,7 +21,7 @@ Public Module ModLVTools
         parOutBtInAllenLVs = False
 
         Dim db As New cBaseProjekt
-        strSQL = "SELECT COUNT(ID) AS AnzOfLVsOhneLos FROM LVHeader WHERE ProjektID = " & parInProjID & " AND (nHierLos = 0 or nHierLos = null) "
+        strSQL = "SELECT COUNT(ID) AS AnzOfLVsOhneLos FROM LVHeader WHERE ProjektID = " & parInProjID & " AND (nHierLos = 0 or nHierLos IS NULL) "
         ' 17.07.2020
         If parInLVHeaderIDsSepByKomma <> "" Then
             strSQL = strSQL & " AND ID IN (" & NurGanzzahlen(parInLVHeaderIDsSepByKomma) & ") "
@@ -38,7 +38,7 @@ Public Module ModLVTools
             parOutLosInAllenLVs = True
         End If
 
-        strSQL = "SELECT COUNT(ID) AS AnzOfLVsOhneBT FROM LVHeader WHERE ProjektID = " & parInProjID & " AND (nHierBT = 0 or nHierBT = null) "
+        strSQL = "SELECT COUNT(ID) AS AnzOfLVsOhneBT FROM LVHeader WHERE ProjektID = " & parInProjID & " AND (nHierBT = 0 or nHierBT IS NULL) "
         ' 17.07.2020
         If parInLVHeaderIDsSepByKomma <> "" Then
             strSQL = strSQL & " AND ID IN (" & NurGanzzahlen(parInLVHeaderIDsSepByKomma) & ") "
