@@ -1476,7 +1476,9 @@ Public Class cKoBKBNet
                     ' Moving to another parent gives a position the next free number there.
                     ' Reordering under the same parent keeps its number and changes only LfdNr.
                     If parKoBKBNetDetailQuelle.ParentID <> parKoBKBNetDetailZiel.ID Then
-                        parKoBKBNetDetailQuelle.Nr = getHighestPosNrOfParent(parKoBKBNetDetailZiel)
+                        If parKoBKBNetDetailQuelle.FRENRTyp = "POSITION" Then
+                            parKoBKBNetDetailQuelle.Nr = getHighestPosNrOfParent(parKoBKBNetDetailZiel)
+                        End If
                         parKoBKBNetDetailQuelle.ParentID = parKoBKBNetDetailZiel.ID
                     End If
                 ElseIf parKoBKBNetDetailQuelle.Kennung = "LOSNR" Or _
@@ -1604,7 +1606,7 @@ Public Class cKoBKBNet
         locNewKoBKBNetDetail.KoID = myKoBKBNetDetailZiel.KoID
         locNewKoBKBNetDetail.KoBKBNetParent = myKoBKBNetDetailZiel.KoBKBNetParent
         locNewKoBKBNetDetail.ParentID = myKoBKBNetDetailZiel.ID
-        locNewKoBKBNetDetail.HierStufe = 0
+        locNewKoBKBNetDetail.HierStufe = myKoBKBNetDetailZiel.HierStufe + 1
         locNewKoBKBNetDetail.Kennung = myKoBKBNetDetailQuelle.Kennung
         Dim locNewNr As String = myKoBKBNetDetailQuelle.Nr
         Dim locNewBez As String = myKoBKBNetDetailQuelle.Bezeichnung
@@ -1620,8 +1622,12 @@ Public Class cKoBKBNet
         locNewKoBKBNetDetail.DIN81Nr = myKoBKBNetDetailQuelle.DIN81Nr
         locNewKoBKBNetDetail.DIN93Nr = myKoBKBNetDetailQuelle.DIN93Nr
         locNewKoBKBNetDetail.DIN06Nr = myKoBKBNetDetailQuelle.DIN06Nr
+        locNewKoBKBNetDetail.DIN18Nr = myKoBKBNetDetailQuelle.DIN18Nr
+        locNewKoBKBNetDetail.DINFreiNr = myKoBKBNetDetailQuelle.DINFreiNr
+        locNewKoBKBNetDetail.EPFaktor = myKoBKBNetDetailQuelle.EPFaktor
         locNewKoBKBNetDetail.AKSNr = myKoBKBNetDetailQuelle.AKSNr
         locNewKoBKBNetDetail.TextQuelle = myKoBKBNetDetailQuelle.TextQuelle
+        locNewKoBKBNetDetail.TextQuelleHistory = myKoBKBNetDetailQuelle.TextQuelleHistory
         locNewKoBKBNetDetail.PosTyp = myKoBKBNetDetailQuelle.PosTyp
         locNewKoBKBNetDetail.GPBudget = myKoBKBNetDetailQuelle.GPBudget
         locNewKoBKBNetDetail.GPBudgetErrechnet = myKoBKBNetDetailQuelle.GPBudgetErrechnet
@@ -1819,6 +1825,8 @@ Public Class cKoBKBNet
                         fillTreeByColl()
                         NewCalcByColl(locKostengruppenDictionary, "GPBudget")
                         NewCalcByColl(locKostengruppenDictionary, "GPSchaetz")
+                        NewCalcByColl(locFreieEintraegeDictionary, "GPBudget")
+                        NewCalcByColl(locFreieEintraegeDictionary, "GPSchaetz")
                     End If
                 End If
                 '#############################################################################################################################################################

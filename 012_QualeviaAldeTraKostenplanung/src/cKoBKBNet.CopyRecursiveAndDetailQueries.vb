@@ -55,7 +55,7 @@ Partial Public Class cKoBKBNet
             locKoautNeu.KoID = locKoautZiel.KoID
             locKoautNeu.KoBKBNetParent = locKoautZiel.KoBKBNetParent
             locKoautNeu.ParentID = locKoautZiel.ID
-            locKoautNeu.HierStufe = 0 'wird in insert neu ermittelt
+            locKoautNeu.HierStufe = locKoautZiel.HierStufe + 1
 
             locKoautNeu.Kennung = locKoautQuell.Kennung
             Dim locNr As String = locKoautQuell.Nr
@@ -83,6 +83,7 @@ Partial Public Class cKoBKBNet
             locKoautNeu.DIN93Nr = locKoautQuell.DIN93Nr
             locKoautNeu.DIN06Nr = locKoautQuell.DIN06Nr
             locKoautNeu.DIN18Nr = locKoautQuell.DIN18Nr
+            locKoautNeu.DINFreiNr = locKoautQuell.DINFreiNr
             locKoautNeu.AKSNr = locKoautQuell.AKSNr
             locKoautNeu.TextQuelle = locKoautQuell.TextQuelle
             locKoautNeu.PosTyp = locKoautQuell.PosTyp

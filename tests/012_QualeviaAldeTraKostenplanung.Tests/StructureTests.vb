@@ -312,6 +312,7 @@ Public Class StructureTests
                 End Sub)
             Assert.Equal("300", ParentOf(target, "310"))
             Assert.Equal("310", ParentOf(target, "1"))
+            Assert.Equal(2, CInt(target.RowOf("310")("HIERSTUFE")))
             Assert.Equal(10000D, CDec(target.RowOf("300")("GPSCHAETZ")))
             Assert.NotNull(source.RowOf("1"))
         End Using
