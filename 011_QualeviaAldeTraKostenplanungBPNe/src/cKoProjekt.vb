@@ -380,7 +380,7 @@ Public Class cKoProjekt
             ' The root row is skipped because the target root already exists and was updated
             ' above.
             strSQL = strSQL & "WHERE KoID = " & KoBKBNetDetailQuell.KoID.ToString & " AND ID <> " & KoBKBNetDetailQuell.ID.ToString
-            BPDBEngine.SetUpNonSELECT(KoBKBNetDetailZiel.FullDatabaseName, strSQL)
+            BPDBEngine.SetUpNonSELECT(KoBKBNetDetailQuell.FullDatabaseName, strSQL)
 
             hsDetailObjQuell = New Hashtable
 
@@ -524,6 +524,7 @@ Public Class cKoProjekt
                     If blnHashVorhanden = False Then parHashParentIDs.Add(DetailQuellParent.ID, newParentID)
                 Else
                     MsgBox("Es ist ein Fehler beim Kopieren einer Kostenschaetzung aufgetreten", MsgBoxStyle.Critical, "cKoProjekt.correctParentIDs")
+                    Exit Sub
                 End If
             End If
 
@@ -549,21 +550,34 @@ Public Class cKoProjekt
                                         parDetailRootZiel As cKoBKBNetDetail)
 
 
-        ' Each pair turns into one UPDATE that moves every target row still pointing at IDQUELL
-        ' over to IDZIEL. All pairs are built before the first UPDATE, so a rewrite cannot alter
-        ' the matching.
+        ' Each pair turns into one UPDATE that moves every target row that pointed at IDQUELL
+        ' before the first UPDATE over to IDZIEL. All pairs and row lists are built before the
+        ' first UPDATE, so a rewrite cannot alter the matching.
         Dim CorrespondingHash As List(Of Hashtable) = getCorrespondingIDHash(parDetailRootQuell, parDetailRootZiel)
         ' Problem bei alten Projekten evtl. ParentID = 0 (KoWohnfl... Ebene) oder ParentID irgendwo "-1"
 
         Dim Sql As String = ""
+        Dim IDListen As New List(Of String)
         For Each htCorr As Hashtable In CorrespondingHash
-            ' Keeps the form responsive, since large estimates issue one UPDATE per inner node.
-            System.Windows.Forms.Application.DoEvents()
-            Sql = "UPDATE BKBNetDetail SET ParentID = " & htCorr("IDZIEL").ToString & " WHERE "
+            Sql = "SELECT ID FROM BKBNetDetail WHERE "
             Sql = Sql & "KoID = " & parDetailRootZiel.KoID.ToString & " AND "
             Sql = Sql & "ParentID = " & htCorr("IDQUELL").ToString()
+            Dim strIDs As String = ""
+            For Each htRow As Hashtable In BPDBEngine.SetUpSELECT(parDetailRootZiel.FullDatabaseName, Sql)
+                strIDs = strIDs & CLng(htRow("ID")).ToString & ","
+            Next
+            IDListen.Add(strIDs.TrimEnd(","c))
+        Next
+        For i As Integer = 0 To CorrespondingHash.Count - 1
+            ' Keeps the form responsive, since large estimates issue one UPDATE per inner node.
+            System.Windows.Forms.Application.DoEvents()
+            If IDListen(i) <> "" Then
+                Sql = "UPDATE BKBNetDetail SET ParentID = " & CorrespondingHash(i)("IDZIEL").ToString & " WHERE "
+                Sql = Sql & "KoID = " & parDetailRootZiel.KoID.ToString & " AND "
+                Sql = Sql & "ID IN (" & IDListen(i) & ")"
 
-            BPDBEngine.SetUpNonSELECT(parDetailRootZiel.FullDatabaseName, Sql)
+                BPDBEngine.SetUpNonSELECT(parDetailRootZiel.FullDatabaseName, Sql)
+            End If
         Next
 
     End Sub

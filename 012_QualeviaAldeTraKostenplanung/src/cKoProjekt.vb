@@ -695,6 +695,7 @@ Public Class cKoProjekt
                     End If
                 Else
                     MsgBox("Es ist ein Fehler beim Kopieren einer Kostenschaetzung aufgetreten", MsgBoxStyle.Critical, "cKoProjekt.correctParentIDs")
+                    Exit Sub
                 End If
             End If
             strUpdateSQL = "UPDATE BKBNetDetail SET ParentID = " & lngZielParentID.ToString & " WHERE "
@@ -813,16 +814,31 @@ Public Class cKoProjekt
         End If
 
         'zum Schluss die ParentIDs im Ziel umsetzen
+        ' The rows of every pair are listed before the first UPDATE, so a row moved to a target ID
+        ' that equals a later source ID is not moved again.
         Dim q As String = ""
+        Dim IDListen As New List(Of String)
         For Each ht In utaltArr
+            q = "SELECT ID FROM BKBNetDetail WHERE "
+            q &= "KoID = " & parDetailRootZiel.KoID.ToString & " AND "
+            q &= "ParentID = " & ht.Item("IDQUELL").ToString
+            Dim strIDs As String = ""
+            For Each htRow As Hashtable In BPDBEngine.SetUpSELECT(parDetailRootZiel.FullDatabaseName, q)
+                strIDs = strIDs & CLng(htRow("ID")).ToString & ","
+            Next
+            IDListen.Add(strIDs.TrimEnd(","c))
+        Next
+        For i As Integer = 0 To utaltArr.Count - 1
 
             ' Lets the window repaint during long copies; queued user input is processed here as
             ' well.
             System.Windows.Forms.Application.DoEvents()
-            q = "UPDATE BKBNetDetail SET ParentID = " & ht.Item("IDZIEL").ToString & " WHERE "
-            q &= "KoID = " & parDetailRootZiel.KoID.ToString & " AND "
-            q &= "ParentID = " & ht.Item("IDQUELL").ToString
-            BPDBEngine.SetUpNonSELECT(parDetailRootZiel.FullDatabaseName, q)
+            If IDListen(i) <> "" Then
+                q = "UPDATE BKBNetDetail SET ParentID = " & utaltArr(i).Item("IDZIEL").ToString & " WHERE "
+                q &= "KoID = " & parDetailRootZiel.KoID.ToString & " AND "
+                q &= "ID IN (" & IDListen(i) & ")"
+                BPDBEngine.SetUpNonSELECT(parDetailRootZiel.FullDatabaseName, q)
+            End If
         Next
 
     End Sub

@@ -103,10 +103,14 @@ Public Class EstimateTests
         End Using
     End Sub
 
-    ''' <summary>"Speichern unter" copies the estimate into another project and shows it there.</summary>
+    ''' <summary>
+    ''' "Speichern unter" copies the estimate into another project, which has an estimate already, and
+    ''' shows it there with its items' tree.
+    ''' </summary>
     <Fact>
     Public Sub SavingAnEstimateUnderAnotherProject()
         Using projekt = KplTestData.StandardProject(143, "2043-01"), ziel As New KplTestData.Projekt(144, "2043-02")
+            ziel.Schaetzung(1441, "DIN06", "Kostenrahmen")
             Dim title As String = Nothing
             Dim user As New MainWindowUser
             user.OnForm(Of frmKostenschaeSpeichernUnter)(
@@ -123,9 +127,12 @@ Public Class EstimateTests
                          MainWindowUser.Click(form, "mnuKostenschaetzungSpeichernUnter")
                          title = form.Text
                      End Sub)
-            Dim copy As Hashtable = Estimates(144).Single()
+            Dim copy As Hashtable = Estimates(144).Single(Function(h) CInt(h("ID")) <> 1441)
             Assert.Equal("Übernommen", copy("BEZEICHNUNG"))
-            Assert.Equal(10000D, CDec(New KplTestData.Schaetzung(CInt(copy("ID")), ziel.KsFile).RowOf("310")("GPSCHAETZ")))
+            Dim items As New KplTestData.Schaetzung(CInt(copy("ID")), ziel.KsFile)
+            Assert.Equal(10000D, CDec(items.RowOf("310")("GPSCHAETZ")))
+            Assert.Equal(CInt(items.RowOf("300")("ID")), CInt(items.RowOf("310")("PARENTID")))
+            Assert.Equal(CInt(items.RowOf("310")("ID")), CInt(items.RowOf("1")("PARENTID")))
             Assert.Contains("2043-02", title)
             Assert.Single(Estimates(143))
         End Using
