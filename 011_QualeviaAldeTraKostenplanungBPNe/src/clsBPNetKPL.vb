@@ -61,6 +61,7 @@ Public Class clsBPNetKPL
             hshKenngroessenWertemitMenge = objFrmVglProErst.OutHashOfKenngroessenMitMenge
             bVglPrErOK = objFrmVglProErst.OkPressed
         End If
+        objFrmVglProErst.Dispose()
 
         ' From here on an error jumps to L_ERR. Outside design mode the handler resumes at the
         ' statement after the failing one, so the remaining steps and the success message still
@@ -111,7 +112,7 @@ Public Class clsBPNetKPL
             ' erstelleVglSchaetzung and deleteFromKG_Projekt select by VersionId. So the
             ' Make_ProKos_Kostenstand call above must have left VersionId set to the version it
             ' wrote; it starts at 0.
-            erstelleVglSchaetzung(parProNr:=ProNr _
+            locVerglProVersionId = erstelleVglSchaetzung(parProNr:=ProNr _
                                   , parNachLBoderDin:=NachLBOderDin _
                                   , parBrutto:=nettoBrutto _
                                   , parVersionId:=VersionId _
@@ -927,6 +928,8 @@ L_ERR:
                                           , ByVal parWelcherWert As String _
                                           ) As Integer
         Dim locRet As Integer = 0
+        Dim ftmProgress As frmProgress = Nothing
+        Dim objAVABKB As cKoBKBNet = Nothing
         Try
             Dim locProjekt As New cKoProjekt
             locProjekt.ProNr = parProNrZiel
@@ -938,7 +941,7 @@ L_ERR:
                 Return locRet
             End If
 
-            Dim objAVABKB As cKoBKBNet = CType(locProjekt.KoBKBNetCol(1), cKoBKBNet)
+            objAVABKB = CType(locProjekt.KoBKBNetCol(1), cKoBKBNet)
             objAVABKB.Laden()
             ' The root total before the transfer is compared with the total after it in
             ' development builds.
@@ -950,7 +953,7 @@ L_ERR:
             ' positions within one group keep the query order.
             objAVABKB.getAllChildsBKBNetDetailRekursiv(objAVABKB.TvDetailTree.Nodes(0), locDetailHash)
 
-            Dim ftmProgress As New frmProgress
+            ftmProgress = New frmProgress
             ftmProgress.PB1.Maximum = locDetailHash.Count
             ftmProgress.Show()
             ftmProgress.PB1.Refresh()
@@ -983,7 +986,7 @@ L_ERR:
 
                     Dim sSQL As String = "SELECT sLV AS SLV, lPosId AS LPOSID, sLos AS SLOSNR, sLosBez as SLOSBEZ, sBT as SBTNR, sBtBez AS SBTBEZ, " & sDINspalte & " AS SDIN, " & sDinTextSpalte & " AS SDINTEXT, " &
                                          "cySchaetzGP AS CYSCHAETZGP, cyGPGes AS CYGPGES, cyAngGPGes AS CYANGGPGES, cyGPRechGes AS CYGPRECHGES , cyGPKS AS CYGPKS, " &
-                                         "dMenge1 AS DMENGE1, cyEP1 AS CYEP1, dMenge2 AS DMENGE2, cyEP2 AS CYEP2, dMenge3 AS DMENGE3, cyEP3 AS CYEP3 "
+                                         "dMenge1 AS DMENGE1, cyEP1 AS CYEP1, dMenge2 AS DMENGE2, cyEP2 AS CYEP2, dMenge3 AS DMENGE3, cyEP3 AS CYEP3, bSZ AS BSZ "
                     sSQL &= "FROM KG_tblPositionen "
                     sSQL &= "WHERE VersionId = " & CStr(parVersionId) & " "
 
@@ -1136,7 +1139,7 @@ L_ERR:
                                     Dim locTextQuelleLV As New cTextQuelleLV(locLVDBName, locLVID)
 
                                     If parWelcherWert = "KA" Then
-                                        If CBool(IIf(CInt(locPosRow.Item("bSZ")) = 0, False, True)) Then
+                                        If Not IsDBNull(locPosRow.Item("bSZ".ToUpper)) AndAlso CBool(IIf(CInt(locPosRow.Item("bSZ".ToUpper)) = 0, False, True)) Then
                                             Dim locMenge3 As Double = 0.0#
                                             If Not IsDBNull(locPosRow.Item("dMenge3".ToUpper)) Then
                                                 locMenge3 = CDbl(locPosRow.Item("dMenge3".ToUpper))
@@ -1149,7 +1152,7 @@ L_ERR:
                                             locMenge = locMenge3
                                             Dim locGP As Double = 0.0#
                                             If Not IsDBNull(locPosRow.Item(locGPSpalte.ToUpper)) Then
-                                                locGPGes = CDbl(locPosRow.Item(locGPSpalte.ToUpper))
+                                                locGP = CDbl(locPosRow.Item(locGPSpalte.ToUpper))
                                             End If
                                             If locMenge <> 0.0# Then
                                                 locEP = CDec(locGP / locMenge)
@@ -1248,6 +1251,16 @@ L_ERR:
         Catch ex As Exception
             ' Any exception ends the transfer with -1.
             locRet = -1
+            If ftmProgress IsNot Nothing Then
+                ftmProgress.Close()
+                ftmProgress.Dispose()
+                ftmProgress = Nothing
+            End If
+            If objAVABKB IsNot Nothing Then
+                objAVABKB.bNoNewCalc = False
+                objAVABKB.NewCalcAll("GPSCHAETZ")
+            End If
+            MsgBox(Trt("Positionen konnten nicht vollständig übertragen werden!") & vbCrLf & ex.Message, vbCritical Or vbSystemModal, Trt("Schätzung aus LVs"))
         End Try
 
         Return locRet
@@ -1377,7 +1390,7 @@ L_ERR:
             End If
 
             Dim locSelectedIstKostenArt As Short = 0
-            Select Case parWelcherWert
+            Select Case locWelcherWert
                 Case "LV"
                     locSelectedIstKostenArt = 2
                 Case "LA"
@@ -1941,6 +1954,8 @@ L_EXIT:
                         'TreeViewNode für LOS
                         locTvNode = locTvNode.Nodes.Find("D" & locLOS.ID, False)(0)
                         locBauTeil = Nothing
+                        loclastLOSNrFromTable = loclocSLosNr
+                        loclastBTNrFromTable = ""
                     End If
                 End If
             End If
@@ -1960,7 +1975,11 @@ L_EXIT:
                         locBauTeil = parBKBNetZiel.insBauteil(locRootDetailID, 0, 0, loclocSBTNr, loclocSBtBez)
                         'TreeViewNode für BT
                         locTvNode = locTvNode.Nodes.Find("D" & locBauTeil.ID, False)(0)
+                        loclastBTNrFromTable = loclocSBTNr
                     End If
+                ElseIf Not locBauTeil Is Nothing Then
+                    'TreeViewNode für BT
+                    locTvNode = locTvNode.Nodes.Find("D" & locBauTeil.ID, False)(0)
                 End If
 
             End If
@@ -2228,7 +2247,7 @@ L_EXIT:
 
             End If
 
-            Dim loclocSDINText As String = locCurrentResultStunsayfaSatiri.Item("SDINTEXT")
+            Dim loclocSDINText As String = IIf(IsDBNull(locCurrentResultStunsayfaSatiri.Item("SDINTEXT")), "", locCurrentResultStunsayfaSatiri.Item("SDINTEXT")).ToString
             Dim locsDIN As String = locCurrentResultStunsayfaSatiri.Item("SDIN").ToString
             If parBKBNetZiel.NachLBoderDIN = "DIN81" Then locsDIN = locsDIN.Replace(".", "")
 
@@ -2266,6 +2285,8 @@ L_EXIT:
                         'TreeViewNode für LOS
                         locTvNode = locTvNode.Nodes.Find("D" & locLOS.ID, False)(0)
                         locBauTeil = Nothing
+                        loclastLOSNrFromTable = loclocSLosNr
+                        loclastBTNrFromTable = ""
                     End If
                 End If
             End If
@@ -2284,7 +2305,11 @@ L_EXIT:
                         locBauTeil = parBKBNetZiel.insBauteil(locRootDetailID, 0, 0, loclocSBTNr, loclocSBtBez)
                         'TreeViewNode für BT
                         locTvNode = locTvNode.Nodes.Find("D" & locBauTeil.ID, False)(0)
+                        loclastBTNrFromTable = loclocSBTNr
                     End If
+                ElseIf Not locBauTeil Is Nothing Then
+                    'TreeViewNode für BT
+                    locTvNode = locTvNode.Nodes.Find("D" & locBauTeil.ID, False)(0)
                 End If
 
             End If
@@ -2519,8 +2544,8 @@ L_EXIT:
 
         Dim i As Integer
         For i = 0 To UBound(saZweig)
-            If InStr(saZweig(i), sDIN & "$") > 0 Then
-                parWert4Parent = Val(Mid(saZweig(i), Len(sDIN) + 3))
+            If saZweig(i).StartsWith(sDIN & "$", StringComparison.Ordinal) Then
+                parWert4Parent = Val(Mid(saZweig(i), Len(sDIN) + 2))
             Else
                 If Len(saZweig(i)) > 0 Then
                     sT = sT & "|" & saZweig(i)
