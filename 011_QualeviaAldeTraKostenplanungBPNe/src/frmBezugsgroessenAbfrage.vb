@@ -92,7 +92,7 @@ Public Class frmBezugsgroessenAbfrage
         ' Falls back to the first entry when the preferred abbreviation is absent; with duplicates
         ' the last match wins. Changing the index raises SelectedIndexChanged, which loads the
         ' dimension and fills the values.
-        cobBezgroessenKuerzel.SelectedIndex = pvarBGFIndex
+        If cobBezgroessenKuerzel.Items.Count > 0 Then cobBezgroessenKuerzel.SelectedIndex = pvarBGFIndex
 
     End Sub
 
@@ -184,7 +184,7 @@ Public Class frmBezugsgroessenAbfrage
 
         ' Chr(0) suppresses the key. Pasted text is not filtered here, so TextChanged checks the
         ' text again.
-        If Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = "-" Or e.KeyChar = "+" Or e.KeyChar = "," Or e.KeyChar = ".") Then e.KeyChar = Chr(0)
+        If Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = "-" Or e.KeyChar = "+" Or e.KeyChar = "," Or e.KeyChar = "." Or e.KeyChar = ControlChars.Back) Then e.KeyChar = Chr(0)
 
     End Sub
 
@@ -203,7 +203,7 @@ Public Class frmBezugsgroessenAbfrage
     End Sub
 
     Private Sub txtZielBezugsgroesseWert_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtZielBezugsgroesseWert.KeyPress
-        If Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = "-" Or e.KeyChar = "+" Or e.KeyChar = "," Or e.KeyChar = ".") Then e.KeyChar = Chr(0)
+        If Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = "-" Or e.KeyChar = "+" Or e.KeyChar = "," Or e.KeyChar = "." Or e.KeyChar = ControlChars.Back) Then e.KeyChar = Chr(0)
     End Sub
 
     Private Sub txtZielBezugsgroesseWert_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtZielBezugsgroesseWert.TextChanged
