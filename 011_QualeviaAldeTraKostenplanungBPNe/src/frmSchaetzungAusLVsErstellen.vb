@@ -160,6 +160,13 @@ Public Class frmSchaetzungAusLVsErstellen
             Me.txtProNr.Text = myProjekt.ProNr
             Me.txtProBez.Text = myProjekt.ProBez
             Me.txtProBez.Tag = myProjekt.ID
+            Me.txtLVNrs.Text = Trt("ALLE")
+            Me.txtLVNrs.Tag = ""
+            ModLVTools.isLosBtVorhanden(myProjekt.ID, "", Me.MitLos, Me.MitBT)
+            Me.chbMitLosGliederung.Checked = Me.MitLos
+            Me.chbMitBTGliederung.Checked = Me.MitBT
+            Me.chbMitLosGliederung.Enabled = Me.MitLos
+            Me.chbMitBTGliederung.Enabled = Me.MitBT
         End If
 
     End Sub
@@ -173,7 +180,7 @@ Public Class frmSchaetzungAusLVsErstellen
         End If
 
         ' An empty Tag means all LVs; otherwise it holds comma-separated LV IDs.
-        Me.LVIDsToTakeSepByKomma = Me.txtLVNrs.Tag.ToString
+        Me.LVIDsToTakeSepByKomma = Convert.ToString(Me.txtLVNrs.Tag)
         Me.SchaetzungBez = Me.txtBezeichnung.Text
         Me.SchaetzungAktivSetzen = Me.chkSchaetzungAKTIVsetzen.Checked
         If Me.rabMitLVMenge.Checked Then Me.KostenberechnungsArt = "LV"
@@ -284,6 +291,7 @@ Public Class frmSchaetzungAusLVsErstellen
             myfrmAuswahl.bWithMultilineSelect = True
             myfrmAuswahl.bWithEdit = False
             myfrmAuswahl.CollOfSingleDBObjects = myLVCollOfBaseLVHeader
+            Dim myOldTag As String = Convert.ToString(Me.txtLVNrs.Tag)
             myfrmAuswahl.ShowDialog()
             Me.txtLVNrs.Tag = myfrmAuswahl.RetID
             If myfrmAuswahl.RetID > 0 Then
@@ -307,6 +315,9 @@ Public Class frmSchaetzungAusLVsErstellen
             Else
                 If Me.txtLVNrs.Text = Trt("ALLE") Then
                     myRetVal = ""
+                    Me.txtLVNrs.Tag = myRetVal
+                Else
+                    myRetVal = myOldTag
                     Me.txtLVNrs.Tag = myRetVal
                 End If
 
