@@ -171,6 +171,11 @@ Public Class frmToSchaetzungAusLVsImport
             Me.txtProNr.Text = ProZiel.ProNr
             Me.txtProBez.Text = ProZiel.ProBez
             Me.txtProBez.Tag = ProZiel.ID
+            Me.txtLVNrs.Text = Trt("ALLE")
+            Me.txtLVNrs.Tag = ""
+            isLosBtVorhanden(ProZiel.ID, Me.txtLVNrs.Tag.ToString, Me.MitLos, Me.MitBT)
+            Me.chbMitLosGliederung.Checked = Me.MitLos
+            Me.chbMitBTGliederung.Checked = Me.MitBT
         End If
     End Sub
 
@@ -310,6 +315,7 @@ Public Class frmToSchaetzungAusLVsImport
             frmAusw.ShowDialog()
             '
             'Zugriff auf ein Array: Die Werte abklopfen
+            Dim vorherTag As String = Me.txtLVNrs.Tag.ToString()
             Me.txtLVNrs.Tag = frmAusw.RetID
             If frmAusw.RetID > 0 Then
                 retVal = frmAusw.RetIDs
@@ -336,6 +342,9 @@ Public Class frmToSchaetzungAusLVsImport
             Else
                 If Me.txtLVNrs.Text = Trt("ALLE") Then
                     retVal = ""
+                    Me.txtLVNrs.Tag = retVal
+                Else
+                    retVal = vorherTag
                     Me.txtLVNrs.Tag = retVal
                 End If
             End If
