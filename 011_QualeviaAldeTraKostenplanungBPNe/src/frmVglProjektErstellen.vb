@@ -342,6 +342,7 @@ Public Class frmVglProjektErstellen
                 .ShowDialog()
                 lAusgewaehlteProjektID = .RetID
             End With
+            frmHelpAuswahl.Dispose()
             If lAusgewaehlteProjektID > 0 Then
                 projektAuswahlSingleGlobal = New cBaseProjekt
                 projektAuswahlSingleGlobal.ID = lAusgewaehlteProjektID
