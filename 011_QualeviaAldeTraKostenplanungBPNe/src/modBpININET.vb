@@ -154,6 +154,7 @@ Public Module ModBpIniNET
             'In DB und jetzt auch Datenbankumgebung müssen wir sowas nachbilden, ABER nur für die
             'IM WRAPPER ALS SQL-STATEMENTS ablaufenden WinApi-Aufrufe für Temp-Dateien...
             'SIEHE auch in: Bpdbfunktionen_Acg.vb Public Sub GETALLTABCONTENT...
+            If IO.File.Exists(sName) Then IO.File.Delete(sName)
             Randomize()
             sName = Environ("tmp")  'Z.B. C:\WINDOWS\Temp
             If Right(sName, 1) <> "\" Then sName = sName + "\"
