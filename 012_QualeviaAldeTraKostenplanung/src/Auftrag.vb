@@ -94,7 +94,11 @@ Public Class cKoBKBVgl
 
     ' Only the numbers re-formatted above reach the filter, so " 12, x,007" gives "[ID] IN
     ' (12,7)". The projects come back sorted by ProNr.
-    KoProjektVglCol = BPDBEngine.GetObjectResultList(mydb, GetType(cKoProjekt), "[ID] IN (" & String.Join(",", idList) & ")", "[ProNr]", Nothing, Nothing)
+    If idList.Count = 0 Then
+      KoProjektVglCol = New List(Of SingleDBObj)
+    Else
+      KoProjektVglCol = BPDBEngine.GetObjectResultList(mydb, GetType(cKoProjekt), "[ID] IN (" & String.Join(",", idList) & ")", "[ProNr]", Nothing, Nothing)
+    End If
 
     Dim p As cKoProjekt
     Dim b As cKoBKBNet
