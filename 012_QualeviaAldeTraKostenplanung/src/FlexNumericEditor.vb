@@ -182,6 +182,8 @@ Public Class FlexNumericEditor
             Case Keys.PageUp
                 ' Clamped below, not wrapped: from row 5 with one fixed row this lands on row 1.
                 row -= 10
+            Case Keys.PageDown
+                row += 10
         End Select
 
         ' move to new cell within the non-fixed area
