@@ -36,6 +36,7 @@ Public Module ModC1FlexNetC_VsFlex
         VSFlex.Rows = 0
         VSFlex.Cols = 0
         VSFlex.LoadGrid(sTempFile, VSFlex7DAO.SaveLoadSettings.flexFileTabText)
+        System.IO.File.Delete(sTempFile)
         ' Rows listed in parRowsToHideSepBySemikolon are hidden, and selection is not copied for
         ' printing.
         UebertragePropsC1FlexToVSFlex(C1Flex, VSFlex, False, parRowsToHideSepBySemikolon)
@@ -77,10 +78,6 @@ Public Module ModC1FlexNetC_VsFlex
         ' removed right after.
         myObj.FlexGrid = VSFlex.GetOcx()
         parForm.Controls.Remove(VSFlex)
-        If VSFlex IsNot Nothing Then
-            ProgDebugOut("ModC1FlexNetC_VsFlex - C1FlexSchnelldruck - Marke950")
-            VSFlex = Nothing
-        End If
         myObj.sKopfZeile = parKopfzeile
         myObj.sFusszeile = parFusszeile
         myObj.sTextVorFlex = parTextBeforeFlex
@@ -88,6 +85,11 @@ Public Module ModC1FlexNetC_VsFlex
         myObj.sAcrobatFileName = parAcrobatFileName
 
         myObj.StarteSchnelldruck(True)
+        If VSFlex IsNot Nothing Then
+            ProgDebugOut("ModC1FlexNetC_VsFlex - C1FlexSchnelldruck - Marke950")
+            VSFlex.Dispose()
+            VSFlex = Nothing
+        End If
 
         ProgDebugOut("ModC1FlexNetC_VsFlex - C1FlexSchnelldruck - Marke1000")
         If myObj IsNot Nothing Then
@@ -256,9 +258,9 @@ Public Module ModC1FlexNetC_VsFlex
                 B = myVbColor.B
 
                 myNewRGBColor = RGB(R, G, B)
-                parVSFlex.Cell(VSFlex7DAO.CellPropertySettings.flexcpBackColor, i, j, i, j) = myNewRGBColor
-
-                parVSFlex.Cell(VSFlex7DAO.CellPropertySettings.flexcpBackColor, i, j, i, j) = parC1Flex.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, i, j)
+                If Not myVbColor.IsEmpty Then
+                    parVSFlex.Cell(VSFlex7DAO.CellPropertySettings.flexcpBackColor, i, j, i, j) = myNewRGBColor
+                End If
 
                 Dim myImage As System.Drawing.Image = parC1Flex.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpPicture, i, j)
                 If myImage IsNot Nothing Then
@@ -312,6 +314,7 @@ Public Module ModC1FlexNetC_VsFlex
         VSFlex.Rows = 0
         VSFlex.Cols = 0
         VSFlex.LoadGrid(sTempFile, VSFlex7DAO.SaveLoadSettings.flexFileTabText)
+        System.IO.File.Delete(sTempFile)
         ' Selection is copied here because getSelectedRowsVSFlex reads it later. No extra rows are
         ' hidden.
         UebertragePropsC1FlexToVSFlex(C1Flex, VSFlex, True, "")
@@ -347,6 +350,7 @@ Public Module ModC1FlexNetC_VsFlex
 
                 VSFlex.SaveGrid(sFileName, VSFlex7DAO.SaveLoadSettings.flexFileAll, True)
                 parForm.Controls.Remove(VSFlex)
+                VSFlex.Dispose()
                 VSFlex = Nothing
 
                 .sFlexTempName = sFileName
@@ -368,6 +372,7 @@ Public Module ModC1FlexNetC_VsFlex
             ' Try block.
             If VSFlex IsNot Nothing Then
                 parForm.Controls.Remove(VSFlex)
+                VSFlex.Dispose()
                 VSFlex = Nothing
             End If
             If myObj IsNot Nothing Then
