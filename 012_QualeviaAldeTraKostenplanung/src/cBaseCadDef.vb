@@ -39,7 +39,7 @@ Public Class cBaseCadDef
     ''' Programm is the required secondary key with up to 50 characters. The primary key is ID
     ''' further down.
     ''' </summary>
-    <IsDBFieldAttribute(IsSecondaryKey:=True, IsAutoIncrement:=True, IsRequired:=True, LenText:=50)> Public Property Programm As String
+    <IsDBFieldAttribute(IsSecondaryKey:=True, IsRequired:=True, LenText:=50)> Public Property Programm As String
     <IsDBFieldAttribute(LenText:=50)> Public Property Hersteller As String
     <IsDBFieldAttribute(LenText:=255)> Public Property CadVerzeichnis As String
     ''' <summary>

@@ -29,7 +29,7 @@ Public Class cBaseCadDef
 	''' <summary>
 	''' Programm is the required secondary key and holds at most 50 characters.
 	''' </summary>
-	<IsDBField(IsSecondaryKey:=True, IsAutoIncrement:=True, IsRequired:=True, LenText:=50)>
+	<IsDBField(IsSecondaryKey:=True, IsRequired:=True, LenText:=50)>
 	Public Property Programm() As String
 		Get
 			Programm = mvarProgramm
