@@ -22,9 +22,10 @@ Public Class cDBDWahlWorker
             Ok = _DBDXML.DBD_Wahl_V2
             ' RequestStop may have cleared _DBDXML while DBD_Wahl_V2 ran, so a stopped worker
             ' neither reports nor re-enables.
-            If Not IsNothing(_DBDXML) Then
+            Dim CurrentXML As bp_dXML.clsDBDxml = _DBDXML
+            If Not IsNothing(CurrentXML) Then
                 ' Online mode suppresses the finish callback even after a successful selection.
-                If _DBDXML.Online = True Then Ok = False
+                If CurrentXML.Online = True Then Ok = False
                 If Ok And Not IsNothing(_DBDFinishCallbackDelegate) Then
                     _DBDFinishCallbackDelegate.Invoke(Ok)
                 End If
