@@ -212,8 +212,8 @@ Partial Public Class cKoBKBNet
         ' Cleared before the base delete so no reference to a deleted detail stays current.
         KoBKBNetDetailAktuell = Nothing
 
-        ' From here on every error is ignored, including one raised by the fallback DELETE
-        ' below. Err.Number is the only sign that MyBase.Loeschen failed.
+        ' An error from MyBase.Loeschen is ignored here, and Err.Number is the only sign that
+        ' it failed. An error raised by the fallback DELETE below is passed to the caller.
         On Error Resume Next
         MyBase.Loeschen()
 
@@ -222,6 +222,7 @@ Partial Public Class cKoBKBNet
         If Err.Number <> 0 Then
             If Not Me.ID > 0 Then Exit Sub
 
+            On Error GoTo 0
             Dim SQLMloeschen As String = "Delete from BKBNet where ID = " & ID
             BPDBEngine.SetUpNonSELECT(MyBase.FullDatabaseName, SQLMloeschen)
         End If
