@@ -456,17 +456,17 @@ JumpToLfdNrZaehlen:
                 Dim locColZielDirectChild As Collection = Me.getAllDirectChildsBKBNetDetail(parKoBKBNetDetailZiel)
                 Dim locHighSuffix As Integer = -1
                 For Each locBKBNetDetail As cKoBKBNetDetail In locColZielDirectChild
-                    ' An existing ELENR entry in the target whose Nr starts with the moved Nr
-                    ' raises the suffix. For example, moving "E1" into a target holding "E1" and
-                    ' "E1_2" renames it "E1_3". With no match, locHighSuffix stays -1 and Nr is
-                    ' kept.
-                    If locBKBNetDetail.Kennung = "ELENR" And locBKBNetDetail.Nr.StartsWith(locOldELENr) Then
+                    ' An existing ELENR entry in the target whose Nr equals the moved Nr, or
+                    ' extends it by "_" and a numeric suffix, raises the suffix. For example,
+                    ' moving "E1" into a target holding "E1" and "E1_2" renames it "E1_3". With
+                    ' no match, locHighSuffix stays -1 and Nr is kept.
+                    If locBKBNetDetail.Kennung = "ELENR" And (locBKBNetDetail.Nr = locOldELENr Or locBKBNetDetail.Nr.StartsWith(locOldELENr & "_")) Then
                         Dim locSuf As Integer = 0
-                        ' Not binds looser than =, so this is true only when Nr contains an
-                        ' underscore. Without one, the suffix counts as 0.
-                        If Not locBKBNetDetail.Nr.Contains("_") = False Then
-                            Dim locPos As Integer = locBKBNetDetail.Nr.IndexOf("_"c)
-                            locSuf = CInt(locBKBNetDetail.Nr.Substring(locPos + 1))
+                        ' Only the text after the moved Nr and its underscore is read as suffix.
+                        ' A non-numeric remainder does not count.
+                        If Not locBKBNetDetail.Nr = locOldELENr Then
+                            Dim locPos As Integer = locOldELENr.Length
+                            If Not Integer.TryParse(locBKBNetDetail.Nr.Substring(locPos + 1), locSuf) Then locSuf = -1
                         End If
                         locHighSuffix = Max(locHighSuffix, locSuf)
                     End If

@@ -164,8 +164,8 @@ Partial Public Class cKoBKBNet
 
                 ' If a direct ELENR child already has this Nr or Nr_n, the new number becomes
                 ' Nr_(highest n + 1). Existing 331 and 331_2 give 331_3, and a lone 331 gives
-                ' 331_1. The suffix is read after the first underscore with CInt, so a non-numeric
-                ' suffix there throws.
+                ' 331_1. Only the text after Nr and its underscore is read as suffix; a non-numeric
+                ' suffix counts as 0.
                 Dim locIntActualEleNr As Integer = -1
                 Dim locEleNrNew As String = parEleNr
 
@@ -178,9 +178,9 @@ Partial Public Class cKoBKBNet
                         If objBKBNetDetailChild.Nr = locEleNrNew Or
                            objBKBNetDetailChild.Nr.StartsWith(locEleNrNew & "_") Then
                             Dim locINTExistingEleNr As Integer = 0
-                            If objBKBNetDetailChild.Nr.Contains("_") Then
-                                Dim locIntPosOfUnterstrich = objBKBNetDetailChild.Nr.IndexOf("_"c)
-                                locINTExistingEleNr = CInt(objBKBNetDetailChild.Nr.Substring(locIntPosOfUnterstrich + 1))
+                            If Not objBKBNetDetailChild.Nr = locEleNrNew Then
+                                Dim locIntPosOfUnterstrich = locEleNrNew.Length
+                                Integer.TryParse(objBKBNetDetailChild.Nr.Substring(locIntPosOfUnterstrich + 1), locINTExistingEleNr)
                             End If
 
                             locIntActualEleNr = Math.Max(locIntActualEleNr, locINTExistingEleNr)
@@ -353,9 +353,9 @@ Partial Public Class cKoBKBNet
                         If objBKBNetDetailChild.Nr = locElePosNrNew Or
                            objBKBNetDetailChild.Nr.StartsWith(locElePosNrNew & "_") Then
                             Dim locINTExistingElePosNr As Integer = 0
-                            If objBKBNetDetailChild.Nr.Contains("_") Then
-                                Dim locIntPosOfUnterstrich = objBKBNetDetailChild.Nr.IndexOf("_"c)
-                                locINTExistingElePosNr = CInt(objBKBNetDetailChild.Nr.Substring(locIntPosOfUnterstrich + 1))
+                            If Not objBKBNetDetailChild.Nr = locElePosNrNew Then
+                                Dim locIntPosOfUnterstrich = locElePosNrNew.Length
+                                Integer.TryParse(objBKBNetDetailChild.Nr.Substring(locIntPosOfUnterstrich + 1), locINTExistingElePosNr)
                             Else
                                 locINTExistingElePosNr = 0
                             End If
