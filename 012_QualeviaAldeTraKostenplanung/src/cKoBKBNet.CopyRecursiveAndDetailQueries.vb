@@ -184,14 +184,13 @@ Partial Public Class cKoBKBNet
                     Dim locHighestSubNr As Integer = -1
                     Dim locKoBKBNetDetailColl As Collection = getAllDirectChildsBKBNetDetail(locKoautZiel)
                     For Each locKoBKBNetDetail As cKoBKBNetDetail In locKoBKBNetDetailColl
-                        If locKoBKBNetDetail.Kennung = "ELENR" And locKoBKBNetDetail.Nr.StartsWith(locOldNr) Then
+                        If locKoBKBNetDetail.Kennung = "ELENR" And (locKoBKBNetDetail.Nr = locOldNr Or locKoBKBNetDetail.Nr.StartsWith(locOldNr & "_")) Then
                             Dim locSubNr As Integer = 0
-                            If locKoBKBNetDetail.Nr.Contains("_") Then
-                                Dim locIndexOfUnderline As Integer = locKoBKBNetDetail.Nr.IndexOf("_"c)
-                                ' The text after the first underscore must be an integer,
-                                ' otherwise CInt throws. A matching child without an
-                                ' underscore counts as 0.
-                                locSubNr = CInt(locKoBKBNetDetail.Nr.Substring(locIndexOfUnderline + 1))
+                            If locKoBKBNetDetail.Nr.Length > locOldNr.Length Then
+                                ' The text after the source number and its underscore counts
+                                ' only if it is an integer. A matching child without a
+                                ' suffix counts as 0.
+                                If Not Integer.TryParse(locKoBKBNetDetail.Nr.Substring(locOldNr.Length + 1), locSubNr) Then locSubNr = -1
                             End If
                             locHighestSubNr = Math.Max(locHighestSubNr, locSubNr)
                         End If
@@ -266,11 +265,11 @@ Partial Public Class cKoBKBNet
                                 ' the source's converted estimate is taken as it is.
                                 locKoautNeu.GPSchaetz = locKoautQuell.GPSchaetzBrutto
                             End If
-                            ' GPBudget is converted only inside the GPSchaetz <> 0 branch.
-                            ' With an estimate of 0 it keeps the source value.
-                            If locKoautNeu.GPBudget <> 0 Then
-                                locKoautNeu.GPBudget = locKoautQuell.GPBudgetBrutto
-                            End If
+                        End If
+                        ' GPBudget is converted whenever it is non-zero, independent of
+                        ' the estimate.
+                        If locKoautNeu.GPBudget <> 0 Then
+                            locKoautNeu.GPBudget = locKoautQuell.GPBudgetBrutto
                         End If
 
                     End If
@@ -290,9 +289,9 @@ Partial Public Class cKoBKBNet
                             Else
                                 locKoautNeu.GPSchaetz = locKoautQuell.GPSchaetzNetto
                             End If
-                            If locKoautNeu.GPBudget <> 0 Then
-                                locKoautNeu.GPBudget = locKoautQuell.GPBudgetNetto
-                            End If
+                        End If
+                        If locKoautNeu.GPBudget <> 0 Then
+                            locKoautNeu.GPBudget = locKoautQuell.GPBudgetNetto
                         End If
 
                     End If
