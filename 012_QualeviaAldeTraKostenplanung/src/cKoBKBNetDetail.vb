@@ -1283,6 +1283,7 @@ ENDE:
                 ' The changed flag is reset after saving, so the same sum is not taken over
                 ' again on the next call.
                 sSQL = "UPDATE [TabMasHead] Set [TabMasHead].[MasChanged] = " & False & " WHERE [TabMasHead].[IDVON] = " & Me.ID & " "
+                sSQL = sSQL & "AND [TabMasHead].[KennVon] = 'KSDETAIL' "
                 Call BPDBEngine.SetUpNonSELECT(Me.FullDatabaseName, sSQL)
             End If
         End If
