@@ -203,8 +203,13 @@ Public Class cKoProjekt
 
             Laden()
             ' The new estimate is looked up by its key after reloading. If parVergl does not match
-            ' what LadenTyp loads, the key is absent and the Collection lookup throws.
-            KoBKBNetAktuell = CType(KoBKBNetCol(strKoKeyOfKoBKBNet), cKoBKBNet)
+            ' what LadenTyp loads, the saved object itself becomes the current one.
+            If KoBKBNetCol.Contains(strKoKeyOfKoBKBNet) Then
+                KoBKBNetAktuell = CType(KoBKBNetCol(strKoKeyOfKoBKBNet), cKoBKBNet)
+            Else
+                KoBKBNet.KoProjektParent = Me
+                KoBKBNetAktuell = KoBKBNet
+            End If
         Else
             MsgBox("Datei:" & WinPfad("BKB", False) & ProNr & ".BP3KSkonnte nicht angelegt werden", MsgBoxStyle.Information,
                    "Kostenschaetzung neu")

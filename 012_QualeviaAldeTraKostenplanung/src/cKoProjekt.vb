@@ -325,6 +325,7 @@ Public Class cKoProjekt
                         If col.Count > 0 Then
                             idSchaetz = col(0)("ID")
                             strKeyBK = "K" & idSchaetz.ToString
+                            If KoBKBNetCol.Contains(strKeyBK) = False Then Laden(idSchaetz)
                             'wegschmeißen und neu anlegen:
                             delKostenschaetzung(strKeyBK, False)
                             ' The recursive call gets the resolved name, not the "$...$" form, so
@@ -357,9 +358,14 @@ Public Class cKoProjekt
                 Me.Speichern()
             End If
             ' The new estimate is found under strKeyBK only if it passes the current LadenTyp and
-            ' the global scheme filter; otherwise the lookup fails.
+            ' the global scheme filter; otherwise the saved object itself becomes the current one.
             Me.Laden()
-            Me.KoBKBNetAktuell = KoBKBNetCol(strKeyBK)
+            If KoBKBNetCol.Contains(strKeyBK) Then
+                Me.KoBKBNetAktuell = KoBKBNetCol(strKeyBK)
+            Else
+                BKBNet.KoProjektParent = Me
+                Me.KoBKBNetAktuell = BKBNet
+            End If
             bOK = True
         Else
             MsgBox("Datei:" & WinPfad("BKB", False) & ProNr & ".BP3KSkonnte nicht angelegt werden", MsgBoxStyle.Information, "Kostenschaetzung neu")
@@ -518,7 +524,7 @@ Public Class cKoProjekt
         strSQL = "INSERT INTO BKBNetDetail IN '" & detZ.FullDatabaseName & "' "
         strSQL &= "SELECT " & strAttribs & " FROM BKBNetDetail "
         strSQL &= "WHERE KoID = " & detQ.KoID.ToString & " AND ID <> " & detQ.ID.ToString
-        BPDBEngine.SetUpNonSELECT(detZ.FullDatabaseName, strSQL)
+        BPDBEngine.SetUpNonSELECT(detQ.FullDatabaseName, strSQL)
 
         Dim hashLeafIDs As New Hashtable
         Dim hashParentIDs As Collections.Hashtable
