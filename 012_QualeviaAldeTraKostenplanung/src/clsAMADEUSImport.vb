@@ -50,7 +50,9 @@ Public Class clsAMADEUSImport
 
         Dim lf_FileName As String = parAMADEUSXMLFilename
         ' Encoding.Default is the system ANSI code page on .NET Framework.
-        AMADEUSXMLStr = New System.IO.StreamReader("" & lf_FileName, System.Text.Encoding.Default).ReadToEnd()
+        Using reader As New System.IO.StreamReader("" & lf_FileName, System.Text.Encoding.Default)
+            AMADEUSXMLStr = reader.ReadToEnd()
+        End Using
 
         Return AMADEUSXMLStr
     End Function
