@@ -5,7 +5,7 @@ Imports System.Text
 Imports System.Windows.Forms
 Imports BauprogrammNET.KostenplanungNET.Markteinfuehrung
 ''' <summary>
-''' Reads BKI XML exports and turns them into cost estimates of the current project, by cost group
+''' Reads BKI XML exports and turns them into cost estimates of the target project, by cost group
 ''' type, by LB, or both.
 ''' </summary>
 Public Class clsBKIImport
@@ -27,6 +27,7 @@ Public Class clsBKIImport
             subKey = Registry.OpenSubKey(path)
             If Not subKey Is Nothing Then
                 erg = True
+                subKey.Close()
             End If
         Catch ex As Exception
             If FunktionenNET.bIstEntwicklungNET() Then
@@ -148,7 +149,9 @@ Public Class clsBKIImport
 
         ' Encoding.Default is the system ANSI code page; a byte order mark in the file overrides
         ' it.
-        erg = New StreamReader(erg & file, Encoding.Default).ReadToEnd()
+        Using sr As New StreamReader(erg & file, Encoding.Default)
+            erg = sr.ReadToEnd()
+        End Using
 
 
         Return erg
@@ -222,13 +225,13 @@ Public Class clsBKIImport
         ' The cost group import runs for any non-empty target other than LB. The LB import runs
         ' only when parAuchNachLB is set.
         If CStr(parNachLBoderDINZiel) <> "" And CStr(parNachLBoderDINZiel) <> "LB" Then
-            erg = doTheImportFromTree(CollOfBkikp_projekt, CollOfBkikp_beschreibung, CollOfBkikp_mengen, tvKGs, modGlobal.KoProjektAktuell, parNachLBoderDINZiel)
+            erg = doTheImportFromTree(CollOfBkikp_projekt, CollOfBkikp_beschreibung, CollOfBkikp_mengen, tvKGs, parKoProjektZiel, parNachLBoderDINZiel)
 
         End If
 
         Dim bGRLB As Integer = 0
         If parAuchNachLB Then
-            bGRLB = doTheImportFromTree(CollOfBkikp_projekt, CollOfBkikp_beschreibung, CollOfBkikp_mengen, tvLBs, modGlobal.KoProjektAktuell, "LB")
+            bGRLB = doTheImportFromTree(CollOfBkikp_projekt, CollOfBkikp_beschreibung, CollOfBkikp_mengen, tvLBs, parKoProjektZiel, "LB")
             ' The result is the ID of the cost group estimate, or the LB estimate's ID when no
             ' cost group estimate was created; 0 means nothing was imported.
             If erg = 0 Then
@@ -255,11 +258,11 @@ Public Class clsBKIImport
             BKIDataProjekt = CType(parCollOfProjekt.Item(1), BKIDataBkikp_projekt)
         End If
 
+        Try
         Dim MwSt As Double = CDbl(BKIDataProjekt.mwstsatz)
         Dim WaehrungSym As String = "EUR"
         ' Only the exact lowercase text brutto selects gross prices; any other value means net.
         Dim bBrutto As Boolean = BKIDataProjekt.bruttonetto = "brutto"
-        Try
 
 
             Dim KKGH As New cKoKostenGrpHead()
@@ -468,7 +471,7 @@ Public Class clsBKIImport
                 End If
 
 
-                putKGsToSchaetzungRek(itm, parKostenGrpHead, KoBKBNet, neuDetail, parBrutto, parMWSt, parBKIArt)
+                If Not neuDetail Is Nothing Then putKGsToSchaetzungRek(itm, parKostenGrpHead, KoBKBNet, neuDetail, parBrutto, parMWSt, parBKIArt)
 
 
             End If
