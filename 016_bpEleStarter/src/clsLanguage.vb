@@ -102,11 +102,12 @@ Public Class clsLanguage
             ' The type checks are exact. MenuStrip and StatusStrip derive from ToolStrip but fail
             ' the ToolStrip check at the later branch, so each strip is handled once.
             If parControl.GetType Is GetType(Windows.Forms.MenuStrip) Then
-                Dim iToolStripMenuItem As Windows.Forms.ToolStripMenuItem
-                ' Every item must be a ToolStripMenuItem. Another item type throws on the cast,
-                ' and the Catch ends this control.
+                Dim iToolStripMenuItem As Windows.Forms.ToolStripItem
+                ' Only ToolStripMenuItem entries are translated; other item types are skipped.
                 For Each iToolStripMenuItem In CType(parControl, Windows.Forms.MenuStrip).Items
-                    TransToolStripMenuItem(iToolStripMenuItem, parFormName)
+                    If TypeOf iToolStripMenuItem Is ToolStripMenuItem Then
+                        TransToolStripMenuItem(CType(iToolStripMenuItem, ToolStripMenuItem), parFormName)
+                    End If
                 Next
             End If
 

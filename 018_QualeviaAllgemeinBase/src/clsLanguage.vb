@@ -128,11 +128,13 @@ Public Class clsLanguage
             Next
 
             ' Exact type checks, so classes derived from MenuStrip, ToolStrip or StatusStrip are
-            ' not handled. The loop variable is typed ToolStripMenuItem, so another item type
-            ' throws and the Catch ends work on this control.
+            ' not handled. Only menu items of the strip are translated; other item types are
+            ' skipped.
             If parControl.GetType = GetType(MenuStrip) Then
-                For Each menuControl As ToolStripMenuItem In CType(parControl, System.Windows.Forms.MenuStrip).Items
-                    TransToolStripMenuItem(menuControl, parFormName)
+                For Each menuControl As ToolStripItem In CType(parControl, System.Windows.Forms.MenuStrip).Items
+                    If TypeOf menuControl Is ToolStripMenuItem Then
+                        TransToolStripMenuItem(CType(menuControl, ToolStripMenuItem), parFormName)
+                    End If
                 Next
             End If
 

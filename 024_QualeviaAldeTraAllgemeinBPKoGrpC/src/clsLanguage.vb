@@ -109,10 +109,11 @@ Public Class clsLanguage
 
             If parControl.GetType = GetType(MenuStrip) Then
                 Dim mnus = CType(parControl, MenuStrip)
-                ' Every item must be a ToolStripMenuItem; any other item throws on the cast and
-                ' the catch below ends this control.
-                For Each menuIt As ToolStripMenuItem In mnus.Items
-                    TransToolStripMenuItem(menuIt, parFormName)
+                ' Only ToolStripMenuItem entries are translated; other item types are skipped.
+                For Each menuIt As ToolStripItem In mnus.Items
+                    If TypeOf menuIt Is ToolStripMenuItem Then
+                        TransToolStripMenuItem(CType(menuIt, ToolStripMenuItem), parFormName)
+                    End If
                 Next
             End If
 

@@ -106,8 +106,10 @@ Public Class clsLanguage
             Next
 
             If parControl.GetType() Is GetType(MenuStrip) Then
-                For Each locToolStripMenuItem As ToolStripMenuItem In CType(parControl, MenuStrip).Items
-                    TransToolStripMenuItem(locToolStripMenuItem, parFormName)
+                For Each locToolStripMenuItem As ToolStripItem In CType(parControl, MenuStrip).Items
+                    If TypeOf locToolStripMenuItem Is ToolStripMenuItem Then
+                        TransToolStripMenuItem(CType(locToolStripMenuItem, ToolStripMenuItem), parFormName)
+                    End If
                 Next
             End If
 

@@ -107,8 +107,10 @@ Public Class clsLanguage
 
             If parControl.GetType() Is GetType(MenuStrip) Then
                 ' Menu items get their text and dropdowns translated, but not their tooltips.
-                For Each tsmi As ToolStripMenuItem In CType(parControl, MenuStrip).Items
-                    TransToolStripMenuItem(tsmi, parFormName)
+                For Each tsmi As ToolStripItem In CType(parControl, MenuStrip).Items
+                    If TypeOf tsmi Is ToolStripMenuItem Then
+                        TransToolStripMenuItem(CType(tsmi, ToolStripMenuItem), parFormName)
+                    End If
                 Next
             End If
 

@@ -30,6 +30,8 @@ Public Class TranslationTests
             Dim label As New Label With {.Text = "Name:"}
             Dim menu As New MenuStrip
             menu.Items.Add(New ToolStripMenuItem("Datei"))
+            menu.Items.Add(New ToolStripSeparator)
+            menu.Items.Add(New ToolStripMenuItem("Ausschreibung"))
             form.Controls.AddRange(New Control() {save, label, menu})
 
             Assert.True(ModAllgTranNet.TransForm(form))
@@ -37,6 +39,8 @@ Public Class TranslationTests
             Assert.Equal("Address", form.Text)
             Assert.Equal("Save", save.Text)
             Assert.Equal("File", menu.Items(0).Text)
+            ' A separator does not stop the items after it.
+            Assert.Equal("Tender", menu.Items(2).Text)
             ' A caption in neither table stays and is recorded for the form.
             Assert.Equal("Name:", label.Text)
             Dim recorded As New cBaseBeschriftung With {.FullDatabaseName = TestSetup.LanguageDB, .Original = "Name"}
