@@ -72,23 +72,24 @@ Public Class clsSearchInFlexC
     ''' <returns>Row index or -1 if not found</returns>
     ''' <remarks>If the contents of the selected cell start with the Buffer content, no search is done and -1 is returned, unless parForceNextSearch</remarks>
     Public Shared Function Search(Optional ByVal parForceNextSearch As Boolean = False) As Integer
+        Dim sBuffer As String = Buffer
         With mvarFlexGridClassic
 
             ' If the current cell already starts with a buffer of two or more characters, the row
             ' is kept and -1 tells the caller not to move. A single character always searches on,
             ' so pressing the same key again steps to the next entry.
-            If Buffer.Length > 1 AndAlso .Item(.Row, .Col).ToString.ToUpper.StartsWith(Buffer.ToUpper) AndAlso Not parForceNextSearch Then
+            If sBuffer.Length > 1 AndAlso Convert.ToString(.Item(.Row, .Col)).ToUpper.StartsWith(sBuffer.ToUpper) AndAlso Not parForceNextSearch Then
                 Search = -1
 
             ElseIf mvarFromBeginning Then
                 ' FixedRows is the first data row, so header rows are never matched. The search is
                 ' case-insensitive and not a full-cell match.
-                Search = .FindRow(Buffer, .FixedRows, .Col, False, False)
+                Search = .FindRow(sBuffer, .FixedRows, .Col, False, False)
 
             ' The search runs only downward from the next row. On the last row nothing is searched
             ' and -1 is returned.
             ElseIf .Row < .Rows - 1 Then
-                Search = .FindRow(Buffer, .Row + 1, .Col, False, False)
+                Search = .FindRow(sBuffer, .Row + 1, .Col, False, False)
 
             Else
                 Search = -1

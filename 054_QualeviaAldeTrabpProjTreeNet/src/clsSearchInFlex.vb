@@ -106,31 +106,31 @@ Public Class clsSearchInFlex
             ' Search from (Fixed)Rows.First
 
             ' Remove asterisk as first letter and set Search should contain
-            If Buffer.StartsWith("*") Then
+            If sStringToSearch.StartsWith("*") Then
                 ' A leading asterisk switches to a case-insensitive contains match on the rest of
                 ' the buffer.
                 sStringToSearch = sStringToSearch.Substring(1)
 
                 ' When search should contain, only change record if options is that search should NOT force search to next 
-                If sStringToSearch.Length > 1 AndAlso MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col).ToString().ToUpper().Contains(sStringToSearch.ToUpper()) AndAlso Not parForceNextSearch Then
+                If sStringToSearch.Length > 1 AndAlso Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) AndAlso Not parForceNextSearch Then
                     GoTo lExit
                 End If
 
                 ' Find the record which contains the searchstring
                 For i As Integer = MyFlexGrid.Rows.Fixed To MyFlexGrid.Rows.Count - 1
-                    If MyFlexGrid(i, MyFlexGrid.Col).ToString().ToUpper().Contains(sStringToSearch.ToUpper()) Then
+                    If Convert.ToString(MyFlexGrid(i, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) Then
                         Return i
                     End If
                 Next
             Else
 
                 ' When search should begins with, only change record if options is that search should NOT force search to next 
-                If Buffer.Length > 1 AndAlso MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col).ToString().ToUpper().Contains(Buffer.ToUpper()) AndAlso Not parForceNextSearch Then
+                If sStringToSearch.Length > 1 AndAlso Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) AndAlso Not parForceNextSearch Then
                     GoTo lExit
                 End If
 
                 ' Find the record which starts with searchstring
-                Return MyFlexGrid.FindRow(Buffer, MyFlexGrid.Rows.Fixed, MyFlexGrid.Col, False, False, True)
+                Return MyFlexGrid.FindRow(sStringToSearch, MyFlexGrid.Rows.Fixed, MyFlexGrid.Col, False, False, True)
             End If
 
             ' Reached only when the contains scan found no row, so the result is -1.
@@ -142,16 +142,16 @@ Public Class clsSearchInFlex
             ' Search from current record
 
             ' Remove asterisk as first letter and set Search should contain
-            If Buffer.StartsWith("*") Then
+            If sStringToSearch.StartsWith("*") Then
                 sStringToSearch = sStringToSearch.Substring(1)
 
                 ' When search should contain, only change record if options is that search should NOT force search to next 
-                If sStringToSearch.Length <= 1 OrElse Not MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col).ToString().ToUpper().Contains(sStringToSearch.ToUpper()) OrElse parForceNextSearch Then
+                If sStringToSearch.Length <= 1 OrElse Not Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) OrElse parForceNextSearch Then
                     ' Find the record which contains the searchstring
                     For i As Integer = MyFlexGrid.Row + 1 To MyFlexGrid.Rows.Count - 1
                         ' This scan stops at the last row and does not wrap, unlike the FindRow
                         ' calls.
-                        If MyFlexGrid(i, MyFlexGrid.Col).ToString().ToUpper().Contains(sStringToSearch.ToUpper()) Then
+                        If Convert.ToString(MyFlexGrid(i, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) Then
                             Return i
                         End If
                     Next
@@ -159,12 +159,12 @@ Public Class clsSearchInFlex
             Else
 
                 ' When search should begins with, only change record if options is that search should NOT force search to next 
-                If Buffer.Length <= 1 OrElse Not MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col).ToString().ToUpper().Contains(Buffer.ToUpper()) OrElse parForceNextSearch Then
+                If sStringToSearch.Length <= 1 OrElse Not Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) OrElse parForceNextSearch Then
                     ' On the last row there is no row below, so -1 is returned.
                     If MyFlexGrid.Row < MyFlexGrid.Rows.Count - 1 Then
                         ' Case-insensitive, not a full-cell match, wrapping past the last row;
                         ' FindRow gives -1 when nothing matches.
-                        Return MyFlexGrid.FindRow(Buffer, MyFlexGrid.Row + 1, MyFlexGrid.Col, False, False, True)
+                        Return MyFlexGrid.FindRow(sStringToSearch, MyFlexGrid.Row + 1, MyFlexGrid.Col, False, False, True)
                     End If
                 End If
 

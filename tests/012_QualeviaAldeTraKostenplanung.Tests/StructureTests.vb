@@ -109,6 +109,7 @@ Public Class StructureTests
     <Fact>
     Public Sub InsertingAHeadingAndAPosition()
         Using projekt = KplTestData.StandardProject(152, "2052-01")
+            Dim headingRow, rowAfterTyping As Integer
             Dim user As New MainWindowUser
             user.OnForm(Of frmNeuLosBauteil)(
                 Sub(dialog)
@@ -126,9 +127,20 @@ Public Class StructureTests
                          Open(form, projekt)
                          SelectRow(form, "1")
                          MainWindowUser.Click(form, "mnuUeberschriftEinfuegen")
+                         ' Typing a number below which none starts so, in the new heading's empty number cell.
+                         Dim grid = MainWindowUser.Grid(form)
+                         grid.Col = grid.ColIndex("NR")
+                         headingRow = grid.Row
+                         MainWindowUser.Call(form, "C1FlexGridClassicDetail_Enter", grid, EventArgs.Empty)
+                         For Each key As Char In "10"
+                             MainWindowUser.Call(form, "C1FlexGridClassicDetail_KeyPress", grid, New KeyPressEventArgs(key))
+                         Next
+                         MainWindowUser.Call(form, "C1FlexGridClassicDetail_Leave", grid, EventArgs.Empty)
+                         rowAfterTyping = grid.Row
                          SelectRow(form, "1")
                          MainWindowUser.Click(form, "popmnuPositionFreieEingabeEinfuegen")
                      End Sub)
+            Assert.Equal(headingRow, rowAfterTyping)
             Dim saved = Items(projekt)
             Dim heading = saved.Rows().Single(Function(h) Convert.ToString(h("FRENRTYP")) = "UEBERSCHRIFT")
             Assert.Equal("Erdarbeiten", heading("BEZEICHNUNG"))
