@@ -71,8 +71,11 @@ Public Class clsSearchInTreeView
         Dim objNode As TreeNode
         Dim objCurrentNode As TreeNode
         Dim strKey As String
+        Dim strBuffer As String
+        Dim blnTestStart As Boolean = False
 
         lBuffer = Buffer
+        strBuffer = lBuffer
 
         strKey = ""
         objNode = Nothing
@@ -85,6 +88,7 @@ Public Class clsSearchInTreeView
             If mvarFromBeginning Then
                 If .Nodes.Count > 0 Then
                     objNode = .Nodes(0)
+                    blnTestStart = True
                 End If
             Else
                 ' Search from currently selected node
@@ -94,36 +98,37 @@ Public Class clsSearchInTreeView
                 Else
                     If .Nodes.Count > 0 Then
                         objNode = .Nodes(0)
+                        blnTestStart = True
                     End If
                 End If
             End If
 
             If Not objNode Is Nothing Then
 
-                ' The search begins after the start node, so the selected node itself is never
-                ' tested and repeated calls step on to the next match.
+                ' When starting from the selected node, the search begins after it, so the selected
+                ' node itself is never tested and repeated calls step on to the next match.
                 objCurrentNode = objNode.NextVisibleNode
 
                 ' If there is no next visible node, the loop below does not run and "" is
                 ' returned.
-                If objCurrentNode Is Nothing Then
+                If objCurrentNode Is Nothing OrElse blnTestStart Then
                     objCurrentNode = objNode
                 End If
 
                 ' The loop ends after the last visible node and does not wrap to the top. Nodes
                 ' under collapsed parents are skipped.
-                Do While Not objCurrentNode Is objNode
+                Do While blnTestStart OrElse Not objCurrentNode Is objNode
 
                     ' A leading "*" switches from prefix match to substring match on the rest of
                     ' the buffer. Both matches are case-sensitive.
-                    If Buffer.StartsWith("*") Then
-                        lBuffer = Buffer.Substring(1)
+                    If strBuffer.StartsWith("*") Then
+                        lBuffer = strBuffer.Substring(1)
                         If objCurrentNode.Text.Contains(lBuffer) Then
                             strKey = objCurrentNode.Name
                             Exit Do
                         End If
                     Else
-                        lBuffer = Buffer
+                        lBuffer = strBuffer
                         If objCurrentNode.Text.StartsWith(lBuffer) Then
                             strKey = objCurrentNode.Name
                             Exit Do
