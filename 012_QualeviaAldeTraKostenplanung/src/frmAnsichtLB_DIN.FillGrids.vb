@@ -86,7 +86,7 @@ Partial Public Class frmAnsichtLB_DIN
                 ' Even when free groups are requested, the tab is dropped if the project has no
                 ' name for them (Nothing, empty or only blanks). Otherwise that name becomes the
                 ' tab caption.
-                If _KoProjekt.KGFrei_Name1 Is Nothing OrElse _KoProjekt.KGFrei_Name1.Trim = "" Then
+                If _KoProjekt Is Nothing OrElse _KoProjekt.KGFrei_Name1 Is Nothing OrElse _KoProjekt.KGFrei_Name1.Trim = "" Then
                     Me.TabControlAnsichten.TabPages.Remove(TabPageFreieKG)
                 Else
                     Me.TabPageFreieKG.Text = _KoProjekt.KGFrei_Name1
