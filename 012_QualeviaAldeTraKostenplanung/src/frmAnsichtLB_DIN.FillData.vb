@@ -398,10 +398,9 @@ Partial Public Class frmAnsichtLB_DIN
 
         Dim varKorappel As String = "KGLB"
 
-        ' This is an exact match, not a prefix match. Only rows whose UserData is exactly "KGLB"
-        ' are cleared here.
+        ' This is a prefix match. Rows whose UserData starts with "KGLB" are cleared here.
         varLBKGRows = From locRow As C1.Win.C1FlexGrid.Row In varFlex1.Rows
-                                           Where locRow.UserData = varKorappel
+                                           Where locRow.UserData IsNot Nothing AndAlso locRow.UserData.ToString.StartsWith(varKorappel, StringComparison.Ordinal)
 
         If varLBKGRows.Count > 0 Then
             Dim locRow As C1.Win.C1FlexGrid.Row
