@@ -347,7 +347,7 @@ Private Sub fillDataIntoFlexPosUndELE(parKostenGrpHeadNameBzwFreieKG As String)
 
         Dim locLastParentTypeForCollapseAll As String = "KGLB"
         Dim qLB = From locRow As Row In flexPos.Rows
-                  Where CType(locRow.UserData, String).StartsWith(locLastParentTypeForCollapseAll) AndAlso Not CType(locRow.UserData, String) = "KGLB???"
+                  Where locRow.UserData IsNot Nothing AndAlso CType(locRow.UserData, String).StartsWith(locLastParentTypeForCollapseAll) AndAlso Not CType(locRow.UserData, String) = "KGLB???"
         If qLB.Count > 0 Then
             For Each locLBRow As Row In qLB
                 ' The group numbers are cleared on header rows only when their column lies right
@@ -395,7 +395,7 @@ Private Sub fillDataIntoFlexPosUndELE(parKostenGrpHeadNameBzwFreieKG As String)
 
         ' der Sammel-Header für Positionen ohne Kostengruppe kommt nach oben
         Dim locLastParentTypeForCollapse As String = "KGLB???"
-        Dim q = From locRow As Row In flexPos.Rows Where CType(locRow.UserData, String).StartsWith("KG") AndAlso CType(locRow.UserData, String) = locLastParentTypeForCollapse
+        Dim q = From locRow As Row In flexPos.Rows Where locRow.UserData IsNot Nothing AndAlso CType(locRow.UserData, String).StartsWith("KG") AndAlso CType(locRow.UserData, String) = locLastParentTypeForCollapse
         If q.Count > 0 Then
 
             Dim locParentNodeRow As Row = q(0)
