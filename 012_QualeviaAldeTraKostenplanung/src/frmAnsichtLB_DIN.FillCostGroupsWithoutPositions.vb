@@ -348,7 +348,7 @@ Partial Public Class frmAnsichtLB_DIN
             Const strCheckKennung As String = "KGONLY"
             ' Matches all group headers, including "KGONLY???", because all of their ids start
             ' with "KGONLY".
-            Dim objFRowsAllKGs As IEnumerable(Of Row) = objC1Flex.Rows.Cast(Of Row).Where(Function(locr) CStr(locr.UserData).Contains(strCheckKennung))
+            Dim objFRowsAllKGs As IEnumerable(Of Row) = objC1Flex.Rows.Cast(Of Row).Where(Function(locr) locr.UserData IsNot Nothing AndAlso CStr(locr.UserData).Contains(strCheckKennung))
 
             If objFRowsAllKGs.Count > 0 Then
                 For Each objRow In objFRowsAllKGs
