@@ -576,7 +576,7 @@ Public Class frmAnsichtSchaetzVgl
                 Dim lKeySchaetz As String = "GPSchaetz_" & _KoProjekt.ID.ToString() & "_" & _KoBKBNet.ID.ToString()
                 Dim lKey As String = .get_ColKey(lColIdx)
 
-                If lKey.StartsWith(lKeyBudget) OrElse lKey.StartsWith(lKeySchaetz) Then
+                If lKey = lKeyBudget OrElse lKey = lKeySchaetz Then
                     If lFirstCount >= 2 Then
                         Exit For
                     Else
