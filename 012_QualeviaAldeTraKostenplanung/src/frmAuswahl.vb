@@ -1475,7 +1475,9 @@ Public Class frmAuswahl
     ''' </summary>
     Dim merkeClsSearchInFlexC_Flex As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Nothing
     Private Sub FlexAuswahl_Enter(sender As Object, e As EventArgs) Handles FlexAuswahl.Enter
-        merkeClsSearchInFlexC_Flex = clsSearchInFlexC.FlexGridClassic
+        If clsSearchInFlexC.FlexGridClassic IsNot FlexAuswahl Then
+            merkeClsSearchInFlexC_Flex = clsSearchInFlexC.FlexGridClassic
+        End If
         ' clsSearchInFlexC is shared, so this grid is bound to it on every focus. Its buffer is
         ' cleared and searching continues from the current row, not from the top.
         clsSearchInFlexC.FlexGridClassic = FlexAuswahl
@@ -1535,9 +1537,9 @@ Public Class frmAuswahl
     Private Sub FlexAuswahl_KeyUp(sender As Object, e As KeyEventArgs) Handles FlexAuswahl.KeyUp
         'letzte Zeile
         With FlexAuswahl
-            ' Enter in the last cell of the last row appends a new row.
+            ' Enter in the last cell of the last row appends a new row when adding is allowed.
             If .Col = FlexAuswahl.Cols - 1 And .Row = FlexAuswahl.Rows - 1 Then
-                If e.KeyCode = Keys.Enter Then
+                If e.KeyCode = Keys.Enter And bWithNeu Then
                     TSBNeu_Click(Nothing, Nothing)
                 End If
             End If
