@@ -17,7 +17,7 @@ Public Class frmBKBNet2LV
     ''' <summary>
     ''' Filled in Load. All selection buttons and the create path iterate it.
     ''' </summary>
-    Dim lvPositionenCollection As Collection = Nothing  'alle <> 0
+    Dim lvPositionenCollection As Collection = New Collection  'alle <> 0
     Private locResultColcBaseLBTabelle As List(Of SingleDBObj)
 
     ''' <summary>
@@ -38,7 +38,7 @@ Public Class frmBKBNet2LV
         ' following lines fail one by one and the form opens with empty fields.
         If IsDesignNET() = False Then On Error Resume Next
         ProgressBar1.Visible = False
-        ' When TransForm fails, Load ends here and lvPositionenCollection stays Nothing. Every
+        ' When TransForm fails, Load ends here and lvPositionenCollection stays empty. Every
         ' selection button iterates that collection.
         If (TransForm(Me, Nothing) = False) Then Exit Sub
         ' A caller may set clsKoBKBNet2LV before showing the form. Otherwise the current estimate
@@ -852,10 +852,10 @@ Public Class frmBKBNet2LV
                             If bpDinBereich.Length > bpAnlStLbStellen Then
                                 bpAnlStLbStellen = bpDinBereich.Length
                             End If
-                        End If
-                    Else
-                        If kobkbnetDetail.Nr.Length > bpAnlStLbStellen Then
-                            bpAnlStLbStellen = kobkbnetDetail.Nr.Length
+                        Else
+                            If kobkbnetDetail.Nr.Length > bpAnlStLbStellen Then
+                                bpAnlStLbStellen = kobkbnetDetail.Nr.Length
+                            End If
                         End If
                     End If
                 Next
@@ -1471,11 +1471,10 @@ err_LVErstellen:
         lErrNr = Err().Number
         sErr = Err().Description
 
-        ' Every error whose message differs from the last one shown raises the counter. While the
-        ' counter stays below 200, the failing statement is skipped with no message. The dialog
-        ' below appears only from the 200th such error on, or when the same message as the last
-        ' shown one comes up again.
-        If fehlermeldung <> Trt("Fehler") & ": " & lErrNr & "   " & sErr & vbLf & Trt("LV erstellen") Then
+        ' An error with the same message as the last one shown raises the counter. While the
+        ' counter stays below 200, that failing statement is skipped with no message. Any other
+        ' error, and such repeats from the 200th on, show the dialog below.
+        If fehlermeldung = Trt("Fehler") & ": " & lErrNr & "   " & sErr & vbLf & Trt("LV erstellen") Then
             counterFuerFehlerAnz += 1
             If counterFuerFehlerAnz < 200 Then
                 Resume Next
