@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Imports Qualevia.Allgemein.DB
 
 Public Class frmBKIOptions
-    Public OKPressed As Boolean = True
+    Public OKPressed As Boolean = False
 
     Public Out_NachLBoderDIN As String = ""
     ''' <summary>
