@@ -476,6 +476,7 @@ Public Class frmBauparameter
                     Else
                         'Feststellen, ob Kürzel abgeändert wurde! 
                         '...definieren und übergeben
+                        KoBKBNetKenngroessen.ID = CInt(.RowData(e.Row).ToString.Substring(1))
                         KoBKBNetKenngroessen.Laden()
                         ' The collection entry replaces the fresh object, so the edits land on the
                         ' instance that saveAndCalcNew later reads.
@@ -632,7 +633,7 @@ Public Class frmBauparameter
 
     Private Sub TSBDelete_Click(sender As Object, e As EventArgs) Handles TSBDelete.Click
         With C1FlexGridClassicParameter
-            If .Row > 0 Then
+            If .Row > 0 AndAlso Not .RowData(.Row) Is Nothing Then
 
                 Dim GUIDkey As String = .RowData(.Row).ToString
                 Dim answer As MsgBoxResult = MsgBox(ModAllgTranNet.Trt("Soll die Kostenkenngröße tatsächlich entfernt werden?"),
@@ -731,7 +732,7 @@ Public Class frmBauparameter
 
     Private Sub C1FlexGridClassicParameter_CellChanged(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles C1FlexGridClassicParameter.CellChanged
         With C1FlexGridClassicParameter
-            If e.Row > .FixedRows Then
+            If e.Row >= .FixedRows Then
                 Dim sNfKurzText As String = .TextMatrix(e.Row, .ColIndex("KUERZEL")).ToUpper
                 If sNfKurzText = "BRI" Or sNfKurzText = "BGF" Or sNfKurzText = "WF" Or sNfKurzText = "HNF" Or sNfKurzText = "NF" Then
                     OutRetWertChanged_BRI_BGF_WF_HNF = True

@@ -172,7 +172,7 @@ Public Class ViewTests
     ''' <summary>
     ''' The quantity of a reference figure entered among the Kostenkennwerte is saved with the
     ''' estimate and taken as the project's; the Kennwert insert gives a position that figure as its
-    ''' unit.
+    ''' unit. A new figure whose Kürzel is changed again keeps its record under the new Kürzel.
     ''' </summary>
     <Fact>
     Public Sub KostenkennwerteAndTheKennwertOfAPosition()
@@ -181,6 +181,12 @@ Public Class ViewTests
             Dim setQuantity As Action(Of frmBauparameter) =
                 Sub(dialog)
                     Dim list = MainWindowUser.Named(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(dialog, "C1FlexGridClassicParameter")
+                    MainWindowUser.ClickTool(dialog, "TSBNeu")
+                    list.Editor.Text = "TKW"
+                    list.FinishEditing()
+                    list.StartEditing(list.Row, list.ColIndex("KUERZEL"))
+                    list.Editor.Text = "TKW2"
+                    list.FinishEditing()
                     list.Row = MainWindowUser.RowWith(list, "BGF")
                     list.TextMatrix(list.Row, list.ColIndex("MENGE")) = "1500"
                     MainWindowUser.ClickTool(dialog, "TSBOk")
@@ -205,6 +211,7 @@ Public Class ViewTests
             Assert.Equal(1500.0, CDbl(figure("MENGE")))
             Assert.Equal(1500.0, CDbl(Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(KplTestData.ProjektDB, "SELECT BGF FROM Projekt WHERE ID = 185").Single()("BGF")))
             Assert.Equal("BGF", New KplTestData.Schaetzung(1851, projekt.KsFile).RowOf("1")("DIMENSION"))
+            Assert.Single(Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(projekt.KsFile, "SELECT * FROM BKBNetKenngroessen WHERE KoID = 1851 AND KoKenngroessenKuerzel = 'TKW2'"))
         End Using
     End Sub
     ''' <summary>
