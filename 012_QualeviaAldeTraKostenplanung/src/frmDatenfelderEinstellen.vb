@@ -58,7 +58,7 @@ Public Class frmDatenfelderEinstellen
                 FlexClassicMain.Rows = 1
 
                 For Each c As C1.Win.C1FlexGrid.Column In .ColumnCollection
-                    If c.Name <> "" And
+                    If c.Name <> "" AndAlso
                         .TextMatrix(0, .ColIndex(c.Name)) <> "" Then
                         FlexClassicMain.Rows += 1
 
@@ -69,9 +69,9 @@ Public Class frmDatenfelderEinstellen
                         ' RowData carries the source column key. AfterEdit and MoveCols find the
                         ' source column through it, not through the displayed header.
                         FlexClassicMain.RowData(FlexClassicMain.Rows - 1) = c.Name
-                    End If
-                    If c.Name.StartsWith("$") Then
-                        FlexClassicMain.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, FlexClassicMain.Rows - 1, FlexClassicMain.ColIndex("SPALTENNAME")) = sperrFarbeFlex
+                        If c.Name.StartsWith("$") Then
+                            FlexClassicMain.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, FlexClassicMain.Rows - 1, FlexClassicMain.ColIndex("SPALTENNAME")) = sperrFarbeFlex
+                        End If
                     End If
                 Next
 
