@@ -52,7 +52,9 @@ Public Class frmDiagramme
 
         With mvarSchaetzungAktuell
             txtLos.Text = Trt("ALLE")
+            txtLos.Tag = ""
             txtBT.Text = Trt("ALLE")
+            txtBT.Tag = ""
             txtKGLB.Text = Trt("ALLE")
             txtPosEle.Text = Trt("ALLE")
 
@@ -62,6 +64,7 @@ Public Class frmDiagramme
             ' wins over lot. KG/LB is checked only if neither exists, and positions/elements only
             ' if nothing else was checked.
             If .HasLos = True Then
+                rabLos.Enabled = True
                 rabLos.Checked = True
                 mindestensEinRadioCheckedWerden = True
             Else
@@ -71,6 +74,7 @@ Public Class frmDiagramme
             End If
 
             If .HasBauteil = True Then
+                rabBT.Enabled = True
                 rabBT.Checked = True
                 mindestensEinRadioCheckedWerden = True
             Else
@@ -109,6 +113,10 @@ Public Class frmDiagramme
                     btnKGLB.Enabled = False
                     chkKumuliertUeberLoseBzwBTs.Enabled = False
                 Else
+                    rabKGLB.Enabled = True
+                    txtKGLB.Enabled = True
+                    cboKGLB.Enabled = True
+                    chkKumuliertUeberLoseBzwBTs.Enabled = True
                     ' Selecting index 0 raises SelectedIndexChanged, which resets txtKGLB to the
                     ' Trt("ALLE") text.
                     cboKGLB.SelectedIndex = 0
@@ -123,6 +131,7 @@ Public Class frmDiagramme
                     rabPosEle.Checked = True
                 End If
             End If
+            setAuswahlBtnEnabled()
         End With
     End Sub
 
@@ -175,6 +184,7 @@ Public Class frmDiagramme
                 txtLos.Text = Trt("ALLE")
                 txtLos.Tag = ""
             End If
+            frm.Dispose()
             txtLos.Text = txtLos.Text.Trim
             If txtLos.Text.EndsWith(",") Then txtLos.Text = txtLos.Text.Substring(0, txtLos.Text.Length - 1)
 
@@ -278,6 +288,7 @@ Public Class frmDiagramme
             Else
                 txtBT.Text = Trt("ALLE")
             End If
+            frm.Dispose()
             txtBT.Text = txtBT.Text.Trim
             If txtBT.Text.EndsWith(",") Then txtBT.Text = txtBT.Text.Substring(0, txtBT.Text.Length - 1)
         End If
@@ -336,6 +347,7 @@ Public Class frmDiagramme
             Else
                 txtKGLB.Text = Trt("ALLE")
             End If
+            frm.Dispose()
             txtKGLB.Text = txtKGLB.Text.Trim
             If txtKGLB.Text.EndsWith(",") Then txtKGLB.Text = txtKGLB.Text.Substring(0, txtKGLB.Text.Length - 1)
         End If
@@ -779,8 +791,9 @@ Public Class frmDiagramme
 
             Me.Close()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         Finally
-            ' Finally runs after success, after the silent Catch and after the Exit Sub in Case
+            ' Finally runs after success, after the Catch and after the Exit Sub in Case
             ' Else. The chart's COM reference is released, the grid is taken off the form and the
             ' cursor is restored.
             If bpChart IsNot Nothing Then
@@ -789,6 +802,7 @@ Public Class frmDiagramme
             End If
             If bpflex IsNot Nothing Then
                 Me.Controls.Remove(bpflex)
+                bpflex.Dispose()
                 bpflex = Nothing
             End If
             Me.Cursor = Cursors.Default
@@ -925,9 +939,9 @@ Public Class frmDiagramme
                     End If
                 End If
 
-                ' A KG/LB node at any level whose Nr is not in the list is skipped, including a
-                ' coarser parent of a listed number.
-                If parKGLBNrsEinschraenkung <> "" AndAlso aktDet.DetailIsKGorLB Then
+                ' A KG/LB node at the chosen level whose Nr is not in the list is skipped. Coarser
+                ' parents are walked through.
+                If parKGLBNrsEinschraenkung <> "" AndAlso aktDet.DetailIsKGorLB AndAlso aktDet.DINNRHierarchie = parDINNRHierstufe Then
                     Dim tmp As String
                     tmp = "," & aktDet.Nr.ToString & ","
                     If Not parKGLBNrsEinschraenkung.Contains(tmp) Then

@@ -32,6 +32,41 @@ Public Class PrintTests
         Assert.Contains(diagramm.Controls.Cast(Of Control), Function(c) c.Text.Contains("4.200,00"))
     End Sub
 
+    ''' <summary>
+    ''' The chart of positions limited to a cost group of the second level (310 under 300) shows the
+    ''' positions of that group.
+    ''' </summary>
+    <Fact>
+    Public Sub ChartShowsThePositionsOfTheCostGroupChosen()
+        Using projekt = KplTestData.StandardProject(191, "2091-01")
+            Dim fusszeile As String = Nothing
+            Dim user As New MainWindowUser
+            user.OnForm(Of frmDiagramme)(
+                Sub(dialog)
+                    MainWindowUser.Named(Of RadioButton)(dialog, "rabPosEle").Checked = True
+                    MainWindowUser.Named(Of ComboBox)(dialog, "cboKGLB").SelectedIndex = 1
+                    MainWindowUser.Named(Of Button)(dialog, "btnKGLB").PerformClick()
+                    MainWindowUser.Named(Of Button)(dialog, "btnOk").PerformClick()
+                    Dim diagramm As Form = Application.OpenForms.Cast(Of Form).First(Function(f) f.Text.StartsWith("Projekt: 2091-01"))
+                    fusszeile = diagramm.Controls.Cast(Of Control).Last().Text
+                    diagramm.Close()
+                End Sub)
+            user.OnForm(Of frmAuswahl)(
+                Sub(auswahl)
+                    Dim list = MainWindowUser.Named(Of C1FlexGridClassic)(auswahl, "FlexAuswahl")
+                    list.Row = MainWindowUser.RowWith(list, "310")
+                    list.IsSelected(list.Row) = True
+                    MainWindowUser.ClickTool(auswahl, "TSBOk")
+                End Sub)
+            user.Run(Sub(form)
+                         MainWindowUser.OpenEstimate(form, 191, "DIN06", 1911)
+                         MainWindowUser.Click(form, "mnuGrafischeDarstellung")
+                     End Sub)
+            Assert.Contains("KGs/LBs: 310", fusszeile)
+            Assert.Contains("10.000,00", fusszeile)
+        End Using
+    End Sub
+
     ''' <summary>Kosten DIN 276 (KostenDIN276.exe, outside) reports from an element calculation: a project without one is told so.</summary>
     <Fact>
     Public Sub KostenDin276NeedsAnElementCalculation()
