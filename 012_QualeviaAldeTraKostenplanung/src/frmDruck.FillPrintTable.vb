@@ -345,14 +345,19 @@ Partial Public Class frmDruck
             Static sAktLOSNR As String = ""
             ' These Static locals keep their values between calls on the same form instance. The
             ' numbering therefore depends on pre-order traversal: a LOSNR node sets the lot number
-            ' before its building parts and cost groups are visited. Each one is only overwritten
-            ' by the next node of the same kind and never cleared here, so a new LOSNR does not
-            ' clear sAktBAUNR.
+            ' before its building parts and cost groups are visited. Lot and building part numbers
+            ' are cleared at the root or project node, and a new LOSNR also clears sAktBAUNR.
+            If objBKBNet.Kennung = "PRONR" OrElse parNode.Parent Is Nothing Then
+                sAktLOSNR = ""
+            End If
             If objBKBNet.Kennung = "LOSNR" Then
                 sAktLOSNR = objBKBNet.Nr
             End If
 
             Static sAktBAUNR As String = ""
+            If objBKBNet.Kennung = "PRONR" OrElse objBKBNet.Kennung = "LOSNR" OrElse parNode.Parent Is Nothing Then
+                sAktBAUNR = ""
+            End If
             If objBKBNet.Kennung = "BAUNR" Then
                 sAktBAUNR = objBKBNet.Nr
                 .DetailNrForm = sAktLOSNR & "." & .DetailNr
@@ -796,9 +801,9 @@ Partial Public Class frmDruck
         'Diverse Leerzeilen aufgrund Ebenenwechsel auffüllen
         If Not parNode.Parent Is Nothing Then
 
-            ' A leaf cost group gets its own sum row right after itself. For DINNR this happens
-            ' only when sums are not top-down, because in top-down mode the block before the
-            ' recursion already wrote it. FRENR groups are written here in either mode.
+            ' A leaf cost group gets its own sum row right after itself. This happens only when
+            ' sums are not top-down, because in top-down mode the block before the recursion
+            ' already wrote it.
             If parNode.Nodes.Count = 0 Then
 
                 '-----------------------------------------------------------------------------------------
@@ -870,7 +875,7 @@ Partial Public Class frmDruck
                         bSumDiffi = False
                     End If
 
-                    If objBKBNetSum.Kennung = "DINNR" Then
+                    If objBKBNetSum.Kennung = "DINNR" Or objBKBNetSum.Kennung = "FRENR" Then
                         If bSumDiffi = True Then
                             bSumDiffi = Not parSummenTopDown
                         End If
@@ -918,6 +923,7 @@ Partial Public Class frmDruck
                         .SumSchNetUnter = objBKBNetSum.GPSchaetzNetto       'SG-7898
                         .SumSchBrutNetUnter = objBKBNetSum.GPSchaetz
                         .SumPrzAnteilUnter = objBKBNetSum.PrzVonGP
+                        .SumMWSTPrzUnter = objBKBNetSum.MWSt
                         .SumMWSTBetrUnter = objBKBNetSum.MWStTatsaechlichNeu("GPSCHAETZ")
 
                         'SG-8213 auf der letzten Summenebene stimmt der Wert im Druck nicht

@@ -217,12 +217,41 @@ Public Class PrintTests
         Strukturen()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(2100, "H1-01", 21001)
         Position(kg, "0010", "Fenster", 6, 700D)
+        Dim job As Hashtable = Nothing
+        Dim zeilen = Gedruckt(2100, 21001, job)
+        Assert.Equal("Kostenschaetzung", job("LISTTYP"))
+        Assert.StartsWith("Schätzung H1-01 nach DIN 276:2008", CStr(job("UEBERSCHRIFT")))
+        Assert.Contains(zeilen, Function(z) CStr(z("DETAILBEZ")) = "Fenster" AndAlso CDec(z("DETAILGPSCHAETZ")) = 4200D AndAlso CStr(z("PROJEKTPRONR")) = "H1-01")
+        Assert.DoesNotContain(zeilen, Function(z) CStr(z("DETAILKENNUNG")) = "PRONR")
+    End Sub
+
+    ''' <summary>
+    ''' A cost group in a lot without building parts is numbered by its lot alone, also after a lot
+    ''' with a building part.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintNumbersTheCostGroupsByTheirOwnLot()
+        Strukturen()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(2101, "H1-02", 21011)
+        Dim los1 As cKoBKBNetDetail = Zeile(kg.FullDatabaseName, New cKoBKBNetDetail With {.KoID = 21011, .Kennung = "LOSNR", .ParentID = kg.ParentID, .Nr = "1", .Bezeichnung = "Los 1", .LfdNr = 2, .HierStufe = 1, .GPSchaetz = 4200D})
+        Dim bauteil As cKoBKBNetDetail = Zeile(kg.FullDatabaseName, New cKoBKBNetDetail With {.KoID = 21011, .Kennung = "BAUNR", .ParentID = los1.ID, .Nr = "A", .Bezeichnung = "Haus A", .LfdNr = 3, .HierStufe = 2, .GPSchaetz = 4200D})
+        TestSetup.Execute(kg.FullDatabaseName, "UPDATE BKBNetDetail SET ParentID = ? WHERE ID = ?", bauteil.ID, kg.ID)
+        Dim los2 As cKoBKBNetDetail = Zeile(kg.FullDatabaseName, New cKoBKBNetDetail With {.KoID = 21011, .Kennung = "LOSNR", .ParentID = kg.ParentID, .Nr = "2", .Bezeichnung = "Los 2", .LfdNr = 4, .HierStufe = 1, .GPSchaetz = 100D})
+        Zeile(kg.FullDatabaseName, New cKoBKBNetDetail With {.KoID = 21011, .Kennung = "DINNR", .ParentID = los2.ID, .Nr = "400", .Bezeichnung = "Bauwerk - Technische Anlagen", .LfdNr = 5, .HierStufe = 2, .MWSt = 19, .GPSchaetz = 100D})
+        Dim zeilen = Gedruckt(2101, 21011, Nothing)
+        Assert.Equal("2.400", zeilen.Where(Function(z) Equals(z("DETAILNR"), "400")).Select(Function(z) CStr(z("DETAILNRFORM")).Trim()).Single())
+    End Sub
+
+    ''' <summary>
+    ''' Drucken in the main window on the estimate: gives the rows of the print job file and its job.
+    ''' </summary>
+    Private Shared Function Gedruckt(proID As Integer, bkbnetID As Integer, ByRef job As Hashtable) As List(Of Hashtable)
         Dim ordner As String = Path.Combine(Path.GetTempPath(), "kpl_druck_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(ordner)
         Dim tmp As String = Environment.GetEnvironmentVariable("tmp")
         Environment.SetEnvironmentVariable("tmp", ordner)
         Try
-            MitSchaetzung(2100, 21001,
+            MitSchaetzung(proID, bkbnetID,
                 Sub(form, grid)
                     MitDialog(Of frmDruck)(
                         Sub(dialog)
@@ -235,14 +264,11 @@ Public Class PrintTests
             Environment.SetEnvironmentVariable("tmp", tmp)
         End Try
         Dim auftrag As String = Directory.GetFiles(ordner).Single()
-        Dim job As Hashtable = Lies(auftrag, "SELECT * FROM Druckbeschreibung").Single()
-        Assert.Equal("Kostenschaetzung", job("LISTTYP"))
-        Assert.StartsWith("Schätzung H1-01 nach DIN 276:2008", CStr(job("UEBERSCHRIFT")))
+        job = Lies(auftrag, "SELECT * FROM Druckbeschreibung").Single()
         Dim zeilen = Lies(auftrag, CStr(job("SQLSTRING")))
-        Assert.Contains(zeilen, Function(z) CStr(z("DETAILBEZ")) = "Fenster" AndAlso CDec(z("DETAILGPSCHAETZ")) = 4200D AndAlso CStr(z("PROJEKTPRONR")) = "H1-01")
-        Assert.DoesNotContain(zeilen, Function(z) CStr(z("DETAILKENNUNG")) = "PRONR")
         Directory.Delete(ordner, True)
-    End Sub
+        Return zeilen
+    End Function
 
     ''' <summary>
     ''' Ansicht nach LB / DIN: the view chosen in frmLB_DIN_Auswahl (DIN 276:2008) shows the estimate's
