@@ -170,9 +170,9 @@ Partial Public Class frmDruck
     ''' print options and filters.
     ''' </summary>
     Private Function bereiteTreeAuf(parNodeQuelle As TreeNode, parNodeZiel As TreeNode) As Integer
-        ' Static, so the count is shared across the recursive calls and the top-level return
+        ' Each call adds the counts returned by its recursive calls, so the top-level return
         ' includes nodes added at every depth.
-        Static locAnzahlKnoten As Integer
+        Dim locAnzahlKnoten As Integer = 0
         Static locKoKostenGrpHead As cKoKostenGrpHead = Nothing
         For Each locNodeQuelle As TreeNode In parNodeQuelle.Nodes
             Dim locKoBKBNetDetail As cKoBKBNetDetail = locNodeQuelle.Tag
@@ -295,7 +295,7 @@ Partial Public Class frmDruck
                 ' Recursion runs only below shown nodes, so hiding a node drops its whole subtree.
                 ' This is why setPrivateVars adds the ancestors of chosen cost groups to the
                 ' number filter.
-                bereiteTreeAuf(locNodeQuelle, locTempDruckNode)
+                locAnzahlKnoten += bereiteTreeAuf(locNodeQuelle, locTempDruckNode)
             End If
         Next
         Return locAnzahlKnoten
