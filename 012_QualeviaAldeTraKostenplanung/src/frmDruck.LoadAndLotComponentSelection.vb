@@ -317,7 +317,8 @@ Partial Public Class frmDruck
         ' chosen layout; with no layout ID it starts without arguments.
         Dim processInfo = New ProcessStartInfo(WinPfad("PROGRAMM", False) & "desgen32.exe", str)
         processInfo.UseShellExecute = True
-        Dim desgen As Process = Process.Start(processInfo)
+        Using desgen As Process = Process.Start(processInfo)
+        End Using
     End Sub
 
     Private Sub btnDruckListe_Click(sender As Object, e As EventArgs) Handles btnDruckListe.Click
@@ -329,7 +330,8 @@ Partial Public Class frmDruck
         End If
         Dim processInfo = New ProcessStartInfo(WinPfad("PROGRAMM", False) & "desgen32.exe", str)
         processInfo.UseShellExecute = True
-        Dim desgen As Process = Process.Start(processInfo)
+        Using desgen As Process = Process.Start(processInfo)
+        End Using
     End Sub
 
 
