@@ -542,7 +542,7 @@ Aends:
 
                 Dim Erstzen As Boolean = Me._POSITIONErsetzenMode
                 If Me.InvokeRequired Then
-                    Me.Invoke(New AddStammtextPositions(AddressOf AddStammtextPositionen))
+                    Me.Invoke(New Action(Of String)(AddressOf AddSiradosbaudatenPositionen), parData)
                     If modDebug.IsDesignNET Then
                         Debugger.Break()
                     End If
