@@ -83,11 +83,10 @@ Partial Public Class frmElemente
                             lokSchaetzung.delElement(mvarElement.ID)
                         End If
                     End If
-                    ' Replace mode is cleared only in this branch. If the import returned no
-                    ' elements, or the row is not one of these four types, _ELEMENTErsetzenMode
-                    ' stays True for the next insertion.
-                    _ELEMENTErsetzenMode = False
                 End If
+                ' Replace mode is cleared after every replace insertion, also when the import
+                ' returned no elements or the row is not one of these four types.
+                _ELEMENTErsetzenMode = False
             End If
 
             Call fill_flex(locDetailAfterInsertion)
@@ -622,8 +621,8 @@ Partial Public Class frmElemente
                     If bIstEntwicklungNET() Then
                         MsgBox("mnuElementErsetzenToolStripMenuItem_Click: locBKBNetDetailPositionedOn.Kennung <> 'ELENR'. Solte nicht vorkommen", vbSystemModal, "bIstEntwicklung")
                     End If
-                    ' Non-ELENR rows abort in every build, but _ELEMENTErsetzenMode has already
-                    ' been set True above.
+                    ' Non-ELENR rows abort in every build, and _ELEMENTErsetzenMode is reset first.
+                    _ELEMENTErsetzenMode = False
                     Exit Sub
                 End If
             End If
