@@ -151,9 +151,11 @@ Partial Public Class frmElemente
             End With
 
         Catch EX As Exception
-            ' Errors are swallowed. A message appears only when IsDesignNET() is True.
+            ' Every error shows a message; in design mode the message names this handler.
             If IsDesignNET() Then
                 MsgBox("clsMassen_MassenSaved Exception: " & EX.Message, MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, "frmElemente (Faktorberechnung)")
+            Else
+                MsgBox(Trt("Die Massen und der Faktor konnten nicht gespeichert werden!") & vbCrLf & EX.Message, MsgBoxStyle.Exclamation Or MsgBoxStyle.SystemModal, Trt("Faktorberechnung"))
             End If
         End Try
     End Sub
