@@ -230,7 +230,7 @@ Partial Public Class frmElemente
                             schaetzungAktuell = mvarElementRoot.KoBKBNetParent
                             Me.Text = Trt("Elementaufschlüsselung") & " " & Trt(mvarElementRoot.BezeichnungKennung) & ": " & mvarElementRoot.Nr & " " & mvarElementRoot.Bezeichnung
                             lblWaehrungEP.Text = schaetzungAktuell.Waehrung
-                            lblWaehrungEP.Text = lblWaehrungGP.Text
+                            lblWaehrungGP.Text = lblWaehrungEP.Text
                             lblELERootDimension.Text = mvarElementRoot.Dimension
 
                             Call init_flex()
@@ -587,9 +587,9 @@ Partial Public Class frmElemente
             With Me.C1FlexRootElementDetail
 
                 ' U texts and Langtext belong to the detail of the current grid row, not to the
-                ' root. They are written only when the row is at FixedRows + 1 or below; otherwise
-                ' their edits are lost when the flags are cleared at the end.
-                If (.Row >= .FixedRows + 1 And .Row <= .Rows - 1) Then
+                ' root. They are written only when the row is a data row (FixedRows or below);
+                ' otherwise their edits are lost when the flags are cleared at the end.
+                If (.Row >= .FixedRows And .Row <= .Rows - 1) Then
                     ' RowData must hold the key of an entry in
                     ' schaetzungAktuell.KoBKBNetDetailCol. An empty RowData throws here.
                     Dim locStr As String = .RowData(.Row).ToString
