@@ -80,14 +80,16 @@ Partial Public Class frmElemente
 
             txtTextQuellenHistory.BringToFront()
 
-            Dim tmpKeyString As String = C1FlexRootElementDetail.RowData(C1FlexRootElementDetail.Row).ToString
-            Dim tmpELEPos As cKoBKBNetDetail = Nothing
+            If C1FlexRootElementDetail.Row >= 1 AndAlso C1FlexRootElementDetail.RowData(C1FlexRootElementDetail.Row) IsNot Nothing Then
+                Dim tmpKeyString As String = C1FlexRootElementDetail.RowData(C1FlexRootElementDetail.Row).ToString
+                Dim tmpELEPos As cKoBKBNetDetail = Nothing
 
-            If schaetzungAktuell.KoBKBNetDetailCol.Contains(tmpKeyString) Then
-                tmpELEPos = DirectCast(schaetzungAktuell.KoBKBNetDetailCol(tmpKeyString), cKoBKBNetDetail)
+                If schaetzungAktuell.KoBKBNetDetailCol.Contains(tmpKeyString) Then
+                    tmpELEPos = DirectCast(schaetzungAktuell.KoBKBNetDetailCol(tmpKeyString), cKoBKBNetDetail)
 
-                If tmpELEPos.DetailIsSUBELE_POSITION OrElse tmpELEPos.DetailIsSUBELEMENT OrElse tmpELEPos.DetailIsROOTELEMENT Then
-                    txtTextQuellenHistory.Text = tmpELEPos.TextQuelleHistory
+                    If tmpELEPos.DetailIsSUBELE_POSITION OrElse tmpELEPos.DetailIsSUBELEMENT OrElse tmpELEPos.DetailIsROOTELEMENT Then
+                        txtTextQuellenHistory.Text = tmpELEPos.TextQuelleHistory
+                    End If
                 End If
             End If
         Else
@@ -294,6 +296,9 @@ Partial Public Class frmElemente
                 tnp = schaetzungAktuell.TvDetailTree.Nodes.Find("D" & parKoBKBNetDetailELE.ID, True)(0)
             Catch ex As Exception
                 AddHandler .AfterRowColChange, AddressOf C1FlexRootElementDetail_AfterRowColChange
+                AddHandler .BeforeRowColChange, AddressOf C1FlexRootElementDetail_BeforeRowColChange
+                .Redraw = RedrawSettings.flexRDDirect
+                mvarIsFilling = False
                 If bIstEntwicklungNET() Then MsgBox(Trt("Appears just when bIstEntwicklungNET() = TRUE -> Detail nicht im Baum"), MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "frmElemente -> fill_flex")
                 Exit Sub
             End Try
@@ -305,6 +310,9 @@ Partial Public Class frmElemente
                 If parKoBKBNetDetailELE Is Nothing Then Exit Sub
                 If Not parKoBKBNetDetailELE.Kennung = "ELENR" Then
                     AddHandler .AfterRowColChange, AddressOf C1FlexRootElementDetail_AfterRowColChange
+                    AddHandler .BeforeRowColChange, AddressOf C1FlexRootElementDetail_BeforeRowColChange
+                    .Redraw = RedrawSettings.flexRDDirect
+                    mvarIsFilling = False
                     Exit Sub
                 Else
                     Dim intFlexRow As Integer = 0
