@@ -11,6 +11,8 @@ Imports System.Drawing
 Partial Public Class frmElemente
     Inherits System.Windows.Forms.Form
 
+    Private Shared ReadOnly mvarWingFont As Font = New Font("WingDings", 11)
+
     ''' <summary>
     ''' Writes the values of every changed detail in the table below into its grid row, then
     ''' reformats the grid. Painting is switched off while the rows change.
@@ -47,6 +49,8 @@ Partial Public Class frmElemente
                     ' The message appears only when bIstEntwicklungNET is true; otherwise the
                     ' refresh ends without notice.
                     If bIstEntwicklungNET() Then MsgBox(Trt("Detail nicht im Baum"), MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "frmElemente -> refresh_flex")
+                    C1FlexRootElementDetail.Redraw = RedrawSettings.flexRDDirect
+                    mvarIsFilling = False
                     Exit Sub
                 End Try
                 '----
@@ -198,7 +202,7 @@ Partial Public Class frmElemente
             ' column 0.
             If WingMarkerIndex > 0 Then
                 .Cell(CellPropertySettings.flexcpBackColor, parRow, WingMarkerIndex) = sperrFarbeFlex
-                Dim WingFont As Font = New Font("WingDings", 11)
+                Dim WingFont As Font = mvarWingFont
                 For spZeile = .FixedRows To .Rows - 1
                     .Cell(CellPropertySettings.flexcpFont, parRow, WingMarkerIndex, parRow, WingMarkerIndex) = WingFont
                     .Cell(CellPropertySettings.flexcpFontBold, parRow, WingMarkerIndex, parRow, WingMarkerIndex) = True
