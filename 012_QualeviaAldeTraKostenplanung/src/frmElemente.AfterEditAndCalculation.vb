@@ -399,7 +399,10 @@ Partial Public Class frmElemente
                 Dim tnDetail As TreeNode = Me.schaetzungAktuell.TvDetailTree.Nodes.Find(keyDetail, True)(0)
                 Dim bkn As cKoBKBNetDetail = CType(tnDetail.Tag, cKoBKBNetDetail)
                 ' Headings and positions get no count tooltip.
-                If bkn.ELENRTyp = "UEBERSCHRIFT" Or bkn.ELENRTyp = "POSITION" Then Exit Sub
+                If bkn.ELENRTyp = "UEBERSCHRIFT" Or bkn.ELENRTyp = "POSITION" Then
+                    Me.LBAktDetailAnzeige.ToolTipText = ""
+                    Exit Sub
+                End If
                 Dim hshAllChilds As New Hashtable 'Alle Kind-Details
                 Me.schaetzungAktuell.getAllChildsBKBNetDetailRekursiv(tnDetail, hshAllChilds)
                 Dim anzUeber As Integer = 0
