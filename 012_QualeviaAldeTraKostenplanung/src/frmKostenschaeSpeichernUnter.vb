@@ -150,12 +150,12 @@ Public Class frmKostenschaeSpeichernUnter
         End If
 
 
-        Dim tmpQuellSchaetzung As cKoBKBNet
+        Dim tmpQuellSchaetzung As cBaseBKBNet
         Dim tmpQuellElemtypName As String
 
         tmpQuellSchaetzung = cboQuellSchaetzArt.Tag
         tmpQuellElemtypName = cKoKostenGrpHead.GetNameFromAnzeigeName(cboQuellSchaetzArt.Text)
-        If tmpQuellSchaetzung.IsSchaetzungNachELEMENTE = True Then
+        If tmpQuellSchaetzung.NachLBoderDIN = cKoKostenGrpHead.NachElemente Then
             tmpQuellElemtypName = cKoKostenGrpHead.GetNameFromAnzeigeName(tmpQuellElemtypName.ToUpper)
         End If
         ' The type stored on the estimate must match the type shown in the combo after mapping
@@ -269,11 +269,11 @@ Public Class frmKostenschaeSpeichernUnter
         tmpProjektObj = Projektauswahl(False, tmpIDToPositionTo)
 
         If tmpProjektObj Is Nothing = False Then
-            ' Setting Text afterwards fires txtQuellProNr_TextChanged, which clears this Tag again
-            ' whenever the number changes.
-            txtQuellProNr.Tag = tmpProjektObj
+            ' Text is set first because txtQuellProNr_TextChanged clears this Tag whenever the
+            ' number changes.
             txtQuellProNr.Text = tmpProjektObj.ProNr
             txtQuellProBez.Text = tmpProjektObj.ProBez
+            txtQuellProNr.Tag = tmpProjektObj
             cboQuellSchaetzArt.Tag = Nothing
             cboQuellSchaetzArt.Text = ""
             txtQuellSchaetzBez.Clear()
@@ -312,6 +312,7 @@ Public Class frmKostenschaeSpeichernUnter
             tmpfrmAuswahl.lIDToPositionTo = parIDToPositionTo
             tmpfrmAuswahl.ShowDialog()
             tmpID = tmpfrmAuswahl.RetID
+            tmpfrmAuswahl.Dispose()
             ' Only a positive RetID counts as a choice.
             If tmpID > 0 Then
                 Projektauswahl = New cBaseProjekt
@@ -462,6 +463,7 @@ Public Class frmKostenschaeSpeichernUnter
             tmpfrmAuswahl.CollOfHashtable = aCollHash
             tmpfrmAuswahl.ShowDialog()
             tmpID = tmpfrmAuswahl.RetID
+            tmpfrmAuswahl.Dispose()
             If tmpID > 0 Then
                 Schaetzungsauswahl = New cBaseBKBNet
                 Schaetzungsauswahl.ID = tmpID
