@@ -210,7 +210,7 @@ Public Class frmNeuKostengruppe
                 maxIdx += 1
                 text &= vbCrLf & aBk.Bezeichnung
                 If maxIdx >= 5 Then
-                    text &= vbCrLf & "..."
+                    If bkColl.Count > 5 Then text &= vbCrLf & "..."
                     Exit For
                 End If
             Next
