@@ -205,10 +205,10 @@ Public Class frmNeuLosBauteil
         ' another way still reports Cancel.
         mvarWhatBtnPressed = 3 'Default mvarWhatBtnPressed: Nicht bestätigt
 
-        ' The number may stay empty only when the type is exactly "UEBERSCHRIFT" or "HIERARCHIE";
+        ' The number may stay empty only when the type is "UEBERSCHRIFT" or "HIERARCHIE" in any case;
         ' otherwise an empty number or description moves focus to that field and the dialog stays
         ' open.
-        If mvarFRENRTyp = "UEBERSCHRIFT" OrElse mvarFRENRTyp = "HIERARCHIE" OrElse txtNr.Text <> "" Then
+        If String.Compare(mvarFRENRTyp, "UEBERSCHRIFT", True) = 0 OrElse String.Compare(mvarFRENRTyp, "HIERARCHIE", True) = 0 OrElse txtNr.Text <> "" Then
             If txtBez.Text <> "" Then
 
                 ' The buttons are told apart by control name, so renaming btnOk would make Ok
@@ -250,6 +250,7 @@ Public Class frmNeuLosBauteil
             Langtext = objfrmLangtextEingabe.Langtext
             LBNr = objfrmLangtextEingabe.LBNr
         End If
+        objfrmLangtextEingabe.Dispose()
         objfrmLangtextEingabe = Nothing
     End Sub
 
