@@ -261,8 +261,8 @@ Public Class frmPosLangform
         End If
 
         parKoBKBNetDetail.Dimension = txtDimension.Text
-        parKoBKBNetDetail.Menge = Double.Parse(txtMenge.Text)
-        parKoBKBNetDetail.EP = Decimal.Parse(txtPreis.Text)
+        parKoBKBNetDetail.Menge = Double.Parse(txtMenge.Text, Globalization.NumberStyles.Any)
+        parKoBKBNetDetail.EP = Decimal.Parse(txtPreis.Text, Globalization.NumberStyles.Any)
         parKoBKBNetDetail.LBNr = txtLBNr.Text
         parKoBKBNetDetail.DIN81Nr = txtDIN81.Text
         parKoBKBNetDetail.DIN93Nr = txtDIN93.Text
@@ -420,6 +420,7 @@ Public Class frmPosLangform
                 Else
                     ' The handler is detached so that restoring the stored Bezeichnung does not
                     ' set SomethingChanged.
+                    e.SuppressKeyPress = True
                     RemoveHandler txtKurztext.TextChanged, AddressOf txtTextBoxes_TextChanged
                     txtKurztext.Text = mvarBKBNetDetail.Bezeichnung
                     AddHandler txtKurztext.TextChanged, AddressOf txtTextBoxes_TextChanged
@@ -537,7 +538,7 @@ Public Class frmPosLangform
             txtTextQuellenHistory.Top = Axbp_HE1.Top
             txtTextQuellenHistory.Width = Axbp_HE1.Width
             txtTextQuellenHistory.Height = Axbp_HE1.Height
-            txtTextQuellenHistory.Text = mvarBKBNetDetail.TextQuelleHistory
+            If Not mvarBKBNetDetail Is Nothing Then txtTextQuellenHistory.Text = mvarBKBNetDetail.TextQuelleHistory Else txtTextQuellenHistory.Text = ""
         Else
             Axbp_HE1.Visible = True
             txtTextQuellenHistory.Visible = False
