@@ -280,7 +280,7 @@ Public Class frmPreiseAendern
         ' dialog stays open and OkPressed stays False.
         If radPreisindex.Checked Then
             'Grundindex-Bezugsdatum prüfen
-            If IsDBNull(KoProjektAktuell.KoBKBNetAktuell.IndexDatum) Then
+            If IsDBNull(KoProjektAktuell.KoBKBNetAktuell.IndexDatum) OrElse KoProjektAktuell.KoBKBNetAktuell.IndexDatum = #12/30/1899# Then
                 MsgBox(Trt("Vergeben Sie zunächst ein Grundindex-Bezugsdatum über den Menüpunkt 'Option'"), _
                         MsgBoxStyle.SystemModal, _
                         Trt("Grundindex-Bezugsdatum fehlt"))
@@ -421,7 +421,10 @@ Public Class frmPreiseAendern
 
         'holt nötige preisinfos aus LB-Datenbank der ersten LB
         If mvarFirstBKBNetDetail Is Nothing OrElse
+            mvarFirstBKBNetDetail.TextQuelle Is Nothing OrElse
             mvarFirstBKBNetDetail.TextQuelle.StartsWith("LB:") = False Then
+
+            mvarFirstBKBNetDetail = Nothing
 
             For Each objBKBNetDetailTemp As cKoBKBNetDetail In KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailCol.Values
                 If objBKBNetDetailTemp.TextQuelle IsNot Nothing AndAlso objBKBNetDetailTemp.TextQuelle.StartsWith("LB:") Then
