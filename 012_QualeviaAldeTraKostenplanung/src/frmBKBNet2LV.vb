@@ -1539,6 +1539,7 @@ err_LVErstellen:
             txtLVNr.Text = CType(destColl.Item("I" & frmAu.RetID), cBaseLVHeader).LVNr
             txtLVBez.Text = CType(destColl.Item("I" & frmAu.RetID), cBaseLVHeader).LVBezeichnung
         End If
+        frmAu.Dispose()
 
     End Sub
 
@@ -1576,6 +1577,7 @@ err_LVErstellen:
         Else
             txtLose.Text = Trt("ALLE")
         End If
+        frmAu.Dispose()
         ' Trim removes the trailing space of ", ", then the final comma is cut.
         txtLose.Text = txtLose.Text.Trim
         If txtLose.Text.EndsWith(",") Then
@@ -1699,6 +1701,7 @@ err_LVErstellen:
         Else
             txtBTs.Text = Trt("ALLE")
         End If
+        frmAu.Dispose()
         txtBTs.Text = txtBTs.Text.Trim
         If txtBTs.Text.EndsWith(",") Then
             txtBTs.Text = txtBTs.Text.Substring(0, txtBTs.Text.Length - 1)
@@ -1765,6 +1768,7 @@ err_LVErstellen:
         Else
             txtLBs.Text = Trt("ALLE")
         End If
+        frmAu.Dispose()
         txtLBs.Text = txtLBs.Text.Trim
         If txtLBs.Text.EndsWith(",") Then
             txtLBs.Text = txtLBs.Text.Substring(0, txtLBs.Text.Length - 1)
@@ -2077,6 +2081,7 @@ err_LVErstellen:
             Else
                 txtKGs.Text = Trt("ALLE")
             End If
+            frmAu.Dispose()
             txtKGs.Text = txtKGs.Text.Trim
             If txtKGs.Text.EndsWith(",") Then
                 txtKGs.Text = txtKGs.Text.Substring(0, txtKGs.Text.Length - 1)

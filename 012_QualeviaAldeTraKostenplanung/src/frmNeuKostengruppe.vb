@@ -100,6 +100,7 @@ Public Class frmNeuKostengruppe
             myfrmAuswahl.ParentIDfuerKostengruppen = objNeueKostengruppe.ID
 
             myfrmAuswahl.ShowDialog()
+            myfrmAuswahl.Dispose()
 
             ' Reload after the dialog so that the detail collection reflects what was added or
             ' deleted there.

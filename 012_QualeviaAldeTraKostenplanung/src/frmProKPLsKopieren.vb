@@ -155,6 +155,7 @@ Public Class frmProKPLsKopieren
             frmObj.lIDToPositionTo = parIDToPositionTo 'ok wenn 0
             frmObj.ShowDialog()
             lID = frmObj.RetID
+            frmObj.Dispose()
             If lID > 0 Then
                 ProObj = New cBaseProjekt
                 ProObj.ID = lID
