@@ -120,6 +120,7 @@ Public Class frmProjektfilter
         Else
             chkAbgeschlosseneProsAusbleneden.Checked = False
         End If
+        mvarChkAbgeschlosseneProjekteAusblendenChanged = False
 
     End Sub
 
