@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 
 Public Class frmSirADosOptions
-    Public OKPressed As Boolean = True
+    Public OKPressed As Boolean = False
 
     ''' <summary>
     ''' Read by the caller after closing; they keep False unless OK copies the checkbox states.
@@ -20,8 +20,8 @@ Public Class frmSirADosOptions
         Out_bNachDIN = ckbKGSchaetzungErstellen.Checked
         Out_bNachLB = ckbLBSchaetzungErstellen.Checked
 
-        ' OKPressed starts True and only Cancel sets it False.
-        If Out_bNachDIN Or Out_bNachLB Then OKPressed = True
+        ' OKPressed starts False and only OK sets it True.
+        OKPressed = True
 
         Me.Close()
     End Sub
