@@ -452,7 +452,7 @@ Partial Public Class frmStart
         With myFlexGrid
             ' Drops leading rows that have no number or are the sum row, up to the first cost
             ' group.
-            While True
+            While .Rows > 1
                 myDINNummer = .TextMatrix(1, .ColIndex("DINNUMMER"))
                 If myDINNummer = "" Or myDINNummer = Trt("SUMME") Then
                     .RemoveItem(1)
@@ -472,6 +472,7 @@ Partial Public Class frmStart
             ' If only the header is left, nothing is printed.
             If .Rows <= 1 Then
                 MsgBox(Trt("Keine Werte ungleich Null vorhanden"), MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, Trt("Investitionsgenehmigungsliste"))
+                myC1FlexGridClassicSchnelldruck.Dispose()
                 Exit Sub
             End If
             ' Rows on the level of the first remaining row count as top cost groups and are set
