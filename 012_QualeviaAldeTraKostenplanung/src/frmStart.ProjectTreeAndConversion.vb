@@ -65,6 +65,8 @@ EndProc:
                 .Redraw = RedrawSettings.flexRDDirect
             End With
         Catch ex As Exception
+            Me.C1FlexGridClassicNachDINNR.Redraw = RedrawSettings.flexRDDirect
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
 
         End Try
     End Sub
