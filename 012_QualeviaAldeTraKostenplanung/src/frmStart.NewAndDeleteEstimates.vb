@@ -509,7 +509,7 @@ REM     Siehe auch: 'Sub IterateUserMenue'
 
 REM  16.05.2012
         If (KoProjektAktuell.KoBKBNetAktuell.NachLBoderDIN = cKoKostenGrpHead.NachElemente) Then
-            locUserSecLeavToPerform = "KPL_DEL"
+            locUserSecLeavToPerform = "ELEKALK_DEL"
             locRechtText = "'" & Trt("Kalkulation löschen") & "'"
         End If
 
@@ -638,7 +638,7 @@ REM   im Falle eines Unvorhergesehenen
             End If
 
             ' The second right is asked for only if the first check passed or was not needed.
-            If (IstKall AndAlso Not UserHatRechtNET(lLoggedInUserId, "KPL_DEL", True, "'" & Trt("Kalkulation löschen") & "'")) OrElse
+            If (IstKall AndAlso Not UserHatRechtNET(lLoggedInUserId, "ELEKALK_DEL", True, "'" & Trt("Kalkulation löschen") & "'")) OrElse
                (IstKoPlan AndAlso Not UserHatRechtNET(lLoggedInUserId, "KPL_DEL", True, "'" & Trt("Schätzung löschen") & "'")) Then
 
                 Exit Sub
