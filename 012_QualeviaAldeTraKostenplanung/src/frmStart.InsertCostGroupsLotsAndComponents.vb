@@ -185,6 +185,11 @@ Partial Public Class frmStart
                         If oOK.HatListeBearbeitet Then
                             oKoKostGrpHead.Laden()
                             nDetailNode = oKoKostGrpHead.TvDetailTree.Nodes(0)
+                            collOfCurKGNodes = New Collection
+                            For Each nn As TreeNode In nDetailNode.Nodes
+                                Dim oKKGD As cKoKostenGrpDetail = nn.Tag
+                                collOfCurKGNodes.Add(oKKGD, "I" & oKKGD.ID)
+                            Next
                         End If
                         IsKGViewUsed = Not IsKGViewUsed
                         Dim collOfCurKGNodesDetail As Collection = Nothing
@@ -335,7 +340,7 @@ Partial Public Class frmStart
             If Not KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell Is Nothing AndAlso KoProjektAktuell.KoBKBNetAktuell.HasLos Then
                 If KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell.Kennung = "BAUNR" Then
                     Dim iActWassollWerBtn As MsgBoxResult = MsgBoxResult.Yes
-                    iActWassollWerBtn = MsgBox(Trt("Wollen Sie zwischen den Bauteilen (vor Bauteilnr. '" & KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell.Nr & "') das neue Los einfügen?"), vbQuestion + vbYesNoCancel + vbSystemModal, Trt("Los einfügen"))
+                    iActWassollWerBtn = MsgBox(Trt("Wollen Sie zwischen den Bauteilen (vor Bauteilnr. '") & KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailAktuell.Nr & Trt("') das neue Los einfügen?"), vbQuestion + vbYesNoCancel + vbSystemModal, Trt("Los einfügen"))
                     If iActWassollWerBtn = MsgBoxResult.Cancel Then Exit Sub
                     If iActWassollWerBtn = MsgBoxResult.Yes Then
                         Dim oKoBKBNet As cKoBKBNet = KoProjektAktuell.KoBKBNetAktuell
