@@ -105,6 +105,7 @@ Partial Public Class frmStart
                 ' Accept & new reopens the dialog by calling this method again with the same
                 ' selection. Each nested call does its own RefreshFlex, and this call refreshes
                 ' once more after it returns.
+                frmPosLangformExempl.Dispose()
                 Call insFreieEingabePosition(parWithHinweis)
 
             Case 2 'Übernehmen
@@ -125,6 +126,7 @@ Partial Public Class frmStart
                     fillFlexNeu(tnODER, NewStandardChild, False)
                 End With
         End Select
+        frmPosLangformExempl.Dispose()
         Call RefreshFlex(blnHinweisGeaendert)
     End Sub
     Private Sub insUeberschrift(parWithHinweis As Boolean)
@@ -201,6 +203,7 @@ Partial Public Class frmStart
                 fillFlexNeu(tnFRENR, NewStandardChild, False)
 
                 ' Accept & new reopens the heading dialog recursively, as for positions.
+                frmNeuLosBauteilExempl.Dispose()
                 Call insUeberschrift(parWithHinweis)
 
             Case 2 'Übernehmen
@@ -219,6 +222,7 @@ Partial Public Class frmStart
                     fillFlexNeu(tnODER, NewStandardChild, False)
                 End With
         End Select
+        frmNeuLosBauteilExempl.Dispose()
         Call RefreshFlex(blnHinweisGeaendert)
     End Sub
     Private Sub updDetailPosition()
