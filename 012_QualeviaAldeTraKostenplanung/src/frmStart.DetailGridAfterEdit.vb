@@ -88,9 +88,11 @@ Partial Public Class frmStart
                                         If tmpBKBNetParent.GesGeschaetztFix Then  'Wenn nicht gefixt, dann nur bTreeLevelAddendChanged aber hier nicht den GPSchaetz löschen
                                             If tmpDetailActual.Kennung <> "PRONR" Then
                                                 tmpDetailActual.GPSchaetz = 0
+                                                bWertChanged = True
                                             End If
                                         Else
                                             tmpDetailActual.GPSchaetz = 0
+                                            bWertChanged = True
                                         End If
                                     Else
                                         ' On No the cell and tmpStr go back to the stored
@@ -357,6 +359,7 @@ Partial Public Class frmStart
                             'non-DIMENSION:
                             .TextMatrix(parEditRow, .ColIndex("DIMENSION")) = tmpDimValue
                             flexDetailAfterEdit(parEditRow, .ColIndex("DIMENSION"), False, False)
+                            RemoveHandler C1FlexGridClassicDetail.BeforeEdit, AddressOf C1FlexGridClassicDetail_BeforeEdit
                         Case Else
                             .TextMatrix(parEditRow, .ColIndex("KENNWERTONLY")) = C1FlexGridClassicDetail.Tag.ToString
                     End Select
@@ -421,10 +424,10 @@ Partial Public Class frmStart
                                         tmpBPMassenTabMassen.KennVon = "KSDETAIL"
                                         tmpBPMassenTabMassen.MasAdr = GetNextAdrNr(tmpDetailActual.FullDatabaseName)
                                         tmpBPMassenTabMassen.MasZl = tmpMassen.CollOfBPMassenTabMassen.Count + 1
-                                        ' The difference is taken against Menge before it is
-                                        ' overwritten below: Menge 98.5 and an entry of 100 give
+                                        ' The difference is taken against the stored take-off
+                                        ' total: a total of 98.5 and an entry of 100 give
                                         ' ZlSum 1.5.
-                                        tmpBPMassenTabMassen.ZlSum = tmpMengeGerundet - tmpDetailActual.Menge
+                                        tmpBPMassenTabMassen.ZlSum = tmpMengeGerundet - tmpMengeOrig
                                         tmpStr = Trt("""Aufschlag/Rundung""")
                                         tmpStr = tmpStr & vbLf & tmpMengeGerundet.ToString & " - " & tmpMengeOrig.ToString
                                         tmpBPMassenTabMassen.RechenText = tmpStr
@@ -567,10 +570,10 @@ Partial Public Class frmStart
                                 If sVar.Length <> 4 Then
                                     Exit For
                                 End If
-                                ' Menge.ToString follows the current culture. Dots are removed
+                                ' Menge is formatted with a comma decimal separator. Dots are removed
                                 ' first and then the comma becomes a point, so "12,5" becomes
                                 ' "12.5".
-                                Dim tmpMengeStr As String = tmpDetailActual.Menge.ToString
+                                Dim tmpMengeStr As String = tmpDetailActual.Menge.ToString(System.Globalization.CultureInfo.GetCultureInfo("de-DE"))
                                 tmpMengeStr = tmpMengeStr.Replace(".", "")
                                 tmpMengeStr = tmpMengeStr.Replace(",", ".")
                                 TQVarError = sVar(0) & "=" & sVar(1) & "=" & sVar(2) & "=" & tmpMengeStr
