@@ -136,6 +136,7 @@ Public Partial Class frmStart
                     ' Each new position is the place of the next, so the positions keep their order.
                     Dim AnkerBKBNetDetail As cKoBKBNetDetail = ParentBKBNetDetail
 
+                    Try
                     For Each sirAdos As bp_GetBaudaten.clsGetBaudaten In clsBaudaten.colSirBaudaten
 
                         ' Items without a Dimension are skipped and not counted in ff. That gap is
@@ -289,6 +290,8 @@ Public Partial Class frmStart
 
                     ' The grid section to refill is taken from the tree node of the last inserted
                     ' detail, looked up in the cache under the key "D" plus its ID.
+                    If ff > 0 Then
+                    newKoBKBNetDetail = CType(clsBaudatenCollection(clsBaudatenCollection.Count), CKoBKBNetDetail)
                     ParentNode = CType(KoProjektAktuell.KoBKBNetAktuell.TvDetailTreeNodeCache.Item("D" & newKoBKBNetDetail.ID), TreeNode).Parent
 
 
@@ -303,6 +306,7 @@ Public Partial Class frmStart
                     ' All inserted rows get the new-detail marker in the fixed column, not only
                     ' the last one.
                     markDeMarkFixedColForDetailsInGrid(C1FlexGridClassicDetail, clsBaudatenCollection, My.Resources.flex_newdetail, False)
+                    End If
 
                     ' ff counts only details that insPosition actually returned, and anzahl counts
                     ' all parsed items. For example, 5 parsed with 1 skipped gives the notice
@@ -315,6 +319,10 @@ Public Partial Class frmStart
                                 "'" & Trt("Position") & "'" & Trt("einfügen"))
 
                     End If
+                    Catch
+                        If Marshal.IsComObject(clsBaudaten) Then Marshal.ReleaseComObject(clsBaudaten)
+                        Throw
+                    End Try
                 Else
                     Dim IsTimerEnabled As Boolean
                     IsTimerEnabled = timerCursorAnimation.Enabled
