@@ -395,22 +395,22 @@ Partial Public Class frmStart
                                 'noch mal eine EncGrenze
                                 bPreisAenderungOK = False
                             End If
-                            ' The new text always comes first. With parBemerkungWo 2 or 3 the old
-                            ' remark follows after "; ". With any other value the old remark is
-                            ' replaced. The cut to 255 characters drops the end of the old remark.
+                            ' parBemerkungWo 1 replaces the old remark. With 2 the new text comes
+                            ' first and the old remark follows after "; ", with 3 the old remark
+                            ' comes first. The cut to 255 characters drops the end of the text.
                             If bPreisAenderungOK And bBemerkungPreisaenderung Then
                                 Dim myGridBemerkung As String = ""
                                 myGridBemerkung = aDetail.Bemerkung
                                 Dim myNewBemerkung As String = parTextInBemerkung
                                 If myGridBemerkung <> "" Then
                                     If parBemerkungWo = 1 Then
-                                        'ganz vorne 
+                                        'vorhandene Bemerkung löschen 
                                     ElseIf parBemerkungWo = 2 Then
-                                        'ganz hinten 
+                                        'vorhandener Bemerkung voranstellen 
                                         myNewBemerkung = myNewBemerkung & "; " & myGridBemerkung
                                     ElseIf parBemerkungWo = 3 Then
-                                        'überschreiben 
-                                        myNewBemerkung = myNewBemerkung & "; " & myGridBemerkung
+                                        'vorhandener Bemerkung anhängen 
+                                        myNewBemerkung = myGridBemerkung & "; " & myNewBemerkung
                                     End If
                                 End If
                                 If myNewBemerkung.Length > 255 Then
@@ -479,13 +479,13 @@ Partial Public Class frmStart
                                         Dim myNewBemerkung As String = parTextInBemerkung
                                         If myGridBemerkung <> "" Then
                                             If parBemerkungWo = 1 Then
-                                                'ganz vorne 
+                                                'vorhandene Bemerkung löschen 
                                             ElseIf parBemerkungWo = 2 Then
-                                                'ganz hinten 
+                                                'vorhandener Bemerkung voranstellen 
                                                 myNewBemerkung = myNewBemerkung & "; " & myGridBemerkung
                                             ElseIf parBemerkungWo = 3 Then
-                                                'überschreiben 
-                                                myNewBemerkung = myNewBemerkung & "; " & myGridBemerkung
+                                                'vorhandener Bemerkung anhängen 
+                                                myNewBemerkung = myGridBemerkung & "; " & myNewBemerkung
                                             End If
                                         End If
                                         If myNewBemerkung.Length > 255 Then
