@@ -466,6 +466,8 @@ Partial Public Class frmStart
 
         AddHandler SplitConHorzUnten.SplitterMoved, AddressOf SplitConHorzUnten_SplitterMoved
         SplitConHorzUnten_SplitterMoved(Nothing, Nothing)
+
+        RibbonCheckBoxBudgetpufferAnsichtFensterelemente.Checked = mnuUnterenBereichEinblenden.Checked
     End Sub
 
 #End Region 'Spaltenverwaltung
@@ -597,6 +599,7 @@ Partial Public Class frmStart
             ' The price and key-figure columns are realigned only when BRI, BGF, WF or HNF changed
             ' in the dialog.
             If frmSchaetz.OutRetWertChanged_BRI_BGF_WF_HNF Then Call richteEPPROKennwertSpalten()
+            frmSchaetz.Dispose()
         Else
             ' Outside the estimate view, the parameters are edited through the other handler.
             Call mnuSchaetzungsparameterBearbeiten_Click(Nothing, Nothing)
