@@ -507,6 +507,7 @@ Partial Public Class frmStart
             ' Detached while SplitterDistance is set, so the change does not run the lower layout
             ' through SplitterMoved.
             RemoveHandler SplitConHorzUnten.SplitterMoved, AddressOf SplitConHorzUnten_SplitterMoved ' wirkt wie ein Lock
+            Try
 
             Dim tempUnterenBereichEinblenden As Integer = 0
 
@@ -518,7 +519,9 @@ Partial Public Class frmStart
                 Me.SplitConHorzUnten.SplitterDistance = Me.SplitConHorzUnten.Height - tempUnterenBereichEinblenden
             End If
 
-            AddHandler SplitConHorzUnten.SplitterMoved, AddressOf SplitConHorzUnten_SplitterMoved
+            Finally
+                AddHandler SplitConHorzUnten.SplitterMoved, AddressOf SplitConHorzUnten_SplitterMoved
+            End Try
         Catch e1 As Exception
 
         End Try
