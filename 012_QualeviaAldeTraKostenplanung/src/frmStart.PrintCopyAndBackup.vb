@@ -41,6 +41,7 @@ Partial Public Class frmStart
             ' The dialog also opens when no project or estimate is loaded. Currency and heading
             ' are then not set here.
             frmDruck.ShowDialog()
+            frmDruck.Dispose()
         Else
             If bIsZusammenfassungView Then
                 Call C1FlexGridClassicVgl.Focus()
@@ -231,6 +232,7 @@ Partial Public Class frmStart
                 bIsC1FlexGridClassic = True
             End If
             If bIsC1FlexGridClassic Then Exit Do
+            If Not TypeOf (actControl) Is ContainerControl Then Exit Do
             actControl = CType(actControl, ContainerControl).ActiveControl
             If actControl Is Nothing Then Exit Do
         Loop
@@ -299,7 +301,7 @@ Partial Public Class frmStart
                     Dim sFilename As String = ""
                     Dim sPfad As String = getProjektDirOfKoProjektAktuell()
                     If Not sPfad = "" Then
-                        sFilename = sPfad + "\" + KoProjektAktuell.ProNr + "_" + Trt("KPL-Liste-Zufas") + "-" + tvProjekte.SelectedNode.Text + "_" + Trt("vom") + "_" + Format(Now, "yyyy-MM-dd")
+                        sFilename = sPfad + "\" + KoProjektAktuell.ProNr + "_" + Trt("KPL-Liste-Uebersicht") + "-" + tvProjekte.SelectedNode.Text + "_" + Trt("vom") + "_" + Format(Now, "yyyy-MM-dd")
                     End If
                     ModC1FlexNetC_VsFlex.C1FlexSchnelldruck(Me, C1FlexGridClassicVgl, sUeberschrift, "", sFilename, "", "")
                 End If
