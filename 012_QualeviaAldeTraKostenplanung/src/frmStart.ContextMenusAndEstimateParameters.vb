@@ -258,7 +258,7 @@ Partial Public Class frmStart
 
                 If .Cell(CellPropertySettings.flexcpBackColor,
                  .Row,
-                 .ColIndex("EP")).Equals(sperrFarbeFlex) = False Then
+                 .ColIndex("EP")).Equals(sperrFarbeFlex) = False AndAlso AktuellesKoBKBNetID IsNot Nothing Then
 
                     Dim detailIdStr As String = .RowData(.Row).ToString
                     Dim RowDetail As cKoBKBNetDetail = AktuellesKoBKBNetID.KoBKBNetDetailCol.Item(detailIdStr)
@@ -301,6 +301,8 @@ Partial Public Class frmStart
                     ContextMenuFlexDetail.Items.Item("popmnuPreisWahl").Visible = False
 
                 End If
+            Else
+                ContextMenuFlexDetail.Items.Item("popmnuPreisWahl").Visible = False
             End If
 
             'Hier bei Dimension
@@ -640,6 +642,8 @@ Partial Public Class frmStart
                             popmnuErstelleKorrespondingSchaetzungNachLB.Visible = True
                             popmnuErstelleKorrespondingSchaetzungNachKGFreiVonProjekt.Visible = True
                             popmnuErstelleSchaetzungNachDIN27681.Enabled = False
+                            popmnuErstelleKorrespondingSchaetzungNachDIN27618.Visible = True
+                            popmnuErstelleKorrespondingSchaetzungNachDIN27618.Enabled = False
                             popmnuErstelleKorrespondingSchaetzungNachDIN27606.Enabled = False
                             popmnuErstelleKorrespondingSchaetzungNachLB.Enabled = False
                             popmnuErstelleKorrespondingSchaetzungNachKGFreiVonProjekt.Enabled = False
@@ -650,6 +654,7 @@ Partial Public Class frmStart
                             popmnuErstelleKorrespondingSchaetzungNachDIN27606.Visible = False
                             popmnuErstelleKorrespondingSchaetzungNachLB.Visible = False
                             popmnuErstelleKorrespondingSchaetzungNachKGFreiVonProjekt.Visible = False
+                            popmnuErstelleKorrespondingSchaetzungNachDIN27618.Visible = False
                         End If
 
                     End If
