@@ -391,6 +391,7 @@ Partial Public Class frmStart
                 .clsKoBKBNet2LV = KoProjektAktuell.KoBKBNetAktuell
             }
             frmBKBNet2LV.ShowDialog()
+            frmBKBNet2LV.Dispose()
         End If
 
     End Sub
