@@ -119,8 +119,8 @@ Partial Public Class frmStart
                     If (bCursoranimationWasStarted) Then
                         StartCursorAnimation(False)
                     End If
-                    Me.EndCursorAnimation()
                 End If
+                Me.EndCursorAnimation()
             End Try
         End If
     End Sub
