@@ -50,11 +50,21 @@ Partial Public Class frmStart
                 ' itself.
                 xtr1.XmlResolver = Nothing
 
-                oKPLDragAndDropCache = CType(xs1.Deserialize(xtr1), clsKPLDragAndDrop)
+                Try
+                    oKPLDragAndDropCache = CType(xs1.Deserialize(xtr1), clsKPLDragAndDrop)
+                Catch ex As Exception
+                    e.Effect = DragDropEffects.None
+                    Exit Sub
+                End Try
                 If Not oKPLDragAndDropCache Is Nothing Then
                     ' Only the first item of the payload is evaluated. The same goes for the first
                     ' ID further down, so a multi-item drag is judged by its first entry alone.
-                    oKPLDragAndDrop = CType(oKPLDragAndDropCache.Items(0), cKPLDragAndDrop)
+                    Try
+                        oKPLDragAndDrop = CType(oKPLDragAndDropCache.Items(0), cKPLDragAndDrop)
+                    Catch ex As Exception
+                        e.Effect = DragDropEffects.None
+                        Exit Sub
+                    End Try
                     If Not oKPLDragAndDrop Is Nothing Then
                         'AVA: Drag vom selben Programm:
 
@@ -311,6 +321,10 @@ Partial Public Class frmStart
                     Dim srcDetaiID As String = oKPLDragAndDrop.DetailIDList
 
 
+                    If bIsDragFromFlex Then
+                        e.Effect = DragDropEffects.None
+                        Exit Sub
+                    End If
                     Dim oKoBKBNetDetailCache As cKoBKBNetDetail = CType(KoProjektAktuell.KoBKBNetAktuell.KoBKBNetDetailCol(Me.C1FlexGridClassicDetail.get_RowData(row)), cKoBKBNetDetail)
                     Dim appGUIDKoA = GlobalAppGUID.ToString
 
