@@ -208,6 +208,8 @@ Partial Public Class frmStart
           MsgBox(Trt("Keine Treffer für diesen Projektfilter gefunden"), MsgBoxStyle.Information + MsgBoxStyle.SystemModal, Trt("Keine Treffer"))
           ' Suchen ergebnislos...
           cmbProFilter.SelectedIndex = 0
+          cmbProFilter.BackColor = Color.White
+          btnProFilter.ImageKey = "btnprofilter_weiss"
           fill_tvProjekte("")
         End If
       End If
