@@ -399,6 +399,7 @@ Partial Public Class frmStart
                 ' The comparison view is rebuilt from the selected node with the new selection.
                 viewKostenschaetzungVgl(tvProjekte.SelectedNode)
             End If
+            frm.Dispose()
         End If
     End Sub
 
