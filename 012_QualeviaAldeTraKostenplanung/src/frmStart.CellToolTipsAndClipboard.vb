@@ -169,6 +169,7 @@ Partial Public Class frmStart
                                 End With
                             End If
                         End If
+                        GRIDHelp.Dispose()
 
                 End Select
             End If
