@@ -188,11 +188,12 @@ Partial Public Class frmStart
                                     'dann... alle Freieinträge absetzen...($297; 397; 797;, ...)
                                     Do Until myParent Is Nothing
                                         myParent = parBKBNetQuelle.GetParent(myParent)
-                                        If myParent.Kennung = "DINNR" Then
+                                        If myParent IsNot Nothing AndAlso myParent.Kennung = "DINNR" Then
                                             Exit Do
                                         End If
                                     Loop
 
+                                    If myParent IsNot Nothing Then
                                     Dim myLoes As String = ""
                                     Dim myBTNR As String = ""
                                     Dim myFreierEintrag As String = ""
@@ -217,6 +218,7 @@ Partial Public Class frmStart
                                         bContinue1 = True
                                     Else
                                         oldLoestrenn = oldLoestrenn & myFreierEintrag
+                                    End If
                                     End If
                                 Else
                                     myParent = Nothing
@@ -273,7 +275,7 @@ Partial Public Class frmStart
                                     End If
                                 End If
 
-                                myGanzeAllgSumme = myGanzeAllgSumme + myParent.GPSchaetz
+                                myGanzeAllgSumme = myGanzeAllgSumme + If(bGPSCHAETZ, myParent.GPSchaetz, myParent.GPBudget)
                             Else
                                 If myHasLos Or myHasBauteil Then
                                     myParent.GetLosNr_BTNr(myLoesNr, myBauTNR)
@@ -439,7 +441,7 @@ Partial Public Class frmStart
                                                 myFreieEintraege.Add(dec, strIdentLoesNrBauTNR)
                                             End If
                                         End If
-                                        myGanzeAllgSumme = myGanzeAllgSumme + myParent.GPSchaetz
+                                        myGanzeAllgSumme = myGanzeAllgSumme + If(bGPSCHAETZ, myParent.GPSchaetz, myParent.GPBudget)
                                     End If
                                 Else
                                     If myHasLos Or myHasBauteil Then
@@ -473,7 +475,7 @@ Partial Public Class frmStart
                                             myFreieEintraege.Add(dec, strIdentLoesNrBauTNR)
                                         End If
                                     End If
-                                    myGanzeAllgSumme = myGanzeAllgSumme + myParent.GPSchaetz
+                                    myGanzeAllgSumme = myGanzeAllgSumme + If(bGPSCHAETZ, myParent.GPSchaetz, myParent.GPBudget)
                                 End If
                             End If
                         End With
