@@ -103,7 +103,8 @@ Partial Public Class frmStart
                     Else
                         DINNRNodeNet = Nothing
                     End If
-                ElseIf isAlreadyFreiFertig = False Then
+                End If
+                If isAlreadyFreiFertig = False Then
                     Dim Lo_Node_Ab As String = ""
                     Dim Ba_Node_Ab As String = ""
                     If DINNRNodeNet Is Nothing Then
