@@ -294,7 +294,7 @@ Partial Public Class frmStart
                                 ' used whenever such an element is found, even when that factor is
                                 ' 1. A position factor of 1.2 under an element factor of 1 gives
                                 ' 1, and under 0.9 gives 0.9.
-                                If dEPFaktor <> 1 Then dEPFaktor = iKoBKBNetDetailELEN.EPFaktor
+                                If dEPFaktor <> 1 AndAlso Not iKoBKBNetDetailELEN Is Nothing Then dEPFaktor = iKoBKBNetDetailELEN.EPFaktor
 
                             End If
 
