@@ -189,7 +189,7 @@ Partial Public Class frmStart
                                                             eBKBNetDetailAkteur.Bezeichnung, eBKBNetDetailAkteur.Langtext, eBKBNetDetailAkteur.LBNr,
                                                             eBKBNetDetailAkteur.TextQuelle,
                                                             eBKBNetDetailAkteur.DIN81Nr, eBKBNetDetailAkteur.DIN93Nr, eBKBNetDetailAkteur.DIN06Nr,
-                                                            eBKBNetDetailAkteur.DIN06Nr, eBKBNetDetailAkteur.AKSNr, eBKBNetDetailAkteur.DINFreiNr,
+                                                            eBKBNetDetailAkteur.DIN18Nr, eBKBNetDetailAkteur.AKSNr, eBKBNetDetailAkteur.DINFreiNr,
                                                             decEP, eBKBNetDetailAkteur.Dimension, dblMenge, eBKBNetDetailAkteur.PosTypRekursiv,
                                                             colTQZ, eBKBNetDetailAkteur.EPFaktor, 0.0)
                             ' With quantity or unit price at 0 the position has no computed total.
@@ -282,7 +282,7 @@ Partial Public Class frmStart
                                                             eBKBNetDetailAkteur.Bezeichnung, eBKBNetDetailAkteur.Langtext, eBKBNetDetailAkteur.LBNr,
                                                             eBKBNetDetailAkteur.TextQuelle,
                                                             eBKBNetDetailAkteur.DIN81Nr, eBKBNetDetailAkteur.DIN93Nr, eBKBNetDetailAkteur.DIN06Nr,
-                                                            eBKBNetDetailAkteur.DIN06Nr, eBKBNetDetailAkteur.AKSNr, eBKBNetDetailAkteur.DINFreiNr,
+                                                            eBKBNetDetailAkteur.DIN18Nr, eBKBNetDetailAkteur.AKSNr, eBKBNetDetailAkteur.DINFreiNr,
                                                             decEP, eBKBNetDetailAkteur.Dimension, dblMenge, eBKBNetDetailAkteur.PosTypRekursiv,
                                                             colTQZ, eBKBNetDetailAkteur.EPFaktor, 0.0)
                             If dblMenge = 0.0 OrElse decEP = 0 Then
@@ -658,6 +658,7 @@ Partial Public Class frmStart
 
                     If modUserVerwLoginNET.UserHatSchreibBerechtigungFromDic("PR", KoProjektAktuell.ProNr, Nothing) = False Then
 
+                        If bKZ_Neu = True Then tvProjekte.SelectedNode.Nodes.RemoveByKey("K" & KoProjektAktuell.ID)
                         MsgBox(ModAllgTranNet.Trt("Schreibberechtigung auf Projekt fehlt.") & " (" & "'" & KoProjektAktuell.ProNr & "') ", vbOKOnly)
                     Else
 
@@ -719,6 +720,7 @@ Partial Public Class frmStart
 
             bOkPressed = frmErstelleVglProjekt.OkPressed
         End If
+        frmErstelleVglProjekt.Dispose()
 
         ' Only errors from here on reach ErrHandler. Errors in the license check or the dialog
         ' above are not handled here.
