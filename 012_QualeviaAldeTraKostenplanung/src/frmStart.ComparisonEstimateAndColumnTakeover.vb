@@ -674,6 +674,7 @@ Partial Public Class frmStart
                 End If
 
                 frmPreise.Close()
+                frmPreise.Dispose()
             End If
         Catch ex As Exception
             MsgBox(Trt("Falsche Positionierung!") & vbCrLf & "mnuSchaetzpreisanpassung_Click: " & ex.Message, MsgBoxStyle.Information + MsgBoxStyle.SystemModal)
