@@ -369,7 +369,7 @@ Partial Public Class frmStart
                 }
 
                 ' Tag holds the phase number that was set on the menu item.
-                Dim p As Integer = mnuItem.Tag
+                Dim p As String = mnuItem.Tag.ToString
                 With KoProjektAktuell.CollOfKPLPhasen.Item(p)
 
                     aenderungsart.SmallImage = New cKoKPLPhase(KoProjektAktuell.CollOfKPLPhasen.Item(p)).SmallImage
@@ -419,6 +419,7 @@ Partial Public Class frmStart
                 ' assigns the new phase.
                 If .Phase = phase Then
                     .SetPhase(0)
+                    phase = 0
                 Else
                     .SetPhase(phase)
                 End If
@@ -471,7 +472,7 @@ Partial Public Class frmStart
                     Dim txt_StatusbarLabel_AktiveSchaetzung As String = LBAktiveSchaetzung.Text
                     Dim txt_StatusbarLabel_Phase = ""
                     Dim key1 As String
-                    ' The phase label stays empty when no phase number above 0 was passed.
+                    ' The phase label stays empty when the estimate is left without a phase above 0.
                     If koProjekt IsNot Nothing AndAlso koBkbNet IsNot Nothing AndAlso phase > 0 Then
                         key1 = phase.ToString
                         txt_StatusbarLabel_Phase = ""
