@@ -49,6 +49,7 @@ Partial Public Class frmStart
         Dim sKey As String = clsSearchInTreeView.Search()
         If sKey <> "" Then
             Dim tnFound As TreeNode = tvProjekte.Nodes.Find(sKey, True)(0)
+            tvProjekte.SelectedNode = tnFound
         End If
     End Sub
 
@@ -70,7 +71,7 @@ Partial Public Class frmStart
         OFDialog.CheckPathExists = True
         OFDialog.CheckFileExists = True
         OFDialog.Filter = "Excel Dateien (*.xls, *.xlsx)|*.xls*"
-        OFDialog.ShowDialog()
+        If OFDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         Dim fileExcel As String = OFDialog.FileName.Trim()
 
         If fileExcel = "" Then Exit Sub
@@ -309,6 +310,7 @@ Partial Public Class frmStart
             frmBKIOptions.lblImportWas.Text = "Importieren von: " & sFileBKI
             frmBKIOptions.ShowDialog()
             If Not frmBKIOptions.OKPressed Then
+                frmBKIOptions.Dispose()
                 Continue For
             Else
 
@@ -476,6 +478,7 @@ Partial Public Class frmStart
         End If
 
         PrzFrm.Close()
+        PrzFrm.Dispose()
         PrzFrm = Nothing
 
         Return sText

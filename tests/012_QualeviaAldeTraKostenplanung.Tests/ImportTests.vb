@@ -280,6 +280,12 @@ Public Class ImportTests
             Sub(form, grid)
                 MitDatei(file, Sub() Klick(form, "mnuAusExcel"))
                 Assert.EndsWith("EXCEL", TestSetup.Find(Of TreeView)(form, "tvProjekte").SelectedNode.Text)
+                ' The user opens the file choice once more and closes it without a file: nothing is imported.
+                Using abbruch As New Windows.Forms.Timer With {.Interval = 60}
+                    AddHandler abbruch.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.GetType().Name = "DialogForm").ToList().ForEach(Sub(f) f.Close())
+                    abbruch.Start()
+                    Klick(form, "mnuAusExcel")
+                End Using
             End Sub)
         Dim werte = Lies(WinPfad("BKB") & "X-52.BP3KS", "SELECT Kennung, Nr, Bezeichnung, GPSchaetz FROM BKBNetDetail WHERE KoID <> 5200 AND Kennung <> 'PRONR' ORDER BY ID")
         Assert.Equal({"DINNR 300", "FRENR 1"}, werte.Select(Function(z) CStr(z("KENNUNG")) & " " & CStr(z("NR"))))
