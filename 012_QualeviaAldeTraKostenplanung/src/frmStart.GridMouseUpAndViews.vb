@@ -36,11 +36,10 @@ Partial Public Class frmStart
                             ' edits are finished.
                             Dim vglSchaetzSpalten As String = .VGLSchaetzSpalten
                             Try
-                                ' Replace drops the column name from the semicolon list, and the
-                                ' following steps tidy the separators. For example, removing "B"
-                                ' from "A;B;C" gives "A;;C", which becomes "A;C". Removing "A"
-                                ' gives ";B;C", which becomes "B;C".
-                                vglSchaetzSpalten = Replace(vglSchaetzSpalten, aColName, "")
+                                ' The column name is dropped as a whole entry from the semicolon
+                                ' list, and the following steps tidy the separators. For example,
+                                ' removing "B" from "A;B;C" gives "A;C". Removing "A" gives "B;C".
+                                vglSchaetzSpalten = String.Join(";", Array.FindAll(vglSchaetzSpalten.Split(";"c), Function(s) s <> aColName))
                                 vglSchaetzSpalten = Replace(vglSchaetzSpalten, ";;", ";")
                                 If vglSchaetzSpalten.StartsWith(";") Then vglSchaetzSpalten = vglSchaetzSpalten.Substring(1)
                                 If vglSchaetzSpalten.EndsWith(";") Then vglSchaetzSpalten = vglSchaetzSpalten.Substring(0, vglSchaetzSpalten.Length - 1)
