@@ -398,9 +398,11 @@ Partial Public Class frmStart
                             glob_bpDBDElemente = Nothing
                         End If
                     Catch ex As Exception
-                        ' Outside a development build the exception is not shown.
+                        ' Outside a development build only the exception message is shown.
                         If bIstEntwicklungNET() Then
                             MsgBox("frmElementDetails_EventDoDBDKostenelemente -> Exception: " & ex.Message, MsgBoxStyle.SystemModal, "EventDoDBDKostenelemente")
+                        Else
+                            MsgBox(ex.Message, MsgBoxStyle.Information + MsgBoxStyle.SystemModal, "EventDoDBDKostenelemente")
                         End If
                     Finally
                         EndCursorAnimation()
