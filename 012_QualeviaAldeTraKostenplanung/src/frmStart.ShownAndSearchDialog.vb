@@ -550,11 +550,11 @@ Partial Public Class frmStart
         ' mnuElementeEinfuegenDBDKostenelemente_Click
         Try
             ' The cursor animation is ended in Finally, so it stops even when the insert fails.
-            ' Exceptions are discarded without a message.
+            ' Exceptions are reported to the user with a message.
             StartCursorAnimation(False)
             elementDBDKostenelementeEinfBearb(Nothing, "DBD")
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical, Trt("Fehler"))
         Finally
             EndCursorAnimation()
         End Try
