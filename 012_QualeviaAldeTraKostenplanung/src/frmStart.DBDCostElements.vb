@@ -874,6 +874,11 @@ Partial Public Class frmStart
                     End If
 
 
+                    strUTNr = ""
+                    strUTKapNr = ""
+                    strViaDIN = ""
+                    strViaSYS = ""
+
                     For Each objCatalog As DBDCatalog In objParFocusMarker.Catalogs
                         ' Both 2006 and 2008 fill strViaDIN, so if a position has both, the later
                         ' catalog in the list wins.
@@ -894,6 +899,7 @@ Partial Public Class frmStart
 
                     strVIAVB = ""
 
+                    strKostAuf = ""
                     If objParFocusMarker.WCtg IsNot Nothing Then
                         strKostAuf = objParFocusMarker.WCtg
                     End If

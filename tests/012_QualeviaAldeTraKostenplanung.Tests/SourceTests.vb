@@ -328,6 +328,8 @@ Public Class SourceTests
         Assert.Equal({"Mauerwerk KS 17,5 cm", "Innenputz Kalkgips"}, positionen.Select(Function(p) CStr(p("BEZEICHNUNG"))))
         Assert.Equal({13.125, 25.0}, positionen.Select(Function(p) CDbl(p("ELEFAKTOR"))))
         Assert.Equal({62.6D, 18.4D}, positionen.Select(Function(p) CDec(p("ELEPREIS"))))
+        ' Only the first position carries a DIN 276:2018 cost group in the catalogue.
+        Assert.Equal({"342", ""}, Lies(kg.FullDatabaseName, "SELECT DIN18Nr FROM BKBNetDetail WHERE ParentID = " & CInt(element("ID")) & " ORDER BY LfdNr").Select(Function(p) If(TypeOf p("DIN18NR") Is String, CStr(p("DIN18NR")), "")))
         ' The element's unit price is that of its positions (13.125 * 62.60 + 25 * 18.40).
         Assert.Equal(1281.63D, CDec(element("EP")))
     End Sub
