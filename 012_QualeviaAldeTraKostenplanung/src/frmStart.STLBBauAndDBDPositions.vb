@@ -405,6 +405,7 @@ Partial Public Class frmStart
 
         Dim iPrevPosID As Integer = -1
         Dim iNextPosID As Integer = -1
+        Dim bPreisAltVorgegeben As Boolean = (parPreisAlt <> 0)
 
         For Each tmp_bpdxml As clsDBDxml In bpDXML.colDBDxmlDaten
 
@@ -458,15 +459,15 @@ Partial Public Class frmStart
             End If
 
             ' A price that arrives non-zero marks the price as given and suppresses the gross
-            ' surcharge below. Once parPreisAlt has been filled from one record, every later
-            ' record in the same loop also counts as priced.
+            ' surcharge below. Only a price passed in by the caller counts as given; a price
+            ' filled from an earlier record in the same loop does not.
             Dim bPreisgefahren As Boolean = False
             If parPreisAlt = 0 Then
                 If clsDBDTmp.Preis <> 0 Then
                     parPreisAlt = clsDBDTmp.Preis
                 End If
             Else
-                bPreisgefahren = True
+                bPreisgefahren = bPreisAltVorgegeben
             End If
 
             Dim iParentID As Integer = parAktParentDetail.ID
@@ -656,10 +657,12 @@ Partial Public Class frmStart
                                              ByVal e As System.EventArgs) Handles popmnuElementeEinfuegenDBDBIMElements.Click
         Try
             StartCursorAnimation(False)
-            ' Errors are ignored. Finally always ends the cursor animation.
+            ' Errors are shown in a message box. Finally always ends the cursor animation.
             elementDBDKostenelementeEinfBearb(Nothing, "BIM")
         Catch ex As Exception
-            ' Do Nothing
+            MsgBox("Fehler beim Einfügen der BIM-Elemente: " & ex.Message,
+                    MsgBoxStyle.Exclamation Or MsgBoxStyle.SystemModal,
+                    GlobalAppName & " (popmnuElementeEinfuegenDBDBIMElements_Click)")
         Finally
             EndCursorAnimation()
         End Try
