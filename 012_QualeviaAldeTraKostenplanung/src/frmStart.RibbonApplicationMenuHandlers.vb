@@ -57,6 +57,7 @@ Partial Public Class frmStart
             Else
                 locAufrufBericht = False
             End If
+            locfrmLB_DIN_Auswahl.Dispose()
             locfrmLB_DIN_Auswahl = Nothing
         Else
             ' Or is used here, so every flag is evaluated; none of them has side effects.
@@ -69,6 +70,7 @@ Partial Public Class frmStart
         If locAufrufBericht Then 'Bericht aufrufen
             Dim locfrmAnsichtLB_DIN As New frmAnsichtLB_DIN(parKoBKBNetKalkulation, locNachLB, locNachDIN18, locNachDIN06, locNachDIN93, locNachDIN81, locNachFreieKG, locNachAKS)
             locfrmAnsichtLB_DIN.ShowDialog()
+            locfrmAnsichtLB_DIN.Dispose()
         End If
 
     End Sub
@@ -233,13 +235,14 @@ Partial Public Class frmStart
     ''' Needs a current estimate; the diagram form works on exactly that estimate.
     ''' </summary>
     Private Sub mnuGrafischeDarstellung_Click(sender As Object, e As EventArgs) Handles mnuGrafischeDarstellung.Click
-        If KoProjektAktuell.KoBKBNetAktuell Is Nothing Then
+        If KoProjektAktuell Is Nothing OrElse KoProjektAktuell.KoBKBNetAktuell Is Nothing Then
             MsgBox(Trt("Positionieren Sie sich erst auf eine Schätzung/Kalkulation."), MsgBoxStyle.SystemModal, Trt("Grafische Darstellung"))
             Exit Sub
         End If
         Dim locFormDiagramme As New frmDiagramme()
         locFormDiagramme.SchaetzungAktuell = KoProjektAktuell.KoBKBNetAktuell
         locFormDiagramme.ShowDialog()
+        locFormDiagramme.Dispose()
     End Sub
 
 #Region "Buttons in Kostenplanung Group"
