@@ -368,6 +368,7 @@ Partial Public Class frmStart
             Dim strProZielNr As String = frmProKPLs.ProZielNr
             Dim strProZielBez As String = frmProKPLs.ProZielBez
 
+            frmProKPLs.Dispose()
             frmProKPLs = Nothing
 
             ' für Fehlerprotokoll nach dem Kopieren
@@ -421,6 +422,7 @@ Partial Public Class frmStart
 
                             Catch ex As Exception
 
+                                MsgBox(Trt("Fehler beim Kopieren der Schätzung") & " " & KoBKBNet.Bezeichnung & vbLf & ex.Message, MsgBoxStyle.Exclamation, Trt(GlobalAppName))
 
                             End Try
 
@@ -430,6 +432,8 @@ Partial Public Class frmStart
                 Next
 
             Catch ex As Exception
+
+                MsgBox(Trt("Fehler beim Kopieren der Schätzungen") & vbLf & ex.Message, MsgBoxStyle.Exclamation, Trt(GlobalAppName))
 
             Finally
                 ' The cursor animation is ended in Finally so it stops even when creating or
@@ -470,7 +474,7 @@ Partial Public Class frmStart
 
                     If Me.tvProjekte.Nodes.Count > 0 Then
                         If Me.tvProjekte.SelectedNode Is Nothing Then
-                            Me.tvProjekte.SelectedNode = Me.tvProjekte.Nodes(1)
+                            Me.tvProjekte.SelectedNode = Me.tvProjekte.Nodes(0)
                         End If
                     End If
 
@@ -491,6 +495,8 @@ Partial Public Class frmStart
 
             End If
 
+        Else
+            frmProKPLs.Dispose()
         End If
 
     End Sub
@@ -733,6 +739,7 @@ Partial Public Class frmStart
                     End If
                     If tvProjekte.CanSelect Then
                         tvProjekte.Select()
+                        aktiveControl = tvProjekte
                     Else
                         Exit Sub
                     End If
