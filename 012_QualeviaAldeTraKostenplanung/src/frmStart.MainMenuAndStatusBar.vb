@@ -88,8 +88,6 @@ Partial Public Class frmStart
                 parParentMenu.DropDownItems.Clear()
                 parParentMenu.DropDownItems.AddRange(items)
 
-                parParentMenu.DropDownItems.AddRange(items)
-
                 RibbonMenuNachEigenerDefApplicationMenu.Items.Clear()
                 For Each RibbonItem As RibbonItem In RibbonItems
                     RibbonMenuNachEigenerDefApplicationMenu.Items.Add(RibbonItem)
@@ -462,7 +460,7 @@ Partial Public Class frmStart
 
             ' The check mark shows whether the budget of the current estimate is locked. With no
             ' current estimate it stays unchecked.
-            mnuGesamtschaetzsummeSperren.Checked = IIf(modGlobal.KoProjektAktuell.KoBKBNetAktuell IsNot Nothing, modGlobal.KoProjektAktuell.KoBKBNetAktuell.GPBudgetGesperrt, False)
+            mnuGesamtschaetzsummeSperren.Checked = If(modGlobal.KoProjektAktuell.KoBKBNetAktuell IsNot Nothing, modGlobal.KoProjektAktuell.KoBKBNetAktuell.GPBudgetGesperrt, False)
             mnuGesamtschaetzsummeSperren.Enabled = True
         End If
 
