@@ -321,7 +321,7 @@ Partial Public Class frmStart
                 Dim oKoBKBNetDetailTopItem As cKoBKBNetDetail = CType(oKoBKBNet.TvDetailTree.Nodes(0).Tag, cKoBKBNetDetail)
 
                 ' One UPDATE clears every marker of this estimate in the database. The FarbeRGB of
-                ' cKoBKBNetDetail objects already in memory is not changed here.
+                ' the cKoBKBNetDetail objects behind the grid rows is cleared in memory below.
                 Dim sqlString As String = "UPDATE BKBNetDetail SET FarbeRGB = NULL WHERE NOT (FarbeRGB IS NULL) AND KoID = " &
                                           oKoBKBNet.ID.ToString
 
@@ -333,6 +333,10 @@ Partial Public Class frmStart
                     ' hidden ones, to match the database.
                     For iR As Integer = .FixedRows To .Rows - 1
                         .SetCellImage(iR, .FixedCols - 1, CType(Nothing, System.Drawing.Image))
+                        If .RowData(iR) IsNot Nothing AndAlso .RowData(iR).ToString <> "" Then
+                            Dim oDetailRow As cKoBKBNetDetail = CType(oKoBKBNet.KoBKBNetDetailCol(.RowData(iR).ToString), cKoBKBNetDetail)
+                            If oDetailRow IsNot Nothing Then oDetailRow.FarbeRGB = ""
+                        End If
                     Next
                 End With
 
