@@ -27,10 +27,12 @@ Partial Public Class frmStart
         If KoProjektAktuell.KoBKBNetAktuell.HasProjekt Then
             TSMIProjektebene.Enabled = True
             TSMIProjektebene.Tag = inx
+            RemoveHandler TSMIProjektebene.Click, AddressOf Me.TSMICollapseDetailGrid_Click
             AddHandler TSMIProjektebene.Click, AddressOf Me.TSMICollapseDetailGrid_Click
 
             RibbonButtonProjektebeneAufZuDetailSchaetzungNavigation.Enabled = True
             RibbonButtonProjektebeneAufZuDetailSchaetzungNavigation.Tag = inx
+            RemoveHandler RibbonButtonProjektebeneAufZuDetailSchaetzungNavigation.Click, AddressOf Me.RibbonButtonCollapseDetailGrid_Click
             AddHandler RibbonButtonProjektebeneAufZuDetailSchaetzungNavigation.Click, AddressOf Me.RibbonButtonCollapseDetailGrid_Click
             inx += 1
 
@@ -42,10 +44,12 @@ Partial Public Class frmStart
         If KoProjektAktuell.KoBKBNetAktuell.HasLos Then
             TSMILosebene.Enabled = True
             TSMILosebene.Tag = inx
+            RemoveHandler TSMILosebene.Click, AddressOf Me.TSMICollapseDetailGrid_Click
             AddHandler TSMILosebene.Click, AddressOf Me.TSMICollapseDetailGrid_Click
 
             RibbonButtonLosebeneAufZuDetailSchaetzungNavigation.Enabled = True
             RibbonButtonLosebeneAufZuDetailSchaetzungNavigation.Tag = inx
+            RemoveHandler RibbonButtonLosebeneAufZuDetailSchaetzungNavigation.Click, AddressOf Me.RibbonButtonCollapseDetailGrid_Click
             AddHandler RibbonButtonLosebeneAufZuDetailSchaetzungNavigation.Click, AddressOf Me.RibbonButtonCollapseDetailGrid_Click
             inx += 1
         Else
@@ -56,10 +60,12 @@ Partial Public Class frmStart
         If KoProjektAktuell.KoBKBNetAktuell.HasBauteil Then
             TSMIBauteilebene.Enabled = True
             TSMIBauteilebene.Tag = inx
+            RemoveHandler TSMIBauteilebene.Click, AddressOf Me.TSMICollapseDetailGrid_Click
             AddHandler TSMIBauteilebene.Click, AddressOf Me.TSMICollapseDetailGrid_Click
 
             RibbonButtonBauteilebeneAufZuDetailSchaetzungNavigation.Enabled = True
             RibbonButtonBauteilebeneAufZuDetailSchaetzungNavigation.Tag = inx
+            RemoveHandler RibbonButtonBauteilebeneAufZuDetailSchaetzungNavigation.Click, AddressOf Me.RibbonButtonCollapseDetailGrid_Click
             AddHandler RibbonButtonBauteilebeneAufZuDetailSchaetzungNavigation.Click, AddressOf Me.RibbonButtonCollapseDetailGrid_Click
             inx += 1
         Else
@@ -175,8 +181,9 @@ Partial Public Class frmStart
             ' estimate build the menu.
             For Each oKoProjektVgl As cKoProjekt In parKoBKBVgl.KoProjektVglCol
                 TSMIProjektebeneVgl.Enabled = True
-                TSMIProjektebene.Tag = inx
+                TSMIProjektebeneVgl.Tag = inx
                 inx += 1
+                RemoveHandler TSMIProjektebeneVgl.Click, AddressOf Me.TSMICollapseVglGrid_Click
                 AddHandler TSMIProjektebeneVgl.Click, AddressOf Me.TSMICollapseVglGrid_Click
 
                 For Each oKoBKBNetVgl As cKoBKBNet In oKoProjektVgl.KoBKBNetCol
@@ -239,7 +246,8 @@ Partial Public Class frmStart
 
                         Exit For
                     Else
-                        TSMIKostengruppenebeneVgl.Enabled = True
+                        TSMIKostengruppenebeneVgl.Enabled = False
+                        TSMIKostengruppenebeneVgl.DropDownItems.Clear()
 
                         Exit For
                     End If
