@@ -367,7 +367,7 @@ Partial Public Class frmStart
     End Sub
 
     Private Sub refreshFlexNachDINNR(ByVal parKoBKBNetDetailAktuell As cKoBKBNetDetail)
-        ' Any exception ends the update with no message, so earlier cells may already hold new
+        ' Any exception ends the update with a message, so earlier cells may already hold new
         ' sums.
         Try
             With Me.C1FlexGridClassicNachDINNR
@@ -437,7 +437,7 @@ Partial Public Class frmStart
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
