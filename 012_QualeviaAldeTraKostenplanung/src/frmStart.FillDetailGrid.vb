@@ -208,7 +208,7 @@ Partial Public Class frmStart
     Private Sub setAufgeklappteZeilenRowData(parRowDataKeysColl As Collection, parFlex As C1FlexGridClassic)
         With parFlex
             For i As Integer = 1 To .Rows - 1
-                If parRowDataKeysColl.Contains(.RowData(i).ToString) Then
+                If .RowData(i) IsNot Nothing AndAlso parRowDataKeysColl.Contains(.RowData(i).ToString) Then
                     Try
                         .IsCollapsed(i) = False
 
