@@ -134,9 +134,9 @@ Partial Public Class frmStart
                                     For Each cKPLPhase As cBaseKPLPhase In cProject.CollOfKPLPhasen
 
                                         If cKPLPhase.Phase = cKoBKB.Phase Then
-                                            sPhaseNr = sPhaseName
-
                                             sPhaseName = cKPLPhase.PhasenameKunde
+
+                                            sPhaseNr = sPhaseName
 
                                             If cKPLPhase.PhasenameStandard = sPhaseName Then
                                                 sPhaseNr = Trt(sPhaseName)
