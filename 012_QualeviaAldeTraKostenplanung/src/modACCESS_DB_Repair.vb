@@ -182,9 +182,11 @@ Module modACCESS_DB_Repair
                     RepairDataOk = True
                 Else
                     If Not paraBoolNoMsg Then MsgBox(Trt("Reparieren nicht gelungen!"), vbCritical Or vbQuestion Or vbSystemModal, paraStrDateiOrig)
+                    RepairDataOk = False
                 End If
             Else
                 If Not paraBoolNoMsg Then MsgBox(Trt("Reparieren nicht gelungen!"), vbCritical Or vbQuestion Or vbSystemModal, paraStrDateiOrig)
+                RepairDataOk = False
             End If
 
             If paraActiveForm IsNot Nothing Then paraActiveForm.Cursor = Cursors.Default
@@ -251,7 +253,7 @@ Module modACCESS_DB_Repair
         Else
             If Not paraBoolNoMsg Then MsgBox(Trt("FileCopy nicht gelungen!") & vbCrLf & paraStrDateiOrig & Trt(" in Verwendung?"), vbCritical Or vbQuestion Or vbSystemModal, "")
         End If
-        If FunktionenNET.UexistNet(file1, False, True) Then FunktionenNET.UnserKillNET(file1, True, False, True)
+        If file1 <> paraStrDateiOrig AndAlso FunktionenNET.UexistNet(file1, False, True) Then FunktionenNET.UnserKillNET(file1, True, False, True)
         RepairDataOk = False
 
         If paraActiveForm IsNot Nothing Then paraActiveForm.Cursor = Cursors.Default
@@ -273,6 +275,15 @@ L0:
             RepairDataOk = False
         End If
         If paraActiveForm IsNot Nothing Then paraActiveForm.Cursor = Cursors.Default
+
+        If bpMeter IsNot Nothing Then
+            On Error GoTo -1
+            On Error Resume Next
+            bpMeter.AllgmeterEnd()
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(bpMeter)
+            bpMeter = Nothing
+            Err.Clear()
+        End If
 
         If myDb IsNot Nothing Then Call DB_CloseDataBase(myDb)
 
