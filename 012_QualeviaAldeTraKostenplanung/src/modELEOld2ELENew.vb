@@ -130,6 +130,7 @@ Module modELEOld2ELENew
         'Prüfen, ob Abbrechen in FRMProgress gedrückt
         If Not parProgressForm Is Nothing AndAlso parProgressForm.Aborted = True Then
             blnREturn = False
+            Return blnREturn
         End If
 
         Dim objKalkEle As cBaseKalk_Ele
@@ -212,7 +213,7 @@ Module modELEOld2ELENew
                                 intSTLBParts = 0
                                 For Each ite As String In arrSTLB
                                     Select Case intSTLBParts
-                                        Case 0
+                                        Case 0, 2
                                             ite.Trim()
                                         Case 1
                                             Dim strTmpStlb As String = ite.Trim()
@@ -426,7 +427,7 @@ Module modELEOld2ELENew
                             intSTLBParts = 0
                             For Each ite As String In arrSTLB
                                 Select Case intSTLBParts
-                                    Case 0
+                                    Case 0, 2
                                         ite.Trim()
                                     Case 1
                                         Dim strTmpStlb As String = ite.Trim()

@@ -392,7 +392,8 @@ Public Class ImportTests
         Directory.CreateDirectory(Path.GetDirectoryName(datei))
         File.WriteAllBytes(datei, New Byte() {})
         Call New cBaseKalk_Ele With {.FullDatabaseName = datei, .KalkulationsID = kalkulation.Id, .HierKey = "E1", .HierParentKey = "PRJK-62", .Sortnumber = 1,
-                                    .BechKZ = "E", .ElementTyp = "FEINELEMENT", .Nummer = "E1", .Kurztext = "Bodenplatte", .Einheit = "m2", .Preis = 50D}.Speichern()
+                                    .BechKZ = "E", .ElementTyp = "FEINELEMENT", .Nummer = "E1", .Kurztext = "Bodenplatte", .Einheit = "m2", .Preis = 50D,
+                                    .Bereich = "DBD", .Stammkennung = "A 012/34 B 56", .StlbBauIdent = "ID1"}.Speichern()
         Call New cBaseKalk_Ele With {.FullDatabaseName = datei, .KalkulationsID = kalkulation.Id, .HierKey = "E2", .HierParentKey = "PRJK-62", .Sortnumber = 2,
                                     .BechKZ = "E", .ElementTyp = "FEINELEMENT", .Nummer = "E2", .Kurztext = "Außenwand", .Einheit = "m2", .Preis = 80D}.Speichern()
 
@@ -409,5 +410,7 @@ Public Class ImportTests
         Assert.Equal("K1", neu)
         Dim zeilen = Lies(WinPfad("BKB") & "K-62.BP3KS", "SELECT Kennung, Nr, Bezeichnung FROM BKBNetDetail WHERE KoID <> 6200 AND Kennung <> 'PRONR' ORDER BY LfdNr")
         Assert.Equal({"ELENR E1 Bodenplatte", "ELENR E2 Außenwand"}, zeilen.Select(Function(z) CStr(z("KENNUNG")) & " " & CStr(z("NR")) & " " & CStr(z("BEZEICHNUNG"))))
+        ' The DBD element keeps its STLB-Bau text source: the third part of its Stammkennung and its ident.
+        Assert.Contains("STLB-Bau  56" & Chr(158) & "ID1", CStr(Lies(WinPfad("BKB") & "K-62.BP3KS", "SELECT TextQuelleHistory FROM BKBNetDetail WHERE Nr = 'E1'").Single()("TEXTQUELLEHISTORY")))
     End Sub
 End Class
