@@ -87,6 +87,9 @@ Module modEleKatNETElemente
     ''' </summary>
     Private Function getELENumberFormatByGAEB_ECInfo(ByRef parListECInfoOutline As List(Of GX_ECBkdn)) As String
         Dim retELENumberFormatStr As String = ""
+        If parListECInfoOutline Is Nothing Then
+            Return retELENumberFormatStr
+        End If
         For Each curECBkdn As GX_ECBkdn In parListECInfoOutline
             Dim curLength As Integer = 0
             If curECBkdn.Length_isEmpty Then
@@ -1012,7 +1015,7 @@ Module modEleKatNETElemente
             Return retPartNumber
         End If
         If TypeOf parINGX_Obj Is GX_CostElement Then
-            Dim currElemPart As String = CType(parINGX_Obj, GX_CostElement).att_ElePart
+            Dim currElemPart As String = If(CType(parINGX_Obj, GX_CostElement).att_ElePart, "")
             If currElemPart.Length > parINPartNoPositionAnz Then
                 'nur die letzten Stellen verwenden
                 currElemPart = currElemPart.Substring(currElemPart.Length - parINPartNoPositionAnz)
@@ -1022,7 +1025,7 @@ Module modEleKatNETElemente
             ' level therefore starts above that element or category.
             parOutNextParent_GX_Obj = CType(parINGX_Obj, G_Object).gParentObject
         ElseIf TypeOf parINGX_Obj Is GX_ECCtgy Then
-            Dim currECCtgyPart As String = CType(parINGX_Obj, GX_ECCtgy).att_ElePart
+            Dim currECCtgyPart As String = If(CType(parINGX_Obj, GX_ECCtgy).att_ElePart, "")
             If currECCtgyPart.Length > parINPartNoPositionAnz Then
                 'nur die letzten Stellen verwenden
                 currECCtgyPart = currECCtgyPart.Substring(currECCtgyPart.Length - parINPartNoPositionAnz)
@@ -1075,11 +1078,14 @@ Module modEleKatNETElemente
 
         If Not gxGaeb Is Nothing Then
             '2. In ClassElementkatalogXML aus GaebToolBoxV330.GX_GAEB
-            retSerializedCLassElementKatalogXML = processGAEBObjektRoot(gxGaeb)
-            ' The tree is disposed only after processGAEBObjektRoot has finished with it. The
-            ' result is a plain string.
-            CType(gxGaeb, G_Object).Dispose()
-            gxGaeb = Nothing
+            Try
+                retSerializedCLassElementKatalogXML = processGAEBObjektRoot(gxGaeb)
+            Finally
+                ' The tree is disposed only after processGAEBObjektRoot has finished with it. The
+                ' result is a plain string.
+                CType(gxGaeb, G_Object).Dispose()
+                gxGaeb = Nothing
+            End Try
         End If
 
         parOutXML = retSerializedCLassElementKatalogXML
