@@ -31,6 +31,7 @@ Module modRestoreBackup
             frmSelect.lIDToPositionTo = iIntPos
             frmSelect.ShowDialog()
             sResult = frmSelect.RetIDs
+            frmSelect.Dispose()
             ' An empty ID string means nothing was chosen, and the backup component is not
             ' created.
             If Not String.IsNullOrEmpty(sResult) Then
@@ -111,6 +112,7 @@ Module modRestoreBackup
             frmSelect.lIDToPositionTo = iIntPos
             frmSelect.ShowDialog()
             Dim sBKBNetIDs As String = frmSelect.RetIDs
+            frmSelect.Dispose()
             If Not String.IsNullOrEmpty(sBKBNetIDs) Then
                 Dim bak As Object = GetBackupApp()
                 If bak IsNot Nothing Then
@@ -240,7 +242,7 @@ Module modRestoreBackup
         Try
             GetRestoreApp = CreateObject(sAppKey)
         Catch ex As Exception
-            MsgBox(Trt("Fehler beim Initialisieren des Objektes") + " " + sAppKey, vbCritical + vbQuestion + vbSystemModal, Trt("Rücksichern") & " - " & Trt("aus Access"))
+            MsgBox(Trt("Fehler beim Initialisieren des Objektes") + " " + sAppKey, vbCritical + vbSystemModal, Trt("Rücksichern") & " - " & Trt("aus Access"))
             Return Nothing
         End Try
     End Function
@@ -260,7 +262,7 @@ Module modRestoreBackup
         Try
             GetBackupApp = CreateObject(sAppKey)
         Catch ex As Exception
-            MsgBox(Trt("Fehler beim Initialisieren des Objektes") + " " + sAppKey, vbCritical + vbQuestion + vbSystemModal, Trt("Sichern"))
+            MsgBox(Trt("Fehler beim Initialisieren des Objektes") + " " + sAppKey, vbCritical + vbSystemModal, Trt("Sichern"))
             Return Nothing
         End Try
     End Function
