@@ -192,7 +192,7 @@ Module modSTLB2KPL
             End Try
         End If
 
-        If Not strTextQuelleSTLB Is Nothing Then
+        If Not String.IsNullOrWhiteSpace(strTextQuelleSTLB) Then
             If Not strTextQuelleSTLB.Trim = "" Then
                 If clsSTLB Is Nothing = False Then
                     clsSTLB.DB = ModBpIniNET.WinPfad("LB", False) & strTextQuelleSTLB & ".BP3LB"
@@ -220,7 +220,7 @@ Module modSTLB2KPL
                 End If
             End If
         Else
-            If parLBToPosTo <> "" Then
+            If parLBToPosTo <> "" AndAlso Not clsSTLB Is Nothing Then
                 ' Adds the catalogue suffix unless the name already contains "_STL" in any letter
                 ' case.
                 If InStr(UCase(parLBToPosTo), "_STL") = 0 Then parLBToPosTo += "_STL.BP3LB"
