@@ -116,7 +116,7 @@ namespace Qualevia.Allgemein.DB;
 						Interaction.MsgBox("Eintrag '" + sAppSchluessel + "'=.. oder Gruppe [" + sAppGruppe + "] oder Datei '" + sAppInifile + "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER");
 					}
 				}
-				else
+				else if (nAppLen > 0)
 				{
 					sAppDefault = ModBpIniNET.Left(sAppDefault, nAppLen);
 					if (Operators.CompareString(ModBpIniNET.Right(sAppDefault, 1), ":", false) != 0 & Operators.CompareString(ModBpIniNET.Right(sAppDefault, 1), "\\", false) != 0)

@@ -104,7 +104,7 @@ Public Module ModBpIniNET
             End If
 
             sSearchStr = ""
-        Else
+        ElseIf nCurrIniStrLen > 0 Then
             sSearchStr = Left(sSearchStr, nCurrIniStrLen)
 
             If Right(sSearchStr, 1) <> ":" And Right(sSearchStr, 1) <> "\" Then
@@ -213,7 +213,7 @@ Public Module ModBpIniNET
                     parForm.Width = w
                     parForm.Height = h
                 End If
-                If regValues.Length = 5 Then
+                If regValues.Length = 5 AndAlso regValues(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

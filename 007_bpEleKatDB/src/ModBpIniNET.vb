@@ -107,8 +107,7 @@ Public Module ModBpIniNET
         sDefault = "Entry Not Found"
         nLen = KonstantenNET.GetPrivateProfileString(sEntryGrp, sEntryKey, _
                     sDefault, sBuffer, Len(sBuffer), INI_FILE)
-        ' Only the default text marks a missing key; an empty stored value passes and comes back
-        ' as "\".
+        ' Only the default text marks a missing key; an empty stored value comes back as "".
         If Left$(sBuffer, nLen) = "Entry Not Found" Then
             '... nicht vorhanden!
             If bNoMsgIfNotFound = False Then
@@ -116,6 +115,7 @@ Public Module ModBpIniNET
             End If
             Exit Function
         End If
+        If nLen = 0 Then Exit Function
         sBuffer = Left$(sBuffer, nLen)
         ' Schlußbackslash hinzu, falls noch nicht vorhanden
         If Right$(sBuffer, 1) <> ":" And Right$(sBuffer, 1) <> "\" Then
@@ -246,8 +246,8 @@ Public Module ModBpIniNET
                     parForm.Width = breite
                     parForm.Height = höhe
                 End If
-                ' Only the field count is checked; any fifth field maximizes the form.
-                If strArray.Length = 5 Then
+                ' A fifth field maximizes the form unless it is empty.
+                If strArray.Length = 5 AndAlso strArray(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
 

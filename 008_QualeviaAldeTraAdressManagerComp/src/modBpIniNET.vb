@@ -143,7 +143,7 @@ Public Module ModBpIniNET
                  sIniName)
 
         ' Unlike Bechwin_Eintrag, an empty entry is not treated as missing: nLen = 0 gives "",
-        ' which the next step turns into "\".
+        ' without a message.
         If Left(sWert, nLen) = "Entry Not Found" Then
             If Not bNoMsgIfNotFound Then
                 MsgBox _
@@ -157,6 +157,7 @@ Public Module ModBpIniNET
 
             Return ""
         End If
+        If nLen = 0 Then Return ""
 
         ' Zeichen Abschneiden, die hinter dem ersten '0' kommen.
         sWert = Left(sWert, nLen)
@@ -252,7 +253,7 @@ Public Module ModBpIniNET
     ''' <summary>
     ''' Reverses BuildSettingsStringOfForm. Outside the debugger parse errors are skipped line by
     ''' line; under it they are raised. Fewer than four fields change nothing; exactly five maximize
-    ''' whatever the fifth says, six or more do not.
+    ''' unless the fifth is empty, six or more do not.
     ''' </summary>
     Public Sub LoadSettingStringToForm(parForm As System.Windows.Forms.Form, parStr As String)
         If IsDesignNET() = False Then
@@ -279,7 +280,7 @@ Public Module ModBpIniNET
                     parForm.Width = w
                     parForm.Height = h
                 End If
-                If arr.Length = 5 Then
+                If arr.Length = 5 AndAlso arr(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

@@ -95,13 +95,13 @@ Public Module ModBpIniNET
 
         nChainLen = GetPrivateProfileString(sKeyGrp, sKey, sDefaultChain, sChain, Len(sChain), sIniFileName)
 
-        ' Only the marker is checked here, so an existing but empty entry passes and comes back as
-        ' "\".
+        ' Only the marker counts as missing. An existing but empty entry shows no message and comes
+        ' back as "".
         If Left(sChain, nChainLen) = "Entry Not Found" Then
             If Not bNoMsgIfNotFound Then
                 MsgBox("Eintrag '" & sKey & "'=.. oder Gruppe [" & sKeyGrp & "] oder Datei '" & sIniFileName & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
             End If
-        Else
+        ElseIf nChainLen > 0 Then
             sChain = Left(sChain, nChainLen)
             'auf :oder \ am Ende prüfen (ansonsten \ anhängen
             If Right(sChain, 1) <> ":" And Right(sChain, 1) <> "\" Then
@@ -216,8 +216,8 @@ Public Module ModBpIniNET
                     parForm.Width = nWidth
                     parForm.Height = nHeight
                 End If
-                ' Exactly five fields mean maximized; the fifth field's text is never checked.
-                If arrWerte.Length = 5 Then
+                ' Exactly five fields mean maximized, unless the fifth field is empty.
+                If arrWerte.Length = 5 AndAlso arrWerte(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

@@ -126,12 +126,12 @@ Public Module ModBpIniNET
         sDefault = "Entry Not Found"
         lBufferSize = KonstantenNET.GetPrivateProfileString(sGruppe, sKey, sDefault, sBuffer, Len(sBuffer), sPfadDateiName)
 
-        ' Only the marker counts as missing. An empty entry goes on and comes back as "\".
+        ' Only the marker counts as missing. An empty entry shows no message and comes back as "".
         If Left(sBuffer, lBufferSize) = "Entry Not Found" Then
             If Not bNoMsgIfNotFound Then
                 MsgBox("Eintrag '" & sKey & "'=.. oder Gruppe [" & sGruppe & "] oder Datei '" & sPfadDateiName & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
             End If
-        Else
+        ElseIf lBufferSize > 0 Then
             sBuffer = Left(sBuffer, lBufferSize)
             ' "D:\Daten" becomes "D:\Daten\". A bare drive "C:" is left unchanged.
             If Right(sBuffer, 1) <> ":" And Right(sBuffer, 1) <> "\" Then sBuffer = sBuffer & "\"
@@ -184,6 +184,7 @@ Public Module ModBpIniNET
         If InStr(sNewTempf, Chr(0)) > 0 Then sNewTempf = Left(sNewTempf, InStr(sNewTempf, Chr(0)) - 1)
 
         If BPDBEngine.GETDBMode > 1 And parDontUseWrapper = False Then
+            If IO.File.Exists(sNewTempf) Then IO.File.Delete(sNewTempf)
             Randomize()
             sNewTempf = Environ("tmp")
             If Right(sNewTempf, 1) <> "\" Then sNewTempf = sNewTempf & "\"
@@ -265,9 +266,9 @@ Public Module ModBpIniNET
                     parForm.Width = w
                     parForm.Height = h
                 End If
-                ' Only the field count is checked. "1;2;3;4;" also splits into five fields and
-                ' maximizes.
-                If str.Length = 5 Then
+                ' A fifth field maximizes only if it is not empty. "1;2;3;4;" splits into five
+                ' fields but does not maximize.
+                If str.Length = 5 AndAlso str(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

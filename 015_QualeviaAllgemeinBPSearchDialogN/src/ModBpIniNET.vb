@@ -91,14 +91,14 @@ Public Module ModBpIniNET
         ' erster versucht aus Eintrag auszulesen:
         nRetLen = GetPrivateProfileString(sGruppenname, sAppKey, sKeyDefault, sText, Len(sText), sWinDriveName2)
 
-        ' Only the sentinel counts as missing. An empty value gets past this check as "" and is
-        ' returned as "\".
+        ' Only the sentinel counts as missing. An empty value gets past this check and is
+        ' returned as "".
         If Left(sText, nRetLen) = "Entry Not Found" Then
             If Not bNoMsgIfNotFound Then
                 MsgBox("Eintrag '" & sAppKey & "'=.. oder Gruppe [" & sGruppenname & "] oder Datei '" & sWinDriveName2 & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
                 End
             End If
-        Else
+        ElseIf nRetLen > 0 Then
             sText = Left(sText, nRetLen)
             ' "C:" stays as is, and "D:\Daten" becomes "D:\Daten\".
             If Right(sText, 1) <> ":" And Right(sText, 1) <> "\" Then
@@ -199,9 +199,9 @@ Public Module ModBpIniNET
                     parForm.Width = myWidth
                     parForm.Height = myHeight
                 End If
-                ' Any fifth field maximizes the form, whatever its text. Six or more fields do
+                ' A fifth field that is not empty maximizes the form. Six or more fields do
                 ' not.
-                If myTeile.Length = 5 Then parForm.WindowState = FormWindowState.Maximized
+                If myTeile.Length = 5 AndAlso myTeile(4).Trim() <> "" Then parForm.WindowState = FormWindowState.Maximized
             End If
         End If
     End Sub

@@ -140,7 +140,7 @@ Public Module ModBpIniNET
                 MsgBox("Eintrag '" & sEintrag & "=' oder Gruppe [" & sGruppe & "] oder Datei '" & sIniFile & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
             End If
             Exit Function
-        Else
+        ElseIf iRueck > 0 Then
             ' ansonsten den nur den Ergebniswert (HyperDirectory), welcher iRueck-Bytes lang ist, zurückgeben.
             Puffer = Left(Puffer, iRueck)
             ' "C:\Daten" becomes "C:\Daten\". A bare drive such as "D:" is left unchanged.
@@ -252,9 +252,9 @@ Public Module ModBpIniNET
                     parForm.Height = parHeight
                 End If
 
-                ' Only the count of exactly 5 fields is checked, not the text of the fifth field.
-                ' This runs after the bounds, so restoring later returns to them.
-                If (arrStrings.Length = 5) Then ' enthaelt das maximized-Flag
+                ' Exactly 5 fields with a fifth that is not empty maximize. This runs after the
+                ' bounds, so restoring later returns to them.
+                If (arrStrings.Length = 5) AndAlso arrStrings(4).Trim() <> "" Then ' enthaelt das maximized-Flag
                     parForm.WindowState = FormWindowState.Maximized
                 End If
 

@@ -115,12 +115,12 @@ Public Module ModBpIniNET
 		sNotF = "Entry Not Found"
 
 		lret = KonstantenNET.GetPrivateProfileString(sGrupp, sKey, sNotF, snTot, Len(snTot), sPath)
-		' Only the not-found marker counts as missing here. An empty entry comes back as "\".
+		' Only the not-found marker counts as missing here. An empty entry comes back as "".
 		If Left(snTot, lret) = "Entry Not Found" Then
 			If Not bNoMsgIfNotFound Then
 				MsgBox("Eintrag '" & sKey & "'=.. oder Gruppe [" & sGrupp & "] oder Datei '" & sPath & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
 			End If
-		Else
+		ElseIf lret > 0 Then
 			snTot = Left(snTot, lret)
 			'Jetzt noch den evtl. FEHLENDEN "\"  ":" anhaengen
 			If Right(snTot, 1) <> ":" And Right(snTot, 1) <> "\" Then
@@ -261,8 +261,8 @@ Public Module ModBpIniNET
 
 
 				' The form is maximized after the bounds are set, so the stored bounds become its
-				' restore size. Only the field count is checked, not the fifth value.
-				If (mySplit.Length = 5) Then
+				' restore size. An empty fifth value does not maximize.
+				If (mySplit.Length = 5) AndAlso mySplit(4).Trim() <> "" Then
 					parForm.WindowState = FormWindowState.Maximized
 				End If
 

@@ -137,7 +137,8 @@ Public Module ModBpIniNET
             'EXTRAKTION DER DATEN
             sBuffer = Left(sBuffer, nLen)
         End If
-        ' An existing empty entry is not treated as missing here, so it comes back as "\".
+        ' An existing empty entry is not treated as missing here; it comes back as "".
+        If nLen = 0 Then Exit Function
         If Right(sBuffer, 1) <> ":" And Right(sBuffer, 1) <> "\" Then
             sBuffer = sBuffer & "\"
         End If
@@ -257,9 +258,9 @@ Public Module ModBpIniNET
                     parForm.Height = height
                 End If
 
-                ' Any fifth field maximizes the form whatever its text, even when the bounds
+                ' A fifth field that is not empty maximizes the form, even when the bounds
                 ' were rejected. Six or more fields do not maximize it.
-                If arr.Length = 5 Then
+                If arr.Length = 5 AndAlso arr(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

@@ -109,7 +109,7 @@ Public Module ModBpIniNET
             If bNoMsgIfNotFound = False Then
                 MsgBox("Eintrag '" & sAppSchlüssel & "'=.. oder Gruppe [" & sAppGruppe & "] oder Datei '" & sAppInifile & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
             End If
-        Else
+        ElseIf nAppLen > 0 Then
             sAppDefault = Left(sAppDefault, nAppLen)
 
             'ist am Schluß ein "\" dann ist alles OK ansonsten wird "\" drangehängt
@@ -233,9 +233,9 @@ Public Module ModBpIniNET
                     parForm.Height = intHeight
                 End If
 
-                ' Only the field count is checked, not the word "maximized". Maximizing happens
-                ' even when the bounds were dropped.
-                If A.Length = 5 Then
+                ' A fifth field that is not empty maximizes, not only the word "maximized".
+                ' Maximizing happens even when the bounds were dropped.
+                If A.Length = 5 AndAlso A(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

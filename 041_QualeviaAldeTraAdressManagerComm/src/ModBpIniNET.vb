@@ -100,13 +100,13 @@ Module ModBpIniNET
         sDefault = "Entry Not Found"
         wErg = GetPrivateProfileString(sSectionGrp, sSectionKey, sDefault, sSectionGrpPath, Len(sSectionGrpPath), wResultIni)
 
-        ' An empty value (wErg = 0) does not match the marker and counts as found. It then becomes
-        ' "\" through the backslash step below.
+        ' An empty value (wErg = 0) does not match the marker; it comes back as "" without a
+        ' message.
         If Left$(sSectionGrpPath, wErg) = "Entry Not Found" Then
             If bNoMsgIfNotFound = False Then
                 MsgBox("Eintrag '" & sSectionKey & "'=.. oder Gruppe [" & sSectionGrp & "] oder Datei '" & wResultIni & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
             End If
-        Else
+        ElseIf wErg > 0 Then
             sSectionGrpPath = Left$(sSectionGrpPath, wErg)                                  ' BufferLänge an den reellen String anpassen: KEIN SPACE AM EINDE !
 
             '#############################################################################################################

@@ -99,7 +99,7 @@ Public Module ModBpIniNET
             If Not bNoMsgIfNotFound Then
                 MsgBox("Eintrag '" & sApp & "'=.. oder Gruppe [" & lpDefault & "] oder Datei '" & lpFileName & "' Nicht gefunden !", vbCritical, "INSTALLATIONS-FEHLER")
             End If
-        Else
+        ElseIf ret > 0 Then
             lpDest = Left(lpDest, ret)
             ' A bare drive such as "D:" keeps its colon. Every other value gets a trailing
             ' backslash so callers can append a file name directly.
@@ -217,9 +217,9 @@ Public Module ModBpIniNET
                     parForm.Height = h
                 End If
 
-                ' The count alone decides: any fifth field means maximized, even when the bounds
+                ' A fifth field that is not empty means maximized, even when the bounds
                 ' were skipped.
-                If aryPosStr.Length = 5 Then 'maximized shows array size of 5, not maximized: 4
+                If aryPosStr.Length = 5 AndAlso aryPosStr(4).Trim() <> "" Then 'maximized shows array size of 5, not maximized: 4
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

@@ -102,14 +102,14 @@ Public Module ModBpIniNET
         sRet = New String(Chr(0), 255)
         iLen = KonstantenNET.GetPrivateProfileString(sUserGrp, sKey, "Entry Not Found", sRet, _
                                         Len(sRet), sSuchIni)
-        ' Only the sentinel counts as missing. An empty entry gives length 0 and ends up as "\"
-        ' below.
+        ' Only the sentinel counts as missing. An empty entry gives length 0 and comes back as "".
         If Left$(sRet, iLen) = "Entry Not Found" Then   'If V3-Kennung fehlt oder Datei nicht gefunden: Message und Ende:
             If bNoMsgIfNotFound Then Exit Function
             MsgBox("Eintrag '" & sKey & "'=.. oder Gruppe [" & sUserGrp & "]" & _
                   " oder Datei '" & sSuchIni & "' Nicht gefunden !", MsgBoxStyle.Critical, "INSTALLATIONS-FEHLER")
             Exit Function
         End If
+        If iLen = 0 Then Exit Function
         sRet = Left$(sRet, iLen)
         ' A trailing backslash is added unless the value ends in ":". "D:\Daten" becomes
         ' "D:\Daten\", while "D:" stays as it is.
@@ -227,8 +227,8 @@ Public Module ModBpIniNET
                     parForm.Height = height
                 End If
 
-                ' Any fifth field maximizes the form, whatever its text.
-                If arr.Length = 5 Then
+                ' A fifth field that is not empty maximizes the form.
+                If arr.Length = 5 AndAlso arr(4).Trim() <> "" Then
                     parForm.WindowState = FormWindowState.Maximized
                 End If
             End If

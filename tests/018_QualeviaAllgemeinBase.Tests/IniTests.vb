@@ -32,7 +32,9 @@ Public Class IniTests
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/AldeTra/Projekt"
         Assert.Equal(folder & "\", WinPfad("PROJEKT"))
         Assert.True(Directory.Exists(WinPfad("Projekt")))
-        ' A folder the ini does not name is "", here without the message box.
+        ' A folder the ini does not name is "", here without the message box; an empty entry is "" too.
         Assert.Equal("", WinPfad("NIRGENDS", True))
+        Bechwin_Schreiben("Datei Verzeichnisse", "LEER", "")
+        Assert.Equal("", WinPfad("LEER"))
     End Sub
 End Class
