@@ -166,7 +166,7 @@ Public Class FoundInfo
             ' Partial mode replaces every non-overlapping occurrence from left to right. For
             ' example, "abAB" with search "ab", replacement "x" and case ignored gives "xx".
             Case EnumMatchTyp.mtTeil
-                If OriginalText.Length >= SearchBuffer.Length Then
+                If SearchBuffer.Length > 0 AndAlso OriginalText.Length >= SearchBuffer.Length Then
                     Dim vorTextUpper As String = OriginalText
                     If CaseSensitiv = False Then
                         vorTextUpper = vorTextUpper.ToUpper
