@@ -139,6 +139,7 @@ Public Module ModBpIniNET
         ' timestamp digits + parTeilName4Sql (or 0 to 5 random digits) + ".tmp". Two calls in the
         ' same second with the same parTeilName4Sql give the same name.
         If BPDBEngine.GETDBMode() > 1 And Not parDontUseWrapper Then
+            If IO.File.Exists(sTempFileName) Then IO.File.Delete(sTempFileName)
             Call Randomize()
             sTempFileName = Environ("tmp") : If Right(sTempFileName, 1) <> "\" Then sTempFileName = sTempFileName & "\"
             sTempFileName = sTempFileName & "~Bec" & Format(Now, "yyMMddHHmmss")
