@@ -205,6 +205,7 @@ Public Class clsBPSearch
         If _MainSearchForm.Visible = False Then
             _MainSearchForm.Show(CType(_ParentForm, IWin32Window))
         End If
+        Return True
 
     End Function
 
@@ -401,11 +402,11 @@ Public Class clsBPSearch
             Select Case searchKind
                 Case enumSearchKind.skTree
                     If _VorwaertsSuche Then
-                        ' Forward stops once the selected node is a leaf without a next sibling,
-                        ' and backward once it has no previous sibling.
-                        If (Me._TreeForSearch.SelectedNode.Nodes.Count = 0) AndAlso (Me._TreeForSearch.SelectedNode.NextNode Is Nothing) Then Exit Do
+                        ' Forward stops once the selected node is the last searchable node in list
+                        ' order, and backward once it is the first.
+                        If isTreeListEnd(Me._TreeForSearch.SelectedNode, True) Then Exit Do
                     Else
-                        If Me._TreeForSearch.SelectedNode.PrevNode Is Nothing Then Exit Do
+                        If isTreeListEnd(Me._TreeForSearch.SelectedNode, False) Then Exit Do
                     End If
 
                 Case enumSearchKind.skFlex
@@ -448,9 +449,9 @@ Public Class clsBPSearch
             Select Case searchKind
                 Case enumSearchKind.skTree
                     If _VorwaertsSuche Then
-                        If (Me._TreeForSearch.SelectedNode.Nodes.Count = 0) AndAlso (Me._TreeForSearch.SelectedNode.NextNode Is Nothing) Then Exit Do
+                        If isTreeListEnd(Me._TreeForSearch.SelectedNode, True) Then Exit Do
                     Else
-                        If Me._TreeForSearch.SelectedNode.PrevNode Is Nothing Then Exit Do
+                        If isTreeListEnd(Me._TreeForSearch.SelectedNode, False) Then Exit Do
                     End If
 
                 Case enumSearchKind.skFlex
@@ -522,11 +523,12 @@ Public Class clsBPSearch
                     Dim treeNodeCurrent As TreeNode = Nothing
 
                     Dim treeNodeIdx As Integer = 0
-                    ' A node must be selected even when the search does not start at the cursor,
-                    ' because its Name is read here.
-                    Dim treeNodeName As String = treeNodeSelected.Name
+                    ' Without a selected node the search starts from the top, or from the end
+                    ' when going backward.
+                    Dim treeNodeName As String = ""
+                    If Not treeNodeSelected Is Nothing Then treeNodeName = treeNodeSelected.Name
                     Dim treeNodeParentName As String = ""
-                    If Not treeNodeSelected.Parent Is Nothing Then treeNodeParentName = treeNodeSelected.Parent.Name
+                    If Not treeNodeSelected Is Nothing AndAlso Not treeNodeSelected.Parent Is Nothing Then treeNodeParentName = treeNodeSelected.Parent.Name
 
                     For treeNodeIdx = 0 To sortedTree.Count - 1
                         Dim treeNodeKey As String = sortedTree.Keys(treeNodeIdx).ToString
@@ -556,7 +558,7 @@ Public Class clsBPSearch
 
                     Next
 
-                    If Not _AbCursorPosSuche Then 'sucht im Knoten Baum von erstem bis letztem beginnt immer kommend von oben in forms Such und Ersetz
+                    If Not _AbCursorPosSuche OrElse (treeNodeSelected Is Nothing AndAlso sortedTree.Count > 0) Then 'sucht im Knoten Baum von erstem bis letztem beginnt immer kommend von oben in forms Such und Ersetz
                         If _VorwaertsSuche Then
                             ' Needs at least one collected entry.
                             treeNodeSelected = CType(sortedTree.Values(0), TreeNode)
@@ -863,6 +865,17 @@ Public Class clsBPSearch
         Next
 
     End Sub
+
+    Private Function isTreeListEnd(ByVal parNode As TreeNode, ByVal parLast As Boolean) As Boolean
+        If parNode Is Nothing Then Return True
+        Dim sortedTree As New System.Collections.Specialized.OrderedDictionary
+        For Each knotenInstance As TreeNode In Me._TreeForSearch.Nodes
+            fillCollectionWithTree(knotenInstance, sortedTree)
+        Next
+        If sortedTree.Count = 0 Then Return True
+        If parLast Then Return sortedTree.Item(sortedTree.Count - 1) Is parNode
+        Return sortedTree.Item(0) Is parNode
+    End Function
 
     Private Sub ClearTextCombo(ByVal parComboBox As ComboBox)
         If parComboBox Is Nothing Then Exit Sub

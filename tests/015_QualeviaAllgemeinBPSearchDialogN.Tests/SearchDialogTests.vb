@@ -204,6 +204,16 @@ Public Class SearchDialogTests
             host.Press("btnErsetzen", "Projekt", 2, True, "Bauvorhaben")
             Assert.Equal("P2", host.Replaced.TreeNodeName)
             Assert.Equal("Bauvorhaben Halle", host.Replaced.NewText)
+
+            ' Marking all goes on from the last child of one branch into the next.
+            view.SelectedNode = view.Nodes(0)
+            host.Press("btnAlleMarkieren", "schul", 0, False)
+            Assert.Equal({"K12", "X7"}, host.AllMarked.Select(Function(i) i.TreeNodeName).ToArray)
+
+            ' With no node selected the search starts at the top.
+            view.SelectedNode = Nothing
+            host.Press("btnSuchen", "Projekt", 2, True)
+            Assert.Equal("P1", host.Hits.Last.TreeNodeName)
         End Using
     End Sub
 
