@@ -74,22 +74,24 @@ Public Class clsSearchInTreeView
         End If
         If myNode IsNot Nothing Then
             Dim myNodeVis As TreeNode = myNode.NextVisibleNode
-            ' If no visible node follows the start node, the loop never runs. The start node
-            ' itself is never tested.
-            If myNodeVis Is Nothing Then myNodeVis = myNode
-            Do While myNodeVis IsNot myNode
+            ' The first node is tested itself when the search starts there; a selected start node
+            ' is not. If no visible node follows the selected node, the loop never runs.
+            Dim myTestStart As Boolean = mvarFromBeginning OrElse myTreeView.SelectedNode Is Nothing
+            If myNodeVis Is Nothing OrElse myTestStart Then myNodeVis = myNode
+            Dim mySearchText As String = Buffer
+            Do While myTestStart OrElse myNodeVis IsNot myNode
                 ' A leading "*" switches to substring search: "*ab" matches "Tabelle", while "ab"
                 ' only matches texts that start with "ab".
-                If Buffer.StartsWith("*") Then
+                If mySearchText.StartsWith("*") Then
                     '--- Suchen im Text:
-                    myBuffer = Buffer.Substring(1)
+                    myBuffer = mySearchText.Substring(1)
                     If myNodeVis.Text.Contains(myBuffer) Then
                         myStr = myNodeVis.Name
                         Exit Do
                     End If
                 Else
                     '--- Normales suchen:
-                    myBuffer = Buffer
+                    myBuffer = mySearchText
                     If myNodeVis.Text.StartsWith(myBuffer) Then
                         myStr = myNodeVis.Name
                         Exit Do

@@ -229,6 +229,11 @@ Public Class SearchDialogTests
             Assert.Equal("K12", clsSearchInTreeView.Search())
             clsSearchInTreeView.Buffer = "Garten"
             Assert.Equal("", clsSearchInTreeView.Search())
+            ' From the beginning the first node is a hit too.
+            clsSearchInTreeView.FromBeginning = True
+            clsSearchInTreeView.Buffer = "Projekt"
+            Assert.Equal("P1", clsSearchInTreeView.Search())
+            clsSearchInTreeView.FromBeginning = False
 
             clsSearchInTreeView.ClearBufferAfterMilliseconds = 50
             clsSearchInTreeView.StartTimer()
