@@ -2,35 +2,10 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Jobs of the main window on an estimate: the price adjustment's remark, SIRADOS data dropped on
-''' a cost group, elements that arrive while no estimate is shown, and the quick print.
+''' Jobs of the main window on an estimate: SIRADOS data dropped on a cost group, elements that arrive
+''' while no estimate is shown, and the quick print.
 ''' </summary>
 Public Class MainWindowActionTests
-
-    ''' <summary>"Vorhandener Bemerkung anhängen": the adjustment's text follows the remark the position had.</summary>
-    <Fact>
-    Public Sub PriceAdjustmentAppendsItsTextToTheRemark()
-        Using projekt = KplTestData.StandardProject(2881, "M8-81")
-            TestSetup.Execute(projekt.KsFile, "UPDATE BKBNetDetail SET Bemerkung = ? WHERE Nr = '1'", "geprüft")
-            Dim user As New MainWindowUser
-            user.OnForm(Of frmPreiseAendern)(
-                Sub(dialog)
-                    MainWindowUser.Named(Of RadioButton)(dialog, "radProzentual").Checked = True
-                    MainWindowUser.Named(Of RadioButton)(dialog, "rabGesamteSchaetzung").Checked = True
-                    MainWindowUser.Named(Of TextBox)(dialog, "txtPrzSatz").Text = "10"
-                    MainWindowUser.Named(Of CheckBox)(dialog, "chkTextUebernehmen").Checked = True
-                    MainWindowUser.Named(Of TextBox)(dialog, "txtBemerkung").Text = "Preisanpassung"
-                    MainWindowUser.Named(Of RadioButton)(dialog, "rabNachBemerkung").Checked = True
-                    MainWindowUser.Named(Of Button)(dialog, "btnOk").PerformClick()
-                End Sub)
-            user.Run(Sub(form)
-                         MainWindowUser.OpenEstimate(form, 2881, "DIN06", 28811)
-                         MainWindowUser.Click(form, "mnuSchaetzpreisanpassung")
-                     End Sub)
-            Dim saved As New KplTestData.Schaetzung(28811, projekt.KsFile)
-            Assert.Equal("geprüft; Preisanpassung", CStr(saved.RowOf("1")("BEMERKUNG")))
-        End Using
-    End Sub
 
     ''' <summary>SIRADOS data holding only a preliminary remark (no unit) takes no position and says so.</summary>
     <Fact>

@@ -15,17 +15,22 @@ Public Class ValuesTests
 
     ''' <summary>
     ''' A surcharge of 10 % on the whole estimate raises the unit prices and the values of cost
-    ''' groups without items; the sums follow through the levels.
+    ''' groups without items; the sums follow through the levels. Its text, to be appended, follows
+    ''' the remark a position had.
     ''' </summary>
     <Fact>
     Public Sub PriceAdjustmentRaisesThePricesAndTheSums()
         Using projekt = KplTestData.StandardProject(160, "2060-01")
+            TestSetup.Execute(projekt.KsFile, "UPDATE BKBNetDetail SET Bemerkung = ? WHERE Nr = '1'", "geprüft")
             Dim user As New MainWindowUser
             user.OnForm(Of frmPreiseAendern)(
                 Sub(dialog)
                     MainWindowUser.Named(Of RadioButton)(dialog, "radProzentual").Checked = True
                     MainWindowUser.Named(Of RadioButton)(dialog, "rabGesamteSchaetzung").Checked = True
                     MainWindowUser.Named(Of TextBox)(dialog, "txtPrzSatz").Text = "10"
+                    MainWindowUser.Named(Of CheckBox)(dialog, "chkTextUebernehmen").Checked = True
+                    MainWindowUser.Named(Of TextBox)(dialog, "txtBemerkung").Text = "Preisanpassung"
+                    MainWindowUser.Named(Of RadioButton)(dialog, "rabNachBemerkung").Checked = True
                     MainWindowUser.Named(Of Button)(dialog, "btnOk").PerformClick()
                 End Sub)
             Dim sum300 As Object = Nothing
@@ -41,6 +46,7 @@ Public Class ValuesTests
             Assert.Equal(110000D, CDec(saved.RowOf("320")("GPSCHAETZ")))
             Assert.Equal(121000D, CDec(saved.RowOf("300")("GPSCHAETZ")))
             Assert.Equal(121000D, CDec(sum300))
+            Assert.Equal("geprüft; Preisanpassung", CStr(saved.RowOf("1")("BEMERKUNG")))
         End Using
     End Sub
 
