@@ -1,3 +1,4 @@
+Imports System.Xml
 Imports System.Xml.Linq
 
 ''' <summary>
@@ -35,8 +36,8 @@ Public Class clsExceptionXElement : Inherits XElement
         End If
 
         ' The root element is named after the full exception type name, for example
-        ' "System.IO.IOException".
-        Dim locExceptionXElement As New XElement(parException.GetType().ToString())
+        ' "System.IO.IOException", with characters not allowed in XML names encoded.
+        Dim locExceptionXElement As New XElement(XmlConvert.EncodeLocalName(parException.GetType().ToString()))
 
         If parException.Message IsNot Nothing Then
             locExceptionXElement.Add(New XElement("Message", parException.Message))
@@ -54,12 +55,12 @@ Public Class clsExceptionXElement : Inherits XElement
             End If
         End If
 
-        ' Each Data key's ToString becomes an element name, so it must be a valid XML name or the
-        ' XElement constructor throws.
+        ' Each Data key's ToString becomes an element name, with characters not allowed in XML
+        ' names encoded.
         If (parException.Data.Count > 0) Then
             locExceptionXElement.Add(New XElement("Data", _
                  From locEntry In parException.Data.Cast(Of DictionaryEntry)() _
-                     Let locKey = locEntry.Key.ToString() _
+                     Let locKey = XmlConvert.EncodeLocalName(locEntry.Key.ToString()) _
                      Let locValue = getValue(locEntry.Value) _
                        Select New XElement(locKey, locValue)))
         End If
