@@ -65,8 +65,12 @@ Public Class clsBPOutlook
         frm.LiView.Items(0).Checked = True
         frm.LiView.Items(0).Selected = True
 
-        frm.ShowDialog()
-        myRetStr = frm.ResultStr
+        Try
+            frm.ShowDialog()
+            myRetStr = frm.ResultStr
+        Finally
+            frm.Dispose()
+        End Try
 
         Return myRetStr
 
