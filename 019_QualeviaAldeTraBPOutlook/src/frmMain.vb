@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Public Class frmMain
 
-    Private mvarResultStr As String
+    Private mvarResultStr As String = ""
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
@@ -21,7 +21,7 @@ Public Class frmMain
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
-        ' Closing through the title bar skips this, and ResultStr stays Nothing.
+        ' Closing through the title bar skips this, and ResultStr keeps its initial empty string.
         mvarResultStr = ""
         Me.Close()
 
