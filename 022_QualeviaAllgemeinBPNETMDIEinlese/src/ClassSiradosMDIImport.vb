@@ -46,6 +46,7 @@ Public Class ClassSiradosMDIImport
     Public Sub CreateElementsFromMDIFile(ByRef ElementCache As Collection, ByVal StartElement As IClassEleItem, ByVal filename As String)
         ' Any exception ends reading of this file without a message; items already added stay in
         ' the cache and in the tree.
+        Dim str As StreamReader = Nothing
         Try
             ' Slot n holds the last object opened at depth n, and slot 0 holds the start element.
             ' So an object index must lie between 0 and 14, and slot ParentIndex must already be
@@ -56,7 +57,7 @@ Public Class ClassSiradosMDIImport
             PName(0) = StartElement
             Dim openObj As Boolean = False
 
-            Dim str As New StreamReader(filename, System.Text.Encoding.Default)
+            str = New StreamReader(filename, System.Text.Encoding.Default)
             ' The whole file is read once only to choose the encoding: with the RTF format line
             ' the ANSI code page of the German Windows (1252; Mono's Encoding.Default is UTF-8) is
             ' used, otherwise code page 850. The file is then reopened from the start.
@@ -194,6 +195,8 @@ Public Class ClassSiradosMDIImport
             str.Close()
         Catch ex As Exception
 
+        Finally
+            If str IsNot Nothing Then str.Close()
         End Try
     End Sub
 
