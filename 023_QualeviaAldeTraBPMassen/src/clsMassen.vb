@@ -55,7 +55,9 @@ Public Class clsMassen
         Dim sSQL As String = ""
         Dim sWhere As String = ""
         If parIdVonListSepByKomma.Trim <> "" Then
-            sWhere = " ID IN (" & parIdVonListSepByKomma & ") AND "
+            Dim sIdList As String = parIdVonListSepByKomma.TrimEnd()
+            If sIdList.EndsWith(",") Then sIdList = sIdList.Substring(0, sIdList.Length - 1)
+            sWhere = " ID IN (" & sIdList & ") AND "
         End If
         If parKennVon = "KSDETAIL" Then
             sSQL = "SELECT ID FROM BKBNetDetail WHERE " & sWhere & "KoID = " & parLVIDorBKBNETIDorRBID.ToString & " AND MengeKZ = TRUE ORDER BY ID"
@@ -702,7 +704,8 @@ Ende:
                         End If
 
                         If sAddr <> "" Then
-                            Ersetz(sLocalte, "#A" & sPoss_Text_Adress, sAddr, vbTextCompare)
+                            sLocalte = Left(sLocalte, iPos - 3) & sAddr & Mid(sLocalte, iPos + Len(sPoss_Text_Adress))
+                            iPos = iPos - 2 + Len(sAddr)
                             bCopyOk = True
                             Exit For
                         Else
@@ -754,6 +757,7 @@ Ende:
                         End If
                     Next
                 End If
+                If parKonsts.EndsWith(",") Then parKonsts = parKonsts.Substring(0, parKonsts.Length - 1)
             End If
             If parKonsts = "" Then Return 0
 

@@ -67,6 +67,11 @@ Public Class MassenTests
         Dim used As Hashtable = SampleData.Rows(data.Projekt, "SELECT * FROM TabKonsUsed").Single()
         Assert.Equal(copy.CollOfBPMassenTabMassen(2).IdMas, CInt(used("USEDINIDMAS")))
         Assert.Equal(1, SampleData.Rows(data.Projekt, "SELECT * FROM TabKons").Count)
+
+        ' Each reference is rewritten where it stands, neither inside a longer one nor twice.
+        Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(data.LV, "INSERT INTO TabMassen (KennVon, IdVon, MasZl, MasAdr, ZlSum, ZlFaktor, RechenText) VALUES ('LV', 1, 5, '5', 30, 1, '#A2+#A1')")
+        Assert.True(clsMassen.CopyMassen(data.LV, data.LV, "LV", "LV", 1, 6, 1, 1, 1, 1, summe))
+        Assert.Equal("5:18:#A15+#A14=30", Lines(clsMassen.GetMassen(data.LV, 1, "LV", "6").Single()).Last())
     End Sub
 
     <Fact>
