@@ -151,7 +151,8 @@ Public Module modEvaluate
             SymbolsLogic(1, 2) = "3.14159265358979323846"
             SymbolLengths(1) = 2
             SymbolsLogic(2, 1) = "e~"
-            SymbolLengths(2) = 1
+            SymbolsLogic(2, 2) = "2.71828182845904523536"
+            SymbolLengths(2) = 2
             SymbolsLogic(3, 1) = "@TODAY"
             SymbolLengths(3) = 6
 
@@ -860,10 +861,7 @@ Das_War_Nix:
     End Sub
 
     Private Function U_QInstrB(ByRef start As Integer, ByRef source As String, ByRef Search As String) As Short
-        Dim Work As String
-
-        Work = ParseStringRueck(0, source, Search, True, False)
-        If Not Work = "" Then U_QInstrB = Len(Work) + 1
+        U_QInstrB = CShort(InStrRev(source, Search, start, CompareMethod.Binary))
     End Function
 
     ''' <summary>

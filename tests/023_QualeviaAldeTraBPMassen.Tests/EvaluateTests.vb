@@ -13,6 +13,7 @@ Public Class EvaluateTests
     <InlineData("8-2-1", 5)>
     <InlineData("3>2", -1)>
     <InlineData("(1=1) AND~ (2<1)", 0)>
+    <InlineData("""AB""=""AB""", -1)>
     Public Sub FormulasFollowTheOperatorsAndFunctions(formula As String, value As Double)
         Assert.Equal(value, modEvaluate.EVALUATE(formula), 9)
     End Sub
@@ -20,6 +21,7 @@ Public Class EvaluateTests
     <Fact>
     Public Sub ConstantsStandForTheirValue()
         Assert.Equal(2 * Math.PI, modEvaluate.EVALUATE("2*PI"), 9)
+        Assert.Equal(2 * Math.E, modEvaluate.EVALUATE("2*e~"), 9)
     End Sub
 
     <Fact>
