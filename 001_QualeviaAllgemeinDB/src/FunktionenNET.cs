@@ -89,6 +89,6 @@ internal static class FunktionenNET
 		{
 			return bLeerIfNixDa ? "" : sString;
 		}
-		return !bReturnLeftPart ? Strings.Mid(sString, lPos2 + Strings.Len(sSuch)) : Strings.Mid(sString, 1, lPos2 - Strings.Len(sSuch));
+		return !bReturnLeftPart ? Strings.Mid(sString, lPos2 + Strings.Len(sSuch)) : Strings.Mid(sString, 1, lPos2 - 1);
 	}
 }

@@ -174,7 +174,7 @@ Public Module FunktionenNET
         End If
 
         If sparFile <> "" Then
-            If sparPathTotal.Trim().Length > 2 Then
+            If sparPathTotal.Trim().Length > 2 AndAlso sparDir.Length >= sparFile.Length Then
                 sparDir = sparDir.Trim().Substring(0, sparDir.Length - sparFile.Length)
             End If
         End If
@@ -655,7 +655,7 @@ Public Module FunktionenNET
             Exit Function
         Else
             If Not bReturnLeftPart Then : ParseStringRueck = Mid(sString, lPos2 + Len(sSuch))
-            Else : ParseStringRueck = Mid(sString, 1, lPos2 - Len(sSuch))
+            Else : ParseStringRueck = Mid(sString, 1, lPos2 - 1)
             End If
             lStartRechts = Len(sGanzString) - lPos2 + Len(sSuch) 'Länge des Heimholstrings merken 
         End If
