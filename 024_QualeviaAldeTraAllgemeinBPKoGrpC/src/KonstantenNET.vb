@@ -225,7 +225,9 @@ Public Module KonstantenNET
     ''' </summary>
     Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
     Public Declare Function SetWindowPos Lib "user32" (ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As SetWindowPosFlags) As Boolean
-    Public Declare Sub SetWindowPosAPI Lib "user32" Alias "SetWindowPos" (ByVal hwnd As Long, ByVal hWndInsertAfter As Long, ByVal x As Long, ByVal y As Long, ByVal cx As Long, ByVal cy As Long, ByVal wFlags As Long)
+    Public Sub SetWindowPosAPI(ByVal hwnd As Long, ByVal hWndInsertAfter As Long, ByVal x As Long, ByVal y As Long, ByVal cx As Long, ByVal cy As Long, ByVal wFlags As Long)
+        SetWindowPos(New IntPtr(hwnd), New IntPtr(hWndInsertAfter), CInt(x), CInt(y), CInt(cx), CInt(cy), CType(wFlags, SetWindowPosFlags))
+    End Sub
     Public Declare Function BringWindowToTop Lib "user32" (ByVal hwnd As IntPtr) As Integer
     Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
     Public Declare Function GetForegroundWindow Lib "user32" () As Integer
