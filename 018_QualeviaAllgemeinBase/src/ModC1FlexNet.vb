@@ -208,7 +208,7 @@ Public Module ModC1FlexNet
                 ' Row 0 is never copied.
                 If iRow <> 0 Then
                     If parC1Flex.Rows(iRow).IsVisible = True Then
-                        For iCol = parC1Flex.Col To parC1Flex.ColSel
+                        For iCol = Math.Min(parC1Flex.Col, parC1Flex.ColSel) To Math.Max(parC1Flex.Col, parC1Flex.ColSel)
                             If parC1Flex.Cols(iCol).IsVisible = True AndAlso parC1Flex.Cols(iCol).Width <> 0 Then
                                 Flex_2_Clip_New = Flex_2_Clip_New & parC1Flex.GetDataDisplay(iRow, iCol).ToString & vbTab
                             End If
@@ -224,7 +224,7 @@ Public Module ModC1FlexNet
             Next
         Else
             'einzelne Zeilen
-            If parC1Flex.Rows(0).Item(0).ToString <> "" Then
+            If Convert.ToString(parC1Flex.Rows(0).Item(0)) <> "" Then
                 iFirstdatarow = 0
             Else
                 iFirstdatarow = 1
