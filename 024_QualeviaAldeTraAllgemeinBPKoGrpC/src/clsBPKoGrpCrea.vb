@@ -53,7 +53,11 @@ Public Class clsBPKoGrpCrea
         ' ShowDialog blocks until the dialog closes, so the second query sees everything saved in
         ' it.
         MainForm = New frmMain(mvarInKGToEdit)
-        MainForm.ShowDialog()
+        Try
+            MainForm.ShowDialog()
+        Finally
+            MainForm.Dispose()
+        End Try
 
 
         ds = BPDBEngine.SetUpSELECT(DB.FullDatabaseName, stSelect)

@@ -621,6 +621,7 @@ Public Class frmMain
             End If
             Me.lblBisStufeWert.Text = StufeBis.ToString
         End If
+        myfrmAuswahl.Dispose()
         ' ####################################################################
     End Sub
     Public ReadOnly Property AllChangesOnDetailsSaved() As Boolean
