@@ -419,13 +419,13 @@ Public Class frmAuswahl
     End Sub
 
     ''' <summary>
-    ''' Enter in the last cell of the last row appends a new row, so entry can continue without the
-    ''' mouse.
+    ''' Enter in the last cell of the last row appends a new row where new rows are allowed, so entry
+    ''' can continue without the mouse.
     ''' </summary>
     Private Sub FlexAuswahl_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FlexAuswahl.KeyUp
         If Me.FlexAuswahl.Col = Me.FlexAuswahl.Cols - 1 Then
             If Me.FlexAuswahl.Row = Me.FlexAuswahl.Rows - 1 Then
-                If e.KeyCode = Keys.Enter Then
+                If e.KeyCode = Keys.Enter AndAlso Me.bWithNeu Then
                     TSBNeu_Click(Nothing, Nothing)
                 End If
             End If

@@ -76,6 +76,11 @@ Public Class WizardTests
             Sub(f)
                 Dim list As C1FlexGridClassic = Dialogs.Named(Of C1FlexGridClassic)(f, "FlexAuswahl")
                 Assert.Equal({"100", "200"}, Enumerable.Range(1, list.Rows - 1).Select(Function(r) list.TextMatrix(r, 1)))
+                ' Enter in the last cell adds no row where the caller allows none.
+                list.Row = list.Rows - 1
+                list.Col = list.Cols - 1
+                GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {New KeyEventArgs(Keys.Enter)})
+                Assert.Equal(3, list.Rows)
                 list.Row = 1
                 CType(Dialogs.Named(Of ToolStrip)(f, "ToolStrip1").Items("TSTextBoxHierarchie"), ToolStripTextBox).Text = "2"
                 Tool(f, "TSBOk")
