@@ -599,7 +599,8 @@ Public Class frmMain
                 For Each strDIAToken As String In strDIAArRet
                     ' The IDs returned by the dialog are looked up with the "D"+ID key of the
                     ' detail collection. Unknown IDs are skipped.
-                    Dim myKoKostenGrpDetail As cKoKostenGrpDetail = myKoKostenGrpHeadQuelle.KoKostenGrpDetailCol("D" & strDIAToken)
+                    Dim myKoKostenGrpDetail As cKoKostenGrpDetail = Nothing
+                    If myKoKostenGrpHeadQuelle.KoKostenGrpDetailCol.Contains("D" & strDIAToken) Then myKoKostenGrpDetail = myKoKostenGrpHeadQuelle.KoKostenGrpDetailCol("D" & strDIAToken)
                     If Not (myKoKostenGrpDetail Is Nothing) Then
                         Me.lblKGAuswahlHier1.Text &= myKoKostenGrpDetail.DINNummer & ","
                     End If
@@ -898,6 +899,9 @@ Public Class frmMain
             ' Bearbeitung des Values schon fertig
 
             e.Cancel = flexDetailAfterEdit(editRow, editCol)
+            If e.Cancel Then
+                Me.C1FlexGridDetail(editRow, editCol) = Me.C1FlexGridDetail.Tag
+            End If
 
             ' The new value is copied into every other row that BeforeEdit remembered, and each of
             ' those rows gets the same bookkeeping as the edited row. The edit handlers are
@@ -1238,7 +1242,7 @@ Public Class frmMain
 
     ''' <summary>
     ''' This walks the tree depth first from the given node and saves level and parent for each
-    ''' child. It shows a message for every hierarchy error at this level and returns False if there
+    ''' child. It shows a message for every hierarchy error in the subtree and returns False if there
     ''' was one.
     ''' </summary>
     Private Function SaveKoKostenGrpHeadTvDetailTree(parParentTreeNode As TreeNode) As Boolean
@@ -1293,7 +1297,7 @@ Public Class frmMain
             ElseIf (Me.KoKostenGrpHead.Separator <> "") Then
                 myKoKostenGrpDetail.Speichern()
             End If
-            SaveKoKostenGrpHeadTvDetailTree(myCurrNode)
+            If Not SaveKoKostenGrpHeadTvDetailTree(myCurrNode) Then myRetValOK = False
             ' Prüfungen der Korrekt gespeicherten Hierarchie
             ' müssen bei rekursivem Aufbau am Ende der aktuellen Rekursion gemacht werden
             ' ( z.B. 3.1.2 muß als Eltern 3.1 haben )

@@ -99,6 +99,9 @@ Public Class WizardTests
                 Type(list, 4, "DINNummer", "130")
                 Type(list, 4, "Bezeichnung", "Neue Gruppe")
                 Type(list, RowOf(list, "110"), "Bezeichnung", "Wert des Grundstücks")
+                ' A number that stands already is refused, and the cell keeps its own.
+                Type(list, 3, "DINNummer", "110")
+                Assert.Equal("120", CStr(list(3, "DINNummer")))
                 list.Rows(RowOf(list, "120")).Selected = True
                 list.ContextMenuStrip.Items("MarkForDeleteToolStripMenuItem").PerformClick()
                 Assert.Equal(Drawing.Color.Red, list.GetCellStyle(RowOf(list, "120"), 0).BackColor)
@@ -111,6 +114,7 @@ Public Class WizardTests
                 Assert.Single(Application.OpenForms.OfType(Of frmLegende)())
                 Dialogs.ClickNamed(f, "btnFertigstellen")
             End Sub) _
+        .Answer("OK", "Nummer schon vorhanden") _
         .Run(AddressOf crea.Start)
 
         Assert.Equal({"100|Grundstück eigen|1|", "110|Wert des Grundstücks|2|100", "130|Neue Gruppe|2|100"}, Tree("EIGEN1"))
