@@ -78,7 +78,9 @@ Partial Friend Class TfrmGUI
     Private Sub TfrmGUI_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         'überlagerung 2015.04.09 Reihenfolge Me
 
-        DoInit()
+        If Not DoInit() Then
+            Me.DialogResult = DialogResult.Cancel
+        End If
     End Sub
 
     ''' <summary>

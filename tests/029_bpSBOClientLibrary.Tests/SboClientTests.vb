@@ -92,8 +92,15 @@ Public Class SboClientTests
         Assert.Equal("Bewehrung nach Statik", data.GroupItem(0).DetailDescriptionToString())
         Dim unknown As New TSetDataGuiData With {.Edit = True}
         unknown.GroupDescription.ID = 9999
-        TakeOver(proxy, "")
-        Assert.False(proxy.SetDataGui(unknown))
+        ' The window closes by itself: no window is left open for the user to close.
+        Dim offen As Boolean = False
+        Using WebPage.Page.WhenOpen("TfrmGUI", Sub(form)
+                                                   offen = True
+                                                   form.Close()
+                                               End Sub)
+            Assert.False(proxy.SetDataGui(unknown))
+        End Using
+        Assert.False(offen)
     End Sub
 
     Private Received As New List(Of String)
