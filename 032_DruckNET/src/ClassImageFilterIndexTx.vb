@@ -15,10 +15,11 @@ Friend Class ClassImageFilterIndexTx
             Dim FilterColl = Regex.Matches(Filters.ToLower, "\*(\.[a-z]+)")
             Dim counter As Integer = 1
             For Each item As Match In FilterColl
-                ' A duplicate extension makes Add throw, and the empty Catch ends the indexing
-                ' there. Extensions before it keep their numbers.
-                _FilterCollection.Add(item.Groups(1).Value.ToLower, counter)
-                counter += 1
+                ' A duplicate extension is skipped and keeps the number of its first occurrence.
+                If Not _FilterCollection.ContainsKey(item.Groups(1).Value.ToLower) Then
+                    _FilterCollection.Add(item.Groups(1).Value.ToLower, counter)
+                    counter += 1
+                End If
             Next
         Catch ex As Exception
         End Try
