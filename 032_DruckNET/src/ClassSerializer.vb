@@ -14,17 +14,20 @@ Public Class ClassSerializer
     ''' <param name="instance"></param>
     Public Shared Sub Serialize(Of T)(ByVal compression As Boolean, ByVal path As String, ByVal instance As T)
         Try
-            Dim sw As Stream = New FileStream(path, FileMode.OpenOrCreate)
-            Dim bf As New BinaryFormatter
-            If compression Then
-                'GZipStreamで圧縮
-                sw = New GZipStream(sw, CompressionMode.Compress)
-            End If
+            Dim sw As Stream = New FileStream(path, FileMode.Create)
+            Try
+                Dim bf As New BinaryFormatter
+                If compression Then
+                    'GZipStreamで圧縮
+                    sw = New GZipStream(sw, CompressionMode.Compress)
+                End If
 
-            'ファイルに書き込む
-            bf.Serialize(sw, instance)
+                'ファイルに書き込む
+                bf.Serialize(sw, instance)
 
-            sw.Close()
+            Finally
+                sw.Close()
+            End Try
 
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, _
@@ -53,17 +56,21 @@ Public Class ClassSerializer
 
             'ファイルを開く
             Dim sr As Stream = New FileStream(path, FileMode.OpenOrCreate)
-            Dim bf As New BinaryFormatter
-            If compression Then
-                'GZipStreamで解凍
-                sr = New GZipStream(sr, CompressionMode.Decompress)
-            End If
+            Dim obj As T
+            Try
+                Dim bf As New BinaryFormatter
+                If compression Then
+                    'GZipStreamで解凍
+                    sr = New GZipStream(sr, CompressionMode.Decompress)
+                End If
 
-            'ファイルから読み込んで復元
-            Dim obj As T = CType(bf.Deserialize(sr), T)
+                'ファイルから読み込んで復元
+                obj = CType(bf.Deserialize(sr), T)
 
-            'ファイルを閉じる
-            sr.Close()
+            Finally
+                'ファイルを閉じる
+                sr.Close()
+            End Try
 
             Return obj
 
@@ -71,6 +78,7 @@ Public Class ClassSerializer
             System.Windows.Forms.MessageBox.Show(ex.Message, _
                 Application.ProductName, Windows.Forms.MessageBoxButtons.OK, _
                 System.Windows.Forms.MessageBoxIcon.Error)
+            Return defaultInstance
         End Try
     End Function
 
