@@ -140,11 +140,11 @@ Partial Public Class cRosaTool_bas
                 If UCase(FeldVar.DataFeld) = "RECHENTEXT" Then
                     bRechtext = True
                     Dim LenPos As Short = InStr(Inhalt, "ELLING")
-                    If LenPos > 0 Then
+                    If LenPos > 1 Then
                         ' In RECHENTEXT a bare LF before "ELLING" becomes CR LF. For example,
                         ' "abc" & vbLf & "ELLING" (LenPos 5) becomes "abc" & vbNewLine & "ELLING".
                         ' Text that already uses CR LF is left as is.
-                        If Not ((Asc(Mid(Inhalt, LenPos - 1, 1)) = 10) And (Asc(Mid(Inhalt, LenPos - 2, 1)) = 13)) Then
+                        If Not ((Asc(Mid(Inhalt, LenPos - 1, 1)) = 10) AndAlso LenPos > 2 AndAlso (Asc(Mid(Inhalt, LenPos - 2, 1)) = 13)) Then
                             If Asc(Mid(Inhalt, LenPos - 1, 1)) = 10 Then
                                 sRtf = Left(Inhalt, LenPos - 2) & vbNewLine & Mid(Inhalt, LenPos)
                             End If
@@ -261,6 +261,7 @@ Partial Public Class cRosaTool_bas
                         sSeitenNr = (CLng(sSeitenNr) + 1).ToString
                         lBreak = rempty
                     Next
+                    Cdh2.Dispose()
                     Dim seite As String = TrtCached("Seite")
                     ' The page label is built from AktSeite, not from sSeitenNr.
                     bp_M.SetSeite(seite & " " & AktSeite.ToString)
