@@ -38,6 +38,7 @@ Partial Public Class cRosaTool_bas
     Public Function List_Print(ByVal sCommandline As String, Optional ByVal PartialPrint As Boolean = False, Optional ByVal Di As PartialDocumentInfo = Nothing) As Boolean
 
         Dim nListenIndex As Short
+        Dim bInhaltKopiert As Boolean = False
 
         PartialNumber = 0
 
@@ -154,6 +155,7 @@ Partial Public Class cRosaTool_bas
                 If bMitInhalt And m_clsInhalt Is Nothing Then
                     sTempInhaltDatei = GetTempFileName("")
                     FunktionenNET.UFileCopyNET(ModBpIniNET.WinPfad("Strukturen", False) & "InhDruck.bp3db", sTempInhaltDatei, 0, True, False, False, False, False)
+                    bInhaltKopiert = True
                 End If
 
                 sTOCLName = UCase(sListenTyp)
@@ -345,7 +347,7 @@ Partial Public Class cRosaTool_bas
                     End If
 
                     ' A list flagged with -1 restarts the running page at VonSeite.
-                    If ResDruck("NeueSeitenNummer") = -1 Then
+                    If ResDruck("NeueSeitenNummer".ToUpper) = -1 Then
                         AktSeite = VonSeite
                     End If
 
@@ -460,7 +462,7 @@ NE2:
         Next
 NE3:
 
-        If bMitInhalt Then
+        If bMitInhalt OrElse bInhaltKopiert Then
             UnserKillNET((sTempInhaltDatei), False, False, False)
         End If
 
