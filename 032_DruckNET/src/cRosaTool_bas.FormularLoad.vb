@@ -211,7 +211,7 @@ Process_Error:
         For i = 0 To nAnzCollect
 
             ' Erste Schleife sucht den ersten Eintrag für Sortierung
-            For N = 0 To UBound(PicVar) - 1
+            For N = 0 To UBound(PicVar)
                 ' Wenn muss Collect
                 If PicVar(N).Used And CInt(PicVar(N).Collect = -1) Then
                     ' Column 1 holds a field with Collect = -1 as the chain start. Each further
@@ -370,9 +370,9 @@ ConnectError:
                         End If
 
                         sgFooterHeight = CSng(IIf(sgFooterHeight >
-                          Fusszeile(nF + nFussNach).Top + Fusszeile(nF + nFussNach).Height + sgURand,
+                          Fusszeile(nFuss + nFussNach).Top + Fusszeile(nFuss + nFussNach).Height + sgURand,
                           sgFooterHeight,
-                          Fusszeile(nF + nFussNach).Top + Fusszeile(nF + nFussNach).Height + sgURand))
+                          Fusszeile(nFuss + nFussNach).Top + Fusszeile(nFuss + nFussNach).Height + sgURand))
                         List_FormularInsert = -1
                 End Select
             Next
@@ -429,11 +429,9 @@ Process_Error:
 
 Process_Error:
 
-        MsgBox(TrtCached("Feld nicht vorhanden") & ": " & PicVar.DataFeld & vbNewLine &
+        List_ControlTest = (MsgBox(TrtCached("Feld nicht vorhanden") & ": " & PicVar.DataFeld & vbNewLine &
                           TrtCached("Trotzdem drucken?"),
-                          MsgBoxStyle.Question + MsgBoxStyle.YesNo, TrtCached("Laden Formular"))
-
-        List_ControlTest = False
+                          MsgBoxStyle.Question + MsgBoxStyle.YesNo, TrtCached("Laden Formular")) = MsgBoxResult.Yes)
     End Function
 
 End Class
