@@ -22,8 +22,8 @@ Partial Public Class cRosaTool_bas
         '*************************************************************************************
 
         On Error GoTo L1
-        ' Defaults to 1; the cancel path returns 2, and an error jumps to L1 and returns whatever
-        ' value was set last.
+        ' Defaults to 1; the cancel path returns 2, and an error jumps to L1, cleans up and
+        ' returns 0.
         List_FormularPrint = 1
         Dim OldSeite As Double
         Dim bNewPage As Short
@@ -99,7 +99,7 @@ Partial Public Class cRosaTool_bas
         CountSeite = 0
         For Each recPDS In m_PDS
             If nAbbruch Then
-                If bp_M.AllgMeterUpdateMitLabel(n, TrtCached("Listen drucken..."), TrtCached("Seite:") & " frmPreview.C1Preview.CurrentPage") Then
+                If bp_M.AllgMeterUpdateMitLabel(n, TrtCached("Listen drucken..."), TrtCached("Seite:") & " " & AktSeite.ToString) Then
                     frmPreview.Cursor = Cursors.Default
                     List_FormularPrint = 2
                     For ifld = 1 To UBound(sTempFiles)
@@ -257,7 +257,14 @@ Partial Public Class cRosaTool_bas
             Next
             ReDim sTempFiles(0)
         End If
+        Exit Function
 L1:
+        frmPreview.Cursor = Cursors.Default
+        List_FormularPrint = 0
+        For ifld = 1 To UBound(sTempFiles)
+            UnserKillNET((sTempFiles(ifld)).ToString, False, False, False)
+        Next ifld
+        ReDim sTempFiles(0)
     End Function
 
 #End Region
