@@ -33,7 +33,7 @@ Partial Public Class cRosaTool_bas
         PicVar.FontItalic = UCase(dsList("Italic".ToUpper))
         PicVar.FontUnderline = UCase(dsList("Underline".ToUpper))
         PicVar.FontStrikethru = UCase(dsList("StrikeThru".ToUpper))
-        PicVar.Tag = UCase(dsList("Tag"))
+        PicVar.Tag = UCase(dsList("Tag".ToUpper))
         PicVar.FeldText = dsList("TEXT").ToString
         PicVar.DataFeld = UCase(dsList("DATAFIELD").ToString)
         PicVar.Farbe = UCase(dsList("Farbe".ToUpper))
