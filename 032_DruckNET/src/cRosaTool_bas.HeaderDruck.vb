@@ -267,7 +267,7 @@ Fehler:
             End With
             Exit Sub
 Fehler:
-            MsgBox(Err())
+            MsgBox("Fehler bei List_HeaderDruckNewpage" & vbCrLf & Err.Description, CInt(MsgBoxStyle.Critical))
         End If
     End Sub
 
@@ -464,7 +464,7 @@ Fehler:
                             s = Format(qds.Item(PicVar.DataFeld), rs)
 
                         ElseIf Trim(PicVar.Format) = "" Then
-                            s = qds.Item(PicVar.DataFeld).ToString
+                            If qds.Item(PicVar.DataFeld) IsNot Nothing Then s = qds.Item(PicVar.DataFeld).ToString
                         Else
                             Dim dmwk As String
                             dmwk = ""
@@ -520,7 +520,7 @@ Fehler:
                             If sDruckDatum = " " Then
                                 s = ""
                             Else
-                                s = Format(Today, "ddddd")
+                                s = Format(Today, "d")
                             End If
                         Else
 

@@ -174,7 +174,7 @@ Module global_druck
 
         Exit Sub
 L0:
-        MsgBox(Err())
+        MsgBox("Fehler bei PutTextFile32" & vbCrLf & Err.Description, MsgBoxStyle.Critical)
         Resume Next
 
     End Sub
