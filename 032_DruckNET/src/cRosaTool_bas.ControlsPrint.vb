@@ -75,7 +75,7 @@ Partial Public Class cRosaTool_bas
             Next j
 
             ' Field definitions are put back from the copy taken before the next record was read.
-            For j = 0 To UBound(PicVar)
+            For j = 1 To UBound(PicVar)
                 PicVar(j) = PicVarOrg(j)
             Next
             Return nGruppeAkt
@@ -95,12 +95,12 @@ Partial Public Class cRosaTool_bas
         For j = 0 To UBound(CollectList, 1) - 1
             If CollectList(j, 0) <> 0 Then
                 sInhaltCpy = ""
+                bInhaltCpy = -1
                 For i = UBound(PicVar) To 1 Step -1
                     If (CollectList(j, i) > 0) And PicVar(CollectList(j, i)).Used Then
                         If PicVar(CollectList(j, i)).FeldTyp = 1 Then
                             ' A FeldTyp 1 field is kept only if text follows it, or if it is the
-                            ' first contributing field of the whole call, because bInhaltCpy is
-                            ' not reset per row.
+                            ' first contributing field of the row.
                             If (sInhaltCpy <> "") Or bInhaltCpy Then
                                 sInhaltCpy = Inhalt(CollectList(j, i)) & Trim(sInhaltCpy)
                             End If
@@ -304,7 +304,7 @@ Err_Printer_NewPage:
             End If
             For j = 1 To UBound(TopListFoot)
                 If Fusszeile(TopListFoot(j)).Used Then
-                    Inhalt(j) = List_ControlRead(Fusszeile(TopListFoot(j)), recPDS)
+                    Inhalt(TopListFoot(j)) = List_ControlRead(Fusszeile(TopListFoot(j)), recPDS)
                 End If
             Next j
             '***** COLLECT
@@ -335,7 +335,7 @@ Err_Printer_NewPage:
             'für alle unterschiedlichen Felder mit den gleichen Daten:
             For j = 1 To UBound(TopListFoot)
                 If Fusszeile(TopListFoot(j)).IstNull = False Then '***
-                    List_Header2OutDev(Fusszeile(TopListFoot(j)), sgFootRefY, Inhalt(j), True, ra, False)
+                    List_Header2OutDev(Fusszeile(TopListFoot(j)), sgFootRefY, Inhalt(TopListFoot(j)), True, ra, False)
                 End If
             Next
             Dim rtLeer As New RenderText()
