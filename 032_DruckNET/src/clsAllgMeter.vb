@@ -41,6 +41,7 @@ Public Class clsAllgMeter
     Function AllgMeterUpdateMitLabel(ByVal nStepVal As Integer, ByVal sBeschriftung As Long, ByVal sCaption As Long) As Boolean
         If nStepVal Then
             m_nStepVal = nStepVal
+            _frmAllgMeter.PBar.Step = nStepVal
         End If
 
         With _frmAllgMeter
