@@ -204,6 +204,7 @@ Partial Public Class frmPreview
                         bp_M.AllgMeterEnd()
                     End With
             End Select
+            C1Preview.PreviewPane.Cursor = Cursors.Default
         End If
     End Sub
 
