@@ -368,7 +368,7 @@ L0:
                             ' "1.2.3.4.56", and "12345" gives "1.2.3.4.5". The first four
                             ' characters are taken singly, after that two at a time.
                             If nVar = 6 Then nVar = nVar - 1
-                            Do Until lngVarA = nVar
+                            Do Until lngVarA >= nVar
                                 If lngVarA < 4 Then
                                     nVar1 = 1
                                     lngVarA = lngVarA + 1
@@ -377,6 +377,7 @@ L0:
                                     lngVarA = lngVarA + 1
                                 End If
                                 sTemp = sTemp & Mid(vData, lngVarA, nVar1) & "."
+                                lngVarA = lngVarA + nVar1 - 1
                             Loop
                             sTemp = Left(sTemp, Len(sTemp) - 1)
                         Else
@@ -511,10 +512,10 @@ L41:
         If sGerundet = "" And Int(dblBetrag * 10 ^ Stellen + 0.501) / 10 ^ Stellen = 0 Then
             decErgebnis = 0
         End If
-        ' An empty text comes from the all-# mask when the rounded value is 0. Zahl itself is then
+        ' An empty text comes from the all-# mask when the rounded value is 0. 0 is then
         ' returned.
         If sGerundet = "" Then
-            decErgebnis = Zahl
+            decErgebnis = 0
         Else
             decErgebnis = sGerundet
         End If

@@ -295,4 +295,9 @@ Public Class DruckNETTests
         Assert.Equal(modus, druck.sPrevPrintParm2)
         Assert.Equal(flag, druck.sPrevPrintParm3)
     End Sub
+
+    <Fact>
+    Public Sub FormatAGroupsTheFirstFourDigitsSinglyAndTheRestInPairs()
+        Assert.Equal("1.2.3.4.56.7", Global.Druck.NET.global_druck.UnserFormat("1234567", "@A"))
+    End Sub
 End Class
