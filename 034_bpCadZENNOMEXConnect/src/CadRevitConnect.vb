@@ -51,7 +51,12 @@ Public Class CadRevitConnect
             ' und gesendet
             WriteStr = Format(WriteStr.Length, "0000000000") + WriteStr
             Dim data = Text.Encoding.UTF8.GetBytes(WriteStr)
-            CadStream.Write(data, 0, data.Length)
+            Try
+                CadStream.Write(data, 0, data.Length)
+            Catch ex As Exception
+                ' Connection lost: release it so the next call connects again.
+                StopTCP()
+            End Try
         End If
     End Sub
 
@@ -97,7 +102,7 @@ Public Class CadRevitConnect
         ' Starts the viewer only when no process named "Revit" exists. A running instance is not
         ' asked to open the drawing.
         If CheckIfRunning("Revit") = False Then
-            System.Diagnostics.Process.Start(RevitPath, "/viewer " & ZeichnungPath)
+            System.Diagnostics.Process.Start(RevitPath, "/viewer """ & ZeichnungPath & """")
         End If
 
     End Sub
@@ -154,6 +159,7 @@ Public Class CadRevitConnect
         Catch ex As Exception
 
         End Try
+        CadStream = Nothing
 
         Try
             CadClient.Close()

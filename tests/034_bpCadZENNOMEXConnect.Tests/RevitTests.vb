@@ -31,6 +31,15 @@ Public Class RevitTests
             Threading.Thread.Sleep(50)
         Loop
         Assert.Equal("/viewer /Projekte/Haus.rvt", File.ReadAllText(Path.Combine(Folder, "args.txt")).Trim)
+
+        ' A path with a blank reaches the viewer as one argument.
+        File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$2"" > """ & Path.Combine(Folder, "drawing.txt") & """" & vbLf)
+        connect.StartRevit("/Projekte/Mein Haus.rvt")
+        watch.Restart()
+        Do Until File.Exists(Path.Combine(Folder, "drawing.txt")) OrElse watch.ElapsedMilliseconds > 10000
+            Threading.Thread.Sleep(50)
+        Loop
+        Assert.Equal("/Projekte/Mein Haus.rvt", File.ReadAllText(Path.Combine(Folder, "drawing.txt")).Trim)
     End Sub
 
     <Fact>
