@@ -83,6 +83,8 @@ Public Class CadZENNOMEXConnect
     ''' </summary>
     Private RequestPending As Boolean
     Dim ReceiveBufferBuffer() As Byte
+    Private ReadOnly SendLock As New Object
+    Private ReadOnly ResultLock As New Object
 
     Public Sub New()
         PendingRequests = New List(Of PendigRequest)
@@ -140,7 +142,7 @@ Public Class CadZENNOMEXConnect
                     CommunicationPort = GetPort(MyPort)
                     ConnectToZENNOMEX()
 
-                    Return True
+                    Return ZENNOMEXStream IsNot Nothing
                 Else
                     Return False
                 End If
@@ -168,6 +170,18 @@ Public Class CadZENNOMEXConnect
         Try
             CadClientReceive.Close()
             CadClientReceive = Nothing
+        Catch ex As Exception
+
+        End Try
+        Try
+            ZENNOMEXStream.Close()
+            ZENNOMEXStream = Nothing
+        Catch ex As Exception
+
+        End Try
+        Try
+            CadClient.Close()
+            CadClient = Nothing
         Catch ex As Exception
 
         End Try
@@ -408,7 +422,11 @@ Public Class CadZENNOMEXConnect
         If ProjectGuid = "" Then
             ' Costs a blocking GetObjectList round trip. If no IfcProject is found, the cache
             ' stays empty and the query repeats on the next call.
-            Dim Result = From item In GetObjectList.Descendants Where item.Attribute("type").Value = "IfcProject" Select item
+            Dim ObjectList As XElement = GetObjectList()
+            If ObjectList Is Nothing Then
+                Return ProjectGuid
+            End If
+            Dim Result = From item In ObjectList.Descendants Where item.@<type> = "IfcProject" Select item
             If Result IsNot Nothing AndAlso Result.Count > 0 Then
                 ProjectGuid = Result(0).Attribute("guid").Value
             End If
@@ -573,7 +591,9 @@ Public Class CadZENNOMEXConnect
     End Function
     Private Sub ClientSend(RequestXML As XElement)
         Dim SendName = RequestXML.Name.ToString()
-        PendingRequests.Add(New PendigRequest(SendName, RequestXML))
+        SyncLock SendLock
+            PendingRequests.Add(New PendigRequest(SendName, RequestXML))
+        End SyncLock
         DoSend()
     End Sub
     ''' <summary>
@@ -582,14 +602,19 @@ Public Class CadZENNOMEXConnect
     ''' </summary>
     Private Function ClientSendWaitResult(RequestXML As XElement, Optional Timeout As Integer = ReceiveTimeout) As String
         Dim SendName = RequestXML.Name.ToString()
-        PendingRequests.Add(New PendigRequest(SendName, RequestXML))
+        SyncLock SendLock
+            PendingRequests.Add(New PendigRequest(SendName, RequestXML))
+        End SyncLock
         ' Registers interest by name, so only replies to waiting calls reach Results. Replies to
         ' ClientSend alone are dropped.
-        PendingResults.Add(New RequestInfo(SendName, True))
+        SyncLock ResultLock
+            PendingResults.Add(New RequestInfo(SendName, True))
+        End SyncLock
         DoSend()
         Return WaitForResponse(SendName, Timeout)
     End Function
     Private Sub DoSend()
+        SyncLock SendLock
         If Not RequestPending Then
             If PendingRequests.Count > 0 Then
                 RequestPending = True
@@ -606,20 +631,24 @@ Public Class CadZENNOMEXConnect
                 ZENNOMEXStream.Flush()
             End If
         End If
+        End SyncLock
     End Sub
     Private Sub ClientRecieveAsync(AsyncResults As IAsyncResult)
         Try
             Dim ReceiveStr As String = ""
             'End the pending async read
-            ZENNOMEXStreamReceive.EndRead(AsyncResults)
+            If ZENNOMEXStreamReceive.EndRead(AsyncResults) = 0 Then
+                ' The viewer closed its connection, so the read is not armed again.
+                Return
+            End If
             'handle eventual message already read
-            ReceiveStr += Text.Encoding.ASCII.GetString(ReceiveBufferBuffer)
+            ReceiveStr += Text.Encoding.UTF8.GetString(ReceiveBufferBuffer)
             'are there any other pending bytes?
             While ZENNOMEXStreamReceive.DataAvailable
                 ' Drains whatever has already arrived, so replies that came together are handled
                 ' in one pass.
                 Dim CurrentCount = ZENNOMEXStreamReceive.Read(ReceiveBufferBuffer, 0, ReceiveBufferBuffer.Length)
-                ReceiveStr += Text.Encoding.ASCII.GetString(ReceiveBufferBuffer, 0, CurrentCount)
+                ReceiveStr += Text.Encoding.UTF8.GetString(ReceiveBufferBuffer, 0, CurrentCount)
             End While
             ' Any received data, including mouse events, releases the next queued request.
             AnalyzeResponse(ReceiveStr)
@@ -711,26 +740,43 @@ Public Class CadZENNOMEXConnect
     Private Sub HandleResponse(RequestName As Object, ResponseValue As Object)
         ' Matching is by request name only. With two waits for the same name, the first registered
         ' one is satisfied first.
-        Dim matches = From Result In PendingResults Where Result.RequestName = RequestName Select Result
-        If matches IsNot Nothing AndAlso matches.Count > 0 Then
-            PendingResults.Remove(matches.First())
-            Results.Add(New RequestInfo(RequestName, ResponseValue))
-        End If
+        SyncLock ResultLock
+            Dim matches = From Result In PendingResults Where Result.RequestName = RequestName Select Result
+            If matches IsNot Nothing AndAlso matches.Count > 0 Then
+                PendingResults.Remove(matches.First())
+                Results.Add(New RequestInfo(RequestName, ResponseValue))
+            End If
+        End SyncLock
     End Sub
 
     Private Function WaitForResponse(RequestName As String, Optional Timeout As Integer = ReceiveTimeout) As String
         Dim sw As Stopwatch = New Stopwatch()
         sw.Start()
         Do
-            Dim matches = From Result In Results Where Result.RequestName = RequestName Select Result
-            If matches IsNot Nothing AndAlso matches.Count > 0 Then
-                Dim r = matches.First()
-                Results.Remove(matches.First())
-                Return r.Result
-            End If
+            SyncLock ResultLock
+                Dim matches = From Result In Results Where Result.RequestName = RequestName Select Result
+                If matches IsNot Nothing AndAlso matches.Count > 0 Then
+                    Dim r = matches.First()
+                    Results.Remove(matches.First())
+                    Return r.Result
+                End If
+            End SyncLock
             ' Polls every 50 ms. Returns "" when the timeout passes without a reply.
             Threading.Thread.Sleep(50)
         Loop While sw.ElapsedMilliseconds < Timeout
+        SyncLock ResultLock
+            Dim waiting = (From Result In PendingResults Where Result.RequestName = RequestName Select Result).FirstOrDefault()
+            If waiting IsNot Nothing Then
+                ' Withdraws the wait, so a later reply is not kept for the next caller.
+                PendingResults.Remove(waiting)
+            Else
+                Dim arrived = (From Result In Results Where Result.RequestName = RequestName Select Result).FirstOrDefault()
+                If arrived IsNot Nothing Then
+                    Results.Remove(arrived)
+                    Return arrived.Result
+                End If
+            End If
+        End SyncLock
         Return ""
     End Function
 
