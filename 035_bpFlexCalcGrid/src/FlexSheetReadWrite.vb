@@ -570,9 +570,9 @@ Public Class FlexSheetReadWrite
                     ' detect formulas.
                     Dim sval As String = _flex(r, c)
                     Try
-                        ' frows(True) and fcols(True) are always 0, so each value lands at its own
-                        ' grid row and column.
-                        Dim xlc As XLCell = sheet(r - frows(True), c - fcols(True))
+                        ' The same offsets as for the row and column properties are used, so each
+                        ' value lands in the sheet row and column that carry its properties.
+                        Dim xlc As XLCell = sheet(r - frows(fixedCells), c - fcols(fixedCells))
                         Dim xs As XLStyle = StyleFromFlex(sheet, _flex.GetCellStyle(r, c))
 
                         ' set cell format and lock according to grid
@@ -740,7 +740,7 @@ Public Class FlexSheetReadWrite
     Private Sub GetBorderValuesFromFlexForDirHorizontal(ByVal style As CellStyle, ByVal cs As XLStyle)
 
         cs.BorderLeft = XLLineStyleEnum.None
-        cs.BorderRight = XLLineStyleEnum.Dotted
+        cs.BorderRight = XLLineStyleEnum.None
         cs.BorderTop = XLLineStyleEnum.None
 
 
