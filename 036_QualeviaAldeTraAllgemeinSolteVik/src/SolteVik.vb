@@ -185,8 +185,8 @@ Public Class SolteVik
             End If
 
             ' The grid is hidden while it is rebuilt. ApplyCONFIG must run before ApplyPROFILE,
-            ' because the profile finds its columns by name in Cols and CONFIGcols, and an unknown
-            ' name throws.
+            ' because the profile finds its columns by name in Cols and CONFIGcols, and skips a
+            ' name the configuration lacks.
             MyBase.Visible = False
             ApplyCONFIG(curConfig)
             ApplyPROFILE(curProfile)
@@ -452,6 +452,10 @@ Public Class SolteVik
             basefp.Speichern()
         Catch ex As Exception
             RaiseEvent SolteVikCriticalERROR(SolteVikExceptionEnum.ErrorWhileSavingProfileToDB)
+            If ProfileSwitched Then
+                profile.Name = "$DEFAULT"
+                ProfileSwitched = False
+            End If
         End Try
         memoryStream.Close()
 
@@ -554,7 +558,8 @@ Public Class SolteVik
             ' indices ascend. Moving them in that order places each column at its index without
             ' shifting the ones already placed. For example, target indices 0, 1, 2 put column 0
             ' first, and later moves only shift columns to its right.
-            MyBase.Cols(col.Name).Move(col.Index)
+            If Not CONFIGcols.ContainsKey(col.Name) Then Continue For
+            MyBase.Cols(col.Name).Move(Min(col.Index, MyBase.Cols.Count - 1))
             MyBase.Cols(col.Name).Caption = col.Caption
             MyBase.Cols(col.Name).Format = col.Format
             MyBase.Cols(col.Name).Width = col.Width

@@ -40,6 +40,17 @@ Public Class ProfileTests
         Assert.False(flex.Cols("Preis").AllowEditing)
         Assert.Equal("N2", flex.Cols("Preis").Format)
         Assert.Equal({"Standardprofil"}, flex.SolteVikGetAvailableProfileNames("ElementKatalogTreeGridNeu", "SINGLEUSER"))
+
+        ' A layout kept from an older configuration names a column that the configuration no longer has.
+        Dim config As New clsSolteVikSerializationClasses.clsFLEXCONFIG With {.Name = "Alt"}
+        config.Columns.Add(New clsSolteVikSerializationClasses.clsFLEXCONFIGcolumn With {.Name = "Nummer", .DataType = "System.String", .Caption = "Nummer", .UserVisible = True})
+        Dim layout As New clsSolteVikSerializationClasses.clsFLEXPROFILE With {.Name = "$DEFAULT", .associatedCONFIG = "Alt", .DefaultColumnWidth = 100, .DefaultRowHeight = 20}
+        layout.Columns.Add(New clsSolteVikSerializationClasses.clsFLEXPROFILEcolumn With {.Name = "Rabatt", .Index = 0, .Width = 50, .Visible = True})
+        layout.Columns.Add(New clsSolteVikSerializationClasses.clsFLEXPROFILEcolumn With {.Name = "Nummer", .Index = 0, .Caption = "Nummer", .Width = 160, .Visible = True})
+        Dim older As New SolteVik
+        older.SolteVikLoadSCHEMA(config, layout)
+        Assert.True(older.Visible)
+        Assert.Equal(160, older.Cols("Nummer").Width)
     End Sub
 
     <Fact>
