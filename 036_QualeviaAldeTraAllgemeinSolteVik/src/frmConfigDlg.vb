@@ -387,8 +387,10 @@ Friend Class frmConfigDlg
         ' the raw number from being drawn.
         If e.Col = 1 And (e.Row > 6 And e.Row < 21) Then
             Dim rec As New System.Drawing.Rectangle(e.Bounds.X + 6, e.Bounds.Y + 2, e.Bounds.Height - 5, e.Bounds.Height - 5)
-            e.Graphics.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(CInt(fgAuswahl(e.Row, e.Col)))), rec)
-            e.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.Black, 2), rec)
+            Using br As New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(CInt(fgAuswahl(e.Row, e.Col)))), pn As New System.Drawing.Pen(System.Drawing.Color.Black, 2)
+                e.Graphics.FillRectangle(br, rec)
+                e.Graphics.DrawRectangle(pn, rec)
+            End Using
             e.Handled = True
         End If
     End Sub
@@ -831,7 +833,7 @@ Friend Class frmConfigDlg
 
     ''' <summary>
     ''' After an error message, only the first character of the current text is kept and the caret
-    ''' moves after it. An empty text would make Chars(0) throw.
+    ''' moves after it. An empty text stays empty.
     ''' </summary>
     Private Sub CBprofile_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBprofile.TextChanged
         If bCBprofile_TextChanged_noAction Then Exit Sub
@@ -839,7 +841,7 @@ Friend Class frmConfigDlg
             CBprofile.ForeColor = Color.Black
             ' The guard stops this handler from reacting to its own change of Text.
             bCBprofile_TextChanged_noAction = True
-            CBprofile.Text = CBprofile.Text.Chars(0).ToString
+            CBprofile.Text = CBprofile.Text.Substring(0, Math.Min(1, CBprofile.Text.Length))
             bCBprofile_TextChanged_noAction = False
             CBprofile.Select(1, 1)
             bProfileNameIsInvalid = False
