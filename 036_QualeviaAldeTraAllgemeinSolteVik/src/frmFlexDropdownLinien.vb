@@ -53,7 +53,7 @@ Friend Class frmFlexDropdownLinien
     ''' This runs on every activation, so the form is placed again each time it is shown.
     ''' </summary>
     Private Sub frmFlexDropdownLinien_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        Dim rect As Rectangle = flexgrid.GetCellRect(row, 1)
+        Dim rect As Rectangle = flexgrid.GetCellRect(row, col)
         Me.Location = flexgrid.PointToScreen(New Point(rect.X, rect.Bottom))
         Me.Size = New Size(rect.Width, Me.ComboBox.Height)
         Me.ComboBox.DroppedDown = True
