@@ -149,6 +149,7 @@ Public Class clsBPKGImport
             End If
             frmImprt.ShowDialog()
             If Not frmImprt.bOk Then
+                frmImprt.Dispose()
                 Exit Sub
             End If
 
@@ -169,6 +170,7 @@ Public Class clsBPKGImport
         frmImprt.Dispose()
         frmImprt = Nothing
 
+        If frmProg Is Nothing Then frmProg = New frmProgress
         frmProg.Show()
 
         bNoClear = False
