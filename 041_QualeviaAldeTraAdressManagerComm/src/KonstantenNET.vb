@@ -82,39 +82,63 @@ Module KonstantenNET
 	End Function
 
 	''' <summary>
-	''' This binds the same SetWindowPos entry point again under a different name with Long
+	''' This forwards to the same SetWindowPos entry point under a different name with Long
 	''' parameters. Both declarations can exist because their names differ.
 	''' </summary>
-	<DllImport("user32", EntryPoint:="SetWindowPos", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
 	Public Sub SetWindowPosAPI(hwnd As Long,
 							ByVal hWndInsertAfter As Long,
 							ByVal x As Long, ByVal y As Long,
 							ByVal cx As Long, ByVal cy As Long,
 							ByVal wFlags As Long)
+		SetWindowPos(New IntPtr(hwnd), New IntPtr(hWndInsertAfter), CInt(x), CInt(y), CInt(cx), CInt(cy), CType(CUInt(wFlags), SetWindowPosFlags))
 	End Sub
 
 	<DllImport("user32", EntryPoint:="BringWindowToTop", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
+	Private Function BringWindowToTopNative(hwnd As IntPtr) As Integer
+	End Function
+
 	Public Function BringWindowToTop(hwnd As Long) As Long
+		Return BringWindowToTopNative(New IntPtr(hwnd))
 	End Function
 
 	<DllImport("user32", EntryPoint:="ShowWindow", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
+	Private Function ShowWindowNative(hwnd As IntPtr, nCmdShow As Integer) As Integer
+	End Function
+
 	Public Function ShowWindow(hwnd As Long, nCmdShow As Long) As Long
+		Return ShowWindowNative(New IntPtr(hwnd), CInt(nCmdShow))
 	End Function
 
 	<DllImport("user32", EntryPoint:="GetForegroundWindow", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
+	Private Function GetForegroundWindowNative() As IntPtr
+	End Function
+
 	Public Function GetForegroundWindow() As Long
+		Return GetForegroundWindowNative().ToInt64()
 	End Function
 
 	<DllImport("user32", EntryPoint:="SetFocus", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
+	Private Function SetFocusNative(hwnd As IntPtr) As IntPtr
+	End Function
+
 	Public Function SetFocusApi(hwnd As Long) As Long
+		Return SetFocusNative(New IntPtr(hwnd)).ToInt64()
 	End Function
 
 	<DllImport("user32", EntryPoint:="SetForegroundWindow", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
+	Private Function SetForegroundWindowNative(hwnd As IntPtr) As Integer
+	End Function
+
 	Public Function SetForegroundWindow(hwnd As Long) As Long
+		Return SetForegroundWindowNative(New IntPtr(hwnd))
 	End Function
 
 	<DllImport("user32", EntryPoint:="GetTopWindow", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
+	Private Function GetTopWindowNative(hwnd As IntPtr) As IntPtr
+	End Function
+
 	Public Function GetTopWindow(hwnd As Long) As Long
+		Return GetTopWindowNative(New IntPtr(hwnd)).ToInt64()
 	End Function
 
 	<DllImport("kernel32", EntryPoint:="GetDriveTypeA", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
