@@ -21,7 +21,7 @@ Public Class clsExceptionXElement
             Throw New ArgumentNullException("exception")
         End If
 
-        Dim locXElement As New XElement(parException.GetType().ToString())
+        Dim locXElement As New XElement(System.Xml.XmlConvert.EncodeLocalName(parException.GetType().ToString()))
         If parException.Message IsNot Nothing Then
             locXElement.Add(New XElement("Message", parException.Message))
         End If
@@ -38,7 +38,7 @@ Public Class clsExceptionXElement
         If parException.Data.Count > 0 Then
             locXElement.Add(New XElement("Data",
                                          From locEntry As DictionaryEntry In parException.Data
-                                         Let locKey = locEntry.Key.ToString
+                                         Let locKey = System.Xml.XmlConvert.EncodeLocalName(locEntry.Key.ToString)
                                          Let locValue = getValue(locEntry.Value)
                                          Select New XElement(locKey, locValue)))
         End If
