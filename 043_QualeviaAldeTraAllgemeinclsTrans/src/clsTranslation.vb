@@ -86,6 +86,10 @@ Friend Class clsTranslation
             Return lookupResult
         End If
     End Function
+
+    Public Overloads Function Trt(parOriginal As String, parForDotNetControl As Boolean) As String
+        Return Translate(parOriginal, False, "", parForDotNetControl)
+    End Function
 End Class
 
 Public Module ModTranslation
@@ -99,7 +103,7 @@ Public Module ModTranslation
         Return trans.Trt(parOriginal)
     End Function
     Public Function Trt(parOriginal As String, parForDotNetControl As Boolean) As String
-        Return trans.Trt(parOriginal)
+        Return trans.Trt(parOriginal, parForDotNetControl)
     End Function
 
     Public Sub TransForm(parForm As Form)
