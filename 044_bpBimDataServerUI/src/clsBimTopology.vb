@@ -411,7 +411,7 @@ Public Class clsVariableData
     End If
 
     If Not IsNothing(_CadLink) Then
-      Dim lDrawing As clsDrawing = _Drawings.Find(Function(x) x.Url.Contains(_CadLink.Drawing))
+      Dim lDrawing As clsDrawing = _Drawings.Find(Function(x) String.Equals(x.Url, _CadLink.Drawing))
 
       If IsNothing(lDrawing) Then
         lDrawing = New clsDrawing
@@ -665,11 +665,9 @@ Public Class clsTopologyData
     End If
 
     If Not IsNothing(_CadLink) Then
-      ' Reuses the first drawing whose Url contains this link's Drawing text; it is a substring
-      ' match, not equality. Example: an entry with Url "plans\A.dwg" is reused for Drawing
-      ' "A.dwg". _Drawings must not be Nothing, and every entry needs a non-null Url, or Find
-      ' throws.
-      Dim lDrawing As clsDrawing = _Drawings.Find(Function(x) x.Url.Contains(_CadLink.Drawing))
+      ' Reuses the first drawing whose Url equals this link's Drawing text exactly.
+      ' _Drawings must not be Nothing, or Find throws.
+      Dim lDrawing As clsDrawing = _Drawings.Find(Function(x) String.Equals(x.Url, _CadLink.Drawing))
 
       ' The new entry goes into the caller's list, so later links to the same file reuse it and
       ' the drawing is listed once.
