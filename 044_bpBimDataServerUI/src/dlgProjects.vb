@@ -21,7 +21,7 @@ Public Class dlgProjects
     ''' </summary>
     Public Shared Function DoDlgProjects(ByVal ASender As Object, ByVal AType As String, ByRef AValue As String) As Boolean
 
-        Dim L_Dlg As New dlgProjects(ASender, AType)
+        Using L_Dlg As New dlgProjects(ASender, AType)
 
         If L_Dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Row 0 is the header row, so only rows from 1 on hold project data.
@@ -36,6 +36,7 @@ Public Class dlgProjects
         Else
             Return False
         End If
+        End Using
 
     End Function
 
