@@ -181,7 +181,7 @@ Class ClassDefaultDocumentSettings
         If Runmode.IsBrief = True Then
             Return _DefaultTextBreiteTexte
         ElseIf Runmode.IsAvaPosition = True Then
-            Dim defaultTextBreite As Integer = _DefaultTextBreiteTexte
+            Dim defaultTextBreite As Integer = _DefaultTextBreiteStandard
             Select Case Runmode.DocumentInfo.PosTextArt
                 Case 1
                     defaultTextBreite = _DefaultTextBreiteAVA1
