@@ -45,7 +45,9 @@ Friend Class ClassHeaderFooterImage
 
             End If
 
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            If IO.File.Exists(spath) Then FunktionenNET.UnserKillNET(spath, False, False, False)
         End Try
 
         ' Runs after the Try block, so the COM object is released whenever it was created,
