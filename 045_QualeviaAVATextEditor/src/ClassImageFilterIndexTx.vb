@@ -13,12 +13,14 @@ Friend Class ClassImageFilterIndexTx
         Dim mc As MatchCollection
         Try
             ' "Bitmap|*.bmp|JPEG|*.jpg;*.jpeg" gives .bmp=1, .jpg=2, .jpeg=3, so patterns are
-            ' counted, not filter entries. A repeated extension makes Add throw, and the catch
-            ' keeps the entries collected so far.
+            ' counted, not filter entries. A repeated extension keeps the position where it
+            ' first appears.
             mc = Regex.Matches(Filters.ToLower, "\*(\.[a-z]+)")
             Dim idx As Integer = 1
             For Each match As Match In mc
-                _FilterCollection.Add(match.Groups(1).Value.ToLower(), idx)
+                If Not _FilterCollection.ContainsKey(match.Groups(1).Value.ToLower()) Then
+                    _FilterCollection.Add(match.Groups(1).Value.ToLower(), idx)
+                End If
                 idx += 1
             Next
         Catch Ex As Exception
