@@ -72,7 +72,7 @@ Friend Class ClassCheckboxHandler
                         {Chr(Checked), "q", "x", "o"}
                 For Each cUncheck In ListofChars
                     Dim stPos As Integer = _TextControl.Find(cUncheck, 0, FindOptions.NoHighlight Or FindOptions.NoMessageBox)
-                    While stPos > 0
+                    While stPos >= 0
                         ' Each match is selected so TransformCharacter can check its font and
                         ' replace it.
                         _TextControl.Select(stPos, 1)
