@@ -33,7 +33,7 @@ Friend Class FormInsertSymbol
             ActualSymbol.Location = New Point(2, 2)
             Me.PanelAktuell.Controls.Add(ActualSymbol)
         End If
-        Me.PanelFontSymbol.ResumeLayout()
+        Me.PanelAktuell.ResumeLayout()
 
         Me.PanelSymbols.SuspendLayout()
 
