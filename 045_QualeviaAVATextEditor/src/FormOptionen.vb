@@ -17,8 +17,12 @@ Friend Class FormOptionen
 
     Function GetWidth() As String
         ' The millimetre value is converted back to the document's own width unit and returned as
-        ' text.
-        Return CStr(_Document.WidthInMMtoQualeviaIni(CInt(TextBoxBreite.Text)))
+        ' text. If the box holds no valid whole number, the document's stored default is returned.
+        Dim breite As Integer
+        If Integer.TryParse(TextBoxBreite.Text, breite) Then
+            Return CStr(_Document.WidthInMMtoQualeviaIni(breite))
+        End If
+        Return CStr(_Document.DocumentInfo.DefaultTextBreite)
     End Function
     Function GetScale() As Boolean
         Return CheckBoxScale.Checked
@@ -77,7 +81,12 @@ Friend Class FormOptionen
 
     Private Sub TextBoxBreite_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxBreite.Validated
         ' Rewrites the text as a plain integer, e.g. "0120" becomes "120".
-        TextBoxBreite.Text = CStr(Convert.ToInt32(TextBoxBreite.Text))
+        Dim breite As Integer
+        If Integer.TryParse(TextBoxBreite.Text, breite) Then
+            TextBoxBreite.Text = CStr(breite)
+        Else
+            TextBoxBreite.Text = CStr(_Document.QualeviaIniWidthToMM(_Document.DocumentInfo.DefaultTextBreite))
+        End If
     End Sub
 
     Private Sub CheckBoxChar_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxChar.CheckedChanged
