@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports TXTextControl
 
 Friend Class FormStyles
@@ -85,7 +86,12 @@ Friend Class FormStyles
 
         ' FontSize is in twips, so dividing by 20 gives points. For example, 240 becomes 12, and
         ' CInt rounds 250 (12.5) to 12.
-        Return New Font(FS.FontName, CInt(FS.FontSize / 20), Style)
+        Return TrackFont(New Font(FS.FontName, CInt(FS.FontSize / 20), Style))
+    End Function
+
+    Private Function TrackFont(ByVal F As Font) As Font
+        _Fonts.Add(F)
+        Return F
     End Function
 
     ''' <summary>
@@ -94,6 +100,8 @@ Friend Class FormStyles
     Public Sub FormatElements()
         ' Größter aufgetretener Zeichensatz (ab 12) 
         Dim MaxFontSize As Integer = 12
+        Dim OldFonts As List(Of Font) = _Fonts
+        _Fonts = New List(Of Font)
 
         ' FormatVorlagen darstellen
         If CheckBoxPreview.Checked Then
@@ -153,7 +161,7 @@ Friend Class FormStyles
             For Each item In ListView1.Items
                 ' Resetting every item is needed because fonts and colours from an earlier preview
                 ' would otherwise stay.
-                item.Font = New Font("Microsoft Sans Serif", 8)
+                item.Font = TrackFont(New Font("Microsoft Sans Serif", 8))
                 item.ForeColor = Color.Black
                 ' Leichter Grauton zur Unterscheidung
                 If item.Tag >= 3 Then item.BackColor = Color.FromArgb(235, 235, 235)
@@ -163,13 +171,17 @@ Friend Class FormStyles
 
         ' Schriftauspitzelung nicht ganz so groß wie Fomatvorlage (bei Arial hat man noch mal Reserven)
         If MaxFontSize > 24 Then MaxFontSize = 24
-        ListView1.Font = New Font("Arial", MaxFontSize)
+        ListView1.Font = TrackFont(New Font("Arial", MaxFontSize))
+        For Each OldFont As Font In OldFonts
+            OldFont.Dispose()
+        Next
         ' The only column is sized to the list's client width, so it follows the list after a
         ' rebuild as well as on resize.
         ListView1.Columns(0).Width = ListView1.ClientRectangle.Width - 2
     End Sub
 
 
+    Private _Fonts As New List(Of Font)
     Private _TextControl As TextControl
     Private _TextControlVorlage As ServerTextControl
     Private _ParentWindow As FormTextEditor
