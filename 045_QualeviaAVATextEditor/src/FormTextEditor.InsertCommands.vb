@@ -27,7 +27,9 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
                 _CacheBitmap = Nothing
                 ' InsertImage returns Nothing when the file extension has no import filter.
                 Dim newImage As TXTextControl.Image = InsertImage(imageFileDialog.FileName)
-                If _CacheBitmap IsNot Nothing Then
+                If newImage Is Nothing Then
+                    MessageBox.Show("Das Bild konnte nicht eingefügt werden.", Me.ProductName)
+                ElseIf _CacheBitmap IsNot Nothing Then
                     newImage.Name = Me._Document.CacheImage(_CacheBitmap)
                 Else
                     newImage.Name = Me._Document.CacheImage(New Bitmap(imageFileDialog.FileName))
@@ -36,7 +38,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
                 _CacheBitmap = Nothing
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.ProductName)
         End Try
     End Sub
 
@@ -79,7 +81,10 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
 
     Private Sub InsertBreak(ByVal insertBreakType As BreakType)
         ' Twips per pixel: 1440 twips per inch divided by screen DPI. At 96 DPI this gives 15.
-        Dim dpi As Integer = CType(1440 / Me._TextControl.CreateGraphics().DpiX, Int32)
+        Dim dpi As Integer
+        Using g As Graphics = Me._TextControl.CreateGraphics()
+            dpi = CType(1440 / g.DpiX, Int32)
+        End Using
         Select Case insertBreakType
             Case BreakType.NextLine
 
@@ -216,7 +221,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
         Me._TextControl.Selection.Start = Start + 1
         ' No separator after the word means it runs to the end of the text.
         If _intTest = -1 Then _intTest = curText.Length
-        Me._TextControl.Selection.Length = _intTest - Start
+        Me._TextControl.Selection.Length = _intTest - Start - 1
         Me._TextControl.Selection.Load(Text, StringStreamType.RichTextFormat)
     End Sub
 
@@ -391,7 +396,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
         _PrintDialog.UseEXDialog = True
         'PrintDialog anzeigen
         If _PrintDialog.ShowDialog() = DialogResult.OK Then
-            _PrintDocument.PrinterSettings.PrintRange = PrintRange.Selection
+            _PrintDocument.PrinterSettings.PrintRange = _PrintDialog.PrinterSettings.PrintRange
             ' One copy is printed per address, starting at the first. The loop prints at least
             ' once before asking whether a next address exists.
             Me._Document.TextFelder.SetFirst()

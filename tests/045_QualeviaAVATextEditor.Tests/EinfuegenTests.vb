@@ -123,6 +123,12 @@ Public Class EinfuegenTests
                 list.btnOk.PerformClick()
             End Sub))
         Assert.EndsWith("Grüßen" & "München, den", f.TextControl.Text.TrimEnd())
+        ' A separator right after the short word stays.
+        f.TextControl.Select(f.TextControl.Text.TrimEnd().Length, 0)
+        f.TextControl.Selection.Text = " mfg."
+        f.TextControl.Select(f.TextControl.Text.TrimEnd().Length - 1, 0)
+        Taste(f, Keys.F12)
+        Assert.EndsWith("den Mit freundlichen Grüßen.", f.TextControl.Text.TrimEnd())
     End Sub
 
     <Fact>
