@@ -253,9 +253,9 @@ Partial Class FormTextEditor
         If Object2 IsNot Nothing Then Type2 = Object2.GetType.ToString
 
 
-        ' Nesting deeper than three levels triggers Debugger.Break; the comparison still carries
-        ' on.
-        If Depth > 3 Then
+        ' Nesting deeper than three levels triggers Debugger.Break when a debugger is attached;
+        ' the comparison still carries on.
+        If Depth > 3 AndAlso Debugger.IsAttached Then
             Debugger.Break()
         End If
 
@@ -265,13 +265,20 @@ Partial Class FormTextEditor
                 Dim value1 As Object = PropInfo.GetValue(Object1, Nothing)
                 Dim value2 As Object = PropInfo.GetValue(Object2, Nothing)
 
+                If value1 Is Nothing OrElse value2 Is Nothing Then
+                    If value1 IsNot value2 Then
+                        Return False
+                    End If
+                    Continue For
+                End If
+
                 If value1.GetType = GetType(Color) Then
 
                     If Not value1.toargb = value2.toargb Then
                         Return False
                     End If
-                ElseIf value1.GetType.IsPrimitive Or ((value1.GetType = GetType(String)) And (value1.GetType.IsArray = False)) Then
-                    ' Numeric types (Integer, Double, etc.) and strings are handled here.
+                ElseIf value1.GetType.IsPrimitive Or value1.GetType.IsEnum Or value1.GetType = GetType(Decimal) Or ((value1.GetType = GetType(String)) And (value1.GetType.IsArray = False)) Then
+                    ' Numeric types (Integer, Double, Decimal, etc.), enums and strings are handled here.
                     If value1 <> value2 Then
                         Return False
                     End If
