@@ -51,9 +51,9 @@ Partial Friend Class FormTextEditor
             ' This aligns the window's right edge 24 px inside this form's right edge, e.g. Left
             ' 100, Width 1200, window 300 gives 976.
             _StylesWindow.Left = Me.Left + Me.Width - _StylesWindow.Width - 24
-            ' The window sits 8 px below the vertical ruler, e.g. ruler Top 0, Height 600, parent
-            ' Top 150 gives 758.
-            _StylesWindow.Top = Me._rulerBarVert.Top + Me._rulerBarVert.Height + Me._rulerBarVert.Parent.Top + 8
+            ' The window sits 8 px below the ruler at the top of the text (_rulerBarVert), taken in
+            ' screen coordinates, e.g. a ruler bottom at screen Y 250 gives 258.
+            _StylesWindow.Top = Me._rulerBarVert.Parent.PointToScreen(New Point(0, Me._rulerBarVert.Bottom)).Y + 8
         End If
 
         ' As an owned form, it stays in front of this form and is minimized and closed with it.
