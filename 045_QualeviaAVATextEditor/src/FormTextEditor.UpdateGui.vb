@@ -39,7 +39,9 @@ Partial Class FormTextEditor
             ' Only the first eight symbols fill gallery items. Further symbols are counted but
             ' ignored, and the gallery needs at least eight items.
             If i < 8 Then
+                Dim oldImage As System.Drawing.Image = RibbonGallerySymbols.Items(i).LargeImage
                 RibbonGallerySymbols.Items(i).LargeImage = PaintSymbol(S.Character, S.FontName)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 RibbonGallerySymbols.Items(i).Text = ""
                 RibbonGallerySymbols.Items(i).Tag = S
             End If
@@ -459,6 +461,10 @@ Partial Class FormTextEditor
         sf.LineAlignment = StringAlignment.Center
 
         g.DrawString(Text, FontGrund, BrushGrund, rect, sf)
+        sf.Dispose()
+        BrushGrund.Dispose()
+        FontGrund.Dispose()
+        g.Dispose()
 
         Return bmp
 
@@ -494,6 +500,9 @@ Partial Class FormTextEditor
             Dim rectdibo As New RectangleF(New PointF(0, 1), New SizeF(72, 15))
             Dim sfdibo As New StringFormat
             sfdibo.Alignment = StringAlignment.Near
+            sfdibo.Dispose()
+            BrushDibo.Dispose()
+            FontDibo.Dispose()
 
         End If
 
@@ -524,6 +533,13 @@ Partial Class FormTextEditor
         sfname.Trimming = StringTrimming.EllipsisCharacter
         sfname.Alignment = StringAlignment.Center
         g.DrawString(FormatStyle.Name, FontName, BrushName, rectname, sfname)
+        sfname.Dispose()
+        BrushName.Dispose()
+        FontName.Dispose()
+        sfgrund.Dispose()
+        BrushGrund.Dispose()
+        FontGrund.Dispose()
+        g.Dispose()
         Return bmp
 
     End Function
