@@ -54,6 +54,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
             result = GetNewImage(FileName, filterIndex)
             result.HorizontalScaling = HorizontalScaling
             result.VerticalScaling = VerticalScaling
+            _FileImage = result
 
             If _TextControl.TextChars.Count > 0 AndAlso _TextControl.TextChars.Item(curpos) IsNot Nothing AndAlso _TextControl.Paragraphs.GetItem(curpos) IsNot Nothing AndAlso curpos < _TextControl.TextChars.Count Then
                 Dim _rect As Rectangle = Me._TextControl.TextChars.Item(curpos).Bounds
@@ -70,6 +71,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
             ElseIf Me._TextControl.Images.Add(result, TXTextControl.HorizontalAlignment.Center, -1, ImageInsertionMode.DisplaceText) Then
                 Me._Document.SetDocumentDirty(True)
             End If
+            _FileImage = Nothing
         End If
         PerformImageCheck(result)
         Return result

@@ -360,6 +360,17 @@ Partial Friend Class FormTextEditor
 				Return
 			End If
 		End If
+
+		If e.KeyCode = Keys.Delete Then
+
+			If Me._TextControl.Selection.Length = 0 Then
+				Me.RemoveFieldIfCursorIsNear(Me._TextControl.Selection.Start)
+
+			ElseIf Me._TextControl.Selection.Length > 0 Then
+				Me.ExpandSelectionToCompleteTextField()
+
+			End If
+		End If
 	End Sub
 
 	Private Sub TextControl_ChartClicked(ByVal sender As Object, ByVal e As ChartEventArgs) Handles _TextControl.ChartClicked
@@ -447,7 +458,8 @@ Partial Friend Class FormTextEditor
 			End If
 		End If
 
-		Me._Document.Open(Me._Document.DocumentInfo.FileName, False)
+		Dim droppedFiles As String() = DirectCast(e.Data.GetData(DataFormats.FileDrop), [String]())
+		Me._Document.Open(droppedFiles(0), False)
 
 	End Sub
 
@@ -647,7 +659,7 @@ Partial Friend Class FormTextEditor
 
 
 		' In text-field-only mode, characters typed outside a field are swallowed. The early
-		' Return also skips the Backspace and Delete handling below.
+		' Return also skips the Backspace handling below.
 		If Me._Document.Runmode.IsTextfeldOnly Then
 			If Not IsNothing(Me._TextControl.TextFields.GetItem()) Then
 				e.Handled = False
@@ -672,17 +684,6 @@ Partial Friend Class FormTextEditor
 				End If
 			ElseIf GetTextControlCurrentSelection.Length > 0 Then
 				ExpandSelectionToCompleteTextField()
-
-			End If
-		End If
-
-		If e.KeyChar = Chr(Keys.Delete) Then
-
-			If Me._TextControl.Selection.Length = 0 Then
-				Me.RemoveFieldIfCursorIsNear(Me._TextControl.Selection.Start)
-
-			ElseIf Me._TextControl.Selection.Length > 0 Then
-				Me.ExpandSelectionToCompleteTextField()
 
 			End If
 		End If
@@ -752,9 +753,9 @@ Partial Friend Class FormTextEditor
 		End If
 
 		Dim ImageLinkFileId As String = ""
-		' A pasted image is cached and its ID goes into Image.Name. Without a clipboard image the
-		' name gets no cache ID.
-		If System.Windows.Forms.Clipboard.ContainsImage Then
+		' A pasted image is cached and its ID goes into Image.Name. Without a clipboard image, or
+		' for an image that InsertImage adds from a file, the name gets no cache ID.
+		If System.Windows.Forms.Clipboard.ContainsImage AndAlso e.Image IsNot _FileImage Then
 			ImageLinkFileId = Me._Document.CacheImage(System.Windows.Forms.Clipboard.GetImage())
 
 		End If

@@ -51,6 +51,10 @@ Partial Friend Class FormTextEditor
     ''' release the previous image; it stays allocated until it is disposed or collected.
     ''' </summary>
     Private _CacheBitmap As Bitmap
+    ''' <summary>
+    ''' The image that InsertImage is adding from a file; ImageCreated takes no clipboard image for it.
+    ''' </summary>
+    Private _FileImage As TXTextControl.Image
 
 #End Region
 

@@ -74,6 +74,11 @@ Public Class EinfuegenTests
         Klick(f, f.RibbonInsertFeld)
         Klick(f, f.RibbonInsertBieterFeld)
         Assert.Equal({"9[Datum]", "2000[]", "4000'.............................'"}, Felder(f))
+        ' A full stop typed at the date field leaves the field in place.
+        f.TextControl.Select(f.TextControl.TextFields.Cast(Of TextField).First(Function(t) t.ID = 9).Start, 0)
+        Dim onKeyPress = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        onKeyPress.Invoke(f.TextControl, New Object() {New KeyPressEventArgs("."c)})
+        Assert.Equal({"9[Datum]", "2000[]", "4000'.............................'"}, Felder(f))
     End Sub
 
     <Fact>
