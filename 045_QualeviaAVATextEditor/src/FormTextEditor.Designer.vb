@@ -1655,11 +1655,11 @@ Partial Class FormTextEditor
         Me._TextControl.HideSelection = False
         Me._TextControl.Location = New System.Drawing.Point(25, 25)
         Me._TextControl.Name = "_TextControl"
-        Me._TextControl.RulerBar = Me._rulerBarHor
+        Me._TextControl.RulerBar = Me._rulerBarVert
         Me._TextControl.Size = New System.Drawing.Size(1269, 475)
         Me._TextControl.StatusBar = Me._StatusBar
         Me._TextControl.TabIndex = 0
-        Me._TextControl.VerticalRulerBar = Me._rulerBarVert
+        Me._TextControl.VerticalRulerBar = Me._rulerBarHor
         '
         '_rulerBarHor
         '
