@@ -44,6 +44,7 @@ Partial Friend Class FormVerweisAuswahl
 
             Dim i As Integer = -1
             For Each clm As Column In Me.FlexAuswahl.Cols
+                i = -1
                 If dbfelder.Contains(UCase(clm.Name)) Then
                     clm.Visible = True
                     i = dbfelder.IndexOf(UCase(clm.Name))
@@ -60,7 +61,9 @@ Partial Friend Class FormVerweisAuswahl
             Next
             ' Moving each listed column to the end in turn leaves them in DBFELDER order.
             For Each DbFeldName As String In dbfelder
-                Me.FlexAuswahl.Cols.Move(Me.FlexAuswahl.Cols.IndexOf(DbFeldName), Me.FlexAuswahl.Cols.Count - 1)
+                If Me.FlexAuswahl.Cols.IndexOf(DbFeldName) > -1 Then
+                    Me.FlexAuswahl.Cols.Move(Me.FlexAuswahl.Cols.IndexOf(DbFeldName), Me.FlexAuswahl.Cols.Count - 1)
+                End If
             Next
             If dbfelder.Count > 0 Then
                 ' Puts the cursor on the first listed column.
