@@ -57,6 +57,7 @@ Friend Class FormVerweise
                 SetFlexLayout()
             End If
         End If
+        FormAuswahl.Dispose()
     End Sub
 
     Public Sub New()
@@ -81,7 +82,7 @@ Friend Class FormVerweise
                 ' taken from the suggestions finds a record.
                 FoundItems = From x In _Suggestions
                              Where _TextFelder.Verweise.GetSearchValue(BereichName, x) = Suggestion
-                If FoundItems IsNot Nothing Then
+                If FoundItems IsNot Nothing AndAlso FoundItems.Any() Then
                     ' Takes the first match when several records share the same search value.
                     NewSearchID = _TextFelder.Verweise.GetSearchID(BereichName, FoundItems.FirstOrDefault)
                     _TextFelder.Verweise.UpdateVerweis(BereichName, NewSearchID)
