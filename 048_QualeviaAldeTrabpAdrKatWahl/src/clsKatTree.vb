@@ -72,6 +72,7 @@ Public Class clsKatTree
             mvarUnterkategorie = myfrm.Unterkategorie
             mvarKatTreeChanged = myfrm.KatTreeChanged
         End If
+        myfrm.Dispose()
     End Function
 
 
