@@ -54,6 +54,7 @@ Public Class clsFlexCalcGridProps
                 Dim col As Integer = i
 
                 lMax = 0
+                nImg = 0
                 ' Row 0 user data holds the serialized clsColumnDataInfo. Only visible columns
                 ' whose info has Col = 2 are measured.
                 sStrData = _flex.GetUserData(0, col)
@@ -102,6 +103,7 @@ Public Class clsFlexCalcGridProps
             If Runtime.InteropServices.Marshal.IsComObject(oMeter) Then Runtime.InteropServices.Marshal.ReleaseComObject(oMeter)
             oMeter = Nothing
             Cursor.Current = Cursors.Default
+            oGr.Dispose()
         End Try
     End Sub
 
