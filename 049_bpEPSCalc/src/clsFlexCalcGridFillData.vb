@@ -216,9 +216,6 @@ Public Class clsFlexCalcGridFillData
 
           If sColKey <> "" Then
 
-            ' Runs before sText is filled for this cell, so it sees the empty string set above.
-            Call MakeVerticalBorders(AFlexCalcGrid, lRow, lCol, cellStyleNormal)
-
             If record.ContainsKey(sColKey.ToUpper) Then
 
               sText = GetDataFromRecord(record, sColKey)
@@ -249,6 +246,9 @@ Public Class clsFlexCalcGridFillData
               End If
 
             End If
+
+            ' Runs once sText is filled for this cell, so it sees the cell's border marker.
+            Call MakeVerticalBorders(AFlexCalcGrid, lRow, lCol, cellStyleNormal)
 
             Call WriteTextToCell(AFlexCalcGrid, sText, lRow, lCol)
 
@@ -408,8 +408,8 @@ Public Class clsFlexCalcGridFillData
     Dim styleExtension As String = AStyleName
     If (Not IsNothing(rn.Style)) Then
       styleExtension = String.Format("{0} {1}", rn.Style.Name, styleExtension)
-      ' The range already carries exactly this border style, so the caller stops.
-      If rn.Style.Name = AStyleName Then
+      ' The range already carries this border style, alone or combined, so the caller stops.
+      If rn.Style.Name = AStyleName OrElse rn.Style.Name.EndsWith(" " & AStyleName) Then
         shouldReturn = True
         Return
       End If
@@ -879,7 +879,7 @@ Public Class clsFlexCalcGridFillData
     ' A trailing "*" marks a sub-heading and "#" a bold row, both styled across the whole row.
     ' "@" starts the long-text border in column 2. The marker character is then cut from the
     ' text.
-    If InStr("*#@", Right(sText, 1)) > 0 Then
+    If sText <> "" AndAlso InStr("*#@", Right(sText, 1)) > 0 Then
 
       Select Case Right$(sText, 1)
 
@@ -1269,7 +1269,7 @@ Public Class clsFlexCalcGridFillData
 
     ' NachtragKz is shown as "X" when its value is above 0 and as empty otherwise.
     If AKey = "NachtragKz" Then
-      GetDataFromRecord = CStr(IIf((CInt(GetDataFromRecord) > 0), "X", ""))
+      GetDataFromRecord = CStr(IIf((GetDataFromRecord <> "" AndAlso CInt(GetDataFromRecord) > 0), "X", ""))
     End If
 
   End Function

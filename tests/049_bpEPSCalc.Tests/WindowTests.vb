@@ -13,6 +13,8 @@ Public Class WindowTests
     <Fact>
     Public Sub ShowsTheBiddersWithCalculatedSumsAndColours()
         Using cmp As New Comparison()
+            ' The heading row has no NachtragKz.
+            Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(cmp.Param.DataDBName, "UPDATE TabEPS SET NachtragKz = NULL WHERE ID = 1")
             cmp.Open()
             cmp.OnForm(Sub()
                            Dim g = cmp.Grid
@@ -43,6 +45,7 @@ Public Class WindowTests
                            Assert.Equal(Drawing.Color.Blue.ToArgb(), g.GetCellStyle(2, g.Cols("F13").Index).BackColor.ToArgb())
                            Assert.Equal("Bkdn", g.GetCellStyle(1, 2).Name)
                            Assert.True(g.GetCellStyle(1, 2).Font.Bold)
+                           Assert.Equal("", CStr(g(1, g.Cols("NachtragKz").Index)))
                        End Sub)
         End Using
     End Sub
