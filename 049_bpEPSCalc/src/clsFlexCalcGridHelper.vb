@@ -162,13 +162,15 @@ Public Class clsFlexCalcGridHelper
 	Private Sub MakeCellBold(ByVal AFlex As FlexCalcGrid, ByVal ARow As Integer, ByVal ACol As Integer)
 
 		' Each grid has one shared "Bold" style. Its font is rebuilt from the grid's current font
-		' on every call, which changes every cell using it.
+		' when it no longer matches, which changes every cell using it.
 		Dim BoldStyle As CellStyle = AFlex.Styles("Bold")
 		If IsNothing(BoldStyle) Then
 			BoldStyle = AFlex.Styles.Add("Bold")
 		End If
 
-		BoldStyle.Font = New Font(AFlex.Font.Name, AFlex.Font.Size, FontStyle.Bold)
+		If IsNothing(BoldStyle.Font) OrElse Not BoldStyle.Font.Bold OrElse BoldStyle.Font.Name <> AFlex.Font.Name OrElse BoldStyle.Font.Size <> AFlex.Font.Size Then
+			BoldStyle.Font = New Font(AFlex.Font.Name, AFlex.Font.Size, FontStyle.Bold)
+		End If
 		AFlex.SetCellStyle(ARow, ACol, BoldStyle)
 	End Sub
 
