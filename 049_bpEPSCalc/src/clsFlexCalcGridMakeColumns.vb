@@ -710,9 +710,9 @@ Public Class clsFlexCalcGridMakeColumns
             If (.bNotizNr Or .bNotizhinweis) Then
                 nAktBieterCol = nAktBieterCol + 1
                 sF = Trim(Str(BidderColFieldIndex(TColumnKind.ColumnNotiz, nI)))
-                ' When nI equals nMittelBieter the note column gets no header and, in the
-                ' horizontal layout, is hidden.
-                If nI <> _Sender.EPSCalcParam.nMittelBieter Then
+                ' For the mean bidder (nI = nMittelBieter - 1) the note column gets no header
+                ' and, in the horizontal layout, is hidden.
+                If nI <> _Sender.EPSCalcParam.nMittelBieter - 1 Then
                     sHeader = "Notiz "
                     If Not .bVertikal Then
                         sHeader = String.Format(" ({0}){1}Notiz", snI, vbLf)
@@ -725,7 +725,7 @@ Public Class clsFlexCalcGridMakeColumns
 
                 Call _FlexHelper.SetFlexCol(AFlexCalcGrid, New clsFlexCalcGridHelper.clsSetFlexColParams(nAktBieterCol, sgColWidth(15), 40, sHeader, "F" & sF, GetType(String), False, True, 1, "", TColumnKind.None, TBidderKind.None, Nothing))
 
-                If nI = _Sender.EPSCalcParam.nMittelBieter And Not .bVertikal Then
+                If nI = _Sender.EPSCalcParam.nMittelBieter - 1 And Not .bVertikal Then
                     AFlexCalcGrid.Cols(nAktBieterCol).Visible = False
                 End If
 
