@@ -223,7 +223,10 @@ Public Class clsFormelTemplateResolver
                 For Each sValue As String In RefValue
                     If sValue.Contains(":") Then
                         Dim ldelimit() As String = Split(sValue, ":")
-                        sResult = GetAddressRange(ldelimit, LCol)
+                        Dim sRangeAdr As String = GetAddressRange(ldelimit, LCol)
+                        If Not String.IsNullOrEmpty(sRangeAdr) Then
+                            sResult = If(String.IsNullOrEmpty(sResult), sRangeAdr, sResult & "," & sRangeAdr)
+                        End If
                     Else
                         Dim AdressChNr As String = FindAddress(sValue, LCol)
                         If Not String.IsNullOrEmpty(AdressChNr) Then
@@ -297,7 +300,7 @@ Public Class clsFormelTemplateResolver
         Catch ex As Exception
 
         End Try
-        Return lst
+        Return If(lst, New List(Of Hashtable))
     End Function
 #End Region
 
