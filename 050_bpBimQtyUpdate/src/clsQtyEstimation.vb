@@ -384,7 +384,7 @@ Public Class clsQtyEstimation
             ' This first turns every #A into §A, then puts this item's new value in as text.
             ' Example: "#A12*2" with MasAdr 12 and value 3.5 becomes "3.5*2". Other §A addresses
             ' are resolved through DoOnGetExternalObject.
-            LRechenText = LBaseTabMassen.RechenText.Replace("#A", "§A").Replace("§A" & AItem.MasAdr, AItem.Value.ToString)
+            LRechenText = System.Text.RegularExpressions.Regex.Replace(LBaseTabMassen.RechenText.Replace("#A", "§A"), System.Text.RegularExpressions.Regex.Escape("§A" & AItem.MasAdr) & "(?!\w)", AItem.Value.ToString.Replace("$", "$$"))
 
             LQty = EvalEngine.Parse(LRechenText).Evaluate
 

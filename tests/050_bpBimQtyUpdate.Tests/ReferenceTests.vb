@@ -44,4 +44,14 @@ Public Class ReferenceTests
         Assert.True(Apply("101|158|3" & Chr(158) & "101|158|3" & Chr(158) & "102|7|"))
         Assert.Equal({6.0, 1.0}, Rows("SELECT ZlSum FROM TabMassen WHERE IdVon = 20 ORDER BY MasZl").Select(Function(r) CDbl(r("ZLSUM"))))
     End Sub
+
+    <Fact>
+    Public Sub ANewValueForAddress1LeavesAddress12Alone()
+        Head(20)
+        Line(20, 1, "3", 3, "12")
+        Line(20, 2, "#A12*2", 6)
+        Line(20, 3, "#A1+1", 0)
+        Assert.True(Apply("100|1|5" & Chr(158)))
+        Assert.Equal({3.0, 6.0, 6.0}, Rows("SELECT ZlSum FROM TabMassen WHERE IdVon = 20 ORDER BY MasZl").Select(Function(r) CDbl(r("ZLSUM"))))
+    End Sub
 End Class
