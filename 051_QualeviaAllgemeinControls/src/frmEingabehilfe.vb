@@ -213,11 +213,14 @@ Class frmEingabehilfe
         If e.KeyValue >= Keys.D0 And e.KeyValue <= Keys.D9 Then
             RaiseEvent _NumberClicked(Chr(e.KeyValue).ToString)
         End If
-        If e.KeyValue = 43 Or e.KeyValue = 45 Then
-            RaiseEvent _PlusMinusClicked(Chr(e.KeyValue).ToString)
+        If e.KeyCode = Keys.Add Or e.KeyCode = Keys.Oemplus Then
+            RaiseEvent _PlusMinusClicked("+")
         End If
-        If e.KeyValue = 44 Then
-            RaiseEvent _KommaClicked(Chr(e.KeyValue).ToString)
+        If e.KeyCode = Keys.Subtract Or e.KeyCode = Keys.OemMinus Then
+            RaiseEvent _PlusMinusClicked("-")
+        End If
+        If e.KeyCode = Keys.Oemcomma Then
+            RaiseEvent _KommaClicked(",")
         End If
         If e.KeyCode = Keys.Back Then
             RaiseEvent _BackClicked()
