@@ -18,6 +18,8 @@ Public Class FormDBDBrowser
     Private _OutGaebUrl As String = ""
     Private _InGaebUrl As String = ""
     Private _StartUrl As String = ""
+    Private _PendingAbort As Boolean = False
+    Private ReadOnly _AbortLock As New Object
 
     Public Property ReturnString As String = ""
 
@@ -65,14 +67,12 @@ Public Class FormDBDBrowser
         Try
             WS.Login(_ParentClass.DBD_UserName, _ParentClass.DBD_UserPassWD, _ParentClass.DBD_ApplID, _ParentClass.DBD_ForceLogin, _SessionId, _StatusKey, _StatusMessage)
         Catch gen As Exception
-            DialogResult = DialogResult.Abort
-            ReturnString = gen.Message
-            Close()
+            AbortDialog(gen.Message)
             Exit Sub
         End Try
-        WS.Clear(_SessionId)
 
         Try
+            WS.Clear(_SessionId)
 
             ' These are passed to Edit as "Yes"/"No" strings. MengeAnUnvollNull becomes "Yes" only
             ' when an existing text is uploaded.
@@ -95,14 +95,29 @@ Public Class FormDBDBrowser
             WS.Edit(_SessionId, _ParentClass.sOKExitUrl, _ParentClass.sCancelExitUrl, _RefRepItems, _SumSubItems, MengeAnUnvollNull, EPKurzTextAnUnvollNull, _StartUrl)
             SetUrl(_StartUrl)
         Catch gen As Exception
-            DialogResult = DialogResult.Abort
-            ReturnString = gen.Message
-            Try
-                Close()
-            Catch
-            End Try
+            AbortDialog(gen.Message)
             Exit Sub
         End Try
+
+    End Sub
+
+    Private Sub AbortDialog(ByVal Message As String)
+
+        ReturnString = Message
+        SyncLock _AbortLock
+            If IsHandleCreated Then
+                BeginInvoke(New MethodInvoker(AddressOf CloseAborted))
+            Else
+                _PendingAbort = True
+            End If
+        End SyncLock
+
+    End Sub
+
+    Private Sub CloseAborted()
+
+        DialogResult = DialogResult.Abort
+        Close()
 
     End Sub
 
@@ -188,8 +203,9 @@ Public Class FormDBDBrowser
         writer.Flush()
         'Send the file
         request.ContentLength = postData.Length
-        Dim requestStream As System.IO.Stream = request.GetRequestStream()
-        postData.WriteTo(requestStream)
+        Using requestStream As System.IO.Stream = request.GetRequestStream()
+            postData.WriteTo(requestStream)
+        End Using
         postData.Close()
         Dim objHWR As System.Net.HttpWebResponse
         ' A non-success status makes GetResponse throw a WebException, which reaches the caller's
@@ -228,6 +244,10 @@ Public Class FormDBDBrowser
 
             ReturnString = ex.Message
             Return ""
+        Finally
+            If objHWR IsNot Nothing Then
+                objHWR.Close()
+            End If
         End Try
 
     End Function
@@ -252,6 +272,11 @@ Public Class FormDBDBrowser
             WS.Dispose()
             DialogResult = DialogResult.OK
             Close()
+        ElseIf _ParentClass.sCancelExitUrl = e.Url.ToString Then
+            WS.Logout(_SessionId)
+            WS.Dispose()
+            DialogResult = DialogResult.Cancel
+            Close()
         End If
 
         Text = WebBrowser1.Document.Title
@@ -259,6 +284,13 @@ Public Class FormDBDBrowser
     End Sub
 
     Private Sub FormDBDBrowser_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+
+        SyncLock _AbortLock
+            If _PendingAbort Then
+                _PendingAbort = False
+                CloseAborted()
+            End If
+        End SyncLock
 
     End Sub
 
