@@ -86,7 +86,7 @@ Partial Public Class frmCreateProjekt
                 If bOhneFrage Then
                     typ = MsgBoxResult.Yes
                 Else
-                    If .lProjID < 0 Or CStr(Me.Axbp_Projekt1.Tag) = "NEU" Then
+                    If .lProjID <= 0 Or CStr(Me.Axbp_Projekt1.Tag) = "NEU" Then
                         typ = MsgBox(Trt("Neues Projekt speichern?"), MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel + MsgBoxStyle.SystemModal, _
                                 Trt("Projekt speichern"))
                     Else
@@ -102,7 +102,9 @@ Partial Public Class frmCreateProjekt
 
                 Select Case typ
                     Case MsgBoxResult.Yes
-                        If .bSave() = True Then
+                        Dim bGespeichert As Boolean = False
+                        bGespeichert = .bSave()
+                        If bGespeichert = True Then
 
                             If bNeuangelegt = True Then
 
