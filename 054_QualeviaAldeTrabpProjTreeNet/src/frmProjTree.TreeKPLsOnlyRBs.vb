@@ -81,16 +81,17 @@ Partial Public Class frmProjTree
                         End If
 
                         oldprojnr = projNr
-                        ' Storing the bare project number makes the next check see the first
-                        ' standard of this project as a new group.
-                        oldPrDinName = projNr
+                        ' Cleared, so the next check sees the first standard of this project as a
+                        ' new group, also when its name is empty.
+                        oldPrDinName = ""
                     End If
                 End If
 
                 ' The group key is the project number joined to the standard name, for example
                 ' "P100" & "DIN93" gives "P100DIN93". It is compared with oldPrDinName, which was
-                ' last set to the bare project number or to such a key.
-                If oldPrDinName <> oneRow("PROJEKTNR".ToUpper).ToString & oneRow("BKBNETNACHLBODERDIN".ToUpper).ToString Then
+                ' cleared for the project last shown or set to such a key; rows of a project not
+                ' shown get no standard row.
+                If oldprojnr = oneRow("PROJEKTNR".ToUpper).ToString AndAlso oldPrDinName <> oneRow("PROJEKTNR".ToUpper).ToString & oneRow("BKBNETNACHLBODERDIN".ToUpper).ToString Then
 
                     'macht mher sinn, den USER über das BP3KS abzufragen
                     If UserHatLeseBerechtigungFromDic("PR", oneRow("PROJEKTNR".ToUpper).ToString & ".BP3KS", Nothing, False) Then

@@ -139,14 +139,15 @@ Partial Public Class frmProjTree
                     '*********************************************************************************
 
                     strNextProjNr = strPrjNr
-                    ' Setting this to the bare project number forces the group check for the first
-                    ' group of the new project. For example, "P1" never equals "P1DIN06".
+                    ' The group check below always runs on the row that adds a new project, so its
+                    ' first group is added even when the group name is empty.
                     strNextKstNameNeu = strPrjNr
                 End If
 
                 ' A DBNull group converts to "" here, matching the empty strKstGruppe used when
                 ' the key is stored.
-                If strNextKstNameNeu <> ht("PROJEKTNR".ToUpper).ToString & ht("BKBNETNACHLBODERDIN".ToUpper).ToString Then
+                If strNextProjNr = ht("PROJEKTNR".ToUpper).ToString AndAlso
+                   (bAnzeigeMöglichProj OrElse strNextKstNameNeu <> ht("PROJEKTNR".ToUpper).ToString & ht("BKBNETNACHLBODERDIN".ToUpper).ToString) Then
                     bAnzeigeMöglichKst = UserHatLeseBerechtigungFromDic("KS", ht("PROJEKTNR".ToUpper).ToString & ".BP3KS", Nothing, False)
                 End If
 
