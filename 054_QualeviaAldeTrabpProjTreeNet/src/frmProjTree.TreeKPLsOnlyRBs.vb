@@ -141,7 +141,7 @@ Partial Public Class frmProjTree
                     End If
                 End If
 
-                If UserHatLeseBerechtigungFromDic("PR", oneRow("PROJEKTNR".ToUpper).ToString, Nothing, False) Then
+                If UserHatLeseBerechtigungFromDic("PR", oneRow("PROJEKTNR".ToUpper).ToString, Nothing, False) AndAlso UserHatLeseBerechtigungFromDic("PR", oneRow("PROJEKTNR".ToUpper).ToString & ".BP3KS", Nothing, False) Then
                     Dim projid As Integer = oneRow("PROJEKTID".ToUpper)
                     Dim projNr As String = oneRow("PROJEKTNR".ToUpper).ToString
                     Dim projBez As String = ""
