@@ -127,6 +127,7 @@ Partial Public Class frmProjTree
                             C1FlexGrid1(C1FlexGrid1.Rows.Count - 1, treeColumnInGrid) = strPrjNr & "   " & strProjbez
                             C1FlexGrid1.Rows(C1FlexGrid1.Rows.Count - 1).UserData = "PR" & intPrjID
                             C1FlexGrid1.SetCellImage(C1FlexGrid1.Rows.Count - 1, treeColumnInGrid, Me.ImageList1.Images(4))
+                            rowPrjInGrid = C1FlexGrid1.Rows.Count - 1
                         Else
                             Dim snode As Node = row.Node.AddNode(NodeTypeEnum.LastChild, strPrjNr & "   " & strProjbez)
                             snode.Row.UserData = "PR" & intPrjID

@@ -54,6 +54,7 @@ Partial Public Class frmProjTree
             sList = Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(myBaseProjekt.FullDatabaseName, mySelect)
 
             Dim lastProNr As String = ""
+            Dim projectShown As Boolean = False
             For Each sHash As Hashtable In sList
 
                 ' A project entry is created once per run of rows with the same ProNr, and only if
@@ -64,6 +65,7 @@ Partial Public Class frmProjTree
                     Dim pathBool As Boolean = False
                     Dim pathAdd As String = sHash("PROJEKTNR".ToUpper()).ToString
                     userNeedsRightToSeeItem = modUserVerwLoginNET.UserHatLeseBerechtigungFromDic("PR", pathAdd, Nothing, pathBool)
+                    projectShown = userNeedsRightToSeeItem
 
                     If userNeedsRightToSeeItem = True Then
 
@@ -141,14 +143,14 @@ Partial Public Class frmProjTree
                         actProKosTyp = sHash("LVHEADERPROKOSTYP".ToUpper())
                     End If
 
-                    If addProjectName = False Then
+                    If addProjectName = False AndAlso projectShown Then
                         ' The LV goes under the last root node of the tree view. This holds only
                         ' because the rows are sorted and its project node was added just before.
                         Dim myNode1 As TreeNode = TreeAuswahl.Nodes(TreeAuswahl.Nodes.Count - 1).Nodes.Add("LV" & actLVID, actLVNr & "   " & actLVBez, 6, 5)
                         myNode1.Tag = "LV" & CStr(actLVID)
                     End If
 
-                    If addLVName = False Then
+                    If addLVName = False AndAlso projectShown Then
                         C1FlexGrid1.Rows.AddNode(1)
                         C1FlexGrid1(C1FlexGrid1.Rows.Count - 1, treeColumnInGrid) = actLVNr & "   " & actLVBez
                         C1FlexGrid1.Rows(C1FlexGrid1.Rows.Count - 1).UserData = "LV" & CStr(actLVID)
@@ -210,6 +212,7 @@ Partial Public Class frmProjTree
             sList = Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(myBaseProjekt.FullDatabaseName, mySelect)
 
             Dim lastProNr As String = ""
+            Dim projectShown As Boolean = False
             For Each sHash As Hashtable In sList
 
                 If lastProNr <> sHash("PROJEKTNR".ToUpper()).ToString Then
@@ -218,6 +221,7 @@ Partial Public Class frmProjTree
                     Dim pathBool As Boolean = False
                     Dim pathAdd As String = sHash("PROJEKTNR".ToUpper()).ToString
                     userNeedsRightToSeeItem = modUserVerwLoginNET.UserHatLeseBerechtigungFromDic("PR", pathAdd, Nothing, pathBool)
+                    projectShown = userNeedsRightToSeeItem
 
                     If userNeedsRightToSeeItem = True Then
 
@@ -267,6 +271,7 @@ Partial Public Class frmProjTree
                                 C1FlexGrid1(C1FlexGrid1.Rows.Count - 1, treeColumnInGrid) = actProNr & "   " & actProBez
                                 C1FlexGrid1.Rows(C1FlexGrid1.Rows.Count - 1).UserData = "PR" & CStr(actProID)
                                 C1FlexGrid1.SetCellImage(C1FlexGrid1.Rows.Count - 1, treeColumnInGrid, ImageList1.Images(4))
+                                lastStruktureRow = C1FlexGrid1.Rows.Count - 1
                             Else
                                 Dim ZeilenIndexStrut As C1.Win.C1FlexGrid.Node = ZeilenIndex.Node.AddNode(NodeTypeEnum.LastChild, actProNr & "   " & actProBez)
                                 ZeilenIndexStrut.Row.UserData = "PR" & CStr(actProID)
@@ -320,15 +325,15 @@ Partial Public Class frmProjTree
                         actProKosTyp = sHash("LVHEADERPROKOSTYP".ToUpper())
                     End If
 
-                    If addProjectName = False Then
+                    If addProjectName = False AndAlso projectShown Then
                         Dim myNode1 As TreeNode = TreeAuswahl.Nodes(TreeAuswahl.Nodes.Count - 1).Nodes.Add("LV" & actLVID, actLVNr & "   " & actLVBez, 6, 5)
                         myNode1.Tag = "LV" & CStr(actLVID)
                     End If
 
-                    If addLVName = False Then
+                    If addLVName = False AndAlso projectShown Then
 
                         Dim zeileIndex As Integer = lastStruktureRow
-                        ' lastStruktureRow is set only in the structure branch. It starts at 0.
+                        ' lastStruktureRow is set for every added project row. It starts at 0.
                         Dim ZeilenIndexStrut As C1.Win.C1FlexGrid.Node = C1FlexGrid1.Rows(zeileIndex).Node.AddNode(NodeTypeEnum.LastChild, actLVNr & "   " & actLVBez)
                         C1FlexGrid1.Rows(ZeilenIndexStrut.Row.Index).UserData = "LV" & CStr(actLVID)
                         Dim myImg As Image = getLVImage(actLVStatus, actRP_SZ, actProKosTyp)
