@@ -329,9 +329,9 @@ Partial Public Class frmProjTree
                 End If
             End If
 
-            dlgProjFilt.Dispose()
-            dlgProjFilt = Nothing
         End If
+        dlgProjFilt.Dispose()
+        dlgProjFilt = Nothing
     End Sub
 #End Region
 
