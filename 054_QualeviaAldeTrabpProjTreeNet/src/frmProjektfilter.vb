@@ -129,6 +129,7 @@ Public Class frmProjektfilter
         Else
             chkAbgeschlosseneProsAusbleneden.Checked = False
         End If
+        mvarChkAbgeschlosseneProjekteAusblendenChanged = False
 
     End Sub
 
