@@ -46,6 +46,7 @@ Public Class clsStrukturIdReturn
                 MsgBox("Keine Projektstruktur vorhanden.", vbSystemModal, "Hinweis")
             End If
             ' False only when Fill_Struktur fails.
+            frm.Dispose()
             Return False
         End If
 
@@ -61,6 +62,7 @@ Public Class clsStrukturIdReturn
             Me.StrukturBezeichnung = frm.StrukturBezeichnung
             Me.OK_Pressed = frm.OK_Pressed
         End If
+        frm.Dispose()
 
         ' True means the dialog was shown, not that the user confirmed, so callers must check
         ' OK_Pressed.
