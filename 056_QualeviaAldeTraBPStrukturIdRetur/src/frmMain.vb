@@ -204,7 +204,7 @@ Public Class frmMain
     Private Sub cmdCancel_Click(sender As Object, e As System.EventArgs) Handles cmdCancel.Click
 
         Me.Tag = "CANCEL"
-        OK_Pressed = True
+        OK_Pressed = False
         Me.Close()
     End Sub
 
