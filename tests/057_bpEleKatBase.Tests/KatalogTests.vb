@@ -135,6 +135,26 @@ Public Class KatalogTests
         Assert.Equal(21.0, TestSetup.Child(loadedHead, "E1C2").Preis)
     End Sub
 
+    ''' <summary>
+    ''' After an import, an element without positions gets a placeholder position, which goes again
+    ''' once the element has a position of its own.
+    ''' </summary>
+    <Fact>
+    Public Sub AnEmptyElementHoldsAPlaceholderUntilItHasAPosition()
+        Dim kat As ClassElementKatalog = TestSetup.Loaded()
+        Dim element As ClassInnerElement = Nothing
+        Dim head As ClassInnerItem = Sample(kat, element).ParentItem
+        Dim empty As New ClassInnerElement With {.Nummer = "E2", .Kurztext = "Decke", .Typ = ClassElementSubTyp.GrobElement}
+        kat.AddNewObjectToKatalog(head, Nothing, empty)
+        kat.FixEmptyElements(head)
+        Assert.Equal({"E2_POS"}, empty.Children.Select(Function(c) c.Nummer))
+        Assert.Equal({"P1", "P2"}, element.Children.Select(Function(c) c.Nummer))
+
+        kat.AddNewObjectToKatalog(empty, Nothing, New ClassInnerPosition With {.Nummer = "P3", .Kurztext = "Filigrandecke"})
+        kat.FixEmptyElements(head)
+        Assert.Equal({"P3"}, empty.Children.Select(Function(c) c.Nummer))
+    End Sub
+
     <Fact>
     Public Sub ElementsHandedOnAsXmlComeBackWithTheirTree()
         Dim kat As ClassElementKatalog = TestSetup.Loaded()

@@ -135,14 +135,14 @@ Public Class ClassElementKatalog
 	''' </summary>
 	''' <param name="xml">XElement das zu deserialisieren ist.</param>
 	Public Sub DeserializeElementeFromXml(ByVal xml As XElement)
-		' Any error ends the import silently. Items read before the error stay attached and
-		' cached.
+		' Any error ends the import and is passed on to the caller. Items read before the error
+		' stay attached and cached.
 		Try
 			For Each xItem As XElement In xml.Elements
 				Call DeserializeSubElementFromXml(xItem, _StartElement)
 			Next
 		Catch ex As Exception
-			Exit Sub
+			Throw
 		End Try
 	End Sub
 
@@ -156,7 +156,7 @@ Public Class ClassElementKatalog
 			xmlele = XElement.Parse(xmlstring)
 			Call DeserializeElementeFromXml(xmlele)
 		Catch ex As Exception
-			Exit Sub
+			Throw
 		End Try
 	End Sub
 
@@ -465,6 +465,7 @@ Public Class ClassElementKatalog
 		End Get
 		Set(value As ClassContainer)
 			_StartElementStruktur = value
+			If value IsNot Nothing AndAlso value.Item IsNot Nothing Then _StartElement = value.Item
 		End Set
 	End Property
 
@@ -1109,8 +1110,7 @@ Public Class ClassElementKatalog
 					posEle.Typ = ClassElementTyp.Position
 					posEle.Bereich = _Element.Bereich
 
-					' Stored under its number here, and under its GUID by AddElementToCache below.
-					ElementCache.Add(posEle, posEle.Nummer)
+					' Stored under its GUID by AddElementToCache below.
 					eleStruk = New ClassContainer()
 					eleStruk.Item = posEle
 					eleStruk.Menge = 1
@@ -1121,7 +1121,7 @@ Public Class ClassElementKatalog
 				End If
 			End If
 		Else
-			For Each ele As ClassContainer In _Element.Children
+			For Each ele As ClassContainer In New List(Of ClassContainer)(_Element.Children)
 				' Positions are not descended into.
 				If TypeOf ele.Item Is ClassInnerPosition Then
 					If ele.Nummer = _Element.Nummer.ToString & "_POS" AndAlso _Element.Children.Count > 1 Then
