@@ -51,6 +51,8 @@ Public Class ClassSiradosMDIImport
 
   Public Sub CreateElementsFromMDIFile(ByRef ElementCache As Collection, ByVal filename As String, ByVal mySiradosHeader As ClassSiradosHeader, ByVal bASCII As Boolean, ByRef myWorkVar As ClassLBWorkVaris)
     Dim itemid As Long
+    Dim str As System.IO.StreamReader = Nothing
+    Dim strD As System.IO.StreamReader = Nothing
     ' Any exception, such as a non-numeric price or level, stops reading without notice. Items
     ' added so far stay in ElementCache.
     Try
@@ -60,8 +62,8 @@ Public Class ClassSiradosMDIImport
       myWorkVar.KalkPreisVorhanden = False
       myWorkVar.VonMittelBisPreisVorhanden = False
 
-      Dim str As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(850))
-      Dim strD As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(1252))
+      str = New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(850))
+      strD = New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding(1252))
       Dim myWF As New ClassWorkingFunctions
       Dim sText As String
       With Me
@@ -216,11 +218,14 @@ Public Class ClassSiradosMDIImport
           End If
 
         Loop
-        myStreamReader.Close()
 
       End With
     Catch ex As Exception
 
+    Finally
+      ' Both readers are closed, the one not read as well, also when reading stopped on an error.
+      If str IsNot Nothing Then str.Close()
+      If strD IsNot Nothing Then strD.Close()
     End Try
 
   End Sub

@@ -208,9 +208,10 @@ Public Class ClassSiradosMDIImport
                     End If
                 End If
             Loop
-            Tx.Close()
         Catch ex As Exception
 
+        Finally
+            If Tx IsNot Nothing Then Tx.Close()
         End Try
     End Sub
 
@@ -264,6 +265,7 @@ Public Class ClassSiradosMDIImport
         Dim grNr As IEnumerable(Of Linq.IGrouping(Of String, ClassInnerItem)) = listPositions.GroupBy(Function(x) Mid(x.Nummer, 2, 3))
         Dim tx As String = ""
         For Each gr As Linq.IGrouping(Of String, ClassInnerItem) In grNr
+            tx = ""
             Dim db As New ClassElementKatalog_DB_Texte
             db.SetDBName(gr.Key & "_" & stammQuelle)
             If IO.File.Exists(db.FullDatabaseName) Then
