@@ -109,9 +109,8 @@ Public Class FormSiradosMDIImport
                 eigene.Nummer = "0"
                 eigene.Typ = ClassElementTyp.Katalog
 
-                ' The stored elements are deleted before the import runs. The rebuilt catalog is
-                ' only written back at SaveElementeToDB.
-                _ElementKatalog.DeleteAllElementeFromDb()
+                ' The stored elements are deleted only after the import has run, right before the
+                ' rebuilt catalog is written back at SaveElementeToDB.
 
 
             Else
@@ -176,6 +175,9 @@ Public Class FormSiradosMDIImport
             mdiImport.GetStammtexteForAllElements(_ElementKatalog.CreateElementCacheByNumber, TextBoxStamm.Text)
             _ElementKatalog.CreateElementCache(_ElementKatalog.StartElement)
             _ElementKatalog.CreateContainerCache()
+            If RadioButtonUeberschreiben2.Checked Then
+                _ElementKatalog.DeleteAllElementeFromDb()
+            End If
             _ElementKatalog.SaveElementeToDB()
 
             Me.DialogResult = DialogResult.OK
