@@ -55,7 +55,7 @@ Public Class ClassWorkingFunctions
 
     Dim ResColl As Collection
     ' Without any higher SelNr, the result is dVonSelNr + 1.
-    ResColl = GetObjectResultColl(sPfadDatei, GetType(cBaseTEXTE), "SELNR > " & dVonSelNr, "SelNr", Nothing, Nothing)
+    ResColl = GetObjectResultColl(sPfadDatei, GetType(cBaseTEXTE), "SELNR > " & dVonSelNr.ToString(System.Globalization.CultureInfo.InvariantCulture), "SelNr", Nothing, Nothing)
     If ResColl.Count > 0 Then
       For Each oTxt As cBaseTEXTE In ResColl
         NextSelNr = oTxt.SelNr

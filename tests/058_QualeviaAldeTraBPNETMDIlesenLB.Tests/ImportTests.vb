@@ -65,6 +65,11 @@ Public Class ImportTests
         Assert.Equal("331", Rows(file, "SELECT * FROM TEXTE WHERE [Key] = '012.001.0.010'").Single()("DINNRNEU06"))
         Assert.Equal(8, Rows(file, "SELECT * FROM Preise").Count)
 
+        ' A locked row stays, and the update is added after it, also where its SelNr has decimals.
+        Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(file, "UPDATE TEXTE SET NoUpdate = -1, SelNr = 2.5 WHERE [Key] = '012.001.0.010'")
+        Assert.Equal({"Ende MDI Einlesen: Mauerarbeiten"}, Import({"Mauerarbeiten.MDI"}, ascii:=True, update:=True))
+        Assert.Equal({"2,5|-1", "2,51|0"}, Rows(file, "SELECT * FROM TEXTE WHERE [Key] = '012.001.0.010' ORDER BY SelNr").Select(Function(row) CDbl(row("SELNR")) & "|" & row("NOUPDATE")))
+
         Import({"Mauerarbeiten.MDI"}, ascii:=True, update:=False)
 
         Assert.Equal(2, Rows(file, "SELECT * FROM TEXTE WHERE PosKZ = 'N'").Count)
