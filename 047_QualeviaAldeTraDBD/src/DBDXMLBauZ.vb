@@ -116,10 +116,11 @@ Imports System.Xml
         If RahmenLV_In(parRahmenLVNr, parRahmenLVName, "") = False Then Return False
 
         If RahmenLV_Edit() = True Then
-            ' RahmenLV_Out and RahmenLV_GetLBs return "" after a failure, and
-            ' FillRahmenVertrag still receives that value; LoadXml throws an XmlException on
-            ' "", so such failures surface as exceptions, not as False.
+            ' RahmenLV_Out and RahmenLV_GetLBs return "" after a failure; an empty contract
+            ' read-out ends the call with False, while the GetLBs result is still passed on
+            ' to FillRahmenVertrag.
             locRahmenvertragOutXML = RahmenLV_Out()
+            If locRahmenvertragOutXML = "" Then Return False
             locRahmenvertragGetLBsXML = RahmenLV_GetLBs()
             Call Me.FillRahmenVertrag(locRahmenvertragOutXML, locRahmenvertragGetLBsXML)
         Else
@@ -154,6 +155,7 @@ Imports System.Xml
 
         If RahmenLV_Edit() = True Then
             locRahmenvertragOutXML = RahmenLV_Out()
+            If locRahmenvertragOutXML = "" Then Return False
             locRahmenvertragGetLBsXML = RahmenLV_GetLBs()
             Call Me.FillRahmenVertrag(locRahmenvertragOutXML, locRahmenvertragGetLBsXML)
         Else
@@ -226,10 +228,10 @@ Imports System.Xml
                         Exit For
                     End If
                 Next
-                ' KatalogAktuell is not reset here. It keeps whatever this instance held
-                ' before, so the function can still return True with an earlier catalogue, or
-                ' False if none was set.
+                ' KatalogAktuell is reset when no catalogue matches, so the function returns
+                ' False.
                 If Not locFound Then
+                    KatalogAktuell = Nothing
                     MsgBox("STLB-BauZ Version: '" & BauZ_Name & "' mit der dieser Rahmenvertrag erstellt wurde ist nicht mehr installiert!!! Rahmenvertrag kann nicht mehr bearbeitet werden.", _
                         MsgBoxStyle.Information, "eltaVex")
                 End If
@@ -243,6 +245,7 @@ Imports System.Xml
                 Dim hIcon As IntPtr = locSymbol.GetHicon()
                 locIcon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
                 DestroyIcon(hIcon)
+                locSymbol.Dispose()
                 myForm.Icon = locIcon
                 ' Fill the combobox with the available DBD-catalogs
                 For Each loc_Katalog In locKatalogs.Items
@@ -259,6 +262,8 @@ Imports System.Xml
                     ' don't do anything if user canceled
                     KatalogAktuell = Nothing
                 End If
+                myForm.Dispose()
+                locIcon.Dispose()
                 myForm = Nothing
             End If
         End If
@@ -299,6 +304,7 @@ Imports System.Xml
         ' Unlike RahmenVertragNeu, no RahmenLV_Edit step runs here; the contract is only
         ' loaded so the service has it while the user edits the positions.
         locRahmenvertragOutXML = RahmenLV_Out()
+        If locRahmenvertragOutXML = "" Then Return False
         locRahmenvertragGetLBsXML = RahmenLV_GetLBs()
         Call Me.FillRahmenVertrag(locRahmenvertragOutXML, locRahmenvertragGetLBsXML)
 
@@ -339,6 +345,7 @@ Imports System.Xml
         If RahmenLV_In(parRahmenLVNr, parRahmenLVName, parRahmenLVDBDStr) = False Then Return False
 
         locRahmenvertragOutXML = RahmenLV_Out()
+        If locRahmenvertragOutXML = "" Then Return False
         locRahmenvertragGetLBsXML = RahmenLV_GetLBs()
         Call Me.FillRahmenVertrag(locRahmenvertragOutXML, locRahmenvertragGetLBsXML)
 
@@ -533,10 +540,10 @@ Imports System.Xml
         locRequestData = "<?xml version=""1.0"" encoding=""UTF-8"" ?>"
         locRequestData = locRequestData.ToString & "<Request xmlns=""http://www.dbd.de/ProcessXML-BauZ"">"
         locRequestData = locRequestData.ToString & "<RahmenLV_In>"
-        ' Number, name and DBD string are inserted without escaping, so they must not contain
-        ' XML markup characters.
-        locRequestData = locRequestData.ToString & "<RahmenLVNumber>" & parRahmenLVNr & "</RahmenLVNumber>"
-        locRequestData = locRequestData.ToString & "<RahmenLVName>" & parRahmenLVName & "</RahmenLVName>"
+        ' Number and name are escaped; the DBD string is inserted without escaping, so it must
+        ' not contain XML markup characters.
+        locRequestData = locRequestData.ToString & "<RahmenLVNumber>" & System.Security.SecurityElement.Escape(parRahmenLVNr) & "</RahmenLVNumber>"
+        locRequestData = locRequestData.ToString & "<RahmenLVName>" & System.Security.SecurityElement.Escape(parRahmenLVName) & "</RahmenLVName>"
         ' An empty parRahmenLV leaves out the RahmenLV element; RahmenVertragNeu relies on
         ' this to start a new contract, while the edit paths pass the stored DBD string back.
         If parRahmenLV <> "" Then

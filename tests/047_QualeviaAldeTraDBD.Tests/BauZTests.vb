@@ -54,6 +54,9 @@ Public Class BauZTests
         Assert.True(bauZ.RahmenVertragEdit("RV-1", "Rohbau Nord", "BauZ;2023-04;LB 013"))
         Assert.Equal("Rohbau Nord", bauZ.PropRahmenVertrag.RahmenLVName)
         Assert.Equal("BauZ;2023-04;LB 013", bauZ.PropRahmenVertrag.RahmenLVDBDStr)
+        ' A company name with an ampersand reaches the catalogue as it is.
+        Assert.True(bauZ.RahmenVertragNeu("RV-2", "Müller & Söhne"))
+        Assert.Equal("Müller & Söhne", bauZ.PropRahmenVertrag.RahmenLVName)
     End Sub
 
     <Fact>
