@@ -125,7 +125,7 @@ Public Class clsSearchInFlex
             Else
 
                 ' When search should begins with, only change record if options is that search should NOT force search to next 
-                If sStringToSearch.Length > 1 AndAlso Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) AndAlso Not parForceNextSearch Then
+                If sStringToSearch.Length > 1 AndAlso Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().StartsWith(sStringToSearch.ToUpper()) AndAlso Not parForceNextSearch Then
                     GoTo lExit
                 End If
 
@@ -159,7 +159,7 @@ Public Class clsSearchInFlex
             Else
 
                 ' When search should begins with, only change record if options is that search should NOT force search to next 
-                If sStringToSearch.Length <= 1 OrElse Not Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().Contains(sStringToSearch.ToUpper()) OrElse parForceNextSearch Then
+                If sStringToSearch.Length <= 1 OrElse Not Convert.ToString(MyFlexGrid(MyFlexGrid.Row, MyFlexGrid.Col)).ToUpper().StartsWith(sStringToSearch.ToUpper()) OrElse parForceNextSearch Then
                     ' On the last row there is no row below, so -1 is returned.
                     If MyFlexGrid.Row < MyFlexGrid.Rows.Count - 1 Then
                         ' Case-insensitive, not a full-cell match, wrapping past the last row;
@@ -182,9 +182,10 @@ lExit:
     Public Shared Sub StartTimer()
         ' If timer is not assigned yet then assign it and set interval and add event handler
         If _TimerClearBuffer Is Nothing Then
-            ' The interval is fixed here; AutoReset keeps its default, so the buffer is cleared
-            ' every interval while the timer is enabled.
+            ' The interval is fixed here; AutoReset is off, so the buffer is cleared once after
+            ' the interval has passed since the last start.
             _TimerClearBuffer = New System.Timers.Timer(ClearBufferAfterMilliseconds)
+            _TimerClearBuffer.AutoReset = False
             ' Elapsed is raised on a thread-pool thread, so the buffer is cleared outside the UI
             ' thread.
             AddHandler _TimerClearBuffer.Elapsed, AddressOf _TimerClearBuffer_Elapsed
@@ -192,8 +193,9 @@ lExit:
             ' for vb6: https://msdn.microsoft.com/en-us/library/microsoft.visualbasic.timer%28v=vs.80%29.aspx 
         End If
 
-        ' Enable the timer to start the elapsed events
-        _TimerClearBuffer.Enabled = True
+        ' Restart the timer so the interval counts from this call
+        _TimerClearBuffer.Stop()
+        _TimerClearBuffer.Start()
     End Sub ' StartTimer
 
     ' Ends timer

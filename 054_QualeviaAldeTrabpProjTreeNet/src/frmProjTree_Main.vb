@@ -416,6 +416,8 @@ Partial Public Class frmProjTree
             ' match.
             If .Col = treeColumnInGrid Then
                 clsSearchInFlex.Buffer &= e.KeyChar.ToString
+                ' The buffer is cleared only once typing has paused for the timer's interval.
+                clsSearchInFlex.StartTimer()
 
                 i = clsSearchInFlex.Search(False)
                 If i > 0 Then
