@@ -32,6 +32,8 @@ Public Class clsSearchInFlexC
         End Get
         Set(ByVal Value As String)
             mvarBuffer = Value
+            ' Each key starts the interval anew, so the buffer is cleared only once typing has paused.
+            If Value <> "" AndAlso _TimerClearBuffer IsNot Nothing Then _TimerClearBuffer.Stop() : _TimerClearBuffer.Start()
         End Set
     End Property
 
