@@ -15,11 +15,11 @@ Friend Class ClassImageFilterIndexTx
             Dim FilterColl = Regex.Matches(Filters.ToLower, "\*(\.[a-z]+)")
             Dim counter As Integer = 1
             For Each item As Match In FilterColl
-                ' A duplicate extension is skipped and keeps the number of its first occurrence.
+                ' A duplicate extension keeps the number of its first occurrence.
                 If Not _FilterCollection.ContainsKey(item.Groups(1).Value.ToLower) Then
                     _FilterCollection.Add(item.Groups(1).Value.ToLower, counter)
-                    counter += 1
                 End If
+                counter += 1
             Next
         Catch ex As Exception
         End Try
