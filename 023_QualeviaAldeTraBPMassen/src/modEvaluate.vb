@@ -107,11 +107,11 @@ Public Module modEvaluate
         On Error GoTo Das_War_Nix
         ' Static locals keep their values across calls, including the recursive call for
         ' parentheses. Each stage therefore clears the ones it used before leaving.
-        Static functions(29) As String
-        Static FunctionLengths(29) As Object
-        Static Logics(2) As String
-        Static SymbolsLogic(3, 2) As String
-        Static SymbolLengths(3) As Object
+        Static functions(NumOps) As String
+        Static FunctionLengths(NumOps) As Object
+        Static Logics(NumLogic) As String
+        Static SymbolsLogic(NumConst, 2) As String
+        Static SymbolLengths(NumConst) As Object
         Static FunctionNum As Short
         Static Initialized As Short
         Static LeftParen As Short
