@@ -871,7 +871,7 @@ namespace Qualevia.Allgemein.DB
         private static OleDbConnection getServerConnection()
         {
             OleDbConnection functionReturnValue;
-            if ((DBMode >= 2L))
+            if (DBMode >= DBSERVER_MSSQL)
             {
 
                 if (ModBpIniNET.Right(Strings.UCase(serverConnectionString), Strings.Len("PWD=")) == "PWD=" | ModBpIniNET.Right(Strings.UCase(serverConnectionString), Strings.Len("PASSWORD=")) == "PASSWORD=")
