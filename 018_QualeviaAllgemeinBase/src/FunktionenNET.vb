@@ -303,7 +303,7 @@ Public Module FunktionenNET
         End If
 
         Try
-            If BPDBEngine.GETDBMode() > 1 And Not parDontLook4SQLTables And _
+            If BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS And Not parDontLook4SQLTables And _
                UCase(Right(parFName, 4)) <> ".EXE" And UCase(Right(parFName, 4)) <> ".DLL" And Not parLook4Dir Then 'FileServer MDB (SQL)
 
                 Select Case UCase(Right(parFName, 6))
@@ -384,7 +384,7 @@ Public Module FunktionenNET
     ''' </summary>
     Public Function IsSQLMode() As Boolean
         Dim bRet As Boolean = False
-        If BPDBEngine.GETDBMode() > 1 Then : bRet = True
+        If BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS Then : bRet = True
         End If
         IsSQLMode = bRet
 
@@ -476,7 +476,7 @@ Public Module FunktionenNET
 
         Try
             If (parDontLook4SQLTempTables = False) Then
-                If BPDBEngine.GETDBMode() > 1 Then
+                If BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS Then
                     sDateiSave = parDatei
                     If InStr(UCase(parDatei), ".TMP") > 0 Then
                         BPDBEngine.Server_UnserKill_TempTables(parDatei)
@@ -522,7 +522,7 @@ Public Module FunktionenNET
     ''' </summary>
     Public Function DateiVorhandenOrStruktur(ByRef sSuchDatei As String, ByRef sStrukDateiOhnePfad As String) As Integer
         DateiVorhandenOrStruktur = -1
-        If BPDBEngine.GETDBMode() = 1 Then
+        If BPDBEngine.GETDBMode() = BPDBEngine.DBACCESS Then
             If Not UexistNet(sSuchDatei, False, True) Then
                 Dim sStruk As String = WinPfad("STRUKTUREN", False) & sStrukDateiOhnePfad
                 Dim iError As Int32
@@ -574,7 +574,7 @@ Public Module FunktionenNET
 
         Try
 
-            If ((BPDBEngine.GETDBMode() > 1) And (Not parDontLook4SQL)) Then
+            If ((BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS) And (Not parDontLook4SQL)) Then
 
                 ' This is the source folder with its trailing separator: "C:\S\a.mdb" gives
                 ' "C:\S\". It must equal the STRUKTUREN path exactly, including case.

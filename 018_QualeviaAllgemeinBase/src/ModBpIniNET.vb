@@ -189,7 +189,7 @@ Public Module ModBpIniNET
 
 
         'Bei SQL-Abfragen muss die Tempdatei (wegen der Maximalen Länge) etwas kürzer sein
-        If BPDBEngine.GETDBMode() > 1 And parDontUseWrapper = False Then
+        If BPDBEngine.GETDBMode() > BPDBEngine.DBACCESS And parDontUseWrapper = False Then
             If IO.File.Exists(sFile) Then IO.File.Delete(sFile)
             Randomize()
             sFile = Environ("tmp")
