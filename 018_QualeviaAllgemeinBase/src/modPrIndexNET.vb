@@ -1,19 +1,19 @@
 Public Module modPrIndexNET
 
     Function DateToQuartYear(ByVal vDate As Object, Optional ByVal bYear2stellig As Boolean = False) As String
-        Dim s1 As String = ""
+        Dim sJahr As String = ""
         Dim sRet As String = ""
 
         If IsDate(vDate) Then
             ' Date(0) serves as the no-date marker and yields an empty string.
             If vDate.Ticks <> 0 Then
-                s1 = Trim(Str(Year(vDate)))
+                sJahr = Trim(Str(Year(vDate)))
                 If bYear2stellig Then
-                    s1 = ModBpIniNET.Right(s1, 2)
+                    sJahr = ModBpIniNET.Right(sJahr, 2)
                 Else
-                    s1 = Century(s1)
+                    sJahr = Century(sJahr)
                 End If
-                sRet = DateToQuarter(vDate) & "/" & s1
+                sRet = DateToQuarter(vDate) & "/" & sJahr
             End If
         End If
         DateToQuartYear = sRet
@@ -150,7 +150,7 @@ Public Module modPrIndexNET
         Dim nMonat As Integer = 0
         Dim sJahr As String = ""
         Dim sQuartal As String = ""
-        Dim s8 As String = ""
+        Dim sLabel As String = ""
         Dim dIndexWert As Double = 0
 
         ' Date(0) means no date; in that case quarter and year come from Idx.
@@ -188,17 +188,17 @@ Public Module modPrIndexNET
             ' index always produces kind 3.
             Select Case nQuartDateLongKz
                 Case 1
-                    s8 = DateToQuartYear(vDate)
+                    sLabel = DateToQuartYear(vDate)
                 Case 2
-                    s8 = vDate
+                    sLabel = vDate
                 Case 3
-                    s8 = Trt("Index: ") & Format(dIndexWert, "#,##0.00") & "  " & sQuartal & "/" & ModBpIniNET.Right(sJahr, 2)
+                    sLabel = Trt("Index: ") & Format(dIndexWert, "#,##0.00") & "  " & sQuartal & "/" & ModBpIniNET.Right(sJahr, 2)
             End Select
-            sIndexLabel = s8
+            sIndexLabel = sLabel
 
         Else
-            s8 = Trt("Index: ") & Format(dIndexWert, "#,##0.00") & "  " & sQuartal & "/" & ModBpIniNET.Right(sJahr, 2)
-            sIndexLabel = s8
+            sLabel = Trt("Index: ") & Format(dIndexWert, "#,##0.00") & "  " & sQuartal & "/" & ModBpIniNET.Right(sJahr, 2)
+            sIndexLabel = sLabel
         End If
         dRetIndexWert = dIndexWert
 
@@ -465,7 +465,7 @@ Public Module modPrIndexNET
 
     Function getIndexPreisBezugsdatum(ByVal parParentForm As System.Windows.Forms.Form, ByVal parPosToBezugsdatum As String) As String
         Dim dObIndex As Double
-        Dim s8 As String = ""
+        Dim sLabel As String = ""
 
         Dim idx As Object
 
@@ -473,7 +473,7 @@ Public Module modPrIndexNET
 
         If idx Is Nothing Then
             MsgBox(Trt("Fehler") + " " + Trt("beim") + " Create " + Trt("Preisindex"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, "bp_PreisIndex.dll")
-            Return s8
+            Return sLabel
         End If
         Try
             With idx
@@ -491,7 +491,7 @@ Public Module modPrIndexNET
                         ' "q/yyyy" form.
                         Dim daDatum As New Date(0)
                         Dim nQuartDateLongKz As Integer = 1
-                        s8 = sIndexLabel(daDatum, idx, 0, nQuartDateLongKz)
+                        sLabel = sIndexLabel(daDatum, idx, 0, nQuartDateLongKz)
                     End If
                 End If
             End With
@@ -505,7 +505,7 @@ Public Module modPrIndexNET
             idx = Nothing
         End Try
         ' Returns "" on cancel, on a zero index, or after an error.
-        Return s8
+        Return sLabel
     End Function
 
     Function PreisWahl(ByVal parIN_NurPreisnamen As Boolean,
