@@ -102,15 +102,15 @@ namespace GXMLMerger
         
         private void FillComplementsWithConstants(clsMergeInfoItem AItem)
         {
-            clsMergeItemComplement iItem = null;
+            clsMergeItemComplement iComplement = null;
             int i = 1;
             do
             {
-                iItem = new clsMergeItemComplement();
-                iItem.ComplBodyDec = i.ToString();
-                iItem.IsNumeric = false;
-                iItem.PropertyID = i;
-                AItem.Complements.Add(iItem);
+                iComplement = new clsMergeItemComplement();
+                iComplement.ComplBodyDec = i.ToString();
+                iComplement.IsNumeric = false;
+                iComplement.PropertyID = i;
+                AItem.Complements.Add(iComplement);
                 i += 1;
             }
             while (i <= 3);

@@ -160,7 +160,7 @@ namespace GXMLMerger
             return string.Format("//BP:Entity[@ID=\"{0}\"]", AItem.ID.ToString());
         }
 
-        private bool DoMergeItemComplement(int AIndex, clsMergeItemComplement AItem, XPathNavigator ANavigator)
+        private bool DoMergeItemComplement(int AIndex, clsMergeItemComplement AComplement, XPathNavigator ANavigator)
         {
             bool bResult = true;
             XmlNamespaceManager nsMgr = this.NSManager("x", Doc.DocumentElement.NamespaceURI);
@@ -173,13 +173,13 @@ namespace GXMLMerger
             {
                 // A file merged a second time already holds the attribute and ComplBodyDec:
                 // their values are replaced.
-                SetAttribute(iNode, "ArtChrIdent", Convert.ToString(AItem.PropertyID));
+                SetAttribute(iNode, "ArtChrIdent", Convert.ToString(AComplement.PropertyID));
 
-                if (AItem.IsNumeric)
+                if (AComplement.IsNumeric)
                 {                  
                     if (iNode.MoveToChild("ComplBodyDec", Doc.DocumentElement.NamespaceURI))
                     {
-                        SetAttribute(iNode, "Value", this.FormatAsGaebDecimal(AItem.ComplBodyDec));
+                        SetAttribute(iNode, "Value", this.FormatAsGaebDecimal(AComplement.ComplBodyDec));
                     }
                     // The child name is given without prefix but with the document namespace, so
                     // it matches ComplBody in the default namespace.
@@ -191,7 +191,7 @@ namespace GXMLMerger
                         iNode.MoveToParent();
                         if (iNode.MoveToChild("ComplBodyDec", Doc.DocumentElement.NamespaceURI))
                         {
-                            iNode.CreateAttribute("", "Value", "", this.FormatAsGaebDecimal(AItem.ComplBodyDec));
+                            iNode.CreateAttribute("", "Value", "", this.FormatAsGaebDecimal(AComplement.ComplBodyDec));
                         }
                     }
                  }
