@@ -141,7 +141,7 @@ Class Knoten
     Friend Sub CreateHierarchy(HierNrs As List(Of String), PosNr As String, Da11Info As DA11Infos)
         Dim Kat As String = HierNrs.First
         Dim ChildNode As Knoten = GetChild(Kat)
-        Dim graphicsNode As GXML_BoQBodyQD
+        Dim ctgyBodyNode As GXML_BoQBodyQD
         If ChildNode Is Nothing Then
             ' A blank hierarchy number adds no chapter level. The work stays on this node.
             If String.IsNullOrWhiteSpace(Kat) Then
@@ -157,8 +157,8 @@ Class Knoten
                 Add(ChildNode, Kat)
 
                 'GAEB 31
-                graphicsNode = GaebWriter.BuildCategory(GAEBNode, Kat)
-                ChildNode.GAEBNode = graphicsNode
+                ctgyBodyNode = GaebWriter.BuildCategory(GAEBNode, Kat)
+                ChildNode.GAEBNode = ctgyBodyNode
             End If
         End If
 
@@ -174,28 +174,28 @@ Class Knoten
                 ChildNode.Itemlist = GaebWriter.CreateItemlist(ChildNode.GAEBNode)
             End If
             'Positionknoten suchen
-            Dim ItemListNode As Knoten = ChildNode.GetChild(PosNr, Da11Info.IndexNr)
+            Dim PosNode As Knoten = ChildNode.GetChild(PosNr, Da11Info.IndexNr)
 
             ' Lines with the same position and index reuse one item and its quantity
             ' determination. Only a new combination creates a new item.
-            If ItemListNode Is Nothing Then
+            If PosNode Is Nothing Then
 
                 'Positionknoten neu anlegen
-                ItemListNode = New Knoten(PosNr)
-                ItemListNode.Id = PosNr
-                ItemListNode.Index = Da11Info.IndexNr
-                ChildNode.Add(ItemListNode, PosNr)
+                PosNode = New Knoten(PosNr)
+                PosNode.Id = PosNr
+                PosNode.Index = Da11Info.IndexNr
+                ChildNode.Add(PosNode, PosNr)
 
 
                 'neues Item erzeugen
-                Dim gCurrentItem As GXML_ItemQD = GaebWriter.CreateItem(ChildNode.Itemlist, ItemListNode.Id, ItemListNode.Index)
+                Dim gCurrentItem As GXML_ItemQD = GaebWriter.CreateItem(ChildNode.Itemlist, PosNode.Id, PosNode.Index)
 
-                ItemListNode.Item = GaebWriter.CreateQtyDeterm(gCurrentItem)
+                PosNode.Item = GaebWriter.CreateQtyDeterm(gCurrentItem)
 
             End If
 
             ' Every line adds its own determination item holding exactly one take-off row.
-            Dim lQtyDetermitem As GXML_QDetermItem = GaebWriter.CreateQtyDetermItem(ItemListNode.Item)
+            Dim lQtyDetermitem As GXML_QDetermItem = GaebWriter.CreateQtyDetermItem(PosNode.Item)
 
 
             'QTakeOff schreiben
