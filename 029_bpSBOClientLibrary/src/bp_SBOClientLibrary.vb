@@ -35,7 +35,7 @@ Public Class TSBOProxy
       If FProxyFriend Is Nothing Then
         FProxyFriend = New TSBOProxyFriend(FUser, FPassword)
       End If
-      Return CType(FProxyFriend, TSBOProxyFriend)
+      Return FProxyFriend
     End Get
   End Property
 
@@ -400,7 +400,7 @@ Public Class TBPSBOGroupDescription
                     In PropertyList
                     Where AProperty.Id = AID
     If ObjList.Count = 1 Then
-      Return CType(ObjList(0), IBPSBOProperty)
+      Return ObjList(0)
     End If
     Return Nothing
   End Function
