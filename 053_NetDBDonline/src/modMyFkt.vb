@@ -28,7 +28,7 @@ Public Module modMyFkt
     Public Function UnserKillNET(ByRef sDatei As String) As Boolean
 
         Try
-            If CStr(sDatei) = "" Then Exit Function
+            If sDatei = "" Then Exit Function
             If UexistNET(sDatei) = True Then
                 System.IO.File.Delete(sDatei)
             End If
