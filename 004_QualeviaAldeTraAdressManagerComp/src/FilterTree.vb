@@ -510,8 +510,8 @@ Public Class FilterTree
     Private Sub ctxMenuItem_ApplyFilter(ByVal sender As Object, ByVal e As System.EventArgs)
         ' TryCast yields Nothing for non-string tags, and InStr returns 0 for Nothing, so
         ' those tags go to OnFilterApply.
-        Dim fds As String = TryCast(SelectedNode.Tag, String)
-        If InStr(fds, "tFilter") > 0 Then
+        Dim sTag As String = TryCast(SelectedNode.Tag, String)
+        If InStr(sTag, "tFilter") > 0 Then
             OnFilterApplyLangtext(SelectedNode.Text.ToString)
         Else
             OnFilterApply(SelectedNode.Tag)
