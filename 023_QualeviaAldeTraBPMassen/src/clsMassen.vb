@@ -19,15 +19,15 @@ Public Class clsMassen
         Dim collMassenTabMassen As List(Of Allgemein.DB.SingleDBObj) = Allgemein.DB.BPDBEngine.GetObjectResultList(parDBName, GetType(cBaseTabMassen), whereIdVonListHeadUnterKS, sOrderBy, Nothing, Nothing)
 
         For Each objMassenTabMASHead As cBaseTabMasHead In collMassenTabMASHead
-            Dim objNt1raw As New clsMassenansatz
-            objNt1raw.BPMassenTabMasHead = objMassenTabMASHead
+            Dim objMassenansatz As New clsMassenansatz
+            objMassenansatz.BPMassenTabMasHead = objMassenTabMASHead
             For Each objMassenTabMassen As cBaseTabMassen In collMassenTabMassen
                 ' Lines are matched to a head by IdVon alone.
                 If objMassenTabMassen.IdVon = objMassenTabMASHead.IdVon Then
-                    objNt1raw.CollOfBPMassenTabMassen.Add(objMassenTabMassen)
+                    objMassenansatz.CollOfBPMassenTabMassen.Add(objMassenTabMassen)
                 End If
             Next
-            result.Add(objNt1raw)
+            result.Add(objMassenansatz)
         Next
         Return result
     End Function
@@ -294,15 +294,15 @@ Ende:
     Public Shared Function AdresseIsREBKonform(parAdrNr As String) As Boolean
         Dim bResult As Boolean = False
         If parAdrNr.Length = 6 Then
-            Dim sName1 = parAdrNr.Substring(0, 4)
-            Dim sName2 = parAdrNr.Substring(4, 1)
-            Dim sName3 = parAdrNr.Substring(5, 1)
+            Dim sPartA = parAdrNr.Substring(0, 4)
+            Dim sPartB = parAdrNr.Substring(4, 1)
+            Dim sPartC = parAdrNr.Substring(5, 1)
             Dim value1 As Integer
             value1 = 0
 
-            If Integer.TryParse(sName1, value1) = True AndAlso (value1 >= 0 And value1 <= 9999) AndAlso
-                Char.IsUpper(sName2, 0) AndAlso "ÄÖÜ".Contains(sName2) = False AndAlso
-                Char.IsDigit(sName3, 0) = True Then
+            If Integer.TryParse(sPartA, value1) = True AndAlso (value1 >= 0 And value1 <= 9999) AndAlso
+                Char.IsUpper(sPartB, 0) AndAlso "ÄÖÜ".Contains(sPartB) = False AndAlso
+                Char.IsDigit(sPartC, 0) = True Then
                 bResult = True
             End If
         End If
@@ -773,7 +773,7 @@ Ende:
                     Dim dblKonstWertA As Double = CDbl(objHash("KonstWert".ToUpper))
                     ' Invariant culture writes the decimal point as "."; e.g. 2.5 and not "2,5",
                     ' whatever the machine locale.
-                    Dim dblKonstWert As String = dblKonstWertA.ToString(System.Globalization.CultureInfo.InvariantCulture)
+                    Dim sKonstWert As String = dblKonstWertA.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     Dim strDimension As String = objHash("Dimension".ToUpper).ToString
                     Dim strErfasst As Date = Date.Now
 
@@ -784,14 +784,14 @@ Ende:
                         Dim strSQL As String = ""
                         strSQL &= "INSERT INTO TabKons "
                         strSQL &= "(Konstante, ProjektId, KonstWert, Dimension) VALUES "
-                        strSQL &= "('" & SqlWert(strKonstante) & "', " & LProjektId.ToString & ", " & dblKonstWert & ", '" & SqlWert(strDimension) & "') "
+                        strSQL &= "('" & SqlWert(strKonstante) & "', " & LProjektId.ToString & ", " & sKonstWert & ", '" & SqlWert(strDimension) & "') "
                         Allgemein.DB.BPDBEngine.SetUpNonSELECT(sDBNameProject, strSQL)
                     Else
                         ' Update
                         If parTakeOnlyIfnotVorh = False Then
                             Dim strSQL As String = ""
                             strSQL &= "UPDATE TabKons SET "
-                            strSQL &= "KonstWert = " & dblKonstWert & ", "
+                            strSQL &= "KonstWert = " & sKonstWert & ", "
                             strSQL &= "Dimension = '" & SqlWert(strDimension) & "' "
                             strSQL &= "WHERE ProjektId = " & LProjektId.ToString & " AND Konstante = '" & SqlWert(strKonstante) & "'"
                             Allgemein.DB.BPDBEngine.SetUpNonSELECT(sDBNameProject, strSQL)
