@@ -136,14 +136,14 @@ Public Class clsFlexCalcGridFillData
 
     ' Row 0 is the header and each record takes one row. In compact mode one extra row is added
     ' and lRow starts one higher, so data begins at row 2.
-    AFlexCalcGrid.Rows.Count = CInt(_Records.Count + 1)
+    AFlexCalcGrid.Rows.Count = _Records.Count + 1
 
     If _Sender.EPSCalcParam.bKompakt <> 0 Then
-      AFlexCalcGrid.Rows.Count = CInt(_Records.Count + 2)
+      AFlexCalcGrid.Rows.Count = _Records.Count + 2
       lRow += 1
 
     Else
-      AFlexCalcGrid.Rows.Count = CInt(_Records.Count + 1)
+      AFlexCalcGrid.Rows.Count = _Records.Count + 1
     End If
 
     sSummen_netto = Trt("Summen netto")
@@ -439,20 +439,20 @@ Public Class clsFlexCalcGridFillData
     ' Or b) is non-zero only when both are 0.
     If (Not (_Sender.EPSCalcParam.bKompakt Or _Sender.EPSCalcParam.bVertikal)) <> 0 Then
 
-      If _Sender.EPSCalcParam.nAnzBieter = 1 And Right$(CStr(CType(AFlexCalcGrid.Cols(lCol), RowCol).UserData), 2) = "|A" Then
+      If _Sender.EPSCalcParam.nAnzBieter = 1 And Right$(CStr(AFlexCalcGrid.Cols(lCol).UserData), 2) = "|A" Then
 
         Dim rn As CellRange = AFlexCalcGrid.GetCellRange(1, lCol, AFlexCalcGrid.Rows.Count - 1, lCol)
         Call MakeVerticalBordersForRange("MiddelIdeal", AFlexCalcGrid, AStyle, rn, borderOK)
 
       ElseIf _
         ((Right$(sText, 2) = "¯|") Or
-         (Not String.IsNullOrEmpty(CType(AFlexCalcGrid.Cols(lCol), RowCol).UserData) _
-          AndAlso CType(AFlexCalcGrid.Cols(lCol), RowCol).UserData.Contains("|E"))) _
+         (Not String.IsNullOrEmpty(AFlexCalcGrid.Cols(lCol).UserData) _
+          AndAlso AFlexCalcGrid.Cols(lCol).UserData.Contains("|E"))) _
         And (_Sender.EPSCalcParam.nAnzBieter > 1) Then
 
         ' For a hidden column the border goes on the whole column to its left. For a visible one
         ' it goes on this cell only.
-        If Not CType(AFlexCalcGrid.Cols(lCol), RowCol).IsVisible Then
+        If Not AFlexCalcGrid.Cols(lCol).IsVisible Then
 
           Dim rn As CellRange = AFlexCalcGrid.GetCellRange(1, lCol - 1, AFlexCalcGrid.Rows.Count - 1, lCol - 1)
           Call MakeVerticalBordersForRange("LineLeft", AFlexCalcGrid, AStyle, rn, borderOK2)
@@ -1251,7 +1251,7 @@ Public Class clsFlexCalcGridFillData
 
     ' InStr is 1-based, so only keys that start with "QTY" (any case) match. "XQTY" returns 2
     ' and does not.
-    Return CInt(InStr(sColKey.ToUpper, "QTY")) = 1
+    Return InStr(sColKey.ToUpper, "QTY") = 1
 
   End Function
 

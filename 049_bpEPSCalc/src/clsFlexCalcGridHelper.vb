@@ -70,12 +70,12 @@ Public Class clsFlexCalcGridHelper
 				If (Microsoft.VisualBasic.Len(ACol.ColCaption) = 0) Then
 					ACol.ColCaption = AFlex.Cols.Item(I).Name
 				End If
-				ACol.ColDataTyp = CType(AFlex.Cols.Item(I), RowCol).DataType.FullName
-				ACol.ColFormat = CType(AFlex.Cols.Item(I), RowCol).Format
+				ACol.ColDataTyp = AFlex.Cols.Item(I).DataType.FullName
+				ACol.ColFormat = AFlex.Cols.Item(I).Format
 				ACol.ColIsLocked = AParams.iLock
-				ACol.ColIsVisible = CInt(CType(AFlex.Cols.Item(I), RowCol).IsVisible)
-				Dim AStyle As CellStyle = CType(AFlex.Cols.Item(I), RowCol).Style
-				ACol.ColAlignment = CType(If(Not IsNothing(AStyle), AStyle.TextAlign, TextAlignEnum.LeftTop), TextAlignEnum)
+				ACol.ColIsVisible = CInt(AFlex.Cols.Item(I).IsVisible)
+				Dim AStyle As CellStyle = AFlex.Cols.Item(I).Style
+				ACol.ColAlignment = If(Not IsNothing(AStyle), AStyle.TextAlign, TextAlignEnum.LeftTop)
 				ACol.Fieldname = AFlex.Cols.Item(I).Name
 				ACol.Fieldsize = AParams.sgWidth
 				ACol.NotVisible4User = False
@@ -121,15 +121,15 @@ Public Class clsFlexCalcGridHelper
 		If AParams.iCelltype Is GetType(Object) Then AParams.iCelltype = GetType(String)
 		' The grid column is always typed String. iCelltype only decides below whether a Double
 		' number format is applied.
-		CType(AFlex.Cols.Item(AParams.lCol), RowCol).DataType = GetType(String)
+		AFlex.Cols.Item(AParams.lCol).DataType = GetType(String)
 
 		If (AParams.iAlignRight) Then
-			Dim FC As CellStyle = CType(AFlex.Cols.Item(AParams.lCol), RowCol).StyleNew
+			Dim FC As CellStyle = AFlex.Cols.Item(AParams.lCol).StyleNew
 			FC.TextAlign = TextAlignEnum.RightTop
 			FC.Border.Style = BorderStyleEnum.Inset
 			FC.Border.Direction = BorderDirEnum.Vertical
 			FC.Border.Color = Color.White
-			CType(AFlex.Cols.Item(AParams.lCol), RowCol).Style = FC
+			AFlex.Cols.Item(AParams.lCol).Style = FC
 
 			If AParams.iCelltype Is GetType(Double) Then
 				If AParams.sCellFormat = "" Then
@@ -138,15 +138,15 @@ Public Class clsFlexCalcGridHelper
 					AParams.sCellFormat = "###,###,##0."
 					AParams.sCellFormat = AParams.sCellFormat.PadRight(Microsoft.VisualBasic.Len(AParams.sCellFormat) + AParams.nNachkomma, "0"c)
 				End If
-				CType(AFlex.Cols.Item(AParams.lCol), RowCol).Format = AParams.sCellFormat
+				AFlex.Cols.Item(AParams.lCol).Format = AParams.sCellFormat
 			End If
 		Else
-			Dim FC As CellStyle = CType(AFlex.Cols.Item(AParams.lCol), RowCol).StyleNew
+			Dim FC As CellStyle = AFlex.Cols.Item(AParams.lCol).StyleNew
 			FC.TextAlign = TextAlignEnum.LeftTop
 			FC.Border.Style = BorderStyleEnum.Inset
 			FC.Border.Direction = BorderDirEnum.Vertical
 			FC.Border.Color = Color.White
-			CType(AFlex.Cols.Item(AParams.lCol), RowCol).Style = FC
+			AFlex.Cols.Item(AParams.lCol).Style = FC
 		End If
 
 		AFlex.Cols.Item(AParams.lCol).Name = AParams.sFeld
@@ -154,8 +154,8 @@ Public Class clsFlexCalcGridHelper
 		AParams.sTitel = Replace(AParams.sTitel, "(   )", "")
 		AFlex.Item(0, AParams.lCol) = AParams.sTitel
 
-		AFlex.SetCellStyle(0, AParams.lCol, CType(AFlex.Cols.Item(AParams.lCol), RowCol).Style)
-		CType(AFlex.Cols.Item(AParams.lCol), RowCol).AllowEditing = Not (AParams.iLock)
+		AFlex.SetCellStyle(0, AParams.lCol, AFlex.Cols.Item(AParams.lCol).Style)
+		AFlex.Cols.Item(AParams.lCol).AllowEditing = Not (AParams.iLock)
 		Call FillCellData(AFlex, AParams)
 	End Sub
 

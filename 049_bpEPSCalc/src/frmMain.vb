@@ -112,7 +112,7 @@ Partial Friend Class frmMain
 
         'Show address and formula
         Try
-            Dim msg As String = CStr(If(Not IsNothing(CS), CS.Name, String.Empty))
+            Dim msg As String = If(Not IsNothing(CS), CS.Name, String.Empty)
 
             Me.C1TextBoxCellValue.Text = sFormula
         Catch ex As Exception
@@ -351,7 +351,7 @@ Partial Friend Class frmMain
             saveDialog.FileName = _EPSCalcParam.DefaultFileName
             ' Starts in the default file's folder, or in the common application-data folder when
             ' no default name is set.
-            saveDialog.InitialDirectory = CType(If(_EPSCalcParam.DefaultFileName <> String.Empty, System.IO.Path.GetDirectoryName(_EPSCalcParam.DefaultFileName), Application.CommonAppDataPath), String)
+            saveDialog.InitialDirectory = If(_EPSCalcParam.DefaultFileName <> String.Empty, System.IO.Path.GetDirectoryName(_EPSCalcParam.DefaultFileName), Application.CommonAppDataPath)
 
             If clsDialogState.STAShowDialog(saveDialog) = DialogResult.OK Then
                 ' FilterIndex is one-based and follows the filter order: 1 is .xlsx, 2 is .xls.
