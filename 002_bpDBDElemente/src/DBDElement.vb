@@ -32,27 +32,27 @@ Imports bpBase
     End Property
 #End Region
 
-    Private m_random As Boolean
+    Private m_randomized As Boolean
 
     Public Function getSpecialId() As String
         ' Find a Random-Code, if the Element has a BIM-Key (indiaviduelle Lösung)
         Dim retVal As String = ""
-        Dim iTries As Integer = 0
+        Dim iSpecialId As Integer = 0
         For Each apr As DBDAPR In APRs
             ' Each APR adds its BSM_ID twice plus its Lage_ID to a running sum, and the last sum
             ' is returned. For example, APRs (2,3) and (1,5) give 7 then 14, so "14". No APRs
             ' gives "".
-            iTries += CInt(apr.BSM_ID) + CInt(apr.BSM_ID) + CInt(apr.Lage_ID)
-            retVal = iTries.ToString
+            iSpecialId += CInt(apr.BSM_ID) + CInt(apr.BSM_ID) + CInt(apr.Lage_ID)
+            retVal = iSpecialId.ToString
         Next
         If Not IsNothing(_BIMKey) Then
             ' A non-blank BIMKey replaces the sum with a random code padded to four digits, e.g.
             ' 42 becomes "0042".
             If Not _BIMKey.Trim() = "" Then
                 retVal = ""
-                iTries = 0
-                iTries = Me.getRandomInteger(0, 9999)
-                retVal = iTries.ToString.PadLeft(4, "0"c)
+                iSpecialId = 0
+                iSpecialId = Me.getRandomInteger(0, 9999)
+                retVal = iSpecialId.ToString.PadLeft(4, "0"c)
             End If
         End If
         Return retVal
@@ -60,9 +60,9 @@ Imports bpBase
 
     Private Function getRandomInteger(parFromInt As Integer, parToInt As Integer) As Integer
         ' Seeds only once per instance, so later calls continue one sequence.
-        If Not m_random Then
+        If Not m_randomized Then
             Randomize()
-            m_random = True
+            m_randomized = True
         End If
         ' Rnd is below 1, so the result spans both bounds inclusive; 0 to 9999 gives 10000 values.
         Return CInt(Math.Floor((parToInt - parFromInt + 1) * Rnd())) + parFromInt
