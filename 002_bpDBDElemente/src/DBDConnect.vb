@@ -306,11 +306,11 @@ End Property
                 ' ohne Taxonomiewert wird "flatrate" vorbelegt
                 Dim MengenEinheitBauteilTaxonomie As DBDBIMTaxonomie = Nothing
                 ' The first "BaseQuantities" taxonomy wins. Without one, "flatrate" is used.
-                For Each vielbaut As DBDBIMTaxonomie In bauteil.Taxonomies
-                    If vielbaut.Name = "BaseQuantities" Then
+                For Each bimTaxonomie As DBDBIMTaxonomie In bauteil.Taxonomies
+                    If bimTaxonomie.Name = "BaseQuantities" Then
                         MengenEinheitBauteilTaxonomie = New DBDBIMTaxonomie
                         MengenEinheitBauteilTaxonomie.Name = "BaseQuantities"
-                        MengenEinheitBauteilTaxonomie.Value = vielbaut.Value
+                        MengenEinheitBauteilTaxonomie.Value = bimTaxonomie.Value
                         Exit For
                     End If
                 Next
@@ -650,21 +650,21 @@ End Property
                 Dim din276_2018_Taxonomie As DBDBIMTaxonomie = Nothing
                 ' Unlike BaseQuantities, there is no early exit here. If a name occurs twice,
                 ' the last value wins.
-                For Each vielbaut As DBDBIMTaxonomie In PosnewDBD.Taxonomies
-                    If vielbaut.Name = "WorkCategory" Then
+                For Each bimTaxonomie As DBDBIMTaxonomie In PosnewDBD.Taxonomies
+                    If bimTaxonomie.Name = "WorkCategory" Then
                         WorkCategoryTaxonomie = New DBDBIMTaxonomie
                         WorkCategoryTaxonomie.Name = "WorkCategory"
-                        WorkCategoryTaxonomie.Value = vielbaut.Value
+                        WorkCategoryTaxonomie.Value = bimTaxonomie.Value
                     End If
-                    If vielbaut.Name = "DIN276" Then
+                    If bimTaxonomie.Name = "DIN276" Then
                         din276_2008_Taxonomie = New DBDBIMTaxonomie
                         din276_2008_Taxonomie.Name = "DIN276"
-                        din276_2008_Taxonomie.Value = vielbaut.Value
+                        din276_2008_Taxonomie.Value = bimTaxonomie.Value
                     End If
-                    If vielbaut.Name = "DIN276-2018" Then
+                    If bimTaxonomie.Name = "DIN276-2018" Then
                         din276_2018_Taxonomie = New DBDBIMTaxonomie
                         din276_2018_Taxonomie.Name = "DIN276-2018"
-                        din276_2018_Taxonomie.Value = vielbaut.Value
+                        din276_2018_Taxonomie.Value = bimTaxonomie.Value
                     End If
                 Next
                 If Not WorkCategoryTaxonomie Is Nothing Then
@@ -1155,13 +1155,13 @@ End Property
         End If
         ' DBD-BIM: bestehende Session beenden
         If Not _BIMProxy Is Nothing AndAlso Not _BIMProxy.SessionID Is Nothing AndAlso Not _BIMProxy.SessionID.Trim = "" Then
-            Dim bbb As Boolean = False
-            bbb = _BIMProxy.EndSession()
+            Dim sessionEnded As Boolean = False
+            sessionEnded = _BIMProxy.EndSession()
             ' Dropping the proxy forces the next BIMProxy access to build a new instance
             ' without login data or service URL. Connect must run again before the next use.
             _BIMProxy = Nothing ' - Papierkorb
             If System.Diagnostics.Debugger.IsAttached Then
-                MsgBox("_BIMProxy.EndSession() -> """ & bbb.ToString, MsgBoxStyle.OkOnly Or MsgBoxStyle.SystemModal, "Just visible while Debugging!!!")
+                MsgBox("_BIMProxy.EndSession() -> """ & sessionEnded.ToString, MsgBoxStyle.OkOnly Or MsgBoxStyle.SystemModal, "Just visible while Debugging!!!")
             End If
         End If
     End Sub
@@ -1186,10 +1186,10 @@ End Property
                     ' Field 11, counted from zero, of the "QZ" entry is the catalog name. Any
                     ' error keeps the default "STLB BAU ONLINE".
                     If Not tmpa.Length < 12 Then
-                        Dim tmp1 As String = tmpa(11)
-                        Dim tmp2 As String = If(tmpa.Length > 12, tmpa(12), "")
-                        If Not tmp1 Is Nothing Then
-                            rV = tmp1
+                        Dim katalogName As String = tmpa(11)
+                        Dim versionFlag As String = If(tmpa.Length > 12, tmpa(12), "")
+                        If Not katalogName Is Nothing Then
+                            rV = katalogName
                         End If
 
                     End If
@@ -1221,17 +1221,17 @@ End Property
                     ' alone, with any nonzero value meaning the new version. A non-numeric
                     ' flag falls back to the name containing "ONLINE" or "OFFLINE".
                     If Not tmpa.Length < 13 Then
-                        Dim tmp1 As String = tmpa(11)
-                        Dim tmp2 As String = tmpa(12)
-                        If IsNumeric(tmp2) Then
+                        Dim katalogName As String = tmpa(11)
+                        Dim versionFlag As String = tmpa(12)
+                        If IsNumeric(versionFlag) Then
                             Dim Var As Integer = 0
-                            If Int32.TryParse(tmp2, Var) Then
+                            If Int32.TryParse(versionFlag, Var) Then
                                 If Not Var = 0 Then
                                     rV = True
                                 End If
                             End If
                         Else
-                            If tmp1.ToUpper.Contains("ONLINE") OrElse tmp1.ToUpper.Contains("OFFLINE") Then
+                            If katalogName.ToUpper.Contains("ONLINE") OrElse katalogName.ToUpper.Contains("OFFLINE") Then
                                 rV = True
                             End If
                         End If
@@ -1263,13 +1263,13 @@ End Property
                     ' containing "ONLINE". For example, "STLB BAU OFFLINE" with flag "1" gives
                     ' True, and "STLB BAU ONLINE" with flag "1" gives False.
                     If Not tmpa.Length < 13 Then
-                        Dim tmp1 As String = tmpa(11)
-                        Dim tmp2 As String = tmpa(12)
-                        If IsNumeric(tmp2) Then
+                        Dim katalogName As String = tmpa(11)
+                        Dim versionFlag As String = tmpa(12)
+                        If IsNumeric(versionFlag) Then
                             Dim Var As Integer = 0
-                            If Int32.TryParse(tmp2, Var) Then
+                            If Int32.TryParse(versionFlag, Var) Then
                                 If Not Var = 0 Then
-                                    If Not tmp1 Is Nothing AndAlso tmp1.ToUpper.Contains("ONLINE") Then
+                                    If Not katalogName Is Nothing AndAlso katalogName.ToUpper.Contains("ONLINE") Then
                                         rV = False
                                     Else
                                         rV = True
@@ -1277,13 +1277,13 @@ End Property
                                 End If
                             End If
                         Else
-                            If tmp1.ToUpper.Contains("ONLINE") OrElse tmp1.ToUpper.Contains("OFFLINE") Then
-                                If tmp1.ToUpper.Contains("ONLINE") Then
+                            If katalogName.ToUpper.Contains("ONLINE") OrElse katalogName.ToUpper.Contains("OFFLINE") Then
+                                If katalogName.ToUpper.Contains("ONLINE") Then
                                     rV = False
                                 End If
                                 ' A name containing both words counts as offline, because this
                                 ' check comes second.
-                                If tmp1.ToUpper.Contains("OFFLINE") Then
+                                If katalogName.ToUpper.Contains("OFFLINE") Then
                                     rV = True
                                 End If
                             End If
