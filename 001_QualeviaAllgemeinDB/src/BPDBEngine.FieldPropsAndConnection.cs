@@ -173,7 +173,7 @@ namespace Qualevia.Allgemein.DB
         {
             Hashtable parDBFieldPropsCol;
 
-            var type1 = parDBObj.GetType();
+            var objType = parDBObj.GetType();
 
             //----------------
             //GET CollOFPROPs:
@@ -184,11 +184,11 @@ namespace Qualevia.Allgemein.DB
             {
                 if (DBFieldProp.IsBLOB)
                 {
-                    DBFieldProp.ValueBLOB = (byte[])type1.GetProperty(DBFieldProp.Name).GetValue(parDBObj);
+                    DBFieldProp.ValueBLOB = (byte[])objType.GetProperty(DBFieldProp.Name).GetValue(parDBObj);
                 }
                 else
                 {
-                    DBFieldProp.Value = type1.GetProperty(DBFieldProp.Name).GetValue(parDBObj);
+                    DBFieldProp.Value = objType.GetProperty(DBFieldProp.Name).GetValue(parDBObj);
                 }
             }
 
@@ -289,7 +289,7 @@ namespace Qualevia.Allgemein.DB
                 string DBExtension = "";
                 string sSQL = "";
                 bool toStructure = false;
-                string name1 = "";
+                string baseName = "";
                 List<string> sqlParams = new List<string>();
                 mvarName = parDBName;
                 mvarIsTemp = false;
@@ -297,7 +297,7 @@ namespace Qualevia.Allgemein.DB
                 // The path is the full name minus the file part, and it is compared with the
                 // structures folder to detect structure databases. Those need no id lookup.
                 string pfad = ModBpIniNET.Left(parDBName, checked(Strings.Len(parDBName) - Strings.Len(FunktionenNET.OhnePfad(parDBName, false))));
-                name1 = FunktionenNET.OhnePfad(parDBName, true);
+                baseName = FunktionenNET.OhnePfad(parDBName, true);
                 toStructure = false;
 
                 string skey = pfad.ToUpper();
@@ -310,14 +310,14 @@ namespace Qualevia.Allgemein.DB
 
                 // The extension starts after the base name and its dot, so name "X.BP3LB" gives
                 // "BP3LB".
-                DBExtension = Strings.Mid(FunktionenNET.OhnePfad(parDBName, false), checked(Strings.Len(name1) + 2));
+                DBExtension = Strings.Mid(FunktionenNET.OhnePfad(parDBName, false), checked(Strings.Len(baseName) + 2));
                 skey = "." + Strings.UCase(DBExtension);
                 switch (skey) {
                     case ".BP3LB":
                         if (!toStructure)
                         {
                             sSQL = "SELECT ID FROM LbTabelle WHERE DBName=?";
-                            sqlParams.Add(Strings.UCase(name1));
+                            sqlParams.Add(Strings.UCase(baseName));
                         }
                         break;
                     case ".BP3LV":
@@ -336,14 +336,14 @@ namespace Qualevia.Allgemein.DB
                             sSQL = "";
                         break;
                     case ".BP3OB":
-                        if (Operators.CompareString(Strings.UCase(name1), "OBJFIN", false) == 0 | Operators.CompareString(Strings.UCase(name1), "OBJKTOINH", false) == 0 | Operators.CompareString(Strings.UCase(name1), "OPTIONEN", false) == 0 | Operators.CompareString(Strings.UCase(name1), "OBJBEM", false) == 0 | toStructure)
+                        if (Operators.CompareString(Strings.UCase(baseName), "OBJFIN", false) == 0 | Operators.CompareString(Strings.UCase(baseName), "OBJKTOINH", false) == 0 | Operators.CompareString(Strings.UCase(baseName), "OPTIONEN", false) == 0 | Operators.CompareString(Strings.UCase(baseName), "OBJBEM", false) == 0 | toStructure)
                         {
                             sSQL = "";
                         }
                         else
                         {
                                 sSQL = "SELECT ID FROM Projekt WHERE ProNr=?";
-                                sqlParams.Add(name1);
+                                sqlParams.Add(baseName);
                         }
                         break;
                     case ".TMP":
@@ -351,19 +351,19 @@ namespace Qualevia.Allgemein.DB
                             mvarIsTemp = true;
                         break;
                     case ".BP3RB":
-                        if (Operators.CompareString(Strings.UCase(name1), "RB_ALLG", false) == 0 | Operators.CompareString(Strings.UCase(name1), "RB_DBDRU", false) == 0)
+                        if (Operators.CompareString(Strings.UCase(baseName), "RB_ALLG", false) == 0 | Operators.CompareString(Strings.UCase(baseName), "RB_DBDRU", false) == 0)
                         {
                             sSQL = "";
                         }
                         else
                         {
                                 sSQL = "SELECT ID FROM Projekt WHERE ProNr=?";
-                                sqlParams.Add(name1);
+                                sqlParams.Add(baseName);
                         }
                         break;
                     case ".BP3DN":
                             sSQL = "SELECT ID FROM Inhalt WHERE DatanormNr=?";
-                            sqlParams.Add(name1);
+                            sqlParams.Add(baseName);
                         break;
                     default:
                 {
@@ -374,12 +374,12 @@ namespace Qualevia.Allgemein.DB
                             else if (Strings.InStr(Strings.UCase(".vor;"), Strings.UCase(DBExtension), CompareMethod.Binary) > 0)
                             {
                                 sSQL = "SELECT ID*(-1) AS ID FROM Vorlagen WHERE FileName=?";
-                                sqlParams.Add(Strings.UCase(name1) + "." + Strings.UCase(DBExtension));
+                                sqlParams.Add(Strings.UCase(baseName) + "." + Strings.UCase(DBExtension));
                             }
                             else
                             {
                                 sSQL = "SELECT ID FROM Projekt WHERE ProNr=?";
-                                sqlParams.Add(name1);
+                                sqlParams.Add(baseName);
                             }
 
                             break;
@@ -435,7 +435,7 @@ namespace Qualevia.Allgemein.DB
                 {
                     // Mid(...,2) drops the first character of the base name before the table
                     // prefix test.
-                    name1 = Strings.Mid(FunktionenNET.OhnePfad(Strings.Trim(parDBName), true), 2);
+                    baseName = Strings.Mid(FunktionenNET.OhnePfad(Strings.Trim(parDBName), true), 2);
 
                     string sSQLTables = "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME LIKE 'BEC%'";
                     OleDbConnection ConnTables;
@@ -461,7 +461,7 @@ namespace Qualevia.Allgemein.DB
                                 // A temp name counts as existing when some BEC table name starts
                                 // with the name followed by "_". For name "ABC", a table "ABC_1"
                                 // matches.
-                                if (Operators.CompareString(Strings.UCase(name1) + "_", ModBpIniNET.Left(Strings.UCase(DBExtension), checked(Strings.Len(name1) + 1)), false) == 0)
+                                if (Operators.CompareString(Strings.UCase(baseName) + "_", ModBpIniNET.Left(Strings.UCase(DBExtension), checked(Strings.Len(baseName) + 1)), false) == 0)
                                 {
                                     exists = true;
                                     break;
