@@ -73,9 +73,9 @@ Public Class ClassAdeApi
             modDebugProg.ProgDebugOut("Ausschreiben.de-Protokol bp_AdeApi.dll -> ClassAdeApi.StartAde -> 8th Command in StartAde", False)
 
 
-            ' cin stays True only if the runtime version can be read; a throw means WebView2 is
-            ' missing, and no form is created.
-            Dim cin As Boolean = True
+            ' bRuntimeInstalled stays True only if the runtime version can be read; a throw means
+            ' WebView2 is missing, and no form is created.
+            Dim bRuntimeInstalled As Boolean = True
             Try
                 Dim ver As String = ""
                 ver = Microsoft.Web.WebView2.Core.CoreWebView2Environment.GetAvailableBrowserVersionString()
@@ -83,11 +83,11 @@ Public Class ClassAdeApi
                     MsgBox("WebView2-Runtime-Version: " & ver)
                 End If
             Catch ex As Exception
-                cin = False
+                bRuntimeInstalled = False
                 MsgBox(ModAllgTranNet.Trt("Das Programm ") & """Microsoft Edge WebView2-Runtime""" & ModAllgTranNet.Trt(" ist notwendig aber nicht installiert.") & vbNewLine & vbNewLine & ModAllgTranNet.Trt("Bitte kontaktieren Sie Ihren IT-Support!"), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "ausschreiben.de")
             End Try
 
-            If cin Then
+            If bRuntimeInstalled Then
                 mWebBrowserForm = New WebBrowserForm(mAdeApi.StartUpUri, ah)
                 ' WebView2 initialisation did not complete in the constructor, so the same
                 ' teardown as a failed connection runs. The Closed handler sets mWebBrowserForm to

@@ -131,7 +131,7 @@ Friend Class WebBrowserForm
                                            My.Application.Info.Version.Revision)
 
         Dim CurrentVersion As String = ""
-        Dim CurrentAssemblyPath As String = ""
+        Dim LoadedAssemblies As String = ""
 
         '----- CurrentVersion auslösen
         CurrentVersion = Bechwin_Eintrag("Programm Version", "Version", "")
@@ -145,14 +145,14 @@ Friend Class WebBrowserForm
             Catch ex As Exception
                 strAssemblyFileversion = ""
             End Try
-            CurrentAssemblyPath &= a.FullName & IIf(a.GlobalAssemblyCache = True, " aus GAC", "").ToString & " Fileversion: " & strAssemblyFileversion & vbNewLine
+            LoadedAssemblies &= a.FullName & IIf(a.GlobalAssemblyCache = True, " aus GAC", "").ToString & " Fileversion: " & strAssemblyFileversion & vbNewLine
         Next
 
         MsgBox("bp_AdeApi.dll" & vbNewLine &
                Trt("Dateiversion") & ": " & strFileversion & vbNewLine &
                Trt("Assemblyversion") & ": " & strAssemblyversion & vbNewLine &
                Trt("QUALEVIA AVA - Version") & ": " & CurrentVersion & vbNewLine & vbNewLine &
-               Trt("Geladene Assemblies") & ": " & vbNewLine & CurrentAssemblyPath,
+               Trt("Geladene Assemblies") & ": " & vbNewLine & LoadedAssemblies,
                MsgBoxStyle.Critical,
                Trt("Info zur ausschreiben.de Schnittstelle"))
     End Sub
