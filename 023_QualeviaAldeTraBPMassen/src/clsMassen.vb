@@ -452,7 +452,6 @@ Ende:
         Dim collMassen_1_Quelle As Collection = Nothing
         Dim iOffset As Integer = 0
         Dim sDBNameProject As String = ""
-        Static iAeneds As Integer = 0
         Dim sQuellAdrListSepByPipe As String = ""
         Dim sZielAdrListSepByPipe As String = ""
         Dim sQuellRechenText As String = ""
@@ -775,7 +774,6 @@ Ende:
                     ' whatever the machine locale.
                     Dim sKonstWert As String = dblKonstWertA.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     Dim strDimension As String = objHash("Dimension".ToUpper).ToString
-                    Dim strErfasst As Date = Date.Now
 
                     If lstAllFields_Z.Count = 0 Then
                         iResult += 1
