@@ -303,7 +303,7 @@ Partial Friend Class frmMain
             ' while it runs are ignored here, so the edit-mode toggle is not triggered again by
             ' its own refresh.
             If Not _UpdateGUI Then
-                If e.EventType = CType(1, c1glob.RibbonEventType) Then
+                If e.EventType = c1glob.RibbonEventType.Click Then
                     Try
                         Dim itm As c1glob.RibbonItem = CType(e.Item, c1glob.RibbonItem)
                         Select Case itm.ID
@@ -336,7 +336,7 @@ Partial Friend Class frmMain
                     End Try
                 End If
             End If
-        ElseIf e.EventType = CType(17, c1glob.RibbonEventType) Then
+        ElseIf e.EventType = c1glob.RibbonEventType.DefaultAction Then
             If Not IsNothing(_Flex) Then
                 _Flex.Focus()
             End If
@@ -357,11 +357,11 @@ Partial Friend Class frmMain
                 ' FilterIndex is one-based and follows the filter order: 1 is .xlsx, 2 is .xls.
                 Select Case saveDialog.FilterIndex
                     Case 1
-                        _Flex.SaveToExcel(saveDialog.FileName, CType(2, FileFormat), _EPSCalcParam.bLockExcelSheet)
+                        _Flex.SaveToExcel(saveDialog.FileName, FileFormat.OpenXml, _EPSCalcParam.bLockExcelSheet)
                     Case 2
-                        _Flex.SaveToExcel(saveDialog.FileName, CType(0, FileFormat), _EPSCalcParam.bLockExcelSheet)
+                        _Flex.SaveToExcel(saveDialog.FileName, FileFormat.Biff8, _EPSCalcParam.bLockExcelSheet)
                     Case 3
-                        _Flex.SaveToExcel(saveDialog.FileName, CType(5, FileFormat), _EPSCalcParam.bLockExcelSheet)
+                        _Flex.SaveToExcel(saveDialog.FileName, FileFormat.Csv, _EPSCalcParam.bLockExcelSheet)
                     Case Else
                         MessageBox.Show("bad format")
                 End Select
