@@ -1890,7 +1890,7 @@ L_EXIT:
         'Schleife über alle Summen LOS, BT, Kennung, Nr
         Dim locBezugsgroesseFaktor As Double = parBezugsgroessenFaktor
 
-        For Each locCurrentResultStunsayfaSatiri As Hashtable In RSEx1
+        For Each locCurrentResultRow As Hashtable In RSEx1
             ftmProgress.PB1.PerformStep()
             ftmProgress.PB1.Refresh()
 
@@ -1908,7 +1908,7 @@ L_EXIT:
                     Dim loccyNewGPSchaetz As Decimal = 0.0#
                     ' The Decimal value is multiplied by the Double factor and converted back to
                     ' Decimal.
-                    loccyNewGPSchaetz = CDec(locCurrentResultStunsayfaSatiri.Item(locSpalte)) * locBezugsgroesseFaktor
+                    loccyNewGPSchaetz = CDec(locCurrentResultRow.Item(locSpalte)) * locBezugsgroesseFaktor
                     If locGPSchaetz < loccyNewGPSchaetz Then
                         locGPSchaetz = loccyNewGPSchaetz
                     End If
@@ -1916,13 +1916,13 @@ L_EXIT:
 
             Else
                 ' nur für eine Spalte
-                locGPSchaetz = CDec(locCurrentResultStunsayfaSatiri.Item(locSpaltenOfRecordset)) * locBezugsgroesseFaktor
+                locGPSchaetz = CDec(locCurrentResultRow.Item(locSpaltenOfRecordset)) * locBezugsgroesseFaktor
 
             End If
 
             ' A NULL text becomes an empty string.
-            Dim loclocSDINText As String = IIf(IsDBNull(locCurrentResultStunsayfaSatiri.Item("SDINTEXT")), "", locCurrentResultStunsayfaSatiri.Item("SDINTEXT")).ToString
-            Dim locsDIN As String = locCurrentResultStunsayfaSatiri.Item("SDIN").ToString
+            Dim loclocSDINText As String = IIf(IsDBNull(locCurrentResultRow.Item("SDINTEXT")), "", locCurrentResultRow.Item("SDINTEXT")).ToString
+            Dim locsDIN As String = locCurrentResultRow.Item("SDIN").ToString
             ' For DIN81 the points are removed before the number is compared with DINNummer, so
             ' "3.1" is looked up as "31".
             If parBKBNetZiel.NachLBoderDIN = "DIN81" Then locsDIN = locsDIN.Replace(".", "")
@@ -1933,12 +1933,12 @@ L_EXIT:
             Dim loclocSBtBez As String = ""
 
             If parMitLos Then
-                loclocSLosNr = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sLosNr".ToUpper))
-                loclocSLosBez = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sLosBez".ToUpper))
+                loclocSLosNr = MyFeldStr(locCurrentResultRow.Item("sLosNr".ToUpper))
+                loclocSLosBez = MyFeldStr(locCurrentResultRow.Item("sLosBez".ToUpper))
             End If
             If parMitBT Then
-                loclocSBTNr = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sBTNr".ToUpper))
-                loclocSBtBez = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sBtBez".ToUpper))
+                loclocSBTNr = MyFeldStr(locCurrentResultRow.Item("sBTNr".ToUpper))
+                loclocSBtBez = MyFeldStr(locCurrentResultRow.Item("sBtBez".ToUpper))
             End If
 
             ' A Los is inserted below the root, and the Bauteil of an earlier Los is dropped.
@@ -2219,7 +2219,7 @@ L_EXIT:
         'Schleife über alle Summen LOS, BT, Kennung, Nr
         Dim locBezugsgroesseFaktor As Double = parBezugsgroessenFaktor
 
-        For Each locCurrentResultStunsayfaSatiri As Hashtable In RSEx1
+        For Each locCurrentResultRow As Hashtable In RSEx1
             ftmProgress.PB1.PerformStep()
             ftmProgress.PB1.Refresh()
 
@@ -2235,7 +2235,7 @@ L_EXIT:
                 'für jede Spalte prüfen ob größer als bisher gefundener Wert
                 For Each locSpalte As String In locSpaltenArr
                     Dim loccyNewGPSchaetz As Decimal = 0.0#
-                    loccyNewGPSchaetz = CDec(locCurrentResultStunsayfaSatiri.Item(locSpalte)) * locBezugsgroesseFaktor
+                    loccyNewGPSchaetz = CDec(locCurrentResultRow.Item(locSpalte)) * locBezugsgroesseFaktor
                     If locGPSchaetz < loccyNewGPSchaetz Then
                         locGPSchaetz = loccyNewGPSchaetz
                     End If
@@ -2243,12 +2243,12 @@ L_EXIT:
 
             Else
                 ' nur für eine Spalte
-                locGPSchaetz = CDec(locCurrentResultStunsayfaSatiri.Item(locSpaltenOfRecordset)) * locBezugsgroesseFaktor
+                locGPSchaetz = CDec(locCurrentResultRow.Item(locSpaltenOfRecordset)) * locBezugsgroesseFaktor
 
             End If
 
-            Dim loclocSDINText As String = IIf(IsDBNull(locCurrentResultStunsayfaSatiri.Item("SDINTEXT")), "", locCurrentResultStunsayfaSatiri.Item("SDINTEXT")).ToString
-            Dim locsDIN As String = locCurrentResultStunsayfaSatiri.Item("SDIN").ToString
+            Dim loclocSDINText As String = IIf(IsDBNull(locCurrentResultRow.Item("SDINTEXT")), "", locCurrentResultRow.Item("SDINTEXT")).ToString
+            Dim locsDIN As String = locCurrentResultRow.Item("SDIN").ToString
             If parBKBNetZiel.NachLBoderDIN = "DIN81" Then locsDIN = locsDIN.Replace(".", "")
 
             Dim loclocSLosNr As String = ""
@@ -2257,8 +2257,8 @@ L_EXIT:
             Dim loclocSBtBez As String = ""
 
             If parMitLos Then
-                loclocSLosNr = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sLosNr".ToUpper))
-                loclocSLosBez = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sLosBez".ToUpper))
+                loclocSLosNr = MyFeldStr(locCurrentResultRow.Item("sLosNr".ToUpper))
+                loclocSLosBez = MyFeldStr(locCurrentResultRow.Item("sLosBez".ToUpper))
                 ' The record of imported DINs holds for one Los and one Bauteil only; a change of
                 ' either starts it empty again.
                 If locParentLOSDin <> loclocSLosNr Then
@@ -2267,8 +2267,8 @@ L_EXIT:
                 End If
             End If
             If parMitBT Then
-                loclocSBTNr = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sBTNr".ToUpper))
-                loclocSBtBez = MyFeldStr(locCurrentResultStunsayfaSatiri.Item("sBtBez".ToUpper))
+                loclocSBTNr = MyFeldStr(locCurrentResultRow.Item("sBTNr".ToUpper))
+                loclocSBtBez = MyFeldStr(locCurrentResultRow.Item("sBtBez".ToUpper))
                 If locParentBTDin <> loclocSBTNr Then
                     locParentKGDin = ""
                     locParentBTDin = loclocSBTNr
@@ -2644,7 +2644,7 @@ L_EXIT:
         Dim abortedFlag As Boolean = False
 
         'Schleife über alle Summen
-        For Each locCurrentResultStunsayfaSatiri As Hashtable In RSEx1
+        For Each locCurrentResultRow As Hashtable In RSEx1
             ftmProgress.PB1.PerformStep()
             ftmProgress.PB1.Refresh()
 
@@ -2658,16 +2658,16 @@ L_EXIT:
             If locMehrereSpaltenFelder Then
                 For Each locSpalte As String In locSpaltenArr
                     Dim loccyNewGPSchaetz As Decimal = 0.0#
-                    loccyNewGPSchaetz = CType(locCurrentResultStunsayfaSatiri.Item(locSpalte), Decimal)
+                    loccyNewGPSchaetz = CType(locCurrentResultRow.Item(locSpalte), Decimal)
                     If locGPSchaetz < loccyNewGPSchaetz Then
                         locGPSchaetz = loccyNewGPSchaetz
                     End If
                 Next
             Else
-                locGPSchaetz = CType(locCurrentResultStunsayfaSatiri.Item(locSpaltenOfRecordset), Decimal)
+                locGPSchaetz = CType(locCurrentResultRow.Item(locSpaltenOfRecordset), Decimal)
             End If
 
-            Dim locsDIN As String = locCurrentResultStunsayfaSatiri.Item("SDIN").ToString
+            Dim locsDIN As String = locCurrentResultRow.Item("SDIN").ToString
             If parBKBNetZiel.NachLBoderDIN = "DIN81" Then locsDIN = locsDIN.Replace(".", "")
 
             If locGPSchaetz <> 0.0# Then
