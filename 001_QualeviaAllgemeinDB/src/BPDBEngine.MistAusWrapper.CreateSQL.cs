@@ -68,7 +68,7 @@ namespace Qualevia.Allgemein.DB
             /// </summary>
             private string CreateSQL()
             {
-                string fromContainsLower = "";
+                string tablePrefix = "";
 
                 if (mvarIsTemp)
                 {
@@ -89,7 +89,7 @@ namespace Qualevia.Allgemein.DB
                                 if (Strings.InStr(array[i], " JOIN ", CompareMethod.Binary) > 0)
                                 {
                                     mvarOutJoins = array[i];
-                                    fromContainsLower = Strings.Mid(OhnePfad(mvarName, true), 2);
+                                    tablePrefix = Strings.Mid(OhnePfad(mvarName, true), 2);
                                 }
                             }
                             int num2 = Information.UBound(array, 1);
@@ -98,7 +98,7 @@ namespace Qualevia.Allgemein.DB
                                 // Prefixes every listed table inside the join text. Items are
                                 // taken from the uppercased split, so the join text is passed
                                 // through SmartUcase first to make the plain text match.
-                                mvarOutJoins = Strings.Replace(SmartUcase(mvarOutJoins), Strings.Trim(array[j]), fromContainsLower + "_" + Strings.Trim(array[j]));
+                                mvarOutJoins = Strings.Replace(SmartUcase(mvarOutJoins), Strings.Trim(array[j]), tablePrefix + "_" + Strings.Trim(array[j]));
                             }
                         }
                         else
@@ -109,15 +109,15 @@ namespace Qualevia.Allgemein.DB
                     }
                     if (Strings.InStr(mvarOutTabellen, " JOIN ", CompareMethod.Binary) > 0)
                     {
-                        fromContainsLower = seziere_join(mvarOutTabellen, 0L, 6);
+                        tablePrefix = seziere_join(mvarOutTabellen, 0L, 6);
                     }
                     else
                     {
-                        fromContainsLower = mvarOutTabellen;
+                        tablePrefix = mvarOutTabellen;
                     }
-                    string[] array2 = Strings.Split(Strings.UCase(fromContainsLower), ",", -1, CompareMethod.Binary);
-                    // From here fromContainsLower holds the set-name prefix, not the table list.
-                    fromContainsLower = Strings.Mid(OhnePfad(mvarName, true), 2);
+                    string[] array2 = Strings.Split(Strings.UCase(tablePrefix), ",", -1, CompareMethod.Binary);
+                    // From here tablePrefix holds the set-name prefix, not the table list.
+                    tablePrefix = Strings.Mid(OhnePfad(mvarName, true), 2);
 
                     var upperBound2 = array2.Length - 1;
                     for (int k = 0; k <= upperBound2; k++)
@@ -129,28 +129,28 @@ namespace Qualevia.Allgemein.DB
                             // becomes "PREFIX_Kunden" rather than "PREFIX_[Kunden]".
                             if (str.StartsWith("[")) str = str.Substring(1);
                             if (str.EndsWith("]")) str = str.Substring(0, str.Length - 1);
-                            mvarOutTabellen = Strings.Replace(SmartUcase(mvarOutTabellen), Strings.Trim(array2[k]), Strings.UCase(fromContainsLower) + "_" + str);
+                            mvarOutTabellen = Strings.Replace(SmartUcase(mvarOutTabellen), Strings.Trim(array2[k]), Strings.UCase(tablePrefix) + "_" + str);
                             // Replace also hits names that already carry the prefix, or that
                             // contain an earlier table name. This collapses the doubled prefix
                             // that results.
-                            mvarOutTabellen = Strings.Replace(mvarOutTabellen, Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            mvarOutTabellen = Strings.Replace(mvarOutTabellen, Strings.UCase(tablePrefix) + "_" + Strings.UCase(tablePrefix) + "_", Strings.UCase(tablePrefix) + "_");
                             // A name that follows a dot is a qualified part and must keep its
                             // original name, so the prefix is removed after ".".
-                            mvarOutTabellen = Strings.Replace(mvarOutTabellen, "." + Strings.UCase(fromContainsLower) + "_", ".");
-                            mvarOutJoins = Strings.Replace(SmartUcase(mvarOutJoins), Strings.Trim(array2[k]), Strings.UCase(fromContainsLower) + "_" + str);
-                            mvarOutJoins = Strings.Replace(mvarOutJoins, Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
-                            mvarOutJoins = Strings.Replace(mvarOutJoins, "." + Strings.UCase(fromContainsLower) + "_", ".");
+                            mvarOutTabellen = Strings.Replace(mvarOutTabellen, "." + Strings.UCase(tablePrefix) + "_", ".");
+                            mvarOutJoins = Strings.Replace(SmartUcase(mvarOutJoins), Strings.Trim(array2[k]), Strings.UCase(tablePrefix) + "_" + str);
+                            mvarOutJoins = Strings.Replace(mvarOutJoins, Strings.UCase(tablePrefix) + "_" + Strings.UCase(tablePrefix) + "_", Strings.UCase(tablePrefix) + "_");
+                            mvarOutJoins = Strings.Replace(mvarOutJoins, "." + Strings.UCase(tablePrefix) + "_", ".");
                             // Fields, conditions, sorting and grouping are matched only with a
                             // trailing ".". This way only table qualifiers are renamed, not column
                             // names that equal a table name.
-                            mvarOutFelder = Strings.Replace(Strings.UCase(mvarOutFelder), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
-                            mvarOutFelder = Strings.Replace(Strings.UCase(mvarOutFelder), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
-                            mvarOutBedingungen = Strings.Replace(Strings.UCase(mvarOutBedingungen), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
-                            mvarOutBedingungen = Strings.Replace(Strings.UCase(mvarOutBedingungen), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
-                            mvarOutSortierung = Strings.Replace(Strings.UCase(mvarOutSortierung), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
-                            mvarOutSortierung = Strings.Replace(Strings.UCase(mvarOutSortierung), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
-                            mvarOutGruppierung = Strings.Replace(Strings.UCase(mvarOutGruppierung), Strings.Trim(array2[k]) + ".", Strings.UCase(fromContainsLower) + "_" + str + ".");
-                            mvarOutGruppierung = Strings.Replace(Strings.UCase(mvarOutGruppierung), Strings.UCase(fromContainsLower) + "_" + Strings.UCase(fromContainsLower) + "_", Strings.UCase(fromContainsLower) + "_");
+                            mvarOutFelder = Strings.Replace(Strings.UCase(mvarOutFelder), Strings.Trim(array2[k]) + ".", Strings.UCase(tablePrefix) + "_" + str + ".");
+                            mvarOutFelder = Strings.Replace(Strings.UCase(mvarOutFelder), Strings.UCase(tablePrefix) + "_" + Strings.UCase(tablePrefix) + "_", Strings.UCase(tablePrefix) + "_");
+                            mvarOutBedingungen = Strings.Replace(Strings.UCase(mvarOutBedingungen), Strings.Trim(array2[k]) + ".", Strings.UCase(tablePrefix) + "_" + str + ".");
+                            mvarOutBedingungen = Strings.Replace(Strings.UCase(mvarOutBedingungen), Strings.UCase(tablePrefix) + "_" + Strings.UCase(tablePrefix) + "_", Strings.UCase(tablePrefix) + "_");
+                            mvarOutSortierung = Strings.Replace(Strings.UCase(mvarOutSortierung), Strings.Trim(array2[k]) + ".", Strings.UCase(tablePrefix) + "_" + str + ".");
+                            mvarOutSortierung = Strings.Replace(Strings.UCase(mvarOutSortierung), Strings.UCase(tablePrefix) + "_" + Strings.UCase(tablePrefix) + "_", Strings.UCase(tablePrefix) + "_");
+                            mvarOutGruppierung = Strings.Replace(Strings.UCase(mvarOutGruppierung), Strings.Trim(array2[k]) + ".", Strings.UCase(tablePrefix) + "_" + str + ".");
+                            mvarOutGruppierung = Strings.Replace(Strings.UCase(mvarOutGruppierung), Strings.UCase(tablePrefix) + "_" + Strings.UCase(tablePrefix) + "_", Strings.UCase(tablePrefix) + "_");
                         }
                     }
                     // For an UPDATE that has join text, only the first table remains as the
