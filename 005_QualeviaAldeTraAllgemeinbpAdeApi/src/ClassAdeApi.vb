@@ -93,7 +93,7 @@ Public Class ClassAdeApi
                 ' teardown as a failed connection runs. The Closed handler sets mWebBrowserForm to
                 ' Nothing, which skips the block below.
                 If Not mWebBrowserForm Is Nothing AndAlso mWebBrowserForm.bCoreWebView2InitializationCompleted = False Then
-                    If FunktionenNET.bIstEntwicklungNET() Then MsgBox(ModAllgTranNet.Trt("Beim Starten der ""ausschreiben.de""-Schnittstelle, ist ein Fehler aufgetreten"), 16 + 4096, "ausscheieben.de")
+                    If FunktionenNET.bIstEntwicklungNET() Then MsgBox(ModAllgTranNet.Trt("Beim Starten der ""ausschreiben.de""-Schnittstelle, ist ein Fehler aufgetreten"), MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, "ausscheieben.de")
                     If Not mWebBrowserForm Is Nothing Then
                         ' Cleared before the handlers are called, so the Closing handler skips its
                         ' disconnect branch, the only branch that touches its event args, which
@@ -378,7 +378,7 @@ Public Class ClassAdeApi
             ' Created on first use and reused until ReleaseBpPost; send errors are ignored.
             If bppost Is Nothing Then bppost = New bp_Runtime.bp_Post()
             Try
-                bppost.PostSend(0, "bp_AdeApi", 0, 0, cThisDLL, 0, 0, 0, False, Nothing, Nothing, vTag, 0, False, False)
+                bppost.PostSend(bp_Runtime.enumPOST_SenderType.POST_SENDER, "bp_AdeApi", 0, bp_Runtime.enumPOST_ReceiverType.POST_RECEIVER, cThisDLL, 0, bp_Runtime.enumPOST_MessageType.POST_MESSAGE, 0, False, Nothing, Nothing, vTag, bp_Runtime.enumCLIP_StorageArea.BP_CLIP_STORAGE_ALL, False, False)
             Catch ex As Exception
             End Try
         End If
