@@ -98,7 +98,7 @@ Public Class frmAuswahl
                     .Rows = 1 : .Cols = 1
 
                     'Breitenangaben
-                    .ColWidth(0) = 25
+                    .ColWidth(0) = FIXED_COL_WIDTH
 
                     'fixierte Spalten 
                     .FixedCols = 1 'damit die Spalte 1 nicht weggescrollt werden kann
@@ -127,7 +127,7 @@ Public Class frmAuswahl
                     .Rows = 1 : .Cols = 1
 
                     'Breitenangaben
-                    .ColWidth(0) = 25
+                    .ColWidth(0) = FIXED_COL_WIDTH
 
                     'fixierte Spalten 
                     .FixedCols = 1 'damit die Spalte 1 nicht weggescrollt werden kann
@@ -159,7 +159,7 @@ Public Class frmAuswahl
                     .Rows = 1 : .Cols = 1
 
                     'Breitenangaben
-                    .ColWidth(0) = 25
+                    .ColWidth(0) = FIXED_COL_WIDTH
 
                     'fixierte Spalten 
                     .FixedCols = 1 'damit die Spalte 1 nicht weggescrollt werden kann
