@@ -4,15 +4,15 @@ Imports System.Net.Sockets
 
 Public Class CadRevitConnect
     Private CadClient As TcpClient
-    Private Const IpPort As String = "127.0.0.1"
+    Private Const LocalIp As String = "127.0.0.1"
     Private Const RevitPort As Integer = 3000
     Private CadStream As NetworkStream
     Private DrawingPath As String
     Dim WithEvents bppost As New bp_Runtime.bp_Post
     Public Sub ConnectToRevit()
         Try
-            Dim add As Net.IPAddress = Net.IPAddress.Parse(IpPort)
-            CadClient = New TcpClient(IpPort, RevitPort)
+            Dim add As Net.IPAddress = Net.IPAddress.Parse(LocalIp)
+            CadClient = New TcpClient(LocalIp, RevitPort)
             CadStream = CadClient.GetStream
         Catch ex As Exception
 

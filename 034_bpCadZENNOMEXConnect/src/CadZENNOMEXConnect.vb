@@ -6,7 +6,7 @@
 Public Class CadZENNOMEXConnect
     Const SepChar As Char = ";"
     Const ReceiveTimeout = 5000
-    Const IpPort = "127.0.0.1"
+    Const LocalIp = "127.0.0.1"
     ''' <summary>
     ''' Separator inside host messages. VB's Chr for values above 127 uses the system ANSI code
     ''' page, so sender and receiver must run under the same one.
@@ -92,7 +92,7 @@ Public Class CadZENNOMEXConnect
         Results = New List(Of RequestInfo)
         CurrentViewerState = New ViewerState
         ReDim ReceiveBufferBuffer(1024)
-        LocalAddr = System.Net.IPAddress.Parse(IpPort)
+        LocalAddr = System.Net.IPAddress.Parse(LocalIp)
         DummyForm = New ContainerForm
         bppost = New bp_Runtime.bp_Post
     End Sub
@@ -128,7 +128,7 @@ Public Class CadZENNOMEXConnect
                 ' Probes 51 ports. With the default 49000 that is 49000 to 49050, and the first
                 ' free one is used.
                 For i As Integer = InitialPort To InitialPort + 50
-                    If Not IsPortOpen(IpPort, i) Then
+                    If Not IsPortOpen(LocalIp, i) Then
                         MyPort = i
                         Exit For
                     End If
@@ -784,7 +784,7 @@ Public Class CadZENNOMEXConnect
         Try
 
             If CommunicationPort > 0 Then
-                CadClient = New Net.Sockets.TcpClient(IpPort, CommunicationPort)
+                CadClient = New Net.Sockets.TcpClient(LocalIp, CommunicationPort)
                 If CadClient.Connected Then
                     'create networkstream for communication with server
                     ZENNOMEXStream = CadClient.GetStream
@@ -802,19 +802,19 @@ Public Class CadZENNOMEXConnect
             TcpServerZENNOMEX = New Net.Sockets.TcpListener(LocalAddr, PortNumber)
             TcpServerZENNOMEX.Start()
             'create networkstream for communication with ZENNOMEXViewer
-            Dim comPorts(1024) As Byte
+            Dim receiveBytes(1024) As Byte
             Dim receiveBuffer As String = Nothing
             CadClientReceive = TcpServerZENNOMEX.AcceptTcpClient()
             ZENNOMEXStreamReceive = CadClientReceive.GetStream
             ' The first message must hold a login element with a replyport attribute. Any
             ' exception shows a message box and returns 0.
-            Dim receiveLength As Integer = ZENNOMEXStreamReceive.Read(comPorts, 0, comPorts.Length)
-            receiveBuffer = System.Text.Encoding.ASCII.GetString(comPorts, 0, receiveLength)
+            Dim receiveLength As Integer = ZENNOMEXStreamReceive.Read(receiveBytes, 0, receiveBytes.Length)
+            receiveBuffer = System.Text.Encoding.ASCII.GetString(receiveBytes, 0, receiveLength)
             Dim returnPort = XElement.Parse(receiveBuffer).Element("login").Attribute("replyport").Value
 
             ' The second message is only appended to MessageLog.
-            receiveLength = ZENNOMEXStreamReceive.Read(comPorts, 0, comPorts.Length)
-            receiveBuffer = System.Text.Encoding.ASCII.GetString(comPorts, 0, receiveLength)
+            receiveLength = ZENNOMEXStreamReceive.Read(receiveBytes, 0, receiveBytes.Length)
+            receiveBuffer = System.Text.Encoding.ASCII.GetString(receiveBytes, 0, receiveLength)
             MessageLog += receiveBuffer + vbNewLine
             ' Starts the receive loop. ClientRecieveAsync re-arms it after each message.
             ZENNOMEXStreamReceive.BeginRead(ReceiveBufferBuffer, 0, ReceiveBufferBuffer.Length, AddressOf ClientRecieveAsync, ZENNOMEXStreamReceive)
