@@ -136,12 +136,12 @@ namespace Qualevia.Allgemein.DB
 					else
 					{
 						string locString = ModBpIniNET.Left(BPDBEngine.mvarName, Strings.Len(BPDBEngine.mvarName) - Strings.Len(FunktionenNET.OhnePfad(BPDBEngine.mvarName, false)));
-						string GeneraldLocStar = "Strukturen";
+						string pfadName = "Strukturen";
 						bool locbool = false;
 						// Tables whose database sits in the Strukturen folder are renamed the same
 						// way, and "TABLE.*" in the field list is rewritten first so it still
 						// matches the new name.
-						if (Operators.CompareString(locString, ModBpIniNET.WinPfad(ref GeneraldLocStar, ref locbool), TextCompare: false) == 0)
+						if (Operators.CompareString(locString, ModBpIniNET.WinPfad(ref pfadName, ref locbool), TextCompare: false) == 0)
 						{
 							BPDBEngine.mvarOutFelder = Strings.Replace(BPDBEngine.mvarOutFelder, Strings.UCase(BPDBEngine.mvarOutTabellen) + ".*", "TMP__" + FunktionenNET.OhnePfad(BPDBEngine.mvarName, true) + "__" + Strings.UCase(BPDBEngine.mvarOutTabellen) + ".*", 1, -1, CompareMethod.Binary);
 							BPDBEngine.mvarOutTabellen = "TMP__" + FunktionenNET.OhnePfad(BPDBEngine.mvarName, true) + "__" + BPDBEngine.mvarOutTabellen;
