@@ -14,7 +14,7 @@ Public Class WorkSheet
 
     ReadOnly Property CellFind(ByVal objWorkSheet As Object, ByVal SearchFor As Object) As Structs.CellNumber
         Get
-            Dim Column As String = Nothing
+            Dim Address As String = Nothing
             Dim xstruct As New Structs.CellNumber
             xstruct.ColumnNumber = 0
             xstruct.RowNumber = 0
@@ -28,9 +28,9 @@ Public Class WorkSheet
                 xstruct.ColumnNumber = objWorkSheet.Cells.Find(SearchFor).Column()
                 ' Going through the A1 string lets CellNumberStructure fill ColumnString and
                 ' Range as well as the numbers.
-                Column = F.CellNumber2String(xstruct.ColumnNumber, xstruct.RowNumber)
-                Column = F.CellNumber2String(xstruct.ColumnNumber, xstruct.RowNumber)
-                xstruct = F.CellNumberStructure(Column)
+                Address = F.CellNumber2String(xstruct.ColumnNumber, xstruct.RowNumber)
+                Address = F.CellNumber2String(xstruct.ColumnNumber, xstruct.RowNumber)
+                xstruct = F.CellNumberStructure(Address)
             End If
             Return xstruct
         End Get
@@ -76,12 +76,12 @@ Public Class WorkSheet
 
     Sub InsertLines(ByVal objWorkSheet As Object, ByVal atRow As Integer, Optional ByVal RowsCount As Integer = 1)
         ' Column A is only an anchor, because EntireRow takes the whole row.
-        Dim Number2String As String = "A" & atRow.ToString
-        Dim xlocalI As Integer
+        Dim AnchorCell As String = "A" & atRow.ToString
+        Dim i As Integer
         ' Each insert pushes the row at atRow down, so repeating the same address adds
         ' RowsCount rows above the original row. A RowsCount of 0 inserts nothing.
-        For xlocalI = 1 To RowsCount
-            objWorkSheet.Range(Number2String).EntireRow.Insert()
+        For i = 1 To RowsCount
+            objWorkSheet.Range(AnchorCell).EntireRow.Insert()
         Next
     End Sub
     Sub InsertFormula(ByVal objWorkSheet As Object, ByVal mRange As String, ByVal mText As String)
