@@ -70,7 +70,7 @@ Partial Friend Class frmMain
     ''' <summary>
     ''' Named ranges display by name. Any other value is shown as its string form.
     ''' </summary>
-    Private Sub C1ComboBox1_Formatting(sender As Object, e As C1.Win.C1Input.FormatEventArgs) Handles C1ComboBoxRanges.Formatting
+    Private Sub C1ComboBoxRanges_Formatting(sender As Object, e As C1.Win.C1Input.FormatEventArgs) Handles C1ComboBoxRanges.Formatting
         Dim tmp As XLNamedRange
         tmp = TryCast(e.Value, XLNamedRange)
         If Not IsNothing(tmp) Then
