@@ -1044,7 +1044,7 @@ namespace RevitTCPServerPlugin
             }
             else
             {
-                SendMessageToClient(format + "s could not be saved.", VK_ESC);
+                SendMessageToClient(format + "s could not be saved.", 27);
             }
         }
 

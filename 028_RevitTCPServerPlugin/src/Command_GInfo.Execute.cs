@@ -15,7 +15,6 @@ namespace RevitTCPServerPlugin
         private UIApplication m_revit;
         private View3D m_v3d = null;
         private static bool isMetric { get { return RevitTCPServerPlugin.isMetric; } }
-        private const int VK_ESC = RevitTCPServerPlugin.VK_ESC;
 
         private static bool isAbstract(Element element)
         {

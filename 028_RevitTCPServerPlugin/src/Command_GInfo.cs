@@ -129,8 +129,8 @@ namespace RevitTCPServerPlugin
             }
             else
             {
-                // VK_ESC is passed as the message code for a failure, while success uses 0.
-                RevitTCPServerPlugin.SendMessageToClient("DWFs could not be saved.", VK_ESC);
+                // 27 is passed as the message code for a failure, while success uses 0.
+                RevitTCPServerPlugin.SendMessageToClient("DWFs could not be saved.", 27);
 
             }
             

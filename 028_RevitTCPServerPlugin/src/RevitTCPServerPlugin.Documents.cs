@@ -251,8 +251,8 @@ namespace RevitTCPServerPlugin
                 List<IntPtr> childList = GetDirectChildWindows(mainWindowHandle);
                 foreach (var ii in childList)
                 {
-                    StringBuilder _className = new StringBuilder(viewPlanMuMScaleDefault);
-                    int nRet = GetClass(ii, _className, viewPlanMuMScaleDefault);
+                    StringBuilder _className = new StringBuilder(100);
+                    int nRet = GetClass(ii, _className, 100);
 
                     if (_className.ToString().Contains("MDIClient"))
                     {
@@ -509,8 +509,8 @@ namespace RevitTCPServerPlugin
                 List<IntPtr> childList = GetDirectChildWindows(mainWin.Handle);
                 foreach (var ii in childList)
                 {
-                    StringBuilder _className = new StringBuilder(viewPlanMuMScaleDefault);
-                    int nRet = GetClass(ii, _className, viewPlanMuMScaleDefault);
+                    StringBuilder _className = new StringBuilder(100);
+                    int nRet = GetClass(ii, _className, 100);
 
                     if (_className.ToString().Contains("MDIClient"))
                     {
@@ -549,8 +549,8 @@ namespace RevitTCPServerPlugin
                 List<IntPtr> childList = GetDirectChildWindows(mainWin.Handle);
                 foreach (var ii in childList)
                 {
-                    StringBuilder _className = new StringBuilder(viewPlanMuMScaleDefault);
-                    int nRet = GetClass(ii, _className, viewPlanMuMScaleDefault);
+                    StringBuilder _className = new StringBuilder(100);
+                    int nRet = GetClass(ii, _className, 100);
 
                     if (_className.ToString().Contains("MDIClient"))
                     {

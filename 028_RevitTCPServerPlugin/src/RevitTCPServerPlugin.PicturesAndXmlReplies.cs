@@ -656,8 +656,8 @@ namespace RevitTCPServerPlugin
             List<IntPtr> mainChildren = GetDirectChildWindows(mainWindow);
             foreach (IntPtr childWindow in mainChildren)
             {
-                StringBuilder className = new StringBuilder(viewPlanMuMScaleDefault);
-                GetClass(childWindow, className, viewPlanMuMScaleDefault);
+                StringBuilder className = new StringBuilder(100);
+                GetClass(childWindow, className, 100);
                 if (className.ToString().Contains("MDIClient"))
                 {
                     List<IntPtr> viewWindows = GetDirectChildWindows(childWindow);

@@ -255,12 +255,12 @@ namespace RevitTCPServerPlugin
                             }
                         }
                         // This busy-waits until another handler sets both result and isCompleted.
-                        // Each round sleeps viewPlanMuMScaleDefault milliseconds; after maxRound
+                        // Each round sleeps 100 milliseconds; after maxRound
                         // rounds a timeout reply with code -1 is substituted. The message text
                         // assumes the product of the two is about 30 seconds.
                         while (result == null || isCompleted == false)
                         {
-                            Thread.Sleep(viewPlanMuMScaleDefault);
+                            Thread.Sleep(100);
                             round++;
                             if (round == maxRound)
                             {
@@ -830,10 +830,10 @@ namespace RevitTCPServerPlugin
                 List<IntPtr> directChildren = GetDirectChildWindows(hWndRevit.Handle);
                 foreach (IntPtr mdiChild in directChildren)
                 { 
-                    // viewPlanMuMScaleDefault is used both as the buffer capacity for the class
+                    // 100 is used both as the buffer capacity for the class
                     // name and as the maximum length passed to GetClass.
-                    System.Text.StringBuilder sbClass = new System.Text.StringBuilder(viewPlanMuMScaleDefault);
-                    int lenClass = GetClass(mdiChild, sbClass, viewPlanMuMScaleDefault);
+                    System.Text.StringBuilder sbClass = new System.Text.StringBuilder(100);
+                    int lenClass = GetClass(mdiChild, sbClass, 100);
                     if (sbClass.ToString().Contains("MDIClient"))
                     {
                         List<IntPtr> viewWindows = GetDirectChildWindows(mdiChild);
@@ -874,8 +874,8 @@ namespace RevitTCPServerPlugin
                 List<IntPtr> directChildren = GetDirectChildWindows(hWndRevit.Handle);
                 foreach (IntPtr mdiChild in directChildren)
                 {
-                    System.Text.StringBuilder sbClass = new System.Text.StringBuilder(viewPlanMuMScaleDefault);
-                    int lenClass = GetClass(mdiChild, sbClass, viewPlanMuMScaleDefault);
+                    System.Text.StringBuilder sbClass = new System.Text.StringBuilder(100);
+                    int lenClass = GetClass(mdiChild, sbClass, 100);
                     if (sbClass.ToString().Contains("MDIClient"))
                     {
                         List<IntPtr> viewWindows = GetDirectChildWindows(mdiChild);

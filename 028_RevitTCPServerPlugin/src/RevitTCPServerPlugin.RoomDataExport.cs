@@ -127,7 +127,7 @@ namespace RevitTCPServerPlugin
                 sbHtml.AppendLine("<td width=\"204\" >");
                 // This picture goes in the room header row. Its file name includes the room id, so
                 // different rooms never share an image file.
-                Image roomImage = GetImageFromRoom(app, r, 90, 0, VK_K, VK_K, false, true, -1, null);
+                Image roomImage = GetImageFromRoom(app, r, 90, 0, 75, 75, false, true, -1, null);
 
                 string imageSourceTarg = GetImageSourceTag(roomImage, embedImageData, localTargetPath, "RoomPic " + r.Id.IntegerValue);
 

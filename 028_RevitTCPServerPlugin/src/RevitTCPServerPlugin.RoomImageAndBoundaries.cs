@@ -66,8 +66,8 @@ namespace RevitTCPServerPlugin
             // Passing null asks for the model bounding box rather than one in a view. Only its XY
             // corners are used, plus its centre, which also serves as the offset.
             BoundingBoxXYZ boundingBoxXYZ = room.get_BoundingBox(null);
-            int xSize_mm = viewPlanMuMScaleDefault;
-            int ySize_mm = viewPlanMuMScaleDefault;
+            int xSize_mm = 100;
+            int ySize_mm = 100;
 
             Bitmap bitmap = null;
             Graphics graphics = null;
@@ -395,7 +395,7 @@ namespace RevitTCPServerPlugin
             else
             {
                 // Without a bounding box a blank white image of the default
-                // viewPlanMuMScaleDefault size is returned, and the requested size is not used.
+                // size (100 x 100) is returned, and the requested size is not used.
                 bitmap = new Bitmap(xSize_mm, ySize_mm);
                 graphics = Graphics.FromImage(bitmap);
 
