@@ -233,9 +233,9 @@ Public Class FormDBDBrowser
             objHWR = request.GetResponse
             objHWR.GetResponseStream()
             Dim oSR As New System.IO.StreamReader(objHWR.GetResponseStream())
-            Dim LOLString As String = oSR.ReadToEnd()
+            Dim responseText As String = oSR.ReadToEnd()
             objHWR.Close()
-            Return LOLString
+            Return responseText
         Catch ex As System.Net.WebException
 
             If objHWR IsNot Nothing Then
