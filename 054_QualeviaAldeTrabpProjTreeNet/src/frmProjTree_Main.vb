@@ -187,9 +187,9 @@ Partial Public Class frmProjTree
 
                                         For Each zahDic As Hashtable In zahDicList
                                             Dim idZahl As Integer = CInt(zahDic("LIDZAHL".ToUpper))
-                                            Dim kddAz As String = ""
+                                            Dim kzAz As String = ""
                                             If Not zahDic("SKZAZ".ToUpper) Is Nothing AndAlso Not IsDBNull(zahDic("SKZAZ".ToUpper)) Then
-                                                kddAz = zahDic("SKZAZ".ToUpper).ToString
+                                                kzAz = zahDic("SKZAZ".ToUpper).ToString
                                             End If
                                             Dim nAzNr As String = ""
                                             If Not zahDic("NAZNR".ToUpper) Is Nothing AndAlso Not IsDBNull(zahDic("NAZNR".ToUpper)) Then
@@ -201,12 +201,12 @@ Partial Public Class frmProjTree
                                             End If
 
                                             ' The payment key extends the order key. For example,
-                                            ' kddAz "K" and nAzNr "3" append "__K.3".
+                                            ' kzAz "K" and nAzNr "3" append "__K.3".
                                             elementname = OhnePfad(tmpDBName, False) _
                                                 & "__" & aufNr & "." & unterNr _
-                                                & "__" & kddAz & "." & nAzNr
+                                                & "__" & kzAz & "." & nAzNr
                                             If UserHatLeseBerechtigungFromDic("ZA", elementname, Nothing, False) Then
-                                                Dim subNode As C1.Win.C1FlexGrid.Node = newNode.AddNode(C1.Win.C1FlexGrid.NodeTypeEnum.LastChild, kddAz & " " & nAzNr & "   " & azBez)
+                                                Dim subNode As C1.Win.C1FlexGrid.Node = newNode.AddNode(C1.Win.C1FlexGrid.NodeTypeEnum.LastChild, kzAz & " " & nAzNr & "   " & azBez)
                                                 C1FlexGrid1.Rows(subNode.Row.Index).UserData = "ZA" & idZahl
                                                 C1FlexGrid1.Rows(subNode.Row.Index).HeightDisplay = _RowDisplayHeightZA
                                             End If
@@ -495,7 +495,7 @@ Partial Public Class frmProjTree
                     projStruk.ID = id
                     projStruk.Laden()
                     If projStruk.ID > 0 Then
-                        Dim inserig As Boolean = newForm.VorAktuellerHierarchieEinfuegen
+                        Dim vorAktuellerEinfuegen As Boolean = newForm.VorAktuellerHierarchieEinfuegen
                         Dim lfdnr As Double = projStruk.LFDNR
                         Dim strukbez As String = newForm.HierarchieBez
                         Dim parentKey As Integer = CInt(parentUserData.Substring(2))
@@ -503,7 +503,7 @@ Partial Public Class frmProjTree
                         ' and the same parent.
                         Dim tiefe As Short = CShort(node.Level)
                         Dim dblLfdNr As Double = lfdnr + 1
-                        If inserig = True Then
+                        If vorAktuellerEinfuegen = True Then
                             ' Before the current level, the default is half its LFDNR, for example
                             ' 3 -> 1.5. After it, the default is LFDNR + 1, for example 3 -> 4.
                             ' These defaults only hold when no sibling lies on that side.
@@ -515,7 +515,7 @@ Partial Public Class frmProjTree
                         ' Str always writes a period as the decimal separator, so the SQL literal
                         ' is valid under any culture. A fractional LFDNR such as 2.5 stays intact.
                         sql = "SELECT MIN(LFDNR) AS NEXTLFDNR FROM Projektverwaltung WHERE ParentKey = " & parentKey & " AND LFDNR > " & Str(lfdnr)
-                        If inserig = True Then
+                        If vorAktuellerEinfuegen = True Then
                             sql = "SELECT MAX(LFDNR) AS NEXTLFDNR FROM Projektverwaltung WHERE ParentKey = " & parentKey & " AND LFDNR < " & Str(lfdnr)
                         End If
                         Dim reclist As List(Of Hashtable) = Nothing
