@@ -163,8 +163,7 @@ Partial Public Class frmProjTree
     'Darf keinen Zweig unberücksichtigt lassen.
     Private Sub cmbProFilter_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbProFilter.SelectedIndexChanged
         ' Choosing an entry is handled the same way as pressing Enter in the box.
-        Dim obf As New KeyEventArgs(Keys.Enter)
-        cmbProFilter_KeyUp(sender, obf)
+        cmbProFilter_KeyUp(sender, New KeyEventArgs(Keys.Enter))
     End Sub
 
     Private Sub cmbProFilter_KeyUp(sender As Object, e As KeyEventArgs) Handles cmbProFilter.KeyUp
