@@ -83,15 +83,12 @@ Public Class frmSearch
     ''' added to the history.
     ''' </summary>
     Private Sub btnSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSuchen.Click
-        Dim zw_sSrch As String
-
         Select Case cboSucheNach.Text
             Case ""
                 MsgBox(Trt("Eingabe fehlt!"), MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, Me.lblSucheNach.Text)
 
             Case Else
-                zw_sSrch = cboSucheNach.Text
-                ErweiterComboBoxList(Me.cboSucheNach, zw_sSrch)
+                ErweiterComboBoxList(Me.cboSucheNach, cboSucheNach.Text)
 
                 'Search() NICHT schon hier, über EventRaise
                 RaiseEvent PressedSuchen()
@@ -103,9 +100,6 @@ Public Class frmSearch
     ''' Both fields must be non-empty before anything is stored or raised.
     ''' </summary>
     Private Sub btnErsetzen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnErsetzen.Click
-        Dim zw_sSrch As String
-        Dim zw_sErs As String
-
         Select Case cboSucheNach.Text
             Case ""
                 MsgBox(Trt("Eingabe fehlt!"), MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, Me.lblSucheNach.Text)
@@ -125,20 +119,15 @@ Public Class frmSearch
         End Select
 
 
-        zw_sSrch = cboSucheNach.Text
-        ErweiterComboBoxList(Me.cboSucheNach, zw_sSrch)
+        ErweiterComboBoxList(Me.cboSucheNach, cboSucheNach.Text)
 
-        zw_sErs = cboErsetzenMit.Text
-        ErweiterComboBoxList(Me.cboErsetzenMit, zw_sErs)
+        ErweiterComboBoxList(Me.cboErsetzenMit, cboErsetzenMit.Text)
 
         RaiseEvent PressedErsetzen()
 
     End Sub
 
     Private Sub btnAlleErsetzen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAlleErsetzen.Click
-        Dim zw_sSrch As String
-        Dim zw_sErs As String
-
         Select Case cboSucheNach.Text
             Case ""
                 MsgBox(Trt("Eingabe fehlt!"), MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, Me.lblSucheNach.Text)
@@ -158,11 +147,9 @@ Public Class frmSearch
         End Select
 
 
-        zw_sSrch = cboSucheNach.Text
-        ErweiterComboBoxList(Me.cboSucheNach, zw_sSrch)
+        ErweiterComboBoxList(Me.cboSucheNach, cboSucheNach.Text)
 
-        zw_sErs = cboErsetzenMit.Text
-        ErweiterComboBoxList(Me.cboErsetzenMit, zw_sErs)
+        ErweiterComboBoxList(Me.cboErsetzenMit, cboErsetzenMit.Text)
 
         RaiseEvent PressedAlleErsetzen()
 
@@ -177,9 +164,6 @@ Public Class frmSearch
     ''' history.
     ''' </summary>
     Private Sub btnAlleMarkieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAlleMarkieren.Click
-        Dim zw_sSrch As String
-        Dim zw_sErs As String
-
         Select Case cboSucheNach.Text
             Case ""
                 MsgBox(Trt("Eingabe fehlt!"), MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, Me.lblSucheNach.Text)
@@ -189,11 +173,9 @@ Public Class frmSearch
 
         End Select
 
-        zw_sSrch = cboSucheNach.Text
-        ErweiterComboBoxList(Me.cboSucheNach, zw_sSrch)
+        ErweiterComboBoxList(Me.cboSucheNach, cboSucheNach.Text)
 
-        zw_sErs = cboErsetzenMit.Text
-        ErweiterComboBoxList(Me.cboErsetzenMit, zw_sErs)
+        ErweiterComboBoxList(Me.cboErsetzenMit, cboErsetzenMit.Text)
 
         RaiseEvent PressedAlleMarkieren()
 
