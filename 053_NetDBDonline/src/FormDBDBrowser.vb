@@ -180,12 +180,10 @@ Public Class FormDBDBrowser
         Dim writer As New System.IO.StreamWriter(postData)
 
         Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(New System.Text.UTF8Encoding().GetBytes(parText), True)
-        Dim result() As Byte
         ' Sized to the byte count, not the character count. An empty text gives a zero-length
         ' array (upper bound 0 - 1 = -1).
         Dim byteSTR(CInt(ms.Length) - 1) As Byte
         ms.Read(byteSTR, 0, byteSTR.Length)
-        result = byteSTR
         'Generate Header
         writer.Write("--" & boundary & lineBreak)
         ' GetTempFileName creates a temp file, and only its name is sent as the filename.
@@ -195,7 +193,7 @@ Public Class FormDBDBrowser
         ' The header text must be flushed before the raw bytes go straight into postData, or the
         ' buffered header would land after the content.
         writer.Flush()
-        postData.Write(result, 0, result.Length)
+        postData.Write(byteSTR, 0, byteSTR.Length)
         writer.Write(lineBreak)
 
         writer.Write("--{0}--{1}", boundary, lineBreak)
