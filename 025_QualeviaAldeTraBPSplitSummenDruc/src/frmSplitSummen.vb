@@ -99,8 +99,8 @@ Public Class frmSplitSummen
     Private Sub fill_flex()
         Dim strProNr As String = ""
         Dim strProBez As String = ""
-        Dim strVsaNr As String = ""
-        Dim strVsaBez As String = ""
+        Dim strLVNr As String = ""
+        Dim strLVBez As String = ""
         ' This instance only supplies the table name and type, then serves as the loop variable.
         Dim objBase As cBaseTabSplitSummen = New cBaseTabSplitSummen()
         Dim lngRow As Integer = 0
@@ -140,9 +140,9 @@ Public Class frmSplitSummen
                     lngHDR = objBase.LVHeaderID
                     lngRow = lngRow + 1
                     .Rows = .Rows + 1
-                    FunktionenNET.GetLVNrBezFromLVId(objBase.LVHeaderID, strVsaNr, strVsaBez, 0)
-                    .TextMatrix(lngRow, colSPLITNUMMER) = strVsaNr
-                    .TextMatrix(lngRow, colBEZ) = strVsaBez
+                    FunktionenNET.GetLVNrBezFromLVId(objBase.LVHeaderID, strLVNr, strLVBez, 0)
+                    .TextMatrix(lngRow, colSPLITNUMMER) = strLVNr
+                    .TextMatrix(lngRow, colBEZ) = strLVBez
                     .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpFontBold, lngRow, colSPLITNUMMER, lngRow, colBEZ) = True
                     .IsSubtotal(lngRow) = True
                     ' The heading takes the Stufe of its bill's first record, and the splits go
