@@ -303,7 +303,7 @@ Public Class cKoKostenGrpHead
                     keysColl.RemoveAt(keysColl.Count - 1)
                     parentDIN = String.Join(Separator, keysColl)
                 End If
-                locCol = CType(KoKostenGrpDetailCol, System.Collections.IEnumerable).OfType(Of cKoKostenGrpDetail).Where(Function(x) (x.DINNummer = parentDIN))
+                locCol = KoKostenGrpDetailCol.OfType(Of cKoKostenGrpDetail).Where(Function(x) (x.DINNummer = parentDIN))
                 If (locCol.Count > 0) Then
                     parentKoKGD = locCol.First
                     ' Find searches the whole tree, so the parent must already have been added
@@ -555,7 +555,7 @@ Public Class cKoKostenGrpHead
                 ' Inserts before the first sibling with a greater number, or else before the first
                 ' entry above the parent number at the parent's level or higher. For example
                 ' "300.315" goes before "300.320", or before "400" when no such sibling exists.
-                Dim childDINCol As IEnumerable(Of cKoKostenGrpDetail) = CType(KoKostenGrpDetailCol, System.Collections.IEnumerable).OfType(Of cKoKostenGrpDetail).Where(Function(x) ((x.ParentDINNummer = parDIN) And (x.DINNummer > parKoKostenGrpDetail.DINNummer)) Or ((x.DINNummer > parDIN) And (x.Stufe <= locStufe - 1))).OrderBy(Function(x) x.DINNummer)
+                Dim childDINCol As IEnumerable(Of cKoKostenGrpDetail) = KoKostenGrpDetailCol.OfType(Of cKoKostenGrpDetail).Where(Function(x) ((x.ParentDINNummer = parDIN) And (x.DINNummer > parKoKostenGrpDetail.DINNummer)) Or ((x.DINNummer > parDIN) And (x.Stufe <= locStufe - 1))).OrderBy(Function(x) x.DINNummer)
                 If (childDINCol.Count > 0) Then
                     Dim next_key As String = "D" & childDINCol.First.ID
                     parKoKostenGrpDetail.ParentDINNummer = parDIN

@@ -189,7 +189,7 @@ Public Class clsBPKGImport
                             Exit Sub
                         Case MsgBoxResult.Yes
                             Dim setUpClearStr As String = "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & curKoHead.ID
-                            BPDBEngine.SetUpNonSELECT(CType(curKoHead, cBaseKostenGrpHead).FullDatabaseName, setUpClearStr)
+                            BPDBEngine.SetUpNonSELECT(curKoHead.FullDatabaseName, setUpClearStr)
                         Case MsgBoxResult.No
                             bNoClear = True
                         Case Else : bNoClear = True
@@ -345,7 +345,7 @@ Public Class clsBPKGImport
         If proIDColl.Count = 0 Then
             getProIdByProNr = 0
         Else
-            getProIdByProNr = proIDColl(0)(CType("ID", String).ToUpper)
+            getProIdByProNr = proIDColl(0)("ID".ToUpper)
         End If
     End Function
 
