@@ -216,7 +216,7 @@ Public Class clsSAPTextImport
         listExistingDetails = BPDBEngine.GetObjectResultList(objKostenGrpDetail.FullDatabaseName, GetType(cBaseKostenGrpDetail), "HeadID = " & lKostenGrpHead_ID, "DINNummer", Nothing, Nothing)
         For Each o In listExistingDetails
             strkey = CType(o, cBaseKostenGrpDetail).DINNummer
-            collExistingDetails.Add(CType(o, Object), strkey)
+            collExistingDetails.Add(o, strkey)
         Next
         Return collExistingDetails
     End Function
