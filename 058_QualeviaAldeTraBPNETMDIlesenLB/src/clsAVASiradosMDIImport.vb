@@ -136,33 +136,33 @@ Public Class ClassSiradosMDIImport
                 myTextSR.Kurztext = zeile1(1)
               ElseIf tag.Typ = "[ZEIT]" Then
                 'Zeit
-                CType(myTextSR, IClassSiradosLB).Zeit = CDbl(zeile1(1))
+                myTextSR.Zeit = CDbl(zeile1(1))
               ElseIf tag.Typ = "[VONPREIS]" Then
                 'Von-Preis
-                CType(myTextSR, IClassSiradosLB).vonPreis = CDbl(zeile1(1))
+                myTextSR.vonPreis = CDbl(zeile1(1))
                 ' Set when any of the from, middle or to prices appears. It is reset at the start
                 ' of each import.
                 myWorkVar.VonMittelBisPreisVorhanden = True
               ElseIf tag.Typ = "[MITTELPREIS]" Then
                 'Mittel-Preis
-                CType(myTextSR, IClassSiradosLB).MittelPreis = CDbl(zeile1(1))
+                myTextSR.MittelPreis = CDbl(zeile1(1))
                 myWorkVar.VonMittelBisPreisVorhanden = True
               ElseIf tag.Typ = "[BISPREIS]" Then
                 'Bis-Preis
-                CType(myTextSR, IClassSiradosLB).BisPreis = CDbl(zeile1(1))
+                myTextSR.BisPreis = CDbl(zeile1(1))
                 myWorkVar.VonMittelBisPreisVorhanden = True
               ElseIf tag.Typ = "[KALKULATIONSPREIS]" Then
-                CType(myTextSR, IClassSiradosLB).Kalkulationspreis = CDbl(zeile1(1))
+                myTextSR.Kalkulationspreis = CDbl(zeile1(1))
                 myWorkVar.KalkPreisVorhanden = True
               ElseIf tag.Typ = "[EINHEIT]" Then
                 'Einheit
-                CType(myTextSR, IClassSiradosLB).Einheit = zeile1(1)
+                myTextSR.Einheit = zeile1(1)
               ElseIf tag.Typ = "[KG276]" Then
                 'KG276
-                CType(myTextSR, IClassSiradosLB).KG276 = zeile1(1)
+                myTextSR.KG276 = zeile1(1)
               ElseIf tag.Typ = "[KG276_2018]" Then
                 'KG276_2018
-                CType(myTextSR, IClassSiradosLB).KG276_2018 = zeile1(1)
+                myTextSR.KG276_2018 = zeile1(1)
               ElseIf tag.Typ = "[HINWEISTEXT]" Then
                 'Hinweistext
                 myTextSR.Hinweistext = zeile1(1)
@@ -189,11 +189,11 @@ Public Class ClassSiradosMDIImport
                 'OrdString
                 myTextSR.PositionsID = zeile1(1)
               ElseIf tag.Typ = "[MATERIAL]" Then
-                CType(myTextSR, IClassSiradosLB).Material = CDbl(zeile1(1))
+                myTextSR.Material = CDbl(zeile1(1))
               ElseIf tag.Typ = "[LOHN]" Then
-                CType(myTextSR, IClassSiradosLB).Lohn = CDbl(zeile1(1))
+                myTextSR.Lohn = CDbl(zeile1(1))
               ElseIf tag.Typ = "[GERAET]" Then
-                CType(myTextSR, IClassSiradosLB).Geraet = CDbl(zeile1(1))
+                myTextSR.Geraet = CDbl(zeile1(1))
               ElseIf tag.Typ = "[CDINFO]" Then
                 ' Only the text before the first ";" is kept.
                 mySiradosHeader.CDINFO = zeile1(0)
