@@ -63,7 +63,7 @@ Partial Public Class EleDetailGrid
         Rows.Count = 1
         FillGridRow(aktEle, Nothing, 0, False)
         setNodeImage(aktEle.Item, Rows(1).Node, True)
-        DirectCast(Rows(1), C1.Win.C1FlexGrid.RowCol).Style = _rowstyleAktElement
+        Rows(1).Style = _rowstyleAktElement
         Redraw = True
 
     End Sub

@@ -31,7 +31,7 @@ Partial Public Class FormElementKatalog
                     LabelStammSelektion.Text = ""
 
                     LabelStamm.Text = BechFlexDetail.SelectedElement.StammLB + "_" + BechFlexDetail.SelectedElement.StammTextquelle
-                    LabelStammSelektion.Text = CStr(BechFlexDetail.SelectedElement.StammSelektionsNr)
+                    LabelStammSelektion.Text = BechFlexDetail.SelectedElement.StammSelektionsNr
 
 
                     ' Encoding.Default is the system ANSI code page. MemToDoc receives the text as

@@ -500,7 +500,7 @@ Partial Public Class FormElementKatalog
     Private Sub BechFlexDetail_BeforeRowColChange(sender As Object, e As C1.Win.C1FlexGrid.RangeEventArgs) Handles BechFlexDetail.BeforeRowColChange
         ' fillSubDetails is skipped while Redraw is off, so bulk updates do not reload sub-details
         ' row by row.
-        If CBool(BechFlexDetail.Redraw) = True Then
+        If BechFlexDetail.Redraw = True Then
             fillSubDetails()
         End If
         ' The Try swallows the error raised when the new row holds no element.
