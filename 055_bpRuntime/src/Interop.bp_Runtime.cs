@@ -72,7 +72,7 @@ namespace bp_Runtime
             try
             {
                 __bp_LS_SinkHelper helper;
-                int num;
+                int cookie;
                 // Add and remove lock the same object, so the helper list and the connection point
                 // always change together.
                 Monitor.Enter(this, ref lockTaken);
@@ -81,11 +81,11 @@ namespace bp_Runtime
                     this.Init();
                 }
                 helper = new __bp_LS_SinkHelper();
-                num = 0;
+                cookie = 0;
                 // If Advise throws, the helper is never stored in the list, so nothing is left to
                 // unadvise later.
-                this.m_ConnectionPoint.Advise(helper, out num);
-                helper.m_dwCookie = num;
+                this.m_ConnectionPoint.Advise(helper, out cookie);
+                helper.m_dwCookie = cookie;
                 helper.m_ErrorEventDelegate = handler;
                 this.m_aEventSinkHelpers.Add(helper);
             }
@@ -105,8 +105,8 @@ namespace bp_Runtime
         /// </summary>
         public void remove_ErrorEvent(__bp_LS_ErrorEventEventHandler handler)
         {
-            int num;
-            int num2;
+            int count;
+            int index;
             bool lockTaken = false;
             try
             {
@@ -115,20 +115,20 @@ namespace bp_Runtime
                 {
                     // This is the count before removal. A value of 1 means the list is empty once
                     // this match is removed.
-                    num = this.m_aEventSinkHelpers.Count;
-                    num2 = 0;
-                    if (0 < num)
+                    count = this.m_aEventSinkHelpers.Count;
+                    index = 0;
+                    if (0 < count)
                     {
                         while (true)
                         {
-                            __bp_LS_SinkHelper helper = (__bp_LS_SinkHelper) this.m_aEventSinkHelpers[num2];
+                            __bp_LS_SinkHelper helper = (__bp_LS_SinkHelper) this.m_aEventSinkHelpers[index];
                             if ((helper.m_ErrorEventDelegate != null) && helper.m_ErrorEventDelegate.Equals(handler))
                             {
-                                this.m_aEventSinkHelpers.RemoveAt(num2);
+                                this.m_aEventSinkHelpers.RemoveAt(index);
                                 this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 // The last sink is gone, so release the connection point and drop
                                 // the list. The next add then starts over through Init.
-                                if (num <= 1)
+                                if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
                                     this.m_ConnectionPoint = null;
@@ -136,8 +136,8 @@ namespace bp_Runtime
                                 }
                                 break;
                             }
-                            num2++;
-                            if (num2 >= num)
+                            index++;
+                            if (index >= count)
                             {
                                 break;
                             }
