@@ -511,7 +511,7 @@ Public Class clsBimQtyUpdater
         ' References are packed and grouped in AForeignReferences.
         ' Each element of the list contains in order the ID, the estimation adress
         ' and the referenced value, separated by a '|'
-        For Each reference In Split(AForeignReferences & Chr(158), Chr(158))
+        For Each reference In Split(AForeignReferences & Chr(BP_SEP_ITEM), Chr(BP_SEP_ITEM))
             If reference <> "" Then
                 ' The element text is the Collection key, so a repeated element is added only
                 ' once. Collection keys ignore case.
