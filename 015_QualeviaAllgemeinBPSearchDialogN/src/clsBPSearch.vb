@@ -203,7 +203,7 @@ Public Class clsBPSearch
         _MainSearchForm.TopLevel = True 'als nicht TopLevel geht eh nicht mit minimieren 
         ' An open dialog is only refreshed, not shown again.
         If _MainSearchForm.Visible = False Then
-            _MainSearchForm.Show(CType(_ParentForm, IWin32Window))
+            _MainSearchForm.Show(_ParentForm)
         End If
         Return True
 
