@@ -1316,8 +1316,8 @@ Public Class frmMain
                     Else
                         ' ##################################################################################
                         ' Für jedes KoKostenGrpDetail kann! die Stufe > 1 eine Parent.DINNummer haben.
-                        Dim myParentDINNummer As cKoKostenGrpDetail = Me.KoKostenGrpHead.KoKostenGrpDetailCol(parParentName)
-                        If myParentDINNummer.DINNummer Is Nothing OrElse myParentDINNummer.DINNummer <> myKoKostenGrpDetail.ParentDINNummer Then
+                        Dim myParentDetail As cKoKostenGrpDetail = Me.KoKostenGrpHead.KoKostenGrpDetailCol(parParentName)
+                        If myParentDetail.DINNummer Is Nothing OrElse myParentDetail.DINNummer <> myKoKostenGrpDetail.ParentDINNummer Then
                             err_HierarchieStufeNummer = True
                         End If
                     End If
