@@ -401,7 +401,7 @@ Friend Class ClassTextFelder
                             HeaderFooter.Activate()
                             ' TextField.Start counts from 1 and input positions count from 0,
                             ' so Start - 1 places the new field at the old field's position.
-                            _TextControl.InputPosition = New TXTextControl.InputPosition(_TextField.Start - 1, CType(2, TXTextControl.TextFieldPosition))
+                            _TextControl.InputPosition = New TXTextControl.InputPosition(_TextField.Start - 1, TXTextControl.TextFieldPosition.InsideNextTextField)
                             Dim NewField As TextField = CreatePageNumberField(_TextField.ID, False)
                             ColorizeTextField(NewField, ShowColor, _TextControl.Selection)
                             ' The old field is removed only after the new one is inserted
@@ -416,7 +416,7 @@ Friend Class ClassTextFelder
 
                         For Each _TextField As PageNumberField In AllPageNumberFields
                             HeaderFooter.Activate()
-                            _TextControl.InputPosition = New TXTextControl.InputPosition(_TextField.Start - 1, CType(2, TXTextControl.TextFieldPosition))
+                            _TextControl.InputPosition = New TXTextControl.InputPosition(_TextField.Start - 1, TXTextControl.TextFieldPosition.InsideNextTextField)
                             Dim NewField As TextField = CreateTextField("[Seitennummer]", _TextField.ID, False)
                             ColorizeTextField(NewField, ShowColor, _TextControl.Selection)
                             HeaderFooter.PageNumberFields.Remove(_TextField)
@@ -642,7 +642,7 @@ Friend Class ClassTextFelder
                 If TextField.Text <> _FieldPrefix + _FieldSuffix Then
                     TextField.Text = Regex.Replace(TextField.Text, "^\" & _FieldPrefix & "(.*)\" & _FieldSuffix & "$", "$1")
                 Else
-                    _TextControl.InputPosition = New TXTextControl.InputPosition(TextField.Start, CType(1, TXTextControl.TextFieldPosition))
+                    _TextControl.InputPosition = New TXTextControl.InputPosition(TextField.Start, TXTextControl.TextFieldPosition.InsideTextField)
                 End If
             Else
                 ' Fields outside 2000 to 3999 are locked while the caret is inside them.
@@ -677,7 +677,7 @@ Friend Class ClassTextFelder
                     ' editability are restored before the next one is entered.
                     HandleTextFeld(_TextField, False)
                 End If
-                _TextControl.InputPosition = New TXTextControl.InputPosition(textfield.Start - 1, CType(1, TXTextControl.TextFieldPosition))
+                _TextControl.InputPosition = New TXTextControl.InputPosition(textfield.Start - 1, TXTextControl.TextFieldPosition.InsideTextField)
                 HandleTextFeld(textfield, True)
                 Exit Sub
             End If
