@@ -31,17 +31,17 @@ Public Class TBPBIMElementDescription
 
         'ElementDescriptions
         If Not IsNothing(Me.ElementDescriptions) AndAlso Not IsNothing(AData.ElementDescriptions) Then
-            For Each LDIN As BIMElementDescription In AData.ElementDescriptions
+            For Each LItem As BIMElementDescription In AData.ElementDescriptions
                 ' Nested descriptions are converted recursively, so the depth of the copy follows
                 ' the depth of the service data.
-                Me._ElementDescriptions.Add(New TBPBIMElementDescription(LDIN))
+                Me._ElementDescriptions.Add(New TBPBIMElementDescription(LItem))
             Next
         End If
 
         'FeatureValues
         If Not IsNothing(Me.FeatureValues) AndAlso Not IsNothing(AData.FeatureValues) Then
-            For Each LDIN As BIMFeatureValueDescription In AData.FeatureValues
-                Me._FeatureValues.Add(New TBPBIMFeatureValueDescription(LDIN))
+            For Each LItem As BIMFeatureValueDescription In AData.FeatureValues
+                Me._FeatureValues.Add(New TBPBIMFeatureValueDescription(LItem))
             Next
         End If
 
@@ -104,8 +104,8 @@ Public Class TBPBIMElementDetailPricing
 
         'Items
         If Not IsNothing(Me.WorkItems) AndAlso Not IsNothing(AData.WorkItems) Then
-            For Each LDIN As BIMElementWorkItemPricing In AData.WorkItems
-                Me._WorkItems.Add(New TBPBIMElementWorkItemPricing(LDIN))
+            For Each LItem As BIMElementWorkItemPricing In AData.WorkItems
+                Me._WorkItems.Add(New TBPBIMElementWorkItemPricing(LItem))
             Next
         End If
     End Sub
