@@ -71,7 +71,7 @@ Friend Class frmMFFedit
 
         Me.ListBoxFelder.Items.AddRange(cDbFields.DbFields)
 
-        Me.fg.EditOptions = CType(65, EditFlags)
+        Me.fg.EditOptions = EditFlags.AutoSearch Or EditFlags.MultiCheck
 
         'first column editor -> "open brackets"...
         cb = New ComboBox
