@@ -73,7 +73,7 @@ End Class
 Friend Class AuftragnehmerNewSQL
     Inherits cFilterBase
 
-    Private _Name As String
+    Private _SQL As String
 
     Public Overrides ReadOnly Property Name() As String
         Get
@@ -97,12 +97,12 @@ Friend Class AuftragnehmerNewSQL
         If String.IsNullOrEmpty(Me.Name) Then
 
         End If
-        Dim res As String = _Name
+        Dim res As String = _SQL
         Return res
     End Function
 
-    Public Sub New(ByVal parName As String)
-        _Name = parName
+    Public Sub New(ByVal parSQL As String)
+        _SQL = parSQL
     End Sub
 
 End Class
