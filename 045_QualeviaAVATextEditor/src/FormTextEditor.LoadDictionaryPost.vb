@@ -543,12 +543,12 @@ Partial Class FormTextEditor
     Private Sub PerformImageCheck(imageNew As TXTextControl.Image)
         Try
             Dim g As Graphics = Me.CreateGraphics
-            Dim verticalResolution As Single = g.DpiX
-            Dim horizontalResolution = g.DpiY
+            Dim horizontalResolution As Single = g.DpiX
+            Dim verticalResolution = g.DpiY
             ' The DPI divided by 25.4 gives pixels per millimetre. Example: at 96 DPI that is
             ' about 3.78.
-            Dim x As Double = CType(verticalResolution / 25.4, Double)
-            Dim y As Double = CType(horizontalResolution / 25.4, Double)
+            Dim x As Double = CType(horizontalResolution / 25.4, Double)
+            Dim y As Double = CType(verticalResolution / 25.4, Double)
             g.Dispose()
 
             ' The image size is divided by 15, which turns twips into pixels at 96 DPI (1440 /
