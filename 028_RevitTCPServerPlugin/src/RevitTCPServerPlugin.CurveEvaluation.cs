@@ -28,7 +28,7 @@ namespace RevitTCPServerPlugin
                 List<XYZ> points = new List<XYZ>();
                 // Normalized parameter step. For divisions 4 the points fall at 0, 0.25, 0.5 and
                 // 0.75, then 1.0 is added.
-                double param = (double)(1.0 / (double)divisions);
+                double param = 1.0 / divisions;
                 for( int i = 0; i < divisions; i++ )
                 {
                     points.Add(c.Evaluate(i * param, true));
@@ -226,7 +226,7 @@ namespace RevitTCPServerPlugin
                         // Non-arc bounded curves use normalized parameters from 0 to 1. The loop
                         // stops at divisions and then adds 1.0, so it yields divisions + 1 points
                         // and divisions pieces, like the Line branch.
-                        double param = (double)(1.0 / (double)divisions);
+                        double param = 1.0 / divisions;
                         for (int i = 0; i < divisions; i++)
                         {
                             interPoint.Add(c.Evaluate(i * param, true));
@@ -618,7 +618,7 @@ namespace RevitTCPServerPlugin
             if (c is Line)
             {
                 List<XYZ> points = new List<XYZ>();
-                double param = (double)(1.0 / (double)divisions);
+                double param = 1.0 / divisions;
                 for( int i = 0; i < divisions; i++ )
                 {
                     points.Add(c.Evaluate(i * param, true));
@@ -795,7 +795,7 @@ namespace RevitTCPServerPlugin
 
                     else
                     {
-                        double param = (double)(1.0 / (double)divisions);
+                        double param = 1.0 / divisions;
                         for (int i = 0; i < divisions; i++)
                         {
                             interPoint.Add(c.Evaluate(i * param, true));

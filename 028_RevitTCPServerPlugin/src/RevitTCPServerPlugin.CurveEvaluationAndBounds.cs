@@ -45,7 +45,7 @@ namespace RevitTCPServerPlugin {
             // be positive.
             if (c is Line) {
                 List<XYZ> points = new List<XYZ>();
-                double step = (double)(1.0 / divisions);
+                double step = 1.0 / divisions;
                 for (int i = 0; i < divisions; i++) {
                     points.Add(c.Evaluate(i * step, true));
                 }
@@ -167,7 +167,7 @@ namespace RevitTCPServerPlugin {
 
                     }
                     else {
-                        double step = (double)(1.0 / divisions);
+                        double step = 1.0 / divisions;
                         // The loop stops at divisions before the end point is added. Example:
                         // divisions 4 gives parameters 0, 0.25, 0.5, 0.75 and 1, and so four
                         // segments.

@@ -631,7 +631,7 @@ namespace RevitTCPServerPlugin
 				{
 					// Both endpoints of every edge are added, so a vertex shared by two edges
 					// appears twice. GetUniquePoints can be used to collapse the duplicates.
-					for (int i = 0; i < (int)(ea.Size); i++)
+					for (int i = 0; i < ea.Size; i++)
 					{
 						Autodesk.Revit.DB.Curve c = null;
 						c = ea[i].AsCurve();
