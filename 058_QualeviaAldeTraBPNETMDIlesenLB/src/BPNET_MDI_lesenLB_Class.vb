@@ -580,12 +580,12 @@ Public Class ClassLBImport
         smydata.SelNr = clssWorkVar.SelNr
         ' Each part is trimmed and left-padded to four characters. For example, UGNr "0" and UTNr
         ' "97" give "   0  97", the same form used in Test.
-        Dim xx As String = Trim(clssWorkVar.UGNr).PadLeft(4) & Trim(clssWorkVar.UTNr).PadLeft(4)
+        Dim sUgUt As String = Trim(clssWorkVar.UGNr).PadLeft(4) & Trim(clssWorkVar.UTNr).PadLeft(4)
 
         smydata.FullDatabaseName = clssWorkVar.LBPfadDatei
         smydata.Untergewerk = clssWorkVar.UGNr
         smydata.UTNr = clssWorkVar.UTNr
-        smydata.UgUt1 = xx
+        smydata.UgUt1 = sUgUt
         smydata.Dimension = locPOS.Einheit
         smydata.Kurztext = locPOS.Kurztext
         smydata.Key = locPOS.PositionsNummer
@@ -804,12 +804,12 @@ Public Class ClassLBImport
         Dim mybaseUT As New cBaseUntertitel
 
         ' The UgUt key uses the same 4+4 padded form as saveRecord_LB, for example "   0  97".
-        Dim xx As String = Trim(clssWorkVar.UGNr).PadLeft(4) & Trim(clssWorkVar.UTNr).PadLeft(4)
+        Dim sUgUt As String = Trim(clssWorkVar.UGNr).PadLeft(4) & Trim(clssWorkVar.UTNr).PadLeft(4)
         mybaseUT.Untergewerk = clssWorkVar.UGNr
         mybaseUT.UTNr = clssWorkVar.UTNr
         mybaseUT.UTBez = clssWorkVar.UGUT_Bezeichnung
         mybaseUT.LB_ID = clssWorkVar.ID_LBTabelle
-        mybaseUT.UgUt = xx
+        mybaseUT.UgUt = sUgUt
         mybaseUT.Aktualisierung = Now
         mybaseUT.Speichern()
 
