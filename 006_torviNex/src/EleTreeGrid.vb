@@ -35,8 +35,7 @@ Public Class EleTreeGrid
             ' call does not translate them again.
             If Me.Cols("Kurztext").Caption = "Kurztext" Then
                 For Each C As Column In Me.Cols
-                    Dim xx = Trt(C.Caption)
-                    C.Caption = xx
+                    C.Caption = Trt(C.Caption)
                 Next
             End If
 
