@@ -945,18 +945,16 @@ Public Class ClassElementKatalog
 		'Clean up the caches
 
 		'Clean up the containers
-		For Each Eleas0 As ClassContainer In ContainerCache
-			Dim Eleas As ClassContainer = Eleas0
-			If Eleas.Item Is Nothing Then
-				Eleas.IsDeleted = True
+		For Each cont As ClassContainer In ContainerCache
+			If cont.Item Is Nothing Then
+				cont.IsDeleted = True
 			End If
 		Next
 
 		'Clean up the items
-		For Each Eleas0 As ClassInnerItem In ElementCache
-			Dim Eleas As ClassInnerItem = Eleas0
-			If Eleas.Containers.Count = 0 Then
-				Eleas.IsDeleted = True
+		For Each innerItem As ClassInnerItem In ElementCache
+			If innerItem.Containers.Count = 0 Then
+				innerItem.IsDeleted = True
 			End If
 		Next
 
