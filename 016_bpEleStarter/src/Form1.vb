@@ -13,8 +13,7 @@ Public Class Form1
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim frmKat As New FormElementKatalog
-        Dim receiver As String = TextBox1.Text
-        frmKat.ReceiverName = receiver
+        frmKat.ReceiverName = TextBox1.Text
         If CheckBoxFilter.Checked Then
             frmKat.InitialFilter = ComboBox1.SelectedIndex
         End If
