@@ -16,14 +16,14 @@ Public Class ClassSettings
     Private Function SerializeToString() As String
         ' Copy mode comes first, then drag mode, each followed by Chr(158); Shallow and Link give
         ' "2" Chr(158) "1" Chr(158).
-        Return CInt(CopyMode).ToString() & Chr(158) & CInt(DragDropMode).ToString() & Chr(158)
+        Return CInt(CopyMode).ToString() & Chr(BP_SEP_ITEM) & CInt(DragDropMode).ToString() & Chr(BP_SEP_ITEM)
 
     End Function
     Private Sub DeserializeFromString(ser As String)
         ' A missing or non-numeric field ends parsing silently; fields already read stay set, the
         ' rest keep the constructor defaults.
         Try
-            Dim Strings() As String = Split(ser, Chr(158))
+            Dim Strings() As String = Split(ser, Chr(BP_SEP_ITEM))
             CopyMode = CInt(Strings(0))
             DragDropMode = CInt(Strings(1))
         Catch ex As Exception

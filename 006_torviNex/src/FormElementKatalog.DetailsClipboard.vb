@@ -288,7 +288,7 @@ Private Sub TakeClipPos(Optional ByVal targetRow As Integer = -2)
         Dim d As New delegateTakeClipPos(AddressOf TakeClipPos)
         BechFlexDetail.BeginInvoke(d, New Object() {targetRow})
     Else
-            Dim IDListe As String() = Split(clsClip.sIDList, Chr(158))
+            Dim IDListe As String() = Split(clsClip.sIDList, Chr(BP_SEP_ITEM))
             Dim myElementCopyList As New List(Of ClassContainer)
             Dim myTextContext As New ClassElementKatalog_DB_Texte
             Dim myPreisContext As New ClassElementKatalog_DB_Preise
@@ -411,7 +411,7 @@ Private Sub clsPost_PostReceive(ByRef eSenderType As enumPOST_SenderType, ByRef 
 
     ' Parameters arrive as key=value pairs separated by Chr(158), the same separator TakeClipPos
     ' uses for its ID list.
-    Dim aParam() As String = Split(vTag, Chr(158))
+    Dim aParam() As String = Split(vTag, Chr(BP_SEP_ITEM))
     Dim doShow As Boolean = False
     ' Only messages addressed to this program's product name or to "BPELESTARTER" are handled. Any
     ' other message leaves doShow False, so nothing below has an effect.
