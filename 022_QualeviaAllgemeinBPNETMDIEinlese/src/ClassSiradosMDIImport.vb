@@ -51,10 +51,10 @@ Public Class ClassSiradosMDIImport
             ' Slot n holds the last object opened at depth n, and slot 0 holds the start element.
             ' So an object index must lie between 0 and 14, and slot ParentIndex must already be
             ' filled.
-            Dim PName(15) As IClassEleItem
+            Dim ParentAtLevel(15) As IClassEleItem
             Dim NewParent As IClassEleItem = Nothing
             Dim NewGUID As Integer = 0
-            PName(0) = StartElement
+            ParentAtLevel(0) = StartElement
             Dim openObj As Boolean = False
 
             str = New StreamReader(filename, System.Text.Encoding.Default)
@@ -144,9 +144,9 @@ Public Class ClassSiradosMDIImport
                         End If
 
                         NewParent.Level = ParentIndex + 1
-                        PName(ParentIndex).Add(NewParent)
+                        ParentAtLevel(ParentIndex).Add(NewParent)
                         ' The new node becomes the parent for following objects one level deeper.
-                        PName(ParentIndex + 1) = NewParent
+                        ParentAtLevel(ParentIndex + 1) = NewParent
                         ' Tags before the first object, such as the format line, are skipped.
                         openObj = True
                     End If
