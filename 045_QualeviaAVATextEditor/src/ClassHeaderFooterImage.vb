@@ -35,9 +35,9 @@ Friend Class ClassHeaderFooterImage
                 BechKopfSL = CreateObject("bp_Kopf2BMP.cKopf2bmp")
                 BechKopfSL.erzeugeBitmap(iCellId, spath, dblLinks, dblRechts, dblOben, dblUnten, 4, IsFooter)
 
-                Dim dblBreite As Integer = CType((dblRechts - dblLinks), Integer)
+                Dim dblBreite As Integer = dblRechts - dblLinks
 
-                Dim dblHoehe As Integer = CType((dblUnten - dblOben), Integer)
+                Dim dblHoehe As Integer = dblUnten - dblOben
 
                 TextForm.InsertImage(spath, 25, 25)
 

@@ -547,8 +547,8 @@ Partial Class FormTextEditor
             Dim verticalResolution = g.DpiY
             ' The DPI divided by 25.4 gives pixels per millimetre. Example: at 96 DPI that is
             ' about 3.78.
-            Dim x As Double = CType(horizontalResolution / 25.4, Double)
-            Dim y As Double = CType(verticalResolution / 25.4, Double)
+            Dim x As Double = horizontalResolution / 25.4
+            Dim y As Double = verticalResolution / 25.4
             g.Dispose()
 
             ' The image size is divided by 15, which turns twips into pixels at 96 DPI (1440 /

@@ -91,7 +91,7 @@ Partial Friend Class FormTextEditor
                                     Exit For
                                 End If
                             Next
-                            _TextControl.InputFormat.FontSize = CInt(y * 20)
+                            _TextControl.InputFormat.FontSize = y * 20
                             UpdateGUIFont()
                             _TextControl.Focus()
                         End If
@@ -117,7 +117,7 @@ Partial Friend Class FormTextEditor
                                 _TextControl.Focus()
                             Next
 
-                            _TextControl.InputFormat.FontSize = CInt(y * 20)
+                            _TextControl.InputFormat.FontSize = y * 20
                         End If
                     Case RibbonSubscript.Name : _TextControl.InputFormat.Subscript = CType(it, C1.Win.C1Ribbon.RibbonToggleButton).Pressed : _TextControl.Focus()
                     Case RibbonSuperscript.Name : _TextControl.InputFormat.Superscript = CType(it, C1.Win.C1Ribbon.RibbonToggleButton).Pressed : _TextControl.Focus()
