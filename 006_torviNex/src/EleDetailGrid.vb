@@ -93,9 +93,6 @@ Partial Public Class EleDetailGrid
                         Dim vbAnswer As MsgBoxResult = MsgBox("Sie haben das Element " & aktEle.Nummer & " umbenannt. Möchten Sie alle Vorkommen des Elements umbenennen?", MsgBoxStyle.YesNoCancel)
                         If vbAnswer = MsgBoxResult.No Then                    ' Answer No 
 
-                            ' The number is captured before the change so the refresh below
-                            ' receives the old number.
-                            Dim altnummer As String = aktEle.Nummer
                             _ElementKatalog.ReplaceElementByCopy(aktEle, CType(Me(e.Row, e.Col), String))
                             Me.NotifyElementInhaltOnlyNeedsRefreshGUID(aktEle.GUID)
                             _ElementKatalog.SaveElementToDB(aktEle)
