@@ -131,8 +131,8 @@ namespace RevitTCPServerPlugin
         public CurveArray GetOrthogonalEndLines(bool isStart)
         {
             var CurveArray = new CurveArray();
-            var array = this.GetOrthogonalEndLine(isStart);
-            CurveArray.Append(array);
+            var endLine = this.GetOrthogonalEndLine(isStart);
+            CurveArray.Append(endLine);
             return CurveArray;
         }
 
