@@ -303,7 +303,7 @@ namespace RevitTCPServerPlugin
             ImageFileType targetImageFileType = ImageFileType.PNG;
             List<string> imageFileTypeStrList = new List<string>(new[] { "PNG", "JPG", "BMP", "TGA", "TIF" });
 
-            BuiltInParameter pRoomArea = (BuiltInParameter)(-1);
+            BuiltInParameter pRoomArea = BuiltInParameter.INVALID;
             pRoomArea = (BuiltInParameter)(-1002125);
 
             try
