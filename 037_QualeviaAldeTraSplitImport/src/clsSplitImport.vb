@@ -625,15 +625,15 @@ Public Class clsSplitImport
     Private Function getProIdByProNr(parProNr As String) As Integer
 
         Dim strSQL As String
-        Dim strMSAVA As String
+        Dim strProjektDB As String
         Dim aHT As List(Of Hashtable)
 
         ' Single quotes in the project number are doubled for the SQL literal. When no row is
         ' found the result is 0.
         strSQL = "SELECT [ID] FROM [Projekt] WHERE [ProNr] = '" & Replace(parProNr, "'", "''") & "'"
 
-        strMSAVA = ModBpIniNET.WinPfad("PROJEKT", False) & "PROJEKT.BP3DB"
-        aHT = DB.BPDBEngine.SetUpSELECT(strMSAVA, strSQL)
+        strProjektDB = ModBpIniNET.WinPfad("PROJEKT", False) & "PROJEKT.BP3DB"
+        aHT = DB.BPDBEngine.SetUpSELECT(strProjektDB, strSQL)
         If aHT.Count = 0 Then
             Return 0
         Else
