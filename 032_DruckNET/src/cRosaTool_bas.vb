@@ -105,7 +105,7 @@ Partial Public Class cRosaTool_bas
 		CurrentDoc.PageLayout.PageSettings.BottomMargin = 0
 		CurrentDoc.PageLayout.PageSettings.PaperKind = System.Drawing.Printing.PaperKind.A4
 		CurrentDoc.DisableUserReflow = True
-		CurrentDoc.DefaultUnit = CType(3, UnitTypeEnum)
+		CurrentDoc.DefaultUnit = UnitTypeEnum.Mm
 		CurrentDoc.PageLayout.PageSettings.Landscape = False
 		CurrentDoc.AllowNonReflowableDocs = True
 		CurrentDoc.EmfType = System.Drawing.Imaging.EmfType.EmfOnly
@@ -183,7 +183,7 @@ Partial Public Class cRosaTool_bas
 		InitDoc(m_C1DOC)
 		PartialNumber = 0
 
-		C1PrintDocument.MeasurementDevice = CType(0, MeasurementDeviceEnum)
+		C1PrintDocument.MeasurementDevice = MeasurementDeviceEnum.Screen
 		' Read only after InitDoc and the measurement device are set, so this is the height of the
 		' portrait A4 page with zero margins.
 		sgPrintHeightMm = m_C1DOC.PageLayout.PageSettings.Height.Value
