@@ -173,7 +173,7 @@ Fehler:
 
         Exit Sub
 Fehler:
-        MsgBox("Fehler bei List_HeaderDruck" & vbCrLf & Err.Description, CInt(MsgBoxStyle.Critical))
+        MsgBox("Fehler bei List_HeaderDruck" & vbCrLf & Err.Description, MsgBoxStyle.Critical)
     End Sub
     Public Sub List_HeaderDruckNewpage(ByRef qds As Hashtable, ByRef sgHeadRefY As Double, ByRef r As RenderArea)
         Dim lRetwert As Double
@@ -267,7 +267,7 @@ Fehler:
             End With
             Exit Sub
 Fehler:
-            MsgBox("Fehler bei List_HeaderDruckNewpage" & vbCrLf & Err.Description, CInt(MsgBoxStyle.Critical))
+            MsgBox("Fehler bei List_HeaderDruckNewpage" & vbCrLf & Err.Description, MsgBoxStyle.Critical)
         End If
     End Sub
 

@@ -261,7 +261,7 @@ Partial Public Class frmPreview
     End Function
 
     Private Function GetCrashTempName() As String
-        Return CStr(GetTempFileName(""))
+        Return GetTempFileName("")
     End Function
 
     ''' <summary>
