@@ -501,10 +501,8 @@ Partial Public Class frmElemente
                     .Cell(CellPropertySettings.flexcpFontItalic, parRow, .ColIndex("EP")) = True
 
 
-                    ' Despite its name, the loop runs over columns, from FixedCols to the last
-                    ' column.
-                    For spZeile = .FixedCols To .Cols - 1
-                        .Cell(CellPropertySettings.flexcpForeColor, parRow, spZeile) = System.Drawing.Color.Gray
+                    For spSpalte = .FixedCols To .Cols - 1
+                        .Cell(CellPropertySettings.flexcpForeColor, parRow, spSpalte) = System.Drawing.Color.Gray
                     Next
                 Else
                     .Cell(CellPropertySettings.flexcpFontItalic, parRow, .ColIndex("NR")) = False
@@ -513,8 +511,8 @@ Partial Public Class frmElemente
 
                     ' Black is set explicitly so that a row which loses OhneGP gets its normal
                     ' text colour back. The italic flags are reset for the same reason.
-                    For spZeile = .FixedCols To .Cols - 1
-                        .Cell(CellPropertySettings.flexcpForeColor, parRow, spZeile) = System.Drawing.Color.Black
+                    For spSpalte = .FixedCols To .Cols - 1
+                        .Cell(CellPropertySettings.flexcpForeColor, parRow, spSpalte) = System.Drawing.Color.Black
                     Next
                 End If
                 '------------------------------------------------------------------
