@@ -335,7 +335,7 @@ Partial Public Class frmElemente
                     elep = elep + bkn.EP
                 End If
             Next
-            parentDetail.ELEPreis = CType(elep, Decimal)
+            parentDetail.ELEPreis = elep
             ' This parent EP is not rounded, unlike the EP computed for an ELEPREIS edit.
             parentDetail.EP = CType((parentDetail.ELEPreis * parentDetail.ELEFaktor), Decimal)
             'Markieren

@@ -114,7 +114,7 @@ Public Class frmPreiseAendern
 
     Public Property PreisRundungValue() As Integer
         Get
-            Return CInt(cboPreisrundung.SelectedIndex)
+            Return cboPreisrundung.SelectedIndex
         End Get
         Set(ByVal value As Integer)
             cboPreisrundung.SelectedIndex = value

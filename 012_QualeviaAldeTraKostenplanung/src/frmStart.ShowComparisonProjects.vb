@@ -458,7 +458,7 @@ Partial Public Class frmStart
                     For Each iColIndex As Integer In iColEPPROKENNWERT
                         If iColIndex > 0 Then
                             Dim iColKeyName As String = C1FlexGridClassicDetail.ColKey(iColIndex)
-                            Dim iStartLength As Integer = CStr("$EPPROKENNWERT_AKTUELLE_KUERZEL_").Length
+                            Dim iStartLength As Integer = "$EPPROKENNWERT_AKTUELLE_KUERZEL_".Length
                             Dim iKenngroesse As String = iColKeyName.Substring(iStartLength)
                             Dim iParRowsSepByKomma As String = "" ' fill_ mit komma
                             fill_SpalteEPPROKENNUNG_AKTUELLE(iKenngroesse, iParRowsSepByKomma)
