@@ -330,7 +330,7 @@ Partial Public Class frmElemente
                 If clsKoPosTypen.Liste.ContainsKey(posTyp) Then
                     posTypOhneGP = clsKoPosTypen.Liste.Item(posTyp).OhneGP
                 End If
-                '5.9.2013 GP00025647: Position ist NUR_MENGE -> nicht in Preisberechnung 
+                '5.9.2013: Position ist NUR_MENGE -> nicht in Preisberechnung 
                 If posTypOhneGP = False Then
                     elep = elep + bkn.EP
                 End If

@@ -54,7 +54,7 @@ Partial Public Class frmStart
                         Dim ob As Long '20160913
 
                         If .bSave() Then
-                            '20170302	Bug1188: beim Upload von SAP-Leistungsverzeichnissen: KO-Baukasten wird nach dem Fragen, ob neues Projekt gespeichert werden 
+                            '20170302	beim Upload von SAP-Leistungsverzeichnissen: KO-Baukasten wird nach dem Fragen, ob neues Projekt gespeichert werden 
                             'soll, nicht aktualisiert.
 
                             If bIsNeuesProjekt Then
