@@ -355,15 +355,13 @@ Public Class ClassDocumentInfo
     Private Shared Function UTF8ByteArrayToString(characters As Byte()) As String
 
         Dim encoding As New UTF8Encoding()
-        Dim constructedString As String = encoding.GetString(characters)
-        Return constructedString
+        Return encoding.GetString(characters)
     End Function
 
     Private Shared Function StringToUTF8ByteArray(pXmlString As String) As Byte()
 
         Dim encoding As New UTF8Encoding()
-        Dim byteArray As Byte() = encoding.GetBytes(pXmlString)
-        Return byteArray
+        Return encoding.GetBytes(pXmlString)
     End Function
 
 

@@ -432,8 +432,7 @@ Partial Friend Class FormTextEditor : Inherits C1.Win.C1Ribbon.C1RibbonForm
     End Function
 
     Private Function GetCurrentHeight() As Int32
-        Dim _TextBreite As Int32 = CType(Me._TextControl.PageSize.Height - Me._TextControl.PageMargins.Top - Me._TextControl.PageMargins.Bottom, Int32)
-        Return _TextBreite
+        Return CType(Me._TextControl.PageSize.Height - Me._TextControl.PageMargins.Top - Me._TextControl.PageMargins.Bottom, Int32)
     End Function
 
     Private Sub SaveSettings()
