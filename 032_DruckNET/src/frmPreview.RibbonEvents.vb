@@ -256,8 +256,7 @@ Partial Public Class frmPreview
     End Sub
 
     Private Function SaveCrashData(ByVal TempFileName As String) As Boolean
-        Dim RTN As Boolean = False
-        Return RTN
+        Return False
     End Function
 
     Private Function GetCrashTempName() As String
