@@ -178,7 +178,7 @@ Fehler:
     Public Sub List_HeaderDruckNewpage(ByRef qds As Hashtable, ByRef sgHeadRefY As Double, ByRef r As RenderArea)
         Dim lRetwert As Double
         Dim so As Single
-        Dim Herzbitterr As Single
+        Dim sgTopGeloeschteZeile As Single
 
 
         'neu
@@ -237,7 +237,7 @@ Fehler:
 
                 For i = 1 To UBound(ToplistHead)
                     If Not Kopfzeile(ToplistHead(i)).IstNull Then
-                        If Herzbitterr > 0.0 And Kopfzeile(ToplistHead(i)).Top > Herzbitterr Then
+                        If sgTopGeloeschteZeile > 0.0 And Kopfzeile(ToplistHead(i)).Top > sgTopGeloeschteZeile Then
                             nRet = List_Header2OutDev(Kopfzeile(ToplistHead(i)), sgHeadRefY - so, sControlText(ToplistHead(i)), False, lRenderArea, False)
                         Else
                             nRet = List_Header2OutDev(Kopfzeile(ToplistHead(i)), sgHeadRefY, sControlText(ToplistHead(i)), False, lRenderArea, False)
@@ -246,7 +246,7 @@ Fehler:
                     Else
                         If Kopfzeile(ToplistHead(i)).LineDelete Then
                             so = so + Kopfzeile(ToplistHead(i)).Height
-                            Herzbitterr = Kopfzeile(ToplistHead(i)).Top
+                            sgTopGeloeschteZeile = Kopfzeile(ToplistHead(i)).Top
                         End If
                     End If
                 Next

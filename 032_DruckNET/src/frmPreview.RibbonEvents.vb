@@ -304,7 +304,7 @@ Partial Public Class frmPreview
         FileVersion = String.Format(FileVersion, myFileVersionInfo.FileVersion)
         Dim AssemblyVersion As String = "{0}.{1}.{2}.{3}"
         AssemblyVersion = String.Format(AssemblyVersion, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build, My.Application.Info.Version.Revision)
-        Dim Agvav As String = Calletra_Eintrag("Programm Version", "Version", "")
+        Dim AvaVersion As String = Calletra_Eintrag("Programm Version", "Version", "")
         Dim assString As String = ""
         For Each a As Assembly In My.Application.Info.LoadedAssemblies
             Dim av As String = ""
@@ -319,7 +319,7 @@ Partial Public Class frmPreview
             assString &= a.FullName & IIf(a.GlobalAssemblyCache, " aus GAC", "").ToString & " Fileversion: " & av & vbNewLine
         Next
         ' SystemModal keeps the box above other windows.
-        MsgBox("QUALEVIA Druck-Modul" & vbNewLine & Trt("Dateiversion") & ": " & FileVersion & vbNewLine & Trt("Assemblyversion") & ": " & AssemblyVersion & vbNewLine & Trt("QUALEVIA AVA - Version") & ": " & Agvav & vbNewLine & vbNewLine & Trt("Geladene Assemblies") & ": " & vbNewLine & assString, MsgBoxStyle.Information + MsgBoxStyle.SystemModal, Trt("Info zum QUALEVIA Druck-Modul"))
+        MsgBox("QUALEVIA Druck-Modul" & vbNewLine & Trt("Dateiversion") & ": " & FileVersion & vbNewLine & Trt("Assemblyversion") & ": " & AssemblyVersion & vbNewLine & Trt("QUALEVIA AVA - Version") & ": " & AvaVersion & vbNewLine & vbNewLine & Trt("Geladene Assemblies") & ": " & vbNewLine & assString, MsgBoxStyle.Information + MsgBoxStyle.SystemModal, Trt("Info zum QUALEVIA Druck-Modul"))
     End Sub
 
 
