@@ -18,18 +18,18 @@ Friend Class ClassAdressStarter
     End Function
 
     Public Shared Sub StartAdressen(GUID As String, AdressIDs As String, DatabasePath As String, Caption As String)
-        Dim devExpFullName As String = Allgemein.Base.FunktionenNET.GetEXEmitPfad("AdressManager.exe")
+        Dim adressManagerFullName As String = Allgemein.Base.FunktionenNET.GetEXEmitPfad("AdressManager.exe")
         ' An empty path starts nothing and shows no message; a missing file shows one.
-        If devExpFullName <> "" Then
-            If Not System.IO.File.Exists(devExpFullName) Then
-                MsgBox(Allgemein.Base.ModAllgTranNet.Trt("Programm nicht verfügbar!") + vbLf + devExpFullName, vbSystemModal + MsgBoxStyle.Information, Allgemein.Base.ModAllgTranNet.Trt(Caption))
+        If adressManagerFullName <> "" Then
+            If Not System.IO.File.Exists(adressManagerFullName) Then
+                MsgBox(Allgemein.Base.ModAllgTranNet.Trt("Programm nicht verfügbar!") + vbLf + adressManagerFullName, vbSystemModal + MsgBoxStyle.Information, Allgemein.Base.ModAllgTranNet.Trt(Caption))
                 Exit Sub
             End If
             ' GUID is passed as the module identifier. The fields go as one quoted argument, so that the
             ' database path keeps its spaces and separators.
-            Dim devExpStartInfo As New System.Diagnostics.ProcessStartInfo(devExpFullName, """" & CreateParams(GUID, AdressIDs, DatabasePath, Caption) & """")
-            devExpStartInfo.UseShellExecute = True
-            System.Diagnostics.Process.Start(devExpStartInfo)
+            Dim adressManagerStartInfo As New System.Diagnostics.ProcessStartInfo(adressManagerFullName, """" & CreateParams(GUID, AdressIDs, DatabasePath, Caption) & """")
+            adressManagerStartInfo.UseShellExecute = True
+            System.Diagnostics.Process.Start(adressManagerStartInfo)
         End If
     End Sub
 End Class

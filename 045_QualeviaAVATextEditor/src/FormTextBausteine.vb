@@ -81,8 +81,8 @@ Partial Friend Class FormTextBausteine
         ' The short text comes from the first 60 characters. Line breaks become spaces, runs of up
         ' to four spaces shrink to one, and the last word is dropped because it may be cut off.
         ' Example: "Alpha beta gamma" gives "Alpha beta".
-        Dim ParumParts = Strings.Left(Text, 60).Replace(vbCr, " ").Replace(vbLf, " ").Replace("  ", " ").Replace("  ", " ").Split(" "c)
-        Dim KurzText As String = String.Join(" ", ParumParts.Take(ParumParts.Length - 1)).Trim
+        Dim Woerter = Strings.Left(Text, 60).Replace(vbCr, " ").Replace(vbLf, " ").Replace("  ", " ").Replace("  ", " ").Split(" "c)
+        Dim KurzText As String = String.Join(" ", Woerter.Take(Woerter.Length - 1)).Trim
         ' A single word leaves nothing, so the whole text is used, even beyond 60 characters.
         If KurzText = "" Then
             KurzText = Text

@@ -33,7 +33,7 @@ Friend Class FormTextBausteineAdd
     ''' </summary>
     Private Sub CreateShiftSelectionCol()
         ' Comparing with "" also drops snippets whose Tastenkennung is Nothing.
-        Dim qVBc = From x In _AllTextBausteine Where x.Tastenkennung <> ""
+        Dim TextbausteineMitTaste = From x In _AllTextBausteine Where x.Tastenkennung <> ""
 
         _ShiftSelectionCol = New Collection()
         Dim Item As ShiftSelection
@@ -46,7 +46,7 @@ Friend Class FormTextBausteineAdd
             _ShiftSelectionCol.Add(Item, Item.Tasten)
         Next
 
-        For Each myTBs As cBaseTextbausteine In qVBc
+        For Each myTBs As cBaseTextbausteine In TextbausteineMitTaste
             If _ShiftSelectionCol.Contains(myTBs.Tastenkennung) Then
                 DirectCast(_ShiftSelectionCol(myTBs.Tastenkennung), ShiftSelection).Id = myTBs.ID
                 DirectCast(_ShiftSelectionCol(myTBs.Tastenkennung), ShiftSelection).Kurztext = myTBs.Kurztext
