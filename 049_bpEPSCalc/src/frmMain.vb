@@ -190,7 +190,7 @@ Partial Friend Class frmMain
         Dim sAssemblyversion As String = "{0}.{1}.{2}.{3}"
         sAssemblyversion = String.Format(sAssemblyversion, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build, My.Application.Info.Version.Revision)
 
-        Dim prodVersion_RIBAnaCalc As String = ModBpIniNET.Bechwin_Eintrag("Programm Version", "Version", "")
+        Dim AvaVersion As String = ModBpIniNET.Bechwin_Eintrag("Programm Version", "Version", "")
 
         Dim aAssemblies As String = ""
         For Each oAssembly As System.Reflection.Assembly In My.Application.Info.LoadedAssemblies
@@ -208,7 +208,7 @@ Partial Friend Class frmMain
         MsgBox("Qualevia Preisspiegel" & vbCrLf _
                & Trt("Dateiversion") & ": " & sFileversion & vbCrLf _
                & Trt("Assemblyversion") & ": " & sAssemblyversion & vbCrLf _
-               & Trt("QUALEVIA AVA - Version") & ": " & prodVersion_RIBAnaCalc & vbCrLf _
+               & Trt("QUALEVIA AVA - Version") & ": " & AvaVersion & vbCrLf _
                & vbCrLf _
                & Trt("Geladene Assemblies") & ": " & vbCrLf & aAssemblies _
                , MsgBoxStyle.Information Or MsgBoxStyle.SystemModal, Trt("Info zum Preisspiegel (EPSCalcStarter)"))
