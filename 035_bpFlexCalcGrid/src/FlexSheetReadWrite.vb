@@ -656,17 +656,17 @@ Public Class FlexSheetReadWrite
     ''' Without fixedCells the expression is returned untouched. Otherwise it passes through the
     ''' parser with the identity token function.
     ''' </summary>
-    Private Function MergeExpressionForFixed(p1 As String, fixedCells As Boolean) As String
+    Private Function MergeExpressionForFixed(AExpression As String, fixedCells As Boolean) As String
 
         If Not fixedCells Then
-            Return p1
+            Return AExpression
         End If
 
         Dim MyParser As New ExpressionParser()
 
         MyParser.OnToken = New TokenFunction(AddressOf DoOnToken)
 
-        Return MyParser.Parse(p1)
+        Return MyParser.Parse(AExpression)
 
     End Function
 
