@@ -242,8 +242,7 @@ Partial Public Class frmStart
                                 If (IsNothing(clsClip)) Then
                                     clsClip = New bp_Runtime.bp_Clip()
                                 End If
-                                Dim aaaClsClip As bp_Runtime.bp_Clip = clsClip
-                                aaaClsClip.GetData(bp_Runtime.enumCLIP_StorageArea.bp_Clip_AllProjects)
+                                clsClip.GetData(bp_Runtime.enumCLIP_StorageArea.bp_Clip_AllProjects)
                                 Dim strDatenbank As String = clsClip.sFile
                                 Dim strDatenbankOhnePfad As String = FunktionenNET.OhnePfad(strDatenbank, True)
                                 Dim lProID As Integer = 0
@@ -443,8 +442,7 @@ Partial Public Class frmStart
             ' emptied and the COM object released, so the next call creates a fresh instance and
             ' reads the clipboard again.
             If (Not IsNothing(clsClip)) Then
-                Dim aaaClsClip As bp_Runtime.bp_Clip = clsClip
-                aaaClsClip.Clear(bp_Runtime.enumCLIP_DeleteArea.bp_Clip_AllProjects)
+                clsClip.Clear(bp_Runtime.enumCLIP_DeleteArea.bp_Clip_AllProjects)
                 If Marshal.IsComObject(clsClip) Then Marshal.ReleaseComObject(clsClip)
                 clsClip = Nothing
             End If

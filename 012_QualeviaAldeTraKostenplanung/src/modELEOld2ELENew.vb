@@ -287,11 +287,8 @@ Module modELEOld2ELENew
                                 If Not objKalkEle.M_MassenKZ Is Nothing AndAlso objKalkEle.M_MassenKZ = "1" Then
                                     Dim strFilePathProject As String = WinPfad("KALKULATION", False) & parProNr & ".BP3EK"
                                     Dim strDBTypSourceDefault = "EKM" 'EXTMDA, EKM oder EKMDA
-                                    Dim strID As Integer = objKalkEle.ID
-                                    Dim strPRJID As Integer = parProjektID
-                                    Dim strKALKID As Integer = parKalkulationsID
 
-                                    objBKBNetDetail_Inserted.MassenImportieren(strFilePathProject, strDBTypSourceDefault, strID, strPRJID, strKALKID)
+                                    objBKBNetDetail_Inserted.MassenImportieren(strFilePathProject, strDBTypSourceDefault, objKalkEle.ID, parProjektID, parKalkulationsID)
 
                                 End If
 
