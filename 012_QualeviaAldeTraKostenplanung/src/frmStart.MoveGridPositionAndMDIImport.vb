@@ -28,8 +28,8 @@ Partial Public Class frmStart
             ' The row that is current on entry. FlexRow starts with the same value, so if no
             ' matching row is found, or the direction or type is unknown, FlexRow stays equal to
             ' it and the row is left unchanged.
-            Dim FlexCol As Integer = C1FlexGridClassicDetail.Row
-            Dim FlexRow As Integer = FlexCol
+            Dim FlexRowStart As Integer = C1FlexGridClassicDetail.Row
+            Dim FlexRow As Integer = FlexRowStart
             Dim StrM As String = ""
 
             StrM = parArt
@@ -415,7 +415,7 @@ Partial Public Class frmStart
 
                 ' The grid is only touched when a different row was found. This avoids re-setting
                 ' .Row, and any row-change handling it triggers, when nothing matched.
-                If (FlexRow <> FlexCol) Then
+                If (FlexRow <> FlexRowStart) Then
                     ' Keeps the row inside the data area, so a plain PREV or NEXT at either edge
                     ' cannot select a fixed header row or an index past the end.
                     If FlexRow <= .Rows - 1 And FlexRow >= .FixedRows Then
