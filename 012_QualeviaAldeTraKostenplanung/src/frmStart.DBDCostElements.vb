@@ -199,9 +199,9 @@ Partial Public Class frmStart
 
             Case parDBDKostenelementToBearb IsNot Nothing
 
-                Dim THString As String = parDBDKostenelementToBearb.TextQuelle
+                Dim strTextQuelle As String = parDBDKostenelementToBearb.TextQuelle
 
-                If THString IsNot Nothing Then
+                If strTextQuelle IsNot Nothing Then
 
                     '****************************************************
                     '* 16.11.2019 Test, ob es sich um ein BimKompass-Element handelt und wenn ja, um was
@@ -211,7 +211,7 @@ Partial Public Class frmStart
                         ' A non-empty TextQuelle overrides parWhatInterface: "DBD-BIMELE" in any
                         ' case selects BIM, and every other value selects DBD. parWhatInterface
                         ' only counts when the element or its TextQuelle is Nothing.
-                        Case THString.ToUpper = "DBD-BIMELE"
+                        Case strTextQuelle.ToUpper = "DBD-BIMELE"
                             strDBDInterfaceScope = "BIM"
 
                             Dim sngMenge As Single = parDBDKostenelementToBearb.Menge
@@ -299,7 +299,7 @@ Partial Public Class frmStart
                     If .DBDInstalled = True Then
                         Dim strDBDIdent As String = ""
                         Dim strBIMKey As String = ""
-                        Dim strDIN As String = ""
+                        Dim strVariablen As String = ""
 
                         Dim blNewDBDaufruf As Boolean = True
 
@@ -332,7 +332,7 @@ Partial Public Class frmStart
                                             End If
 
                                             If itemTQBau.STLBDBDKosEleVariablen IsNot Nothing Then
-                                                strDIN = itemTQBau.STLBDBDKosEleVariablen
+                                                strVariablen = itemTQBau.STLBDBDKosEleVariablen
                                             End If
 
                                         End If
@@ -363,7 +363,7 @@ Partial Public Class frmStart
                                             End If
 
                                             If itemTQBau.STLBDBDKosEleVariablen IsNot Nothing Then
-                                                strDIN = itemTQBau.STLBDBDKosEleVariablen
+                                                strVariablen = itemTQBau.STLBDBDKosEleVariablen
                                             End If
 
                                         End If
@@ -378,7 +378,7 @@ Partial Public Class frmStart
 
                         Me.EndCursorAnimation()
 
-                        .OpenDBDGUIInterface(strDBDIdent, strBIMKey, strDIN, blNewDBDaufruf)
+                        .OpenDBDGUIInterface(strDBDIdent, strBIMKey, strVariablen, blNewDBDaufruf)
 
                         Me.StartCursorAnimation(False)
 
@@ -471,12 +471,12 @@ Partial Public Class frmStart
 
             ' Nothing means no element was chosen. The Else branch then only recalculates and
             ' redisplays the replaced element.
-            Dim ParFocusMarker = parDBDElement
+            Dim objDBDElement = parDBDElement
 
-            If ParFocusMarker IsNot Nothing Then
+            If objDBDElement IsNot Nothing Then
 
                 ' This is called before the position loop, which reads each position's Langtext.
-                glob_bpDBDElemente.GetLangtexteOfPosCollection(ParFocusMarker.Positions, Me.Handle)
+                glob_bpDBDElemente.GetLangtexteOfPosCollection(objDBDElement.Positions, Me.Handle)
 
 
                 ' Mensch Long Text benötigt in der Kostenplanung ggf. 12 Zeichen
@@ -487,36 +487,36 @@ Partial Public Class frmStart
                 Dim strDBDInterface As String = glob_bpDBDElemente.WhatInterface
 
                 ' "000" marks a value that was not found. It is turned into an empty string for
-                ' strViaDIN and strViaSYS but stays in the BIM ident.
-                Dim Type_mensch As String = "000"
-                Dim Cat_System As String = "000"
+                ' strDIN06Nr and strDIN18Nr but stays in the BIM ident.
+                Dim strTaxDIN18 As String = "000"
+                Dim strTaxDIN06 As String = "000"
 
 
                 If strDBDInterface = "DBD" Then
                     ' For example, "DBD" & "12345" & "-" & "6789" gives "DBD12345-6789", which the
                     ' 12-character cut below shortens to "DBD12345-678".
-                    ident_mensch = strDBDInterface & ParFocusMarker.ID & "-" & ParFocusMarker.getSpecialId
+                    ident_mensch = strDBDInterface & objDBDElement.ID & "-" & objDBDElement.getSpecialId
                 Else
 
                     ' Wahl nach den Katalogen
 
-                    If ParFocusMarker.Taxonomies IsNot Nothing Then
+                    If objDBDElement.Taxonomies IsNot Nothing Then
                         ' ka is Object, so Name and Value are bound late, at run time. The
-                        ' DIN276-2018 value becomes strViaSYS and the DIN276 value becomes
-                        ' strViaDIN. If a name occurs twice, the last one wins.
-                        For Each ka As Object In ParFocusMarker.Taxonomies
+                        ' DIN276-2018 value becomes strDIN18Nr and the DIN276 value becomes
+                        ' strDIN06Nr. If a name occurs twice, the last one wins.
+                        For Each ka As Object In objDBDElement.Taxonomies
                             If ka.Name.ToString = "DIN276-2018" Then
-                                Type_mensch = ka.Value.ToString
+                                strTaxDIN18 = ka.Value.ToString
                             End If
 
                             If ka.Name.ToString = "DIN276" Then
-                                Cat_System = ka.Value.ToString
+                                strTaxDIN06 = ka.Value.ToString
                             End If
                         Next
                     End If
 
 
-                    ident_mensch = strDBDInterface & Type_mensch & "-" & ParFocusMarker.getSpecialId
+                    ident_mensch = strDBDInterface & strTaxDIN18 & "-" & objDBDElement.getSpecialId
 
 
                 End If
@@ -530,8 +530,8 @@ Partial Public Class frmStart
                 Dim aktuelleDB As cKoBKBNet = aktKoBKBDetail2.KoBKBNetParent
 
 
-                Dim strKALfVor As Integer = 0
-                Dim strKALdNach As Integer = 0
+                Dim lVorgaengerID As Integer = 0
+                Dim lNachfolgerID As Integer = 0
 
                 If selKoBKBDetail IsNot Nothing Then
                     Select Case True
@@ -545,11 +545,11 @@ Partial Public Class frmStart
                             Dim nachfolger1 = selKoBKBDetail.KoBKBNetParent.GetNachbarNext(aktKoBKBDetail1)
 
                             If aktKoBKBDetail1 IsNot Nothing Then
-                                strKALfVor = aktKoBKBDetail1.ID
+                                lVorgaengerID = aktKoBKBDetail1.ID
                             End If
 
                             If nachfolger1 IsNot Nothing Then
-                                strKALdNach = nachfolger1.ID
+                                lNachfolgerID = nachfolger1.ID
                             End If
 
                         Case selKoBKBDetail.ID = aktKoBKBDetail2.ID
@@ -558,11 +558,11 @@ Partial Public Class frmStart
                             Dim nachfolger2 = selKoBKBDetail.KoBKBNetParent.GetFirstChild(selKoBKBDetail)
 
                             If vorfoger2 IsNot Nothing Then
-                                strKALfVor = vorfoger2.ID
+                                lVorgaengerID = vorfoger2.ID
                             End If
 
                             If nachfolger2 IsNot Nothing Then
-                                strKALdNach = nachfolger2.ID
+                                lNachfolgerID = nachfolger2.ID
                             End If
 
                     End Select
@@ -574,26 +574,26 @@ Partial Public Class frmStart
                 Dim strPosTyp As String = "FEINELEMENT"
                 Dim strNR As String = ident_mensch
 
-                Dim strKurzTxt As String = ParFocusMarker.OutlTxt
+                Dim strKurzTxt As String = objDBDElement.OutlTxt
 
                 Dim bytLangText As Byte() = Nothing
                 Dim bytLangextcontinued As Byte() = Nothing
                 Dim bytPosNotizen As Byte() = Nothing
                 Dim bytFiles As Byte() = Nothing
 
-                Dim strUTNr As String = ""
-                Dim strUTKapNr As String = ""
+                Dim strDIN81Nr As String = ""
+                Dim strDIN93Nr As String = ""
 
-                Dim strViaDIN As String = ""
-                If Cat_System <> "000" Then strViaDIN = Cat_System
+                Dim strDIN06Nr As String = ""
+                If strTaxDIN06 <> "000" Then strDIN06Nr = strTaxDIN06
 
-                Dim strViaSYS As String = ""
-                If Type_mensch <> "000" Then strViaSYS = Type_mensch
+                Dim strDIN18Nr As String = ""
+                If strTaxDIN18 <> "000" Then strDIN18Nr = strTaxDIN18
 
 
-                Dim strVIAVB As String = ""
-                Dim strKostAuf As String = ""
-                Dim strWCtg As String = ""
+                Dim strAKSNr As String = ""
+                Dim strLBNr As String = ""
+                Dim strKGFreiNr As String = ""
 
 
                 Dim dblEP As Decimal = 0
@@ -601,15 +601,15 @@ Partial Public Class frmStart
 
                 Dim blTeilMenge As Boolean = True
                 Dim strMngSRC As String = "NNN"
-                Dim AKtype As String = "DBD"
+                Dim strDimension As String = "DBD"
                 Dim strMeng_einheit As String = ""
 
 
                 ' BIM takes the unit and quantity from the first dimension of the variable string.
                 ' DBD keeps the unit "DBD" and quantity 1.
                 If Me.glob_bpDBDElemente.WhatInterface = "BIM" Then
-                    strMeng_einheit = ParFocusMarker.GetStringOfDBDVars
-                    AKtype = getFirstDimensionOfVariableString(strMeng_einheit)
+                    strMeng_einheit = objDBDElement.GetStringOfDBDVars
+                    strDimension = getFirstDimensionOfVariableString(strMeng_einheit)
                     strTitle = "DBD-BIM-Elements"
                 End If
 
@@ -637,8 +637,8 @@ Partial Public Class frmStart
                 Dim zedMengeKZ As Boolean = False
 
 
-                Dim strNewReturnUmschlussel As String = ""
-                Dim strNewReturnSTLBVariablen As String = ""
+                Dim strNewReturnVersionMonat As String = ""
+                Dim strNewReturnVersionJahr As String = ""
                 Dim strNewReturnSTLBProductGUID As String = ""
 
                 Dim strNewReturnDBDIdent As String
@@ -648,9 +648,9 @@ Partial Public Class frmStart
                 pschTextQuellenBau.Clear()
 
 
-                strNewReturnDBDIdent = ParFocusMarker.getDBDIdent
+                strNewReturnDBDIdent = objDBDElement.getDBDIdent
 
-                strNewReturnDBDBIMKey = ParFocusMarker.BIMKey
+                strNewReturnDBDBIMKey = objDBDElement.BIMKey
 
                 ' The element gets one text source per non-blank key, so an element with both an
                 ' ident and a BIM key gets two. Without a current product the version fields stay
@@ -662,14 +662,14 @@ Partial Public Class frmStart
 
                         If aktDBDProduct IsNot Nothing Then
                             strNewReturnSTLBProductGUID = aktDBDProduct.GUID
-                            strNewReturnUmschlussel = aktDBDProduct.VersionMonth
-                            strNewReturnSTLBVariablen = aktDBDProduct.VersionYear
+                            strNewReturnVersionMonat = aktDBDProduct.VersionMonth
+                            strNewReturnVersionJahr = aktDBDProduct.VersionYear
                         End If
 
                         Dim STLBDBDKosEleVariablen As String
-                        STLBDBDKosEleVariablen = ParFocusMarker.GetStringOfDBDVars
+                        STLBDBDKosEleVariablen = objDBDElement.GetStringOfDBDVars
 
-                        Dim tmpTQ1 As New cTextQuelleSTLBBau(ParFocusMarker.CatalogName, strNewReturnSTLBVariablen, strNewReturnUmschlussel, strNewReturnDBDIdent, strNewReturnSTLBProductGUID, "", STLBDBDKosEleVariablen, "", "")
+                        Dim tmpTQ1 As New cTextQuelleSTLBBau(objDBDElement.CatalogName, strNewReturnVersionJahr, strNewReturnVersionMonat, strNewReturnDBDIdent, strNewReturnSTLBProductGUID, "", STLBDBDKosEleVariablen, "", "")
                         pschTextQuellenBau.Add(tmpTQ1)
 
                     End If
@@ -680,14 +680,14 @@ Partial Public Class frmStart
                         Dim aktDBDProduct As DBDProduct = glob_bpDBDElemente.OutCurrentProduct
                         If aktDBDProduct IsNot Nothing Then
                             strNewReturnSTLBProductGUID = aktDBDProduct.GUID
-                            strNewReturnUmschlussel = aktDBDProduct.VersionMonth
-                            strNewReturnSTLBVariablen = aktDBDProduct.VersionYear
+                            strNewReturnVersionMonat = aktDBDProduct.VersionMonth
+                            strNewReturnVersionJahr = aktDBDProduct.VersionYear
                         End If
 
                         Dim STLBDBDKosEleVariablen As String
-                        STLBDBDKosEleVariablen = ParFocusMarker.GetStringOfDBDVars
+                        STLBDBDKosEleVariablen = objDBDElement.GetStringOfDBDVars
 
-                        Dim tmpTQ1 As New cTextQuelleSTLBBau(ParFocusMarker.CatalogName, strNewReturnSTLBVariablen, strNewReturnUmschlussel, "", strNewReturnSTLBProductGUID, "", STLBDBDKosEleVariablen, strNewReturnDBDBIMKey, "")
+                        Dim tmpTQ1 As New cTextQuelleSTLBBau(objDBDElement.CatalogName, strNewReturnVersionJahr, strNewReturnVersionMonat, "", strNewReturnSTLBProductGUID, "", STLBDBDKosEleVariablen, strNewReturnDBDBIMKey, "")
                         pschTextQuellenBau.Add(tmpTQ1)
 
                     End If
@@ -712,20 +712,20 @@ Partial Public Class frmStart
 
                     strMngSRC = aktKoBKBDetail.PosTyp ' übernommen
 
-                    Dim ssucht1 As cKoBKBNetDetail = aktKoBKBDetail.KoBKBNetParent.GetNachbarPrevious(aktKoBKBDetail)
+                    Dim nachbarVorher As cKoBKBNetDetail = aktKoBKBDetail.KoBKBNetParent.GetNachbarPrevious(aktKoBKBDetail)
 
-                    Dim ssucht2 As cKoBKBNetDetail = aktKoBKBDetail.KoBKBNetParent.GetNachbarNext(aktKoBKBDetail)
+                    Dim nachbarNachher As cKoBKBNetDetail = aktKoBKBDetail.KoBKBNetParent.GetNachbarNext(aktKoBKBDetail)
 
-                    If ssucht1 IsNot Nothing Then
-                        strKALfVor = ssucht1.ID
+                    If nachbarVorher IsNot Nothing Then
+                        lVorgaengerID = nachbarVorher.ID
                     Else
-                        strKALfVor = 0
+                        lVorgaengerID = 0
                     End If
 
-                    If ssucht2 IsNot Nothing Then
-                        strKALdNach = ssucht2.ID
+                    If nachbarNachher IsNot Nothing Then
+                        lNachfolgerID = nachbarNachher.ID
                     Else
-                        strKALdNach = 0
+                        lNachfolgerID = 0
                     End If
 
                 End If
@@ -739,9 +739,9 @@ Partial Public Class frmStart
 
                 ' The new element is inserted before the replaced one is deleted. This lets the
                 ' take-off rows be moved to the new ID while the old element still exists.
-                newCreatedchElement = aktuelleDB.insElement(lngParID, strKALfVor, strKALdNach, strPosTyp, strNR, strKurzTxt, bytLangText, bytLangextcontinued, bytPosNotizen,
-                                              strViaSYS, strViaDIN, dblEP, dblMenge,
-                                              blTeilMenge, strMngSRC, AKtype,
+                newCreatedchElement = aktuelleDB.insElement(lngParID, lVorgaengerID, lNachfolgerID, strPosTyp, strNR, strKurzTxt, bytLangText, bytLangextcontinued, bytPosNotizen,
+                                              strDIN18Nr, strDIN06Nr, dblEP, dblMenge,
+                                              blTeilMenge, strMngSRC, strDimension,
                                               strMeng_menge, pschTextQuellenBau, strElementInterface, zedEPFaktor, zedBemerkung)
 
                 Dim blHasDetailMenge As Boolean = False
@@ -795,11 +795,11 @@ Partial Public Class frmStart
                 ' erhalten bleibt (vor dem Faktor 1.0 geschützt), muss es vorher bereits
                 ' gespeichert worden sein (.Speichern) - so auch geschehen
 
-                strKALfVor = -1
-                ' Both IDs start at -1 for the first position. After that, strKALfVor holds the ID
+                lVorgaengerID = -1
+                ' Both IDs start at -1 for the first position. After that, lVorgaengerID holds the ID
                 ' of the last inserted position, so positions keep the order of
-                ' ParFocusMarker.Positions. A failed insert leaves the predecessor unchanged.
-                strKALdNach = -1
+                ' objDBDElement.Positions. A failed insert leaves the predecessor unchanged.
+                lNachfolgerID = -1
 
                 strPosTyp = "POSITION"
 
@@ -813,23 +813,23 @@ Partial Public Class frmStart
                 bytPosNotizen = Nothing
                 bytFiles = Nothing
 
-                strUTNr = ""
-                strUTKapNr = ""
+                strDIN81Nr = ""
+                strDIN93Nr = ""
 
-                strViaDIN = ""
-                strViaSYS = ""
+                strDIN06Nr = ""
+                strDIN18Nr = ""
 
 
-                strVIAVB = ""
-                strKostAuf = ""
-                strWCtg = ""
+                strAKSNr = ""
+                strLBNr = ""
+                strKGFreiNr = ""
 
                 dblEP = 0
                 dblMenge = 0
 
                 blTeilMenge = True
                 strMngSRC = "NNN"
-                AKtype = ""
+                strDimension = ""
 
                 strMeng_menge = 0
 
@@ -837,15 +837,15 @@ Partial Public Class frmStart
 
                 pschTextQuellenBau.Clear()
 
-                Dim strTextStLBNr As String = ""
-                Dim strTextMenge As String = ""
+                Dim strTextVersionJahr As String = ""
+                Dim strTextVersionMonat As String = ""
                 Dim strTextProduktID As String = ""
                 Dim strTextKatalog As String = ""
 
                 Dim intPosCount As Integer = 0
 
 
-                For Each objParFocusMarker As DBDPosition In ParFocusMarker.Positions
+                For Each objDBDPosition As DBDPosition In objDBDElement.Positions
 
 
                     intPosCount = intPosCount + 1
@@ -859,7 +859,7 @@ Partial Public Class frmStart
                     End If
 
                     strNR = "DBD" & strNR
-                    strKurzTxt = objParFocusMarker.DescriptionText
+                    strKurzTxt = objDBDPosition.DescriptionText
 
 
                     bytLangText = Nothing
@@ -867,58 +867,58 @@ Partial Public Class frmStart
                     bytPosNotizen = Nothing
 
                     ' KoBKBNet_LangText aus Elemente-String ableiten und byte() übergeben
-                    If objParFocusMarker.Langtext IsNot Nothing Then
+                    If objDBDPosition.Langtext IsNot Nothing Then
                         ' Encoding.Default is the system ANSI code page on .NET Framework, and
                         ' characters it cannot represent are replaced.
-                        bytLangText = System.Text.Encoding.Default.GetBytes(objParFocusMarker.Langtext)
+                        bytLangText = System.Text.Encoding.Default.GetBytes(objDBDPosition.Langtext)
                     End If
 
 
-                    strUTNr = ""
-                    strUTKapNr = ""
-                    strViaDIN = ""
-                    strViaSYS = ""
+                    strDIN81Nr = ""
+                    strDIN93Nr = ""
+                    strDIN06Nr = ""
+                    strDIN18Nr = ""
 
-                    For Each objCatalog As DBDCatalog In objParFocusMarker.Catalogs
-                        ' Both 2006 and 2008 fill strViaDIN, so if a position has both, the later
+                    For Each objCatalog As DBDCatalog In objDBDPosition.Catalogs
+                        ' Both 2006 and 2008 fill strDIN06Nr, so if a position has both, the later
                         ' catalog in the list wins.
                         Select Case objCatalog.CtlgID
                             Case "idDIN276_1981"
-                                strUTNr = objCatalog.CtlgCode
+                                strDIN81Nr = objCatalog.CtlgCode
                             Case "idDIN276_1993"
-                                strUTKapNr = objCatalog.CtlgCode
+                                strDIN93Nr = objCatalog.CtlgCode
                             Case "idDIN276_2006"
-                                strViaDIN = objCatalog.CtlgCode
+                                strDIN06Nr = objCatalog.CtlgCode
                             Case "idDIN276_2008"
-                                strViaDIN = objCatalog.CtlgCode
+                                strDIN06Nr = objCatalog.CtlgCode
                             Case "idDIN276_2018"
-                                strViaSYS = objCatalog.CtlgCode
+                                strDIN18Nr = objCatalog.CtlgCode
                         End Select
 
                     Next
 
-                    strVIAVB = ""
+                    strAKSNr = ""
 
-                    strKostAuf = ""
-                    If objParFocusMarker.WCtg IsNot Nothing Then
-                        strKostAuf = objParFocusMarker.WCtg
+                    strLBNr = ""
+                    If objDBDPosition.WCtg IsNot Nothing Then
+                        strLBNr = objDBDPosition.WCtg
                     End If
 
-                    strWCtg = ""
+                    strKGFreiNr = ""
 
                     dblEP = 0
                     ' '.' becomes ',' and the parse uses the current culture. Text that does not
                     ' parse leaves EP at 0, and Qty is handled the same way.
-                    Decimal.TryParse(Replace(objParFocusMarker.BasisPrice, ".", ",").ToString, dblEP)
+                    Decimal.TryParse(Replace(objDBDPosition.BasisPrice, ".", ",").ToString, dblEP)
 
                     dblMenge = 0.0
-                    Double.TryParse(Replace(objParFocusMarker.Qty, ".", ",").ToString, dblMenge)
+                    Double.TryParse(Replace(objDBDPosition.Qty, ".", ",").ToString, dblMenge)
 
 
                     blTeilMenge = False
                     strMngSRC = "NNN"
 
-                    AKtype = objParFocusMarker.QU ' Unit
+                    strDimension = objDBDPosition.QU ' Unit
 
                     strMeng_menge = 0
 
@@ -927,54 +927,54 @@ Partial Public Class frmStart
                     pschTextQuellenBau.Clear()
 
                     Dim strQSTypSTLB As String = "STLB-BAU"
-                    Dim STLBIdent As String = objParFocusMarker.getStlbIdent()
+                    Dim STLBIdent As String = objDBDPosition.getStlbIdent()
                     ' Only positions with an STLB ident get a text source and the STLB-BAU type.
                     ' Other positions are inserted with neither.
                     If STLBIdent IsNot Nothing AndAlso STLBIdent.Trim <> "" Then
 
                         ' Neu aus dem DBD
                         ' Berechnungsvorschrift der Menge (cpaLongText)
-                        Dim STLBBerechMenge As String = objParFocusMarker.QtyMathTerm
+                        Dim STLBBerechMenge As String = objDBDPosition.QtyMathTerm
 
                         ' Version_year
-                        strTextStLBNr = strNewReturnSTLBVariablen
+                        strTextVersionJahr = strNewReturnVersionJahr
                         ' VB's <> treats Nothing like "", so a missing per-position value keeps
                         ' the element-level one.
-                        If objParFocusMarker.VersionYear <> "" Then
-                            strTextStLBNr = objParFocusMarker.VersionYear
+                        If objDBDPosition.VersionYear <> "" Then
+                            strTextVersionJahr = objDBDPosition.VersionYear
                         End If
 
 
                         ' Version_month
-                        strTextMenge = strNewReturnUmschlussel
-                        If objParFocusMarker.VersionMonth <> "" Then
-                            strTextMenge = objParFocusMarker.VersionMonth
+                        strTextVersionMonat = strNewReturnVersionMonat
+                        If objDBDPosition.VersionMonth <> "" Then
+                            strTextVersionMonat = objDBDPosition.VersionMonth
                         End If
 
                         strTextProduktID = strNewReturnSTLBProductGUID
-                        If objParFocusMarker.ProductGUID <> "" Then strTextProduktID = objParFocusMarker.ProductGUID
+                        If objDBDPosition.ProductGUID <> "" Then strTextProduktID = objDBDPosition.ProductGUID
 
                         ' belegen, wenn die einzelne Position einen abw. Katalog hat
-                        strTextKatalog = ParFocusMarker.CatalogName
-                        If objParFocusMarker.CatalogName <> "" Then
-                            strTextKatalog = objParFocusMarker.CatalogName
+                        strTextKatalog = objDBDElement.CatalogName
+                        If objDBDPosition.CatalogName <> "" Then
+                            strTextKatalog = objDBDPosition.CatalogName
                         End If
 
 
                         Dim STLBIsComplete As String = ""
                         ' STLBIsComplete is either "FALSE" or empty.
-                        If objParFocusMarker.IsComplete IsNot Nothing Then
-                            If objParFocusMarker.IsComplete.Trim.ToUpper = "FALSE" Then
+                        If objDBDPosition.IsComplete IsNot Nothing Then
+                            If objDBDPosition.IsComplete.Trim.ToUpper = "FALSE" Then
                                 STLBIsComplete = "FALSE"
                             End If
                         End If
 
-                        If objParFocusMarker.CatalogName <> "" Then
-                            strTextKatalog = objParFocusMarker.CatalogName
+                        If objDBDPosition.CatalogName <> "" Then
+                            strTextKatalog = objDBDPosition.CatalogName
                         End If
 
-                        Dim charlembert As New cTextQuelleSTLBBau(strTextKatalog, strTextStLBNr, strTextMenge, STLBIdent, strTextProduktID, STLBBerechMenge, "", "", STLBIsComplete)
-                        pschTextQuellenBau.Add(charlembert)
+                        Dim tmpTQPos As New cTextQuelleSTLBBau(strTextKatalog, strTextVersionJahr, strTextVersionMonat, STLBIdent, strTextProduktID, STLBBerechMenge, "", "", STLBIsComplete)
+                        pschTextQuellenBau.Add(tmpTQPos)
 
                     Else
                         strQSTypSTLB = ""
@@ -983,17 +983,17 @@ Partial Public Class frmStart
 
                     Dim neuerKDetail_El As cKoBKBNetDetail = Nothing
                     dblEP = Decimal.Round(dblEP, 2, MidpointRounding.AwayFromZero)
-                    neuerKDetail_El = aktuelleDB.insELEPosition(newCreatedchElement.ID, strKALfVor, strKALdNach, strNR, strKurzTxt, bytLangText, bytLangextcontinued, bytPosNotizen, bytFiles,
-                        strKostAuf, strViaSYS, strViaDIN, strUTKapNr, strUTNr, strVIAVB, strWCtg,
+                    neuerKDetail_El = aktuelleDB.insELEPosition(newCreatedchElement.ID, lVorgaengerID, lNachfolgerID, strNR, strKurzTxt, bytLangText, bytLangextcontinued, bytPosNotizen, bytFiles,
+                        strLBNr, strDIN18Nr, strDIN06Nr, strDIN93Nr, strDIN81Nr, strAKSNr, strKGFreiNr,
                         dblEP, dblMenge,
-                        strMngSRC, AKtype,
+                        strMngSRC, strDimension,
                         pschTextQuellenBau, False, strQSTypSTLB)
 
                     If neuerKDetail_El IsNot Nothing Then
-                        strKALfVor = neuerKDetail_El.ID
+                        lVorgaengerID = neuerKDetail_El.ID
                     End If
 
-                Next objParFocusMarker
+                Next objDBDPosition
 
                 aktuelleDB.NewCalcELE_EP(newCreatedchElement)
 
