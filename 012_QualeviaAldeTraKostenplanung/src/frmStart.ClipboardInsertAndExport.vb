@@ -208,6 +208,7 @@ Partial Public Class frmStart
                     Exit While
                 End If
 
+                If Not TypeOf (oTopCtrl) Is ContainerControl Then Exit While
                 oTopCtrl = CType(oTopCtrl, ContainerControl).ActiveControl
                 If oTopCtrl Is Nothing Then
                     Exit While

@@ -97,4 +97,29 @@ Public Class ExportTests
         Assert.Contains("ZEILENART", gespeichert.ToUpper())
         Assert.Contains("750", gespeichert)
     End Sub
+
+    ''' <summary>
+    ''' Exportieren nach after a click on the tab of the project tree exports the estimate shown, as
+    ''' the quick print does.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportierenNachFromTheTreeTabExportsTheEstimate()
+        Dim kg300 As cKoBKBNetDetail = NeuesProjekt(730, "V-73", 7300)
+        Position(kg300, "0010", "Parkett", 20, 40D)
+        Dim temp As String = Directory.CreateDirectory(Path.Combine(TestSetup.IniFolder, "Temp73")).FullName
+        Dim tmp As String = Environment.GetEnvironmentVariable("tmp")
+        Environment.SetEnvironmentVariable("tmp", temp)
+        Dim messages As List(Of String)
+        Try
+            messages = MitSchaetzung(730, 7300,
+                Sub(form, grid)
+                    form.ActiveControl = TestSetup.Find(Of TabControl)(form, "TabControlTrees")
+                    Klick(form, "RibbonButtonExpNachExportSchnitt")
+                End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("tmp", tmp)
+        End Try
+        Assert.DoesNotContain(messages, Function(m) m.Contains("No Active Control"))
+        Assert.Contains(Directory.GetFiles(temp), Function(f) File.ReadAllText(f, System.Text.Encoding.Default).Contains("Parkett"))
+    End Sub
 End Class
