@@ -2,10 +2,9 @@ Public Class frmDBDBIMLogin
 
 #Region "Member"
     ''' <summary>
-    ''' Starts True, so closing by the title bar instead of a button leaves Ok True with empty
-    ''' UserName and UserPW.
+    ''' Starts False, so closing by the title bar instead of a button counts as Abbruch.
     ''' </summary>
-    Dim _Ok As Boolean = True
+    Dim _Ok As Boolean = False
 
     Dim _UserName As String = ""
     Dim _UserPW As String = ""

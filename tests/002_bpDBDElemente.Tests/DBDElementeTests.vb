@@ -86,6 +86,14 @@ Public Class DBDElementeTests
     End Sub
 
     <Fact>
+    Public Sub BimLoginClosedByTheTitleBarIsNoLogin()
+        Dim user As String = "bleibt", password As String = "bleibt", save As Boolean = False
+        WebPage.Page.WhenOpen("frmDBDBIMLogin", Sub(form) form.Close())
+        Assert.False(DBDCatalog.AskForDBDBIMLoginData(False, user, password, save))
+        Assert.Equal({"bleibt", "bleibt"}, {user, password})
+    End Sub
+
+    <Fact>
     Public Sub BimLoginIsStoredEncryptedAndTheTakenElementArrives()
         Assert.True(DBDCatalog.SetDBDBIMOnlineUserInfo("bim.planer", "bim2024"))
         Assert.NotEqual("bim.planer", Qualevia.Allgemein.Base.ModBpIniNET.Calletra_Eintrag("DBD-BIM", "OnlineUser", ""))
