@@ -230,9 +230,9 @@ Partial Friend Class cDbFilterEntry
         Dim other As cDbFilterEntry = CType(obj, cDbFilterEntry)
         Return ID = other.ID And _
           ParentID = other.ParentID And _
-          Key.Equals(other.Key) And _
-          Text.Equals(other.Text) And _
-          Tag.Equals(other.Tag)
+          Key = other.Key And _
+          Text = other.Text And _
+          Tag = other.Tag
     End Function
 
     Private Function ICloneableClone() As Object Implements ICloneable.Clone
