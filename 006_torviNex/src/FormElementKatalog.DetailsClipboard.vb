@@ -98,12 +98,12 @@ Partial Public Class FormElementKatalog
                 Try
 
                     TextBoxPreishinweisSub.DataBindings.Clear()
-                    TextBoxPreishinweisSub.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.PreisHinweis), BechFlexDetail.SelectedElement, "PreisHinweis")
+                    TextBoxPreishinweisSub.DataBindings.Add(GetRtfOrNot(BechFlexDetail.SelectedElement.PreisHinweis), BechFlexDetail.SelectedElement, "PreisHinweis")
                     RichTextBoxHinweistextSub.DataBindings.Clear()
-                    RichTextBoxHinweistextSub.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.Hinweistext), BechFlexDetail.SelectedElement, "Hinweistext")
+                    RichTextBoxHinweistextSub.DataBindings.Add(GetRtfOrNot(BechFlexDetail.SelectedElement.Hinweistext), BechFlexDetail.SelectedElement, "Hinweistext")
 
                     RichTextBoxKomplexbeschreibungSub.DataBindings.Clear()
-                    RichTextBoxKomplexbeschreibungSub.DataBindings.Add(GetRtfOrNot(BechFlexTree.SelectedElement.KomplexBeschreibung), BechFlexDetail.SelectedElement, "KomplexBeschreibung")
+                    RichTextBoxKomplexbeschreibungSub.DataBindings.Add(GetRtfOrNot(BechFlexDetail.SelectedElement.KomplexBeschreibung), BechFlexDetail.SelectedElement, "KomplexBeschreibung")
                 Catch
                 End Try
                 TabControlDetail.SelectedIndex = selind

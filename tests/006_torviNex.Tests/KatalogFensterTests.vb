@@ -108,4 +108,24 @@ Public Class KatalogFensterTests
             Assert.Equal("Kalksandsteinmauerwerk aus KS-L 12-1,4, d=17,5 cm, in Dünnbettmörtel.", langtext)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A sub-element's notes in RTF below an element whose notes are plain text show as text.
+    ''' </summary>
+    <Fact>
+    Public Sub ASubElementsNotesShowInTheirOwnFormat()
+        Dim kat As ClassElementKatalog = TestSetup.Loaded()
+        kat.ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = "1012.110").Hinweistext = "{\rtf1\ansi Innen geputzt}"
+        kat.SaveElementeToDB()
+        Using form As FormElementKatalog = TestSetup.Open()
+            Dim tree As EleTreeGrid = TestSetup.Tree(form)
+            TestSetup.SelectRow(tree, TestSetup.RowOf(tree, "1012.100"))
+            TestSetup.Invoke(form, "BechFlexTree_DoubleClick", tree, EventArgs.Empty)
+            Application.DoEvents()
+            Dim detail As EleDetailGrid = TestSetup.Detail(form)
+            TestSetup.SelectRow(detail, TestSetup.RowOf(detail, "1012.110"))
+            Assert.Equal("Wand beidseitig geputzt", CType(TestSetup.Field(form, "RichTextBoxHinweistext"), RichTextBox).Text)
+            Assert.Equal("Innen geputzt", CType(TestSetup.Field(form, "RichTextBoxHinweistextSub"), RichTextBox).Text)
+        End Using
+    End Sub
 End Class
