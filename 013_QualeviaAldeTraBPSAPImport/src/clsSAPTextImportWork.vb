@@ -455,8 +455,8 @@ Friend Class clsSAPTextImportWork
         BauteilStr = ""
 
         If CInt(Val(Hierarchiestufe)) = 2 Then
-            ' The caller passes SAPIDNummer, so this is its last character: "P1001" gives "1".
-            BauteilStr = Mid(ProjektID, Me.SAPIDNummer.Length)
+            ' The ID after the project number: "P1001" gives "1" and "P10001" gives "01".
+            BauteilStr = Mid(ProjektID, MerkProjektNr.Length + 1)
             Bauteil = BauteilStr
         End If
         Return BauteilStr

@@ -119,6 +119,18 @@ Public Class SAPImportTests
     End Sub
 
     <Fact>
+    Public Sub ATwoDigitBuildingPartIsCutOffWholeBeforeTheCostGroup()
+        Dim projektID As Integer = Import(PspFile(
+            Line("P400", "Rathaus", "1"),
+            Line("P40001", "Altbau", "2"),
+            Line("P40001500", "Aussenanlagen", "3")))
+
+        Dim element As cBasePSPDetail = PspElements(projektID).Last()
+        Assert.Equal({"01", "500"}, {element.PSPD_BT, element.PSPD_KG})
+        Assert.True(CostGroups().ContainsKey("500"))
+    End Sub
+
+    <Fact>
     Public Sub AMissingFileAndATooDeepLineAreReported()
         Dim projektID As Integer = -1
         Dim user As New Dialogs
