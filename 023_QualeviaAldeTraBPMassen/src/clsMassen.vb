@@ -517,6 +517,17 @@ Ende:
             ' Runs before any copy is written and returns at once unless the engine is in BP3DB
             ' mode.
             MassenKonvertierung(parZielFullDatabaseName)
+            ' Each copy takes a fresh number from the target's counter in TabMasInfo, one counter
+            ' step per copied line. All are drawn before the first formula is rewritten, and index n
+            ' of the source list pairs with index n of the target list, so a reference to a later
+            ' line is remapped as well.
+            Dim queZielAdr As New Queue(Of String)
+            For Each objMASSEN_1Quelle As cBaseTabMassen In collMassen_1_Quelle
+                Dim sZielAdr As String = GetNextAdrNr(parZielFullDatabaseName)
+                queZielAdr.Enqueue(sZielAdr)
+                sQuellAdrListSepByPipe &= objMASSEN_1Quelle.MasAdr & "|"
+                sZielAdrListSepByPipe &= sZielAdr & "|"
+            Next
             For Each objMASSEN_1Quelle As cBaseTabMassen In collMassen_1_Quelle
                 Dim objMASSEN_3ZielKopie As cBaseTabMassen = objMASSEN_1Quelle.Clone
 
@@ -525,15 +536,7 @@ Ende:
                 objMASSEN_3ZielKopie.IdVon = parZielIDVon
                 objMASSEN_3ZielKopie.KennVon = parZielKennVon
                 objMASSEN_3ZielKopie.AdrInfo = ""
-                ' Each copy takes a fresh number from the target's counter in TabMasInfo, one
-                ' counter step per copied line.
-                objMASSEN_3ZielKopie.MasAdr = GetNextAdrNr(parZielFullDatabaseName)
-
-                ' Both lists grow in step inside the loop, so index n of the source list pairs
-                ' with index n of the target list. A reference can therefore only be remapped to a
-                ' line copied at or before the current one.
-                sQuellAdrListSepByPipe &= objMASSEN_1Quelle.MasAdr & "|"
-                sZielAdrListSepByPipe &= objMASSEN_3ZielKopie.MasAdr & "|"
+                objMASSEN_3ZielKopie.MasAdr = queZielAdr.Dequeue()
 
                 objMASSEN_3ZielKopie.MasZl = iOffset
 

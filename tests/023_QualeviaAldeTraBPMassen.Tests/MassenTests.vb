@@ -75,6 +75,16 @@ Public Class MassenTests
     End Sub
 
     <Fact>
+    Public Sub CopyMassenRewritesAReferenceToALaterLine()
+        Dim data As New SampleData
+        Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(data.LV, "INSERT INTO TabMassen (KennVon, IdVon, MasZl, MasAdr, ZlSum, ZlFaktor, RechenText) VALUES ('LV', 3, 0, '8', 8, 1, '#A9*2')")
+
+        Assert.True(clsMassen.CopyMassen(data.LV, data.LV, "LV", "LV", 3, 4, 1, 1, 1, 1, 0))
+
+        Assert.Equal({"1:10:#A11*2=8", "2:11:2*2=4"}, Lines(clsMassen.GetMassen(data.LV, 1, "LV", "4").Single()))
+    End Sub
+
+    <Fact>
     Public Sub CopyMassenIntoAnotherProjectCopiesItsConstantsAndRoundsTheSum()
         Dim data As New SampleData
         Dim summe As Double = 0
