@@ -208,6 +208,7 @@ Module modExcelImport
                                     Dim stDim As String = ""
                                     Dim dMenge As Double = 0.0
                                     Dim decEP As Decimal = 0.0#
+                                    Dim decEPZuschlag As Decimal = 0.0#
                                     Dim dEPz As Double = 0.0
 
                                     Dim decGPSchaetz As Decimal = 0.0#
@@ -227,7 +228,7 @@ Module modExcelImport
                                     If SpaltenMenge <> 0 Then Double.TryParse(.Cells(zeile, SpaltenMenge).FormulaR1C1, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, dMenge)
                                     If SpaltenEP <> 0 Then Decimal.TryParse(.Cells(zeile, SpaltenEP).FormulaR1C1, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, decEP)
                                     If SpaltenEPf <> 0 Then Double.TryParse(.Cells(zeile, SpaltenEPf).FormulaR1C1, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, dEPz)
-                                    If SpaltenEPz <> 0 Then Decimal.TryParse(.Cells(zeile, SpaltenEPz).FormulaR1C1, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, decEP)
+                                    If SpaltenEPz <> 0 Then Decimal.TryParse(.Cells(zeile, SpaltenEPz).FormulaR1C1, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, decEPZuschlag)
                                     If SpaltenGP <> 0 Then
                                         ' Unlike the other columns, this parse allows no currency
                                         ' symbol or parentheses, so such cells import as 0.
@@ -278,6 +279,7 @@ Module modExcelImport
                                             usedProBKBDetail.Dimension = stDim
                                             usedProBKBDetail.Menge = dMenge
                                             usedProBKBDetail.EP = decEP
+                                            usedProBKBDetail.EPZuschlag = decEPZuschlag
                                             usedProBKBDetail.GPSchaetz = decGPSchaetz
                                             usedProBKBDetail.GPBudget = decGPBudget
                                             usedProBKBDetail.MWSt = dMWSt
@@ -368,6 +370,7 @@ Module modExcelImport
                                             neuesBZ.Dimension = stDim
                                             neuesBZ.Menge = dMenge
                                             neuesBZ.EP = decEP
+                                            neuesBZ.EPZuschlag = decEPZuschlag
                                             neuesBZ.GPSchaetz = decGPSchaetz
                                             neuesBZ.GPBudget = decGPBudget
                                             neuesBZ.MWSt = dMWSt

@@ -292,6 +292,35 @@ Public Class ImportTests
         Assert.Equal(1500D, CDec(werte(1)("GPSCHAETZ")))
     End Sub
 
+    ''' <summary>Excel: a sheet with unit price, factor and surcharge keeps the unit price; the surcharge is EP × factor.</summary>
+    <Fact>
+    Public Sub ExcelSurchargeColumnKeepsTheUnitPrice()
+        Strukturen()
+        NeuesProjekt(521, "X-521", 5210)
+        Dim file As String = Path.Combine(Path.GetDirectoryName(Datei("leer.txt", "")), "X-521__DIN276-2008.xlsx")
+        Using book As New NPOI.XSSF.UserModel.XSSFWorkbook()
+            Dim sheet = book.CreateSheet("Schätzung")
+            Dim rows As String()() = {New String() {"Nummer", "Bezeichnung", "Menge", "EP", "EP-Faktor", "EP-Zuschlag", "Schätzwert Netto", "Zeilenart"},
+                                      New String() {"X-521", "Projekt", "", "", "", "", "0", "PRO"},
+                                      New String() {"300", "Bauwerk", "", "", "", "", "100", "KG"},
+                                      New String() {"1", "Mauerwerk", "5", "10", "2", "20", "100", "POS"}}
+            For r As Integer = 0 To rows.Length - 1
+                Dim row = sheet.CreateRow(r)
+                For c As Integer = 0 To 7
+                    row.CreateCell(c).SetCellValue(rows(r)(c))
+                Next
+            Next
+            sheet.GroupRow(2, 3)
+            sheet.GroupRow(3, 3)
+            Using stream As New FileStream(file, FileMode.Create)
+                book.Write(stream)
+            End Using
+        End Using
+        MitSchaetzung(521, 5210, Sub(form, grid) MitDatei(file, Sub() Klick(form, "mnuAusExcel")))
+        Dim pos = Assert.Single(Lies(WinPfad("BKB") & "X-521.BP3KS", "SELECT EP, EPFaktor, EPZuschlag FROM BKBNetDetail WHERE KoID <> 5210 AND Nr = '1'"))
+        Assert.Equal({10D, 2D, 20D}, {CDec(pos("EP")), CDec(pos("EPFAKTOR")), CDec(pos("EPZUSCHLAG"))})
+    End Sub
+
     ''' <summary>
     ''' sirAdos (MDI): the file's elements with their positions become an estimate after elements of
     ''' the current project, priced with the middle price; headings only group them.
