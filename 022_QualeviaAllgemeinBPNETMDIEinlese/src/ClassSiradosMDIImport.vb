@@ -44,8 +44,8 @@ Public Class ClassSiradosMDIImport
 
     'Erstellt die Elemente (EleItems und Elements) aus der übergebenen MDI-Datei
     Public Sub CreateElementsFromMDIFile(ByRef ElementCache As Collection, ByVal StartElement As IClassEleItem, ByVal filename As String)
-        ' Any exception ends reading of this file without a message; items already added stay in
-        ' the cache and in the tree.
+        ' Any exception ends reading of this file and goes on to the caller; items already added
+        ' stay in the cache and in the tree.
         Dim str As StreamReader = Nothing
         Try
             ' Slot n holds the last object opened at depth n, and slot 0 holds the start element.
@@ -194,7 +194,7 @@ Public Class ClassSiradosMDIImport
             Loop
             str.Close()
         Catch ex As Exception
-
+            Throw
         Finally
             If str IsNot Nothing Then str.Close()
         End Try

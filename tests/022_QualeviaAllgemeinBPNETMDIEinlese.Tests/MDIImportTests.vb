@@ -100,11 +100,11 @@ Public Class MDIImportTests
     End Sub
 
     <Fact>
-    Public Sub ATagThatDoesNotFitItsNodeEndsTheFileKeepingWhatWasRead()
+    Public Sub ATagThatDoesNotFitItsNodeEndsTheFileWithItsErrorKeepingWhatWasRead()
         Dim broken As String = Rohbau.Replace("[MENGE]a;0,5[END]", "[POSSTATUS]a;N[END]")
         Dim root As New ClassEleItem
 
-        Call New ClassSiradosMDIImport().CreateElementsFromMDIFile(New Collection, root, Write(NewFolder(), "Rohbau.MDI", broken, 1252))
+        Assert.Throws(Of InvalidCastException)(Sub() Call New ClassSiradosMDIImport().CreateElementsFromMDIFile(New Collection, root, Write(NewFolder(), "Rohbau.MDI", broken, 1252)))
 
         Dim element As IClassEleItem = Assert.Single(root.EleItems(0).EleItems)
         Assert.Equal("E100", element.Nummer)
