@@ -38,7 +38,7 @@ Public Class clsAllgMeter
         End With
     End Sub
 
-    Function AllgMeterUpdateMitLabel(ByVal nStepVal As Integer, ByVal sBeschriftung As Long, ByVal sCaption As Long) As Boolean
+    Function AllgMeterUpdateMitLabel(ByVal nStepVal As Integer, ByVal sBeschriftung As String, ByVal sCaption As String) As Boolean
         If nStepVal Then
             m_nStepVal = nStepVal
             _frmAllgMeter.PBar.Step = nStepVal

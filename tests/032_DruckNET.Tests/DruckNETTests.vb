@@ -297,6 +297,20 @@ Public Class DruckNETTests
     End Sub
 
     <Fact>
+    Public Sub TheProgressMeterShowsTheTextsItIsGivenWithItsStep()
+        Dim meter As New Global.Druck.NET.clsAllgMeter
+        meter.AllgMeterStart("Drucken QUALEVIA AVA", "Daten werden aufbereitet!", 0, 100, True, 1)
+        Try
+            Assert.True(meter.AllgMeterUpdateMitLabel(5, "Listen drucken...", "Seite: 2"))
+            Assert.Equal("Listen drucken...", meter.AllgMeter.lblAMText.Text)
+            Assert.Equal("Seite: 2", meter.AllgMeter.Text)
+            Assert.Equal(5, meter.Percentage())
+        Finally
+            meter.AllgMeterEnd()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FormatAGroupsTheFirstFourDigitsSinglyAndTheRestInPairs()
         Assert.Equal("1.2.3.4.56.7", Global.Druck.NET.global_druck.UnserFormat("1234567", "@A"))
     End Sub
