@@ -23,7 +23,10 @@ Partial Class frmPreview
             ' update home tab        
             Dim zoom As Integer = CInt(C1Preview.PreviewPane.ZoomFactor * 100)
             rbtnPrint2.Enabled = Not C1Preview.PreviewPane.Busy And C1Preview.PreviewPane.Document IsNot Nothing
-            rbtnZoom.Enabled = rbtnZoomOnePage.Enabled = rbtnZoomTwoPages.Enabled = rbtnZoomMorePages.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnZoom.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnZoomOnePage.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnZoomTwoPages.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnZoomMorePages.Enabled = Not C1Preview.PreviewPane.Busy
             rbtnZoomFitToWindow.Pressed = (C1Preview.PreviewPane.ZoomMode = ZoomModeEnum.WholePage)
             rbtnZoom10.Pressed = (zoom = 10)
             rbtnZoom25.Pressed = (zoom = 25)
@@ -54,7 +57,10 @@ Partial Class frmPreview
             ' view tab
             rbtnPages.Pressed = C1Preview.PreviewThumbnailView.Visible
             rbtnOutline.Pressed = Not rbtnPages.Pressed
-            rbtnViewSinglePage.Enabled = rbtnViewContinuous.Enabled = rbtnViewPagesFacing.Enabled = rbtnViewPagesFacingContinuous.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnViewSinglePage.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnViewContinuous.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnViewPagesFacing.Enabled = Not C1Preview.PreviewPane.Busy
+            rbtnViewPagesFacingContinuous.Enabled = Not C1Preview.PreviewPane.Busy
             rbtnViewSinglePage.Pressed = Not C1Preview.PreviewPane.Continuous And (C1Preview.PreviewPane.PageLayout = PageLayoutEnum.Single)
             rbtnViewContinuous.Pressed = C1Preview.PreviewPane.Continuous And (C1Preview.PreviewPane.PageLayout = PageLayoutEnum.Single)
             rbtnViewPagesFacing.Pressed = Not C1Preview.PreviewPane.Continuous And (C1Preview.PreviewPane.PageLayout = PageLayoutEnum.Facing)

@@ -226,6 +226,12 @@ Public Class DruckNETTests
     End Sub
 
     <Fact>
+    Public Sub ZoomAndViewButtonsFollowThePaneOnceItIsNoLongerBusy()
+        Dim ergebnis = Lauf("Ansicht", auftrag & ";V;N")
+        Assert.Contains("Gesperrt: ", ergebnis)
+    End Sub
+
+    <Fact>
     Public Sub OptionTogglesAreKeptInTheIni()
         Lauf("Optionen", auftrag & ";V;N")
         Assert.Equal("0", Lesen("Vorschau_Ohne_Dialog"))

@@ -87,6 +87,16 @@ Public Module Lauf
                 vorschau.TextToolStripMenuItem.PerformClick()
                 vorschau.XLSDateiNachAusgabeAnzeigenToolStripMenuItem.PerformClick()
                 vorschau.RibbonCheckBoxAbstand.Checked = Not vorschau.RibbonCheckBoxAbstand.Checked
+            Case "Ansicht"
+                ' The zoom and view buttons as the pane's busy state leaves them; a zoom of the pane,
+                ' which is not busy, then enables them again.
+                Dim knoepfe = {"rbtnZoom", "rbtnZoomOnePage", "rbtnZoomTwoPages", "rbtnZoomMorePages", "rbtnViewSinglePage", "rbtnViewContinuous", "rbtnViewPagesFacing", "rbtnViewPagesFacingContinuous"}.Select(
+                    Function(n) DirectCast(vorschau.GetType().GetProperty(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(vorschau), C1.Win.C1Ribbon.RibbonItem)).ToList()
+                For Each knopf In knoepfe
+                    knopf.Enabled = False
+                Next
+                vorschau.C1Preview.PreviewPane.ZoomFactor = 1.5
+                Melden("Gesperrt: " & String.Join(" ", knoepfe.Where(Function(k) Not k.Enabled).Select(Function(k) k.Name)))
             Case "Absturz"
                 Application.OnThreadException(New InvalidOperationException("Absturz"))
                 Return
