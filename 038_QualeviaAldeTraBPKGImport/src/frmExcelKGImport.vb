@@ -34,9 +34,13 @@ Public Class frmExcelKGImport
         Dim oExcelStart As Object = Nothing
         Dim oExcelWorkBook As Object
         Dim EachSheet As Object
+        ' The ids of the EXCEL processes that ran before CreateObject and of those it started.
+        Dim fremdeExcelIds() As Integer = System.Diagnostics.Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToArray()
+        Dim eigeneExcelIds() As Integer = {}
 
         Try
             oExcelStart = CreateObject("Excel.Application")
+            eigeneExcelIds = System.Diagnostics.Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).Except(fremdeExcelIds).ToArray()
             cobArbeitsblatt.Items.Clear()
 
             Dim oBooks As Object = oExcelStart.Workbooks
@@ -50,13 +54,13 @@ Public Class frmExcelKGImport
         Catch ex As Exception
             MsgBox(Trt("Fehler beim Erstellen des Excelobjektes"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "BPSplitImport->fill_cobArbeitsblatt")
         Finally
-            oExcelStart.ActiveWorkbook.Close()
+            If oExcelStart IsNot Nothing AndAlso oExcelStart.ActiveWorkbook IsNot Nothing Then oExcelStart.ActiveWorkbook.Close()
             'End Excel
 
             Dim myProcesses() As System.Diagnostics.Process
-            ' Kills the EXCEL process with the latest StartTime; Quit is only called when no
-            ' process named EXCEL is found.
-            myProcesses = System.Diagnostics.Process.GetProcessesByName("EXCEL")
+            ' Kills the EXCEL process that CreateObject started (of several, the one with the latest
+            ' StartTime); Quit is only called when none of them is found.
+            myProcesses = System.Diagnostics.Process.GetProcessesByName("EXCEL").Where(Function(p) eigeneExcelIds.Contains(p.Id)).ToArray()
 
             If myProcesses.Length >= 1 Then
                 Dim hitProcess As System.Diagnostics.Process = myProcesses(0)
@@ -66,7 +70,7 @@ Public Class frmExcelKGImport
                 Next
 
                 hitProcess.Kill()
-            Else
+            ElseIf oExcelStart IsNot Nothing Then
                 oExcelStart.Quit()
             End If
 
@@ -77,7 +81,7 @@ Public Class frmExcelKGImport
             End If
             ' Runs after the kill or Quit, so the COM reference is released whether or not the
             ' process is still alive.
-            If System.Runtime.InteropServices.Marshal.IsComObject(oExcelStart) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcelStart)
+            If oExcelStart IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oExcelStart) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcelStart)
             oExcelStart = Nothing
         End Try
     End Sub
