@@ -38,7 +38,9 @@ Public Class frmImport
     Private Sub fill_cobArbeitsblatt(ByVal parExcelFileName As String)
 
         Dim ExcelApplikation As Object = Nothing
-
+        ' The ids of the EXCEL processes that ran before CreateObject and of those it started.
+        Dim fremdeExcelIds() As Integer = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).ToArray()
+        Dim eigeneExcelIds() As Integer = {}
 
         Try
             'EXCEL-DATEI IN EXCEL ÖFFNEN
@@ -46,6 +48,7 @@ Public Class frmImport
 
             'excel application erstellen
             ExcelApplikation = CreateObject("Excel.Application")
+            eigeneExcelIds = Process.GetProcessesByName("EXCEL").Select(Function(p) p.Id).Except(fremdeExcelIds).ToArray()
 
             cobArbeitsblatt.Items.Clear()
 
@@ -59,15 +62,14 @@ Public Class frmImport
             MsgBox(ModAllgTranNet.Trt("Fehler beim erstellen des Excelobjektes"), MsgBoxStyle.Critical, "BPSplitImport->fill_cobArbeitsblatt")
 
         Finally
-            ' The Finally block always closes the active workbook, then kills the EXCEL process
-            ' with the latest start time; Quit is reached only when no process named EXCEL is
-            ' found.
+            ' The Finally block closes the active workbook, if any, then kills the EXCEL process
+            ' that CreateObject started; Quit is reached only when none of them is found.
             If 0 = 0 Then
-                ExcelApplikation.ActiveWorkbook.Close()
-                Dim AllexcelProcesses As Process() = Process.GetProcessesByName("EXCEL")
+                If ExcelApplikation IsNot Nothing AndAlso ExcelApplikation.ActiveWorkbook IsNot Nothing Then ExcelApplikation.ActiveWorkbook.Close()
+                Dim AllexcelProcesses As Process() = Process.GetProcessesByName("EXCEL").Where(Function(p) eigeneExcelIds.Contains(p.Id)).ToArray()
                 If AllexcelProcesses.Length >= 1 Then
                     ' Starts from the first entry and keeps whichever process has a later
-                    ' StartTime, so the newest one is killed.
+                    ' StartTime, so of several the newest one is killed.
                     Dim lastStarttime As Process = AllexcelProcesses(0)
                     For Each excelprocess In AllexcelProcesses
                         If excelprocess.StartTime > lastStarttime.StartTime Then
@@ -75,14 +77,14 @@ Public Class frmImport
                         End If
                     Next
                     lastStarttime.Kill()
-                Else
+                ElseIf ExcelApplikation IsNot Nothing Then
                     ExcelApplikation.Quit()
                 End If
             End If
 
             ' Releases the COM reference after closing, so no Excel instance stays tied to this
             ' form.
-            If Runtime.InteropServices.Marshal.IsComObject(ExcelApplikation) Then Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApplikation)
+            If ExcelApplikation IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(ExcelApplikation) Then Runtime.InteropServices.Marshal.ReleaseComObject(ExcelApplikation)
 
             ExcelApplikation = Nothing
         End Try

@@ -1,4 +1,6 @@
 Imports Qualevia.Allgemein.DB
+Imports System.IO
+Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
@@ -70,5 +72,38 @@ Public Class SplitImportTests
         user.OnForm(Of frmImport)(Sub(f) Dialogs.ClickNamed(f, "btnOK")).Run(AddressOf import.StartImportKGOnly)
         Assert.Equal(3, Splits(other).Count)
         Assert.Equal(3, Splits(projektID).Count)
+    End Sub
+
+    <Fact>
+    Public Sub PickedFilesLeaveTheUsersOwnExcelOpenAndAFileThatIsNoWorkbookGivesOneMessage()
+        ' The user's own Excel, open before the import starts (a program named EXCEL).
+        Dim excel As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "EXCEL")
+        File.Copy("/bin/sleep", excel)
+        Dim notAWorkbook As String = excel & ".txt"
+        File.WriteAllText(notAWorkbook, "keine Mappe")
+        Dim sheets As String() = Nothing
+        Using own As Process = Process.Start(excel, "120")
+            Try
+                Dim user As New Dialogs
+                user.OnForm(Of frmImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Pick(f, notAWorkbook)).Answer("OK", "Excelobjektes") _
+                    .OnForm(Of frmImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Pick(f, Workbook("Blatt.xlsx", "KG", "100|Grundstück|19"))) _
+                    .OnForm(Of frmImport)(Sub(f)
+                                              sheets = Dialogs.Named(Of ComboBox)(f, "cobArbeitsblatt").Items.Cast(Of String)().ToArray()
+                                              Dialogs.ClickNamed(f, "btnAbbruch")
+                                          End Sub) _
+                    .Run(AddressOf New clsSplitImport().StartImport)
+                Assert.False(own.HasExited)
+            Finally
+                If Not own.HasExited Then own.Kill()
+            End Try
+        End Using
+        Assert.Equal({"KG"}, sheets)
+    End Sub
+
+    ''' <summary>The user types the file's full name into Mono's open-file dialog and clicks Open.</summary>
+    Private Shared Sub Pick(dialogForm As Form, file As String)
+        Dim dialog As Object = dialogForm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogForm)
+        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Control).Text = file
+        CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button).PerformClick()
     End Sub
 End Class
