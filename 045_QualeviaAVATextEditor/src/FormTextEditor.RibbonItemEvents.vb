@@ -305,8 +305,9 @@ Partial Friend Class FormTextEditor
                 Select Case it.ID
                     Case RibbonFontFace.Name : _TextControl.InputFormat.FontFamily = CType(it, C1.Win.C1Ribbon.RibbonComboBox).Text : _TextControl.Focus()
                     ' The combo box text is taken as points and stored as twentieths of a point;
-                    ' for example, "10.5" becomes 210. CDbl parses it with the current culture.
-                    Case RibbonFontSize.Name : _TextControl.InputFormat.FontSize = 20 * CDbl(CType(it, C1.Win.C1Ribbon.RibbonComboBox).Text) : _TextControl.Focus()
+                    ' for example, "10.5" becomes 210. CDbl parses it with the current culture. A
+                    ' cleared box or text that is no number changes nothing and keeps the focus.
+                    Case RibbonFontSize.Name : If IsNumeric(CType(it, C1.Win.C1Ribbon.RibbonComboBox).Text) Then _TextControl.InputFormat.FontSize = 20 * CDbl(CType(it, C1.Win.C1Ribbon.RibbonComboBox).Text) : _TextControl.Focus()
                 End Select
             End If
         End If

@@ -78,6 +78,17 @@ Public Class BearbeitenTests
         Assert.False(f.TextControl.SelectionFont.Italic)
     End Sub
 
+    <Fact>
+    Public Sub A_cleared_or_non_numeric_font_size_changes_nothing()
+        Dim f As FormTextEditor = EditorMit("Text")
+        Dim size As Integer? = f.TextControl.InputFormat.FontSize
+        For Each entry As String In {"", "x"}
+            f.RibbonFontSize.Text = entry
+            f.HandleRibbonEvents(f.C1Ribbon1, New C1.Win.C1Ribbon.RibbonEventArgs(f.RibbonFontSize, C1.Win.C1Ribbon.RibbonEventType.TextChanged))
+        Next
+        Assert.Equal(size, f.TextControl.InputFormat.FontSize)
+    End Sub
+
     <Theory>
     <InlineData(1, "hALLO wELT", "Hallo welt")>
     <InlineData(2, "Hallo Welt", "hallo welt")>
