@@ -729,6 +729,8 @@ Partial Class FormTextEditor
                 End If
             End If
         Catch
+            ' A file that cannot be loaded as an image hands its load error to the caller.
+            If objImage Is Nothing Then Throw
         End Try
 
         objImage.SaveMode = TXTextControl.ImageSaveMode.SaveAsData

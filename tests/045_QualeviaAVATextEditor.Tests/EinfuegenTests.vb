@@ -46,6 +46,15 @@ Public Class EinfuegenTests
         Assert.Equal(Color.Magenta.ToArgb(), AmBildschirm(f.TextControl, 0, New Point(20, 15)).ToArgb())
     End Sub
 
+    <Fact>
+    Public Sub An_image_file_that_cannot_be_loaded_reports_its_load_error()
+        Dim f As FormTextEditor = Editor("Bild:")
+        Dim png As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".png")
+        File.WriteAllText(png, "kein Bild")
+        Dim loadError As String = Record.Exception(Function() Bitmap.FromFile(png)).Message
+        Assert.Equal(loadError, Record.Exception(Function() f.InsertImage(png)).Message)
+        Assert.Equal(0, f.TextControl.Images.Count)
+    End Sub
 
     <Fact>
     Public Sub Page_break_and_table()
