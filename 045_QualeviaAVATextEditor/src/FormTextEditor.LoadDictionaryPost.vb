@@ -95,10 +95,11 @@ Partial Class FormTextEditor
 
     ''' <summary>
     ''' SetCursor can be called from the dictionary thread, so it hands the change to the UI thread
-    ''' through the TextControl's Invoke.
+    ''' through the TextControl's Invoke, while the window exists. After the editor was closed there
+    ''' is no window to hand it to, and the cursor is only kept.
     ''' </summary>
     Private Sub SetCursor(ByVal NewCursor As Cursor)
-        If InvokeRequired Then
+        If InvokeRequired AndAlso IsHandleCreated Then
             Dim delC As New delegateInvokeCursor(AddressOf SetCursor)
             Me._TextControl.Invoke(delC, NewCursor)
         Else

@@ -188,6 +188,29 @@ Public Class DateienTests
     End Sub
 
     <Fact>
+    Public Sub The_dictionary_loader_may_end_after_the_editor_closed()
+        NeueUmgebung()
+        Dim editor As New ClassTextEditor With {.LoadFileFormat = 1}
+        Assert.Empty(MitAntworten(Sub() editor.Open(Datei("a.txt", "A", StreamType.PlainText))))
+        Dim f As FormTextEditor = Formular()
+        Assert.Empty(MitAntworten(Sub() editor.Close()))
+        ' The spell checker's loader thread, still at work when the editor was closed.
+        Dim loader = GetType(FormTextEditor).GetMethod("HandleDictionaryNewThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim failure As Exception = Nothing
+        Dim thread As New Threading.Thread(
+            Sub()
+                Try
+                    loader.Invoke(f, Nothing)
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub)
+        thread.Start()
+        thread.Join()
+        Assert.Null(failure)
+    End Sub
+
+    <Fact>
     Public Sub INIT_from_the_host_takes_the_new_document_info()
         NeueUmgebung()
         Dim editor As New ClassTextEditor
