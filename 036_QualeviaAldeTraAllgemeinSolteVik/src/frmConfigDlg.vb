@@ -100,7 +100,7 @@ Friend Class frmConfigDlg
             Case 3 'Formatierung
                 thisSolteVik.Cols(fgDatenfelder(e.Row, 0).ToString).Format = CorrectFormatString(fgDatenfelder(e.Row, e.Col).ToString)
             Case 5 'Feldlänge
-                thisSolteVik.Cols(fgDatenfelder(e.Row, 0).ToString).Width = CInt(fgDatenfelder(e.Row, e.Col))
+                thisSolteVik.CONFIGcols(fgDatenfelder(e.Row, 0).ToString).DBcolumnSize = CInt(fgDatenfelder(e.Row, e.Col))
             Case 6 'Ausrichtung
                 ' The DataMap stores the TextAlignEnum value in the cell, not the display text.
                 thisSolteVik.Cols(fgDatenfelder(e.Row, 0).ToString).TextAlign = CType(CInt(fgDatenfelder(e.Row, e.Col)), TextAlignEnum)
