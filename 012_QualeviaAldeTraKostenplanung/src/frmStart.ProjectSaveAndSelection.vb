@@ -20,7 +20,7 @@ Partial Public Class frmStart
         comeFrom_projektSpeichern = True
 
         ' Because of Resume Next a failing statement is skipped, and the flag reset at the end
-        ' still runs.
+        ' still runs. A save that fails with an error therefore leaves bGespeichert False.
         On Error Resume Next
 
         With Axbp_Projekt1
@@ -53,7 +53,8 @@ Partial Public Class frmStart
                     Case MsgBoxResult.Yes
                         Dim ob As Long '20160913
 
-                        If .bSave() Then
+                        Dim bGespeichert As Boolean = .bSave()
+                        If bGespeichert Then
                             '20170302	beim Upload von SAP-Leistungsverzeichnissen: KO-Baukasten wird nach dem Fragen, ob neues Projekt gespeichert werden 
                             'soll, nicht aktualisiert.
 
@@ -601,8 +602,9 @@ Partial Public Class frmStart
             iProID = .lProjID
             sProjNum = .sProjNum
             sProjBez = .sProjBez
-            ' The project node must exist among the root nodes under "P" plus its ID.
-            tvProjekte.Nodes("P" & iProID).Text = sProjNum & sTreeTrenner & sProjBez
+            ' Only a project node among the root nodes, "P" plus its ID, is renamed. A new project
+            ' has none yet: projektSpeichern adds it after the save.
+            If tvProjekte.Nodes.ContainsKey("P" & iProID) Then tvProjekte.Nodes("P" & iProID).Text = sProjNum & sTreeTrenner & sProjBez
         End With
     End Sub
 

@@ -72,6 +72,31 @@ Public Class ProjectTests
         End Using
     End Sub
 
+    ''' <summary>A save that fails with an error (the project file is away, the control raises it) does not show the name as saved.</summary>
+    <Fact>
+    Public Sub FailedSaveKeepsTheOldNameInTheTree()
+        Using projekt As New KplTestData.Projekt(141, "2041-01")
+            Dim nodeText As String = Nothing
+            Call New MainWindowUser().Run(
+                Sub(form)
+                    Tree(form).SelectedNode = Tree(form).Nodes("P141")
+                    Dim control = MainWindowUser.Member(Of Axbp_Pro.Axbp_Projekt)(form, "Axbp_Projekt1")
+                    AddHandler DirectCast(control.GetOcx(), bp_Pro.bp_ProjektStandIn).ErrorSave, Sub(ByRef oErr As Object) Throw DirectCast(oErr, Exception)
+                    control.sProjBez = "Umbau"
+                    IO.File.Move(KplTestData.ProjektDB, KplTestData.ProjektDB & ".weg")
+                    Try
+                        MainWindowUser.Click(form, "mnuProjektSpeichern")
+                    Finally
+                        IO.File.Move(KplTestData.ProjektDB & ".weg", KplTestData.ProjektDB)
+                    End Try
+                    nodeText = Tree(form).Nodes("P141").Text
+                    ' The change is dropped, so that closing asks nothing.
+                    control.bDirty = False
+                End Sub)
+            Assert.Equal("2041-01   Testprojekt", nodeText)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DeletingAProjectWithAllModulesRemovesIt()
         Using projekt As New KplTestData.Projekt(132, "2031-02")
