@@ -344,6 +344,7 @@ Partial Public Class frmStart
                         ' The nested call does its own save, tree recalculation and refresh, so
                         ' this call leaves right after it instead of saving a second time.
                         flexDetailAfterEdit(parEditRow, .ColIndex("DIMENSION"), False, False)
+                        RemoveHandler C1FlexGridClassicDetail.BeforeEdit, AddressOf C1FlexGridClassicDetail_BeforeEdit
                     Else
                         .TextMatrix(parEditRow, .ColIndex("DIMENSIONONLY")) = C1FlexGridClassicDetail.Tag.ToString
                     End If

@@ -44,6 +44,31 @@ Public Class QuantityTests
     End Sub
 
     ''' <summary>
+    ''' Clearing the values of a position with quantities in the Dim. column (the quantities are deleted)
+    ''' leaves the grid's BeforeEdit handled once.
+    ''' </summary>
+    <Fact>
+    Public Sub ClearingQuantitiesInTheDimColumnKeepsOneBeforeEdit()
+        Dim kg As cKoBKBNetDetail = NeuesProjekt(317, "Q-317", 3170)
+        Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 7.5, 50D)
+        wand.MengeKZ = True
+        wand.Speichern()
+        TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMasHead (KennVon, IdVon, Rundung, MasSumme) VALUES (?, ?, ?, ?)", "KSDETAIL", wand.ID, "3", 7.5)
+        Dim handlers As Integer
+        Dim user As New MainWindowUser
+        user.Answer("Yes", "Massenansatz gelöscht")
+        user.Run(Sub(form)
+                     MainWindowUser.OpenEstimate(form, 317, "DIN06", 3170)
+                     Dim grid = MainWindowUser.Grid(form)
+                     Assert.True(grid.StartEditing(GridZeile(grid, wand), grid.ColIndex("DIMENSIONONLY")))
+                     grid.Editor.Text = "<WERTE LÖSCHEN>"
+                     grid.FinishEditing()
+                     handlers = CType(GetType(C1.Win.C1FlexGrid.C1FlexGridBase).GetField("BeforeEditEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grid), [Delegate]).GetInvocationList().Length
+                 End Sub)
+        Assert.Equal(1, handlers)
+    End Sub
+
+    ''' <summary>
     ''' A copy of the estimate (Kopieren of the active estimate) takes the quantity takeoff of a
     ''' position along to the position's copy.
     ''' </summary>
