@@ -158,10 +158,13 @@ Public Class FilterTreeTests
             End Sub)
         Assert.Equal("2", count)
         Assert.Equal("-Filter;;( ADR.Ort = 'München' )", TreeFilter("SELECT [Tag] FROM Tree_Filter WHERE [Text]='Münchner'")(0)("TAG"))
+        Klick(Knoten("MULTI_FIELD_FILTERS").Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Münchner"))
 
         Starte()
         Klick(Knoten("MULTI_FIELD_FILTERS").Nodes("Münchner"))
         Assert.Equal({"1", "5"}, Adressen())
+        ' The new filter, as the tree made it and as the next start reads it back, is the same filter to the host.
+        Assert.True(applied(applied.Count - 2).Equals(applied.Last()))
         unexpected.AddRange(MitAntworten(Sub() Menue(Knoten("MULTI_FIELD_FILTERS").Nodes("Münchner"), "Filter bearbeiten"),
             Sub(dialog)
                 Dim grid As C1FlexGrid = Steuerelement(Of C1FlexGrid)(dialog, "fg")
@@ -176,30 +179,6 @@ Public Class FilterTreeTests
 
         Assert.Empty(unexpected)
         Assert.Empty(TreeFilter("SELECT ID FROM Tree_Filter WHERE [Text]='Münchner'"))
-    End Sub
-
-    ''' <summary>A new multi-field filter, applied as the tree made it and as the next start reads it back, is the same filter to the host.</summary>
-    <Fact>
-    Public Sub A_new_multi_field_filter_equals_itself_read_back()
-        Starte()
-        Dim unexpected = MitAntworten(Sub() Menue(Knoten("MULTI_FIELD_FILTERS"), "Filter hinzufügen"),
-            Sub(dialog)
-                Steuerelement(Of ListBox)(dialog, "ListBoxFelder").SelectedItem = "Ort"
-                Steuerelement(Of Button)(dialog, "btn_AddRow").PerformClick()
-                Dim grid As C1FlexGrid = Steuerelement(Of C1FlexGrid)(dialog, "fg")
-                grid.FinishEditing()
-                grid(1, "Bedingung") = "="
-                grid(1, "Wert") = "München"
-                Steuerelement(Of TextBox)(dialog, "txtBox_FilterName").Text = "Münchner"
-                Steuerelement(Of Button)(dialog, "btn_OK").PerformClick()
-            End Sub)
-        Klick(Knoten("MULTI_FIELD_FILTERS").Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Münchner"))
-        Starte()
-        Klick(Knoten("MULTI_FIELD_FILTERS").Nodes("Münchner"))
-
-        Assert.Empty(unexpected)
-        Assert.Equal(2, applied.Count)
-        Assert.True(applied(0).Equals(applied(1)))
     End Sub
 
     ''' <summary>The FROM and DISTINCT that cFilterBase builds for fields of ADR, SB and KAT, in field and multi-field filters.</summary>

@@ -258,24 +258,10 @@ Public Class ImportTests
         Strukturen()
         NeuesProjekt(520, "X-52", 5200)
         Dim file As String = Path.Combine(Path.GetDirectoryName(Datei("leer.txt", "")), "X-52__DIN276-2008.xlsx")
-        Using book As New NPOI.XSSF.UserModel.XSSFWorkbook()
-            Dim sheet = book.CreateSheet("Schätzung")
-            Dim rows As String()() = {New String() {"Nummer", "Bezeichnung", "Schätzwert Netto", "Zeilenart"},
-                                      New String() {"X-52", "Projekt", "0", "PRO"},
-                                      New String() {"300", "Bauwerk", "1500", "KG"},
-                                      New String() {"1", "Mauerwerk", "1500", "POS"}}
-            For r As Integer = 0 To rows.Length - 1
-                Dim row = sheet.CreateRow(r)
-                For c As Integer = 0 To 3
-                    row.CreateCell(c).SetCellValue(rows(r)(c))
-                Next
-            Next
-            sheet.GroupRow(2, 3)
-            sheet.GroupRow(3, 3)
-            Using stream As New FileStream(file, FileMode.Create)
-                book.Write(stream)
-            End Using
-        End Using
+        GruppierteMappe(file, {New String() {"Nummer", "Bezeichnung", "Schätzwert Netto", "Zeilenart"},
+                               New String() {"X-52", "Projekt", "0", "PRO"},
+                               New String() {"300", "Bauwerk", "1500", "KG"},
+                               New String() {"1", "Mauerwerk", "1500", "POS"}})
         MitSchaetzung(520, 5200,
             Sub(form, grid)
                 MitDatei(file, Sub() Klick(form, "mnuAusExcel"))
@@ -298,24 +284,10 @@ Public Class ImportTests
         Strukturen()
         NeuesProjekt(521, "X-521", 5210)
         Dim file As String = Path.Combine(Path.GetDirectoryName(Datei("leer.txt", "")), "X-521__DIN276-2008.xlsx")
-        Using book As New NPOI.XSSF.UserModel.XSSFWorkbook()
-            Dim sheet = book.CreateSheet("Schätzung")
-            Dim rows As String()() = {New String() {"Nummer", "Bezeichnung", "Menge", "EP", "EP-Faktor", "EP-Zuschlag", "Schätzwert Netto", "Zeilenart"},
-                                      New String() {"X-521", "Projekt", "", "", "", "", "0", "PRO"},
-                                      New String() {"300", "Bauwerk", "", "", "", "", "100", "KG"},
-                                      New String() {"1", "Mauerwerk", "5", "10", "2", "20", "100", "POS"}}
-            For r As Integer = 0 To rows.Length - 1
-                Dim row = sheet.CreateRow(r)
-                For c As Integer = 0 To 7
-                    row.CreateCell(c).SetCellValue(rows(r)(c))
-                Next
-            Next
-            sheet.GroupRow(2, 3)
-            sheet.GroupRow(3, 3)
-            Using stream As New FileStream(file, FileMode.Create)
-                book.Write(stream)
-            End Using
-        End Using
+        GruppierteMappe(file, {New String() {"Nummer", "Bezeichnung", "Menge", "EP", "EP-Faktor", "EP-Zuschlag", "Schätzwert Netto", "Zeilenart"},
+                               New String() {"X-521", "Projekt", "", "", "", "", "0", "PRO"},
+                               New String() {"300", "Bauwerk", "", "", "", "", "100", "KG"},
+                               New String() {"1", "Mauerwerk", "5", "10", "2", "20", "100", "POS"}})
         MitSchaetzung(521, 5210, Sub(form, grid) MitDatei(file, Sub() Klick(form, "mnuAusExcel")))
         Dim pos = Assert.Single(Lies(WinPfad("BKB") & "X-521.BP3KS", "SELECT EP, EPFaktor, EPZuschlag FROM BKBNetDetail WHERE KoID <> 5210 AND Nr = '1'"))
         Assert.Equal({10D, 2D, 20D}, {CDec(pos("EP")), CDec(pos("EPFAKTOR")), CDec(pos("EPZUSCHLAG"))})
@@ -441,5 +413,23 @@ Public Class ImportTests
         Assert.Equal({"ELENR E1 Bodenplatte", "ELENR E2 Außenwand"}, zeilen.Select(Function(z) CStr(z("KENNUNG")) & " " & CStr(z("NR")) & " " & CStr(z("BEZEICHNUNG"))))
         ' The DBD element keeps its STLB-Bau text source: the third part of its Stammkennung and its ident.
         Assert.Contains("STLB-Bau  56" & Chr(158) & "ID1", CStr(Lies(WinPfad("BKB") & "K-62.BP3KS", "SELECT TextQuelleHistory FROM BKBNetDetail WHERE Nr = 'E1'").Single()("TEXTQUELLEHISTORY")))
+    End Sub
+
+    ''' <summary>Writes the rows into the sheet "Schätzung" of a new workbook, rows 3 and 4 grouped below row 2.</summary>
+    Private Shared Sub GruppierteMappe(file As String, rows As String()())
+        Using book As New NPOI.XSSF.UserModel.XSSFWorkbook()
+            Dim sheet = book.CreateSheet("Schätzung")
+            For r As Integer = 0 To rows.Length - 1
+                Dim row = sheet.CreateRow(r)
+                For c As Integer = 0 To rows(r).Length - 1
+                    row.CreateCell(c).SetCellValue(rows(r)(c))
+                Next
+            Next
+            sheet.GroupRow(2, 3)
+            sheet.GroupRow(3, 3)
+            Using stream As New FileStream(file, FileMode.Create)
+                book.Write(stream)
+            End Using
+        End Using
     End Sub
 End Class

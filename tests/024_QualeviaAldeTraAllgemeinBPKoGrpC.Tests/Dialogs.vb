@@ -121,6 +121,13 @@ Friend Class Dialogs
         CType(f.Controls.Find(name, True).Single(), Button).PerformClick()
     End Sub
 
+    ''' <summary>The user types the file's full name into Mono's open-file dialog and clicks Open.</summary>
+    Friend Shared Sub PickFile(dialogForm As Form, file As String)
+        Dim dialog As Object = dialogForm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogForm)
+        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Control).Text = file
+        CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button).PerformClick()
+    End Sub
+
     ''' <summary>The named control of the form.</summary>
     Friend Shared Function Named(Of T As Control)(f As Form, name As String) As T
         Return CType(f.Controls.Find(name, True).Single(), T)

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
@@ -85,8 +84,8 @@ Public Class ExcelImportTests
         Using own As Process = Process.Start(excel, "120")
             Try
                 Dim user As New Dialogs
-                user.OnForm(Of frmExcelKGImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Pick(f, notAWorkbook)).Answer("OK", "Excelobjektes") _
-                    .OnForm(Of frmExcelKGImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Pick(f, Workbook("Blatt.xlsx", "KG", "100|Grundstück|19"))) _
+                user.OnForm(Of frmExcelKGImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Dialogs.PickFile(f, notAWorkbook)).Answer("OK", "Excelobjektes") _
+                    .OnForm(Of frmExcelKGImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Dialogs.PickFile(f, Workbook("Blatt.xlsx", "KG", "100|Grundstück|19"))) _
                     .OnForm(Of frmExcelKGImport)(Sub(f)
                                                      sheets = Dialogs.Named(Of ComboBox)(f, "cobArbeitsblatt").Items.Cast(Of String)().ToArray()
                                                      Dialogs.ClickNamed(f, "btnAbbruch")
@@ -98,12 +97,5 @@ Public Class ExcelImportTests
             End Try
         End Using
         Assert.Equal({"KG"}, sheets)
-    End Sub
-
-    ''' <summary>The user types the file's full name into Mono's open-file dialog and clicks Open.</summary>
-    Private Shared Sub Pick(dialogForm As Form, file As String)
-        Dim dialog As Object = dialogForm.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogForm)
-        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Control).Text = file
-        CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), Button).PerformClick()
     End Sub
 End Class
