@@ -185,13 +185,10 @@ Public Class clsSplitImport
             If mvarExcelDatei <> "" Then
                 Dim cHeadImport As New cKoKostenGrpHead
                 cHeadImport.Name = mvarKoName
-                ' Old detail rows of an existing catalogue are deleted first, so a re-import
-                ' replaces the entries instead of adding to them.
+                ' An existing catalogue is loaded; its old detail rows are deleted once the sheet
+                ' is found, so a re-import replaces the entries instead of adding to them.
                 If cHeadImport.Exist > 0 Then
-                    Dim sSql As String
                     cHeadImport.Laden()
-                    sSql = "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID
-                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, sSql)
                 End If
 
                 cHeadImport.StrukTiefe = mvarKoStufe
@@ -208,6 +205,7 @@ Public Class clsSplitImport
 
                     Dim xlsBuc As Object = xlsApp.Workbooks.Open(mvarExcelDatei)
                     Dim xlsSht As Object = xlsBuc.Worksheets(mvarArbeitsblattName)
+                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID)
                     Dim sRangeV1 As String
                     Dim sRangeV2 As String
                     Dim sRangeMWSt As String
@@ -258,9 +256,12 @@ Public Class clsSplitImport
 
                 Catch ex As Exception
                     ' Any failure while opening the file, finding the sheet or reading cells
-                    ' ends up here. Details saved before the error remain, and the old ones
-                    ' were already deleted.
+                    ' ends up here, and the splitting is not built. A failure before the sheet
+                    ' is found keeps the old details; one while reading cells leaves the rows
+                    ' saved so far.
                     MsgBox(Trt("Fehler beim erstellen des Excelobjektes"), MsgBoxStyle.Critical, "BPSplitImport->StartImport")
+                    frmProg.Hide()
+                    Exit Sub
                 Finally
                     ' Excel is quit and its COM object released in every case, so the started
                     ' Excel process does not stay open.
@@ -383,10 +384,7 @@ Public Class clsSplitImport
                 Dim cHeadImport As New cKoKostenGrpHead
                 cHeadImport.Name = mvarKoName
                 If cHeadImport.Exist > 0 Then
-                    Dim sSql As String
                     cHeadImport.Laden()
-                    sSql = "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID
-                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, sSql)
                 End If
 
                 cHeadImport.StrukTiefe = mvarKoStufe
@@ -401,6 +399,7 @@ Public Class clsSplitImport
 
                     Dim xlsBuc As Object = xlsApp.Workbooks.Open(mvarExcelDatei)
                     Dim xlsSht As Object = xlsBuc.Worksheets(mvarArbeitsblattName)
+                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID)
                     Dim sRangeV1 As String
                     Dim sRangeV2 As String
                     Dim sRangeMWSt As String
@@ -443,6 +442,8 @@ Public Class clsSplitImport
 
                 Catch ex As Exception
                     MsgBox(Trt("Fehler beim erstellen des Excelobjektes"), MsgBoxStyle.Critical, "BPSplitImport->StartImport")
+                    frmProg.Hide()
+                    Exit Sub
                 Finally
                     If xlsApp IsNot Nothing Then
                         xlsApp.Quit()
