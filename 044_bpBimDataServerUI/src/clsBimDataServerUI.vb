@@ -349,6 +349,9 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
                     IsNothing(BimCurrentProjectData) Then
 
                     BimCurrentProjectData = Nothing
+                    ' Topologies read for the previous project are not this one's
+                    BimTopologies = Nothing
+                    If Not IsNothing(_TopologyForm) Then _TopologyForm.DataValid = False
                     GetBimCurrentProjectData = BimAppl.ProjectManager.GetProject(New SrvDataFilterClass().CreatePjNrFilter(APjNr), BimCurrentProjectData) = 0
 
                     If GetBimCurrentProjectData Then
@@ -622,6 +625,9 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
                     IsNothing(BimCurrentProjectData) Then
 
                 BimCurrentProjectData = Nothing
+                ' Topologies read for the previous project are not this one's
+                BimTopologies = Nothing
+                If Not IsNothing(_TopologyForm) Then _TopologyForm.DataValid = False
                 If BimAppl.ProjectManager.GetProject(New SrvDataFilterClass().CreatePjNrFilter(APjNr), BimCurrentProjectData) <> 0 Then
                     MessageBox.Show(String.Format(Trt("Modell Projekt ") & """{0}""" & Trt(" nicht vorhanden"), APjNr))
                     Return False
@@ -700,6 +706,9 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
                     IsNothing(BimCurrentProjectData) Then
 
                 BimCurrentProjectData = Nothing
+                ' Topologies read for the previous project are not this one's
+                BimTopologies = Nothing
+                If Not IsNothing(_TopologyForm) Then _TopologyForm.DataValid = False
                 If BimAppl.ProjectManager.GetProject(New SrvDataFilterClass().CreatePjNrFilter(APjNr), BimCurrentProjectData) <> 0 Then
                     MessageBox.Show(String.Format(Trt("Modell Projekt ") & """{0}""" & Trt(" nicht vorhanden"), APjNr))
                     Return False

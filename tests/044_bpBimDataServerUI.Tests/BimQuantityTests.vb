@@ -132,6 +132,30 @@ Public Class BimQuantityTests
         Assert.Empty(Messages)
     End Sub
 
+    <Fact>
+    Public Sub EachProjectOffersItsOwnElements()
+        Using ui As New clsBimDataServerUI
+            Assert.True(ui.EvaluateModel("4711", "Haus.ifc"))
+            Assert.True(ui.EvaluateModel("4712", "Anbau.ifc"))
+            ' The user reads the elements offered and cancels.
+            Dim offered As New List(Of String)
+            Dim readAndCancel = Function(f As Form) As Boolean
+                                    offered.Add(String.Join(" ", Control(Of ListView)(f, "LvTopologies").Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
+                                    Control(Of Button)(f, "BtnCancel").PerformClick()
+                                    Return True
+                                End Function
+            Dim xml As String = ""
+            For Each project In {"4711", "4712"}
+                Assert.False(AsUser(Function() ui.GetQuantityData(0, project, "m2", "", xml), readAndCancel))
+            Next
+            For Each model In {"4711|Haus.ifc", "4712|Anbau.ifc"}
+                Assert.False(AsUser(Function() ui.GetQuantityDataExtended(0, model.Split("|"c)(0), model.Split("|"c)(1), "m2", "", xml), readAndCancel))
+            Next
+            Assert.Equal({"1.1 1.2 2.1", "3.1", "1.1 1.2 2.1", "3.1"}, offered)
+        End Using
+        Assert.Empty(Messages)
+    End Sub
+
     Private Shared Function Field(fragment As String, name As String) As String
         Return XElement.Parse("<CADInfo>" & fragment & "</CADInfo>").Element(name).Value
     End Function
