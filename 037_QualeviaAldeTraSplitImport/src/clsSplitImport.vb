@@ -205,6 +205,8 @@ Public Class clsSplitImport
 
                     Dim xlsBuc As Object = xlsApp.Workbooks.Open(mvarExcelDatei)
                     Dim xlsSht As Object = xlsBuc.Worksheets(mvarArbeitsblattName)
+                    ' Cells are read by selecting them, which works only on the active sheet.
+                    xlsSht.Select()
                     DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID)
                     Dim sRangeV1 As String
                     Dim sRangeV2 As String
@@ -399,6 +401,8 @@ Public Class clsSplitImport
 
                     Dim xlsBuc As Object = xlsApp.Workbooks.Open(mvarExcelDatei)
                     Dim xlsSht As Object = xlsBuc.Worksheets(mvarArbeitsblattName)
+                    ' Cells are read by selecting them, which works only on the active sheet.
+                    xlsSht.Select()
                     DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID)
                     Dim sRangeV1 As String
                     Dim sRangeV2 As String
