@@ -396,6 +396,9 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
                                     ' A failed evaluation removes the model project. The block
                                     ' below then creates it again and evaluates from scratch.
                                     BimAppServer.DeleteModelProject(APjNr)
+                                Else
+                                    ' The project data came from the freed BimAppl: read the evaluated project from the new one
+                                    GetBimCurrentProjectData = BimAppl.ProjectManager.GetProject(New SrvDataFilterClass().CreatePjNrFilter(APjNr), BimCurrentProjectData) = 0
                                 End If
                             End If
                         End If
