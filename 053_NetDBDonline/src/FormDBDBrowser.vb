@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Dialog that hosts the online editor. It reports OK once the OK exit URL is reached, or Abort
-''' with the exception text in ReturnString when login or editor setup fails.
+''' with the exception text in ReturnString when login, editor setup or the download of the edited
+''' text fails.
 ''' </summary>
 Public Class FormDBDBrowser
 
@@ -264,11 +265,13 @@ Public Class FormDBDBrowser
         ' character.
         If _ParentClass.sOKExitUrl = e.Url.ToString Then
             WS.GAEBOut(_SessionId, "3.1", _OutGaebUrl)
-            _ParentClass.DBD_OutTextString = GAEBOUTDownload(_OutGaebUrl)
+            Dim lOutText As String = GAEBOUTDownload(_OutGaebUrl)
+            ' A failed download left its message in ReturnString: the text is kept and the dialog aborts
+            If ReturnString = "" Then _ParentClass.DBD_OutTextString = lOutText
             ' Logout happens only after the download has returned.
             WS.Logout(_SessionId)
             WS.Dispose()
-            DialogResult = DialogResult.OK
+            DialogResult = If(ReturnString = "", DialogResult.OK, DialogResult.Abort)
             Close()
         ElseIf _ParentClass.sCancelExitUrl = e.Url.ToString Then
             WS.Logout(_SessionId)

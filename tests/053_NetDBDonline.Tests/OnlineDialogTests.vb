@@ -15,7 +15,7 @@ Public Class OnlineDialogTests
         "<Item RNoPart=""1""><Qty>1</Qty><QU>psch</QU></Item></Itemlist></BoQBody></BoQ></Award></GAEB>"
 
     ' Opens the dialog; once the editor page is up, the user takes textId and confirms.
-    Private Shared Function Edit(server As DBDServices.StlbBauOnline, password As String, inText As String, textId As String) As NetDBDonline.clss_start
+    Private Shared Function Edit(server As DBDServices.StlbBauOnline, password As String, inText As String, textId As String, Optional confirmed As Boolean = True) As NetDBDonline.clss_start
         Dim dialog As New NetDBDonline.clss_start With {.DBD_UserName = "planer", .DBD_UserPassWD = password,
             .DBD_InTextString = inText, .sOKExitUrl = Base & "ok", .sCancelExitUrl = Base & "cancel"}
         WebPage.Page.WhenOpen("FormDBDBrowser",
@@ -31,7 +31,7 @@ Public Class OnlineDialogTests
                 End Using
                 WebPage.Page.Navigated(browser, dialog.sOKExitUrl, "STLB-Bau Online")
             End Sub)
-        Assert.Equal(password = "bau2024", dialog.Start())
+        Assert.Equal(confirmed AndAlso password = "bau2024", dialog.Start())
         Return dialog
     End Function
 
@@ -55,6 +55,27 @@ Public Class OnlineDialogTests
             Dim dialog = Edit(server, "bau2024", "", "012-100")
             Assert.DoesNotContain("GAEBIn", server.Calls)
             Assert.Contains("Innenwand KS 17,5 cm", dialog.DBD_OutTextString)
+        End Using
+    End Sub
+
+    ' A service whose download of the edited text fails.
+    Private Class DownloadFails
+        Inherits DBDServices.StlbBauOnline
+        Public Sub New()
+            MyBase.New(Base, "stlbbau.xml")
+        End Sub
+        Protected Overrides Function Page(request As HttpListenerRequest, body As String, ByRef contentType As String) As String
+            If request.Url.AbsolutePath.Contains("/gaebout/") Then Throw New IOException("Download gestört")
+            Return MyBase.Page(request, body, contentType)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub AFailedDownloadIsNoConfirmedText()
+        Using server As New DownloadFails
+            Dim dialog = Edit(server, "bau2024", InText, "013-200", confirmed:=False)
+            Assert.NotEqual("", dialog.ReturnString)
+            Assert.Contains("Logout", server.Calls)
         End Using
     End Sub
 
