@@ -34,7 +34,8 @@ Public Module modPrIndexNET
         Tbs = Qualevia.Allgemein.DB.BPDBEngine.SetUpSELECT(ModBpIniNET.WinPfad("SYSTEM") & "BKB_IDX.BP3DB", sSql)
         Dim indexDatum As Date
         For Each Htb In Tbs
-            indexDatum = Htb("IndexDatum".ToUpper)
+            ' A row without an IndexDatum sets no limit.
+            indexDatum = If(IsDBNull(Htb("IndexDatum".ToUpper)), Date.MaxValue, Htb("IndexDatum".ToUpper))
             Exit For
         Next
         ' When the old date lies after the IndexDatum stored in Stammtexte, the price comes back
