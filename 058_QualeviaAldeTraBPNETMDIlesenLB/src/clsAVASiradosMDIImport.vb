@@ -53,8 +53,8 @@ Public Class ClassSiradosMDIImport
     Dim itemid As Long
     Dim str As System.IO.StreamReader = Nothing
     Dim strD As System.IO.StreamReader = Nothing
-    ' Any exception, such as a non-numeric price or level, stops reading without notice. Items
-    ' added so far stay in ElementCache.
+    ' Any exception, such as a non-numeric price or level, stops reading and goes on to the
+    ' caller. Items added so far stay in ElementCache.
     Try
       Dim myTextSR As ClassSiradosLB
       myTextSR = Nothing
@@ -221,7 +221,7 @@ Public Class ClassSiradosMDIImport
 
       End With
     Catch ex As Exception
-
+      Throw
     Finally
       ' Both readers are closed, the one not read as well, also when reading stopped on an error.
       If str IsNot Nothing Then str.Close()

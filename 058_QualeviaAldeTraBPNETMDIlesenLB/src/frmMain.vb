@@ -18,9 +18,11 @@ Public Class frmMain
         Dim sTextQuelle As String
         Dim lreturn As String
         Dim sLBListe As String = ""
+        Dim sLesefehler As String = ""
 
         ' An error skips only the failing statement, and the import goes on. The closing message
-        ' adds Err.Description if an error is still recorded at the end.
+        ' adds the errors left by reading the files and Err.Description if an error is still
+        ' recorded at the end.
         On Error Resume Next
 
         If optTextUpdate.Checked = True Then
@@ -63,6 +65,9 @@ Public Class frmMain
         For Each sPathFile As String In sPath
 
             Call cSirados.ImportFromMDIFile(sPathFile, Me.optAscii.Checked, cVaris)
+            ' A file that could not be read to its end leaves its error in Err, which the database
+            ' calls below clear, so it is kept here for the closing message.
+            If Err.Number <> 0 Then sLesefehler &= " " & Err.Description
             sLBListe &= OhnePfad(sPathFile, True) & ", "
 
             cVaris.PosKZ = cSirados.SIRAHeader.ZTV
@@ -247,8 +252,8 @@ Public Class frmMain
 
         lreturn = "Ende MDI Einlesen: " & sLBListe
 
-        If Err.Number <> 0 Then
-            lreturn &= " Bitte prüfen: " & Err.Description
+        If Err.Number <> 0 OrElse sLesefehler <> "" Then
+            lreturn &= " Bitte prüfen: " & Trim(sLesefehler & " " & Err.Description)
         End If
         MsgBox(lreturn)
 

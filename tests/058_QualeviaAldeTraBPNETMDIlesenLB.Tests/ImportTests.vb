@@ -85,5 +85,12 @@ Public Class ImportTests
 
         Assert.StartsWith("Ende MDI Einlesen: Fehlerhaft Bitte prüfen: ", Assert.Single(messages))
         Assert.Equal({"012.001.0.010"}, Rows(LB() & "012_HOC.BP3LB", "SELECT * FROM TEXTE WHERE PosKZ = 'N'").Select(Function(row) CStr(row("KEY"))))
+
+        ' A price that is no number stops the reading of the file there.
+        IO.File.WriteAllText(broken, IO.File.ReadAllText(Path.Combine(Beispiel, "Mauerarbeiten.MDI"), Encoding.GetEncoding(850)).Replace("[VONPREIS]a;70[END]", "[VONPREIS]a;70 EUR[END]"), Encoding.GetEncoding(850))
+
+        messages = Import({"Fehlerhaft.MDI"}, ascii:=True, update:=False)
+
+        Assert.StartsWith("Ende MDI Einlesen: Fehlerhaft Bitte prüfen: ", Assert.Single(messages))
     End Sub
 End Class
