@@ -570,6 +570,12 @@ Imports bp_BimDataServerUI.IfcGuid.IfcGuid
             ' Create the bim application server object
             BimAppServer.ProjectBaseDirectory = GetAvaProjectDirectory()
             DoDeleteModelProject = BimAppServer.DeleteModelProject(aPjNr) = 0
+
+            If DoDeleteModelProject Then
+                ' Free the current project
+                BimCurrentProjectData = Nothing
+                BimTopologies = Nothing
+            End If
         Finally
             ' Free the application server object
             FreeBimAppServer()

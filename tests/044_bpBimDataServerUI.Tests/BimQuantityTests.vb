@@ -209,10 +209,12 @@ Public Class BimQuantityTests
             Assert.True(ui.DeleteModelProject("4711"))
             Assert.False(ui.IsModelEvaluated("4711", "Anbau.ifc"))
             Assert.False(ui.DeleteModelProject("4711"))
+            ' A deleted model project gives no quantities.
+            Assert.False(AsUser(Function() ui.GetActualQuantityData("4711", "<QTY>3</QTY><VARNAME>L</VARNAME><CADELEMKEY>" & WandOst & "</CADELEMKEY>", "", 0)))
 
             ' A model that the server cannot evaluate is reported.
             Assert.False(AsUser(Function() ui.EvaluateModel("4712", "Unbekannt.ifc")))
         End Using
-        Assert.Equal({"Modell Auswertung ""Unbekannt.ifc"" abgebrochen"}, Messages)
+        Assert.Equal({"Modell Projekt ""4711"" nicht vorhanden", "Modell Auswertung ""Unbekannt.ifc"" abgebrochen"}, Messages)
     End Sub
 End Class
