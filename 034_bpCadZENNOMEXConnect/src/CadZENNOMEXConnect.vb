@@ -810,11 +810,17 @@ Public Class CadZENNOMEXConnect
             ' exception shows a message box and returns 0.
             Dim receiveLength As Integer = ZENNOMEXStreamReceive.Read(receiveBytes, 0, receiveBytes.Length)
             receiveBuffer = System.Text.Encoding.ASCII.GetString(receiveBytes, 0, receiveLength)
-            Dim returnPort = XElement.Parse(receiveBuffer).Element("login").Attribute("replyport").Value
+            ' The second message can arrive in the same read; like every message it starts with <P3_CMD>.
+            Dim secondStart As Integer = receiveBuffer.IndexOf("<P3_CMD>", 1)
+            Dim returnPort = XElement.Parse(If(secondStart > 0, receiveBuffer.Substring(0, secondStart), receiveBuffer)).Element("login").Attribute("replyport").Value
 
             ' The second message is only appended to MessageLog.
-            receiveLength = ZENNOMEXStreamReceive.Read(receiveBytes, 0, receiveBytes.Length)
-            receiveBuffer = System.Text.Encoding.ASCII.GetString(receiveBytes, 0, receiveLength)
+            If secondStart > 0 Then
+                receiveBuffer = receiveBuffer.Substring(secondStart)
+            Else
+                receiveLength = ZENNOMEXStreamReceive.Read(receiveBytes, 0, receiveBytes.Length)
+                receiveBuffer = System.Text.Encoding.ASCII.GetString(receiveBytes, 0, receiveLength)
+            End If
             MessageLog += receiveBuffer + vbNewLine
             ' Starts the receive loop. ClientRecieveAsync re-arms it after each message.
             ZENNOMEXStreamReceive.BeginRead(ReceiveBufferBuffer, 0, ReceiveBufferBuffer.Length, AddressOf ClientRecieveAsync, ZENNOMEXStreamReceive)

@@ -81,4 +81,33 @@ Public Class ViewerTests
         Assert.NotEqual(0, Connect.GetWindowHandle())
         Assert.True(Connect.HideWindow())
     End Sub
+
+    <Fact>
+    Public Sub MessagesOfAViewerAreTakenWholeHoweverTheyArrive()
+        ' A viewer played here: it sends its login and the next message in one packet.
+        Qualevia.Allgemein.Base.ModBpIniNET.Calletra_Schreiben("ZENNOMEXViewer", "Pfad", "/bin/true")
+        Dim played As New bpCadZENNOMEXConnect.CadZENNOMEXConnect
+        Dim commands As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        commands.Start()
+        Dim started = Threading.Tasks.Task.Run(Function() played.StartZENNOMEXViewer())
+        Dim back As New Net.Sockets.TcpClient
+        Do Until back.Connected
+            Try
+                If played.GetPort() > 0 Then back.Connect(Net.IPAddress.Loopback, played.GetPort())
+            Catch ex As Net.Sockets.SocketException
+            End Try
+            Threading.Thread.Sleep(50)
+        Loop
+        Dim reply = back.GetStream
+        Dim login = Text.Encoding.ASCII.GetBytes("<P3_CMD><login replyport=""" & CType(commands.LocalEndpoint, Net.IPEndPoint).Port & """/></P3_CMD><P3_CMD><replyOk>login</replyOk></P3_CMD>")
+        reply.Write(login, 0, login.Length)
+        Assert.True(started.Wait(10000) AndAlso started.Result)
+        Assert.Contains("<replyOk>login</replyOk>", played.MessageLog)
+        Dim host = commands.AcceptTcpClient
+
+        played.StopServer()
+        host.Close()
+        back.Close()
+        commands.Stop()
+    End Sub
 End Class
