@@ -644,10 +644,11 @@ Public Class CadZENNOMEXConnect
             'handle eventual message already read
             ReceiveStr += Text.Encoding.UTF8.GetString(ReceiveBufferBuffer)
             'are there any other pending bytes?
-            While ZENNOMEXStreamReceive.DataAvailable
+            While ZENNOMEXStreamReceive.DataAvailable OrElse Not ReceiveStr.TrimEnd(ChrW(0)).TrimEnd().EndsWith("</P3_CMD>")
                 ' Drains whatever has already arrived, so replies that came together are handled
-                ' in one pass.
+                ' in one pass, and waits for the rest of a reply that is still arriving in pieces.
                 Dim CurrentCount = ZENNOMEXStreamReceive.Read(ReceiveBufferBuffer, 0, ReceiveBufferBuffer.Length)
+                If CurrentCount = 0 Then Exit While
                 ReceiveStr += Text.Encoding.UTF8.GetString(ReceiveBufferBuffer, 0, CurrentCount)
             End While
             ' Any received data, including mouse events, releases the next queued request.

@@ -105,6 +105,21 @@ Public Class ViewerTests
         Assert.Contains("<replyOk>login</replyOk>", played.MessageLog)
         Dim host = commands.AcceptTcpClient
 
+        ' A long object list comes in two pieces.
+        Dim list = Threading.Tasks.Task.Run(Function() played.GetObjectList())
+        Dim buffer(4095) As Byte
+        Dim command As String = ""
+        Do Until command.Contains("</P3_CMD>")
+            command &= Text.Encoding.UTF8.GetString(buffer, 0, host.GetStream.Read(buffer, 0, buffer.Length))
+        Loop
+        Assert.Contains("<GetObjectList/>", command)
+        Dim answer = Text.Encoding.ASCII.GetBytes("<P3_CMD>" & String.Concat(Enumerable.Range(1, 100).Select(Function(i) "<Object guid=""" & i & """ type=""IfcWall"" name=""Wand " & i & """ selected=""0""/>")) & "</P3_CMD>")
+        reply.Write(answer, 0, answer.Length \ 2)
+        Threading.Thread.Sleep(300)
+        reply.Write(answer, answer.Length \ 2, answer.Length - answer.Length \ 2)
+        Assert.NotNull(list.Result)
+        Assert.Equal(100, list.Result.Elements("Object").Count)
+
         played.StopServer()
         host.Close()
         back.Close()
