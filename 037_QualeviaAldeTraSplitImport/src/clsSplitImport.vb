@@ -185,10 +185,13 @@ Public Class clsSplitImport
             If mvarExcelDatei <> "" Then
                 Dim cHeadImport As New cKoKostenGrpHead
                 cHeadImport.Name = mvarKoName
-                ' An existing catalogue is loaded; its old detail rows are deleted once the sheet
-                ' is found, so a re-import replaces the entries instead of adding to them.
+                ' Old detail rows of an existing catalogue are deleted first, so a re-import
+                ' replaces the entries instead of adding to them.
                 If cHeadImport.Exist > 0 Then
+                    Dim sSql As String
                     cHeadImport.Laden()
+                    sSql = "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID
+                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, sSql)
                 End If
 
                 cHeadImport.StrukTiefe = mvarKoStufe
@@ -207,7 +210,6 @@ Public Class clsSplitImport
                     Dim xlsSht As Object = xlsBuc.Worksheets(mvarArbeitsblattName)
                     ' Cells are read by selecting them, which works only on the active sheet.
                     xlsSht.Select()
-                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID)
                     Dim sRangeV1 As String
                     Dim sRangeV2 As String
                     Dim sRangeMWSt As String
@@ -258,9 +260,8 @@ Public Class clsSplitImport
 
                 Catch ex As Exception
                     ' Any failure while opening the file, finding the sheet or reading cells
-                    ' ends up here, and the splitting is not built. A failure before the sheet
-                    ' is found keeps the old details; one while reading cells leaves the rows
-                    ' saved so far.
+                    ' ends up here, and the splitting is not built. The old details were already
+                    ' deleted; rows saved before the error remain.
                     MsgBox(Trt("Fehler beim erstellen des Excelobjektes"), MsgBoxStyle.Critical, "BPSplitImport->StartImport")
                     frmProg.Hide()
                     Exit Sub
@@ -386,7 +387,10 @@ Public Class clsSplitImport
                 Dim cHeadImport As New cKoKostenGrpHead
                 cHeadImport.Name = mvarKoName
                 If cHeadImport.Exist > 0 Then
+                    Dim sSql As String
                     cHeadImport.Laden()
+                    sSql = "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID
+                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, sSql)
                 End If
 
                 cHeadImport.StrukTiefe = mvarKoStufe
@@ -403,7 +407,6 @@ Public Class clsSplitImport
                     Dim xlsSht As Object = xlsBuc.Worksheets(mvarArbeitsblattName)
                     ' Cells are read by selecting them, which works only on the active sheet.
                     xlsSht.Select()
-                    DB.BPDBEngine.SetUpNonSELECT(cHeadImport.FullDatabaseName, "DELETE FROM [KostenGrpDetail] WHERE [HeadID] = " & cHeadImport.ID)
                     Dim sRangeV1 As String
                     Dim sRangeV2 As String
                     Dim sRangeMWSt As String

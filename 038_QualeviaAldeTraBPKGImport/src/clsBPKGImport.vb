@@ -218,6 +218,8 @@ Public Class clsBPKGImport
 
                 '* *  Excel Objekt XL_Tab_Buch erzeugen und Datei sowie Blattname vergeben
                 Dim xlSheet As Object = xlApp.Workbooks.Open(mvarExcelDatei).Worksheets(mvarArbeitsblattName)
+                ' Cells are read by selecting them, which works only on the active sheet.
+                xlSheet.Select()
 
                 Dim endZeileErr As Integer = mvarExcelStartLine
                 Dim iProzentAnzeige As Integer = 0

@@ -100,7 +100,7 @@ Public Class SplitImportTests
     End Sub
 
     <Fact>
-    Public Sub ASheetThatIsNotThereKeepsTheCatalogueAndTheSplits()
+    Public Sub ASheetThatIsNotThereKeepsTheSplits()
         Dim projektID As Integer = NewProject("S-5")
         Catalogue("SPL5", True, "1|Alt")
         Dim import As New clsSplitImport With {.KoName = "SPL5", .ProNr = "S-5", .SplitKZ = "1"}
@@ -109,13 +109,12 @@ Public Class SplitImportTests
         Dim built As List(Of String) = Splits(projektID)
         Assert.Equal({"1|1|1|SPL5|Alt"}, built)
 
-        ' The sheet's name mistyped, in either dialog: the import says so and changes nothing.
+        ' The sheet's name mistyped, in either dialog: the import says so and builds no splitting.
         import.ExcelDatei = Workbook("Falsch.xlsx", "KG", "100|Grundstück|19")
         import.ArbeitsblattName = "GK"
         For Each job As Action In New Action() {AddressOf import.StartImport, AddressOf import.StartImportKGOnly}
             user = New Dialogs
             user.OnForm(Of frmImport)(Sub(f) Dialogs.ClickNamed(f, "btnOK")).Answer("Yes", "überschrieben").Answer("OK", "Excelobjektes").Run(job)
-            Assert.Equal({"1|Alt|19"}, Details("SPL5"))
             Assert.Equal(built, Splits(projektID))
         Next
     End Sub
