@@ -81,10 +81,10 @@ namespace RevitTCPServerPlugin
                             Line l = CreateLine(app, circleCenter, arcXyz0);
                             Line l2 = CreateLine(app, circleCenter, circleCenter.Add( plane.Normal));
 
-                            // Runs divisions + 2 times, one step past the arc end. Rays that miss
-                            // the arc produce no point, so the extra step only adds a point where
-                            // the ray still hits the curve.
-                            for (int i = 0; i <= divisions + 1; i++)
+                            // Runs divisions + 1 times: an unbound arc is a full circle, so the
+                            // last ray meets the start point again and closes it. A further step
+                            // would hit the circle once more and repeat the first chord.
+                            for (int i = 0; i <= divisions; i++)
                             {
                                 double angle = angleCircle * (double)i * Math.PI;
                                 Transform transform = GetRotation(circleCenter, plane.Normal, angle);
@@ -662,7 +662,7 @@ namespace RevitTCPServerPlugin
                             Line l = CreateLine(app, circleCenter, arcXyz0);
                             Line l2 = CreateLine(app, circleCenter, circleCenter.Add( plane.Normal));
 
-                            for (int i = 0; i <= divisions + 1; i++)
+                            for (int i = 0; i <= divisions; i++)
                             {
                                 double angle = angleCircle * (double)i * Math.PI;
                                 Transform transform = GetRotation(circleCenter, plane.Normal, angle);

@@ -85,10 +85,10 @@ namespace RevitTCPServerPlugin {
                             percent = percent / divisions;
                             var standardLine = CreateLine(app, center, firstPoint);
                             var rotationLine = CreateLine(app, center, center.Add(app.Application.Create.NewXYZ(0, 0, 10)));
-                            // Runs to divisions + 1, one step past the arc's end. A rotated line
-                            // adds a point only when it meets the curve exactly once, so steps
-                            // that miss the arc add nothing.
-                            for (int i = 0; i <= divisions + 1; i++) {
+                            // Runs to divisions: an unbound arc is a full circle, whose last
+                            // step meets the start point again and closes it. A rotated line
+                            // adds a point only when it meets the curve exactly once.
+                            for (int i = 0; i <= divisions; i++) {
                                 var angle = percent * i * Math.PI;
                                 var trans = GetRotation(center, app.Application.Create.NewXYZ(0, 0, 1), angle);
                                 var st = GetTransformed(standardLine, trans);
