@@ -282,11 +282,11 @@ Partial Public Class FormElementKatalog
     End Sub
 
 Private Sub TakeClipPos(Optional ByVal targetRow As Integer = -2)
-    ' This can be called off the UI thread. The call is then re-posted with BeginInvoke and
-    ' returns at once, before anything is pasted.
+    ' This can be called off the UI thread. The call then runs on the UI thread with Invoke and
+    ' returns once it is pasted, so the caller may clear the clipboard afterwards.
     If BechFlexDetail.InvokeRequired Then
         Dim d As New delegateTakeClipPos(AddressOf TakeClipPos)
-        BechFlexDetail.BeginInvoke(d, New Object() {targetRow})
+        BechFlexDetail.Invoke(d, New Object() {targetRow})
     Else
             Dim IDListe As String() = Split(clsClip.sIDList, Chr(BP_SEP_ITEM))
             Dim myElementCopyList As New List(Of ClassContainer)

@@ -126,6 +126,26 @@ Public Class DiensteTests
             Assert.Equal(2, ks.Children.Where(Function(c) c.Nummer = "1012.110.20").Count)
             ' The clipboard entry is used up.
             Assert.Equal("", clip.GetData(enumCLIP_StorageArea.BothDBs))
+
+            ' A browser that hands over from a thread of its own, twice, while the window is busy:
+            ' each take is pasted with its own texts.
+            TestSetup.SelectRow(detail, TestSetup.RowOf(detail, "1012.120.10"))
+            clip.sModul = "LBS"
+            clip.sFile = WinPfad("LB") & "012_HOC.BP3LB"
+            Dim headings As Integer = TestSetup.Rows(detail).Where(Function(r) r = "Mauerwerk").Count
+            Dim takes As New Threading.Thread(Sub()
+                                                  For Each id As String In {"3", "1"}
+                                                      clip.sIDList = id & Chr(158)
+                                                      clip.SetData(enumCLIP_StorageArea.BothDBs)
+                                                      TestSetup.Invoke(form, "clsStamm_Takedata", enumCLIP_StorageArea.BothDBs)
+                                                  Next
+                                              End Sub)
+            takes.Start()
+            takes.Join(2000)
+            TestSetup.WaitFor(Function() Not takes.IsAlive)
+            porenbeton = TestSetup.Loaded().ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = "1012.120")
+            Assert.Equal(1, porenbeton.Children.Where(Function(c) c.Nummer = "1012.110.20").Count)
+            Assert.Equal(headings + 1, TestSetup.Rows(detail).Where(Function(r) r = "Mauerwerk").Count)
         End Using
     End Sub
 
