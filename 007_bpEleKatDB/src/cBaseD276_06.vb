@@ -2,8 +2,8 @@ Imports Qualevia.Allgemein.DB
 
 
 ''' <summary>
-''' Row of table D276_06 in DPOOL.BP3DB in the SYSTEM folder. cBaseD276_18 inherits these fields and
-''' the file.
+''' Row of table D276_06 in DPOOL.BP3DB in the SYSTEM folder. cBaseD276_18 declares the same fields
+''' for the same file.
 ''' </summary>
 <IsSingleDBObj()> Public Class cBaseD276_06
     Inherits SingleDBObj
