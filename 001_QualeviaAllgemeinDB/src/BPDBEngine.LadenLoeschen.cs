@@ -47,7 +47,8 @@ namespace Qualevia.Allgemein.DB
             {
                 ProjectData.SetProjectError(exception2);
                 // A null reader is the only signal for a failed query. The branch below treats it
-                // as a missing table in DBMode 1 and recreates the table.
+                // as a missing table in DBMode 1 and recreates the table; a query that still
+                // fails leaves 801.
                 tmpReader = null;
                 ProjectData.ClearProjectError();
             }
@@ -73,6 +74,7 @@ namespace Qualevia.Allgemein.DB
                             ProjectData.SetProjectError(ex);
                             Interaction.MsgBox(ex.ToString());
                             Interaction.MsgBox("BPDBEngine.Laden: Tabelle '" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "' konnte nicht angelegt werden.");
+                            parDBObj.LastBaseClass_LadenError = 801;
                             ProjectData.ClearProjectError();
                             return;
                         }
@@ -80,11 +82,13 @@ namespace Qualevia.Allgemein.DB
                     else
                     {
                         Interaction.MsgBox("BPDBEngine.Laden: Tabelle'" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "' SQL '" + tmpSQL + "' fehlgeschlagen! Hier sollte Exception ausgelöst werden!!!");
+                        parDBObj.LastBaseClass_LadenError = 801;
                     }
                 }
                 else
                 {
                     Interaction.MsgBox("BPDBEngine.Laden: Tabelle'" + parDBObj.TabellenName + "' von Datenbank '" + parDBObj.FullDatabaseName + "' SQL '" + tmpSQL + "' fehlgeschlagen! Hier sollte Exception ausgelöst werden!!!");
+                    parDBObj.LastBaseClass_LadenError = 801;
                 }
             }
             else

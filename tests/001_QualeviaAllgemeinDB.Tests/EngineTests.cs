@@ -88,6 +88,17 @@ namespace QualeviaAllgemeinDB.Tests
         }
 
         [Fact]
+        public void ALoadWhoseQueryFailsOnAnExistingTableReportsAnError()
+        {
+            string db = Database.NewFile();
+            new Notiz { FullDatabaseName = db, Kennung = "N1", Text = "Alt" }.Speichern();
+
+            NotizMitNummer notiz = new NotizMitNummer { FullDatabaseName = db, Kennung = "N1", Nummer = "7" };
+            Assert.Single(MessageBoxes.Of(notiz.Laden_NoMsg));
+            Assert.Equal(801L, notiz.LastBaseClass_LadenError);
+        }
+
+        [Fact]
         public void ResultListsFilterAndSortAndCollectionsAreWrittenInOneGo()
         {
             string db = Database.NewFile();

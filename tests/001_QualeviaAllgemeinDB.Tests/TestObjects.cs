@@ -1,5 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
 using Qualevia.Allgemein.DB;
 using Xunit;
 
@@ -41,6 +45,13 @@ namespace QualeviaAllgemeinDB.Tests
         public string Bemerkung { get; set; }
     }
 
+    /// <summary>A later version of Notiz whose key has a second field, which the older table lacks.</summary>
+    public class NotizMitNummer : Notiz
+    {
+        [IsDBField(IsPrimeryKey = true, LenText = 20)]
+        public string Nummer { get; set; }
+    }
+
     public class Position : SingleDBObj
     {
         public override string FullDatabaseName { get; set; }
@@ -55,6 +66,34 @@ namespace QualeviaAllgemeinDB.Tests
 
         [IsDBField]
         public double Menge { get; set; }
+    }
+
+    internal static class MessageBoxes
+    {
+        /// <summary>
+        /// Runs the action and closes every message box it shows, giving back their texts (Mono's
+        /// message box keeps its text in the field msgbox_text).
+        /// </summary>
+        public static List<string> Of(Action action)
+        {
+            List<string> texts = new List<string>();
+            using (Timer closer = new Timer { Interval = 100 })
+            {
+                closer.Tick += (sender, e) =>
+                {
+                    foreach (Form box in Application.OpenForms.Cast<Form>().ToList())
+                    {
+                        FieldInfo text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+                        if (text == null) continue;
+                        texts.Add((string)text.GetValue(box));
+                        box.Close();
+                    }
+                };
+                closer.Start();
+                action();
+            }
+            return texts;
+        }
     }
 
     internal static class Database
