@@ -375,7 +375,18 @@ Partial Class frmPreview
                 Call Form_SetTopMost(Me, True, True)
                 Call Form_SetTopMost(Me, False, True)
             Catch
-
+                ' A part that cannot be built again leaves the pages shown before: the preview
+                ' comes back, the meter and the progress handler go, and the ribbon follows the
+                ' pane again.
+                If Not Me.C1Preview.Visible Then
+                    If TypeOf Me.C1Preview.Document Is C1MultiDocument Then RemoveHandler CType(Me.C1Preview.Document, C1MultiDocument).LongOperation, AddressOf LongOperationHandlerPartial
+                    Me.C1Preview.Show()
+                    Me.C1Preview.ResumeLayout()
+                    bp_M.AllgMeterEnd()
+                    Me.Cursor = System.Windows.Forms.Cursors.Default
+                End If
+                Me._isUpdating = False
+                UpdateUI()
             End Try
 
         End If

@@ -232,6 +232,15 @@ Public Class DruckNETTests
     End Sub
 
     <Fact>
+    Public Sub AnUpdateOfThePreviewThatFailsLeavesThePagesShownAndTheRibbonFollowingThePane()
+        ' Long texts at full height: the shortened ones of the ini's default make every update a
+        ' restart of the program.
+        Setzen("Langtext_verkleinern", "0")
+        Dim ergebnis = Lauf("Aktualisieren", auftrag & ";V;N")
+        Assert.Contains("Nach der Aktualisierung: Vorschau True, Fortschritt False, Zoom 150%", ergebnis)
+    End Sub
+
+    <Fact>
     Public Sub OptionTogglesAreKeptInTheIni()
         Lauf("Optionen", auftrag & ";V;N")
         Assert.Equal("0", Lesen("Vorschau_Ohne_Dialog"))

@@ -100,6 +100,19 @@ Public Module Lauf
             Case "Absturz"
                 Application.OnThreadException(New InvalidOperationException("Absturz"))
                 Return
+            Case "Aktualisieren"
+                ' The host's message that its position of running number 1 changed, when the job
+                ' file is gone: the part cannot be built again. Then the view is zoomed, and the
+                ' preview is closed.
+                File.Delete(Environment.GetEnvironmentVariable("DRUCK_TEST_AUFTRAG"))
+                Dim post As New bp_Runtime.bp_Post
+                post.PostSend(bp_Runtime.enumPOST_SenderType.POST_SENDER_AVA, "AVA", 0, bp_Runtime.enumPOST_ReceiverType.POST_RECEIVER_ALL, "DRUCK", 0,
+                              bp_Runtime.enumPOST_MessageType.POST_MESSAGE, 0, False, "", "", "BP_UPDATEDRUCK")
+                vorschau.C1Preview.PreviewPane.ZoomFactor = 1.5
+                Dim zoom = DirectCast(vorschau.GetType().GetProperty("rlblZoom", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(vorschau), C1.Win.C1Ribbon.RibbonLabel)
+                Melden("Nach der Aktualisierung: Vorschau " & vorschau.C1Preview.Visible & ", Fortschritt " & Application.OpenForms.OfType(Of Druck.NET.frmAllgMeter)().Any(Function(m) m.Visible) & ", Zoom " & zoom.Text)
+                vorschau.Close()
+                Return
         End Select
         ' The preview closes once the job's dialogs are gone.
         fertig = True
