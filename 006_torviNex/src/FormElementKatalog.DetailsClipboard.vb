@@ -34,9 +34,9 @@ Partial Public Class FormElementKatalog
                     LabelStammSelektion.Text = BechFlexDetail.SelectedElement.StammSelektionsNr
 
 
-                    ' Encoding.Default is the system ANSI code page. MemToDoc receives the text as
-                    ' bytes in that encoding.
-                    Dim enc As System.Text.Encoding = System.Text.Encoding.Default
+                    ' MemToDoc receives the text as bytes in the ANSI code page of a German Windows,
+                    ' 1252 (Encoding.Default is that code page only there).
+                    Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
                     Dim sLangtext As String = BechFlexDetail.SelectedElement.Langtext
                     If Len(sLangtext) > 0 Then
                         '-----------------------------------

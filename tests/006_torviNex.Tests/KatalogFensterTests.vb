@@ -106,6 +106,9 @@ Public Class KatalogFensterTests
                                       dialog.Close()
                                   End Sub)
             Assert.Equal("Kalksandsteinmauerwerk aus KS-L 12-1,4, d=17,5 cm, in Dünnbettmörtel.", langtext)
+            ' The same long text on the position's long-text page.
+            CType(TestSetup.Field(form, "TabControlDetail"), TabControl).SelectedIndex = 1
+            Assert.Equal(langtext, CType(TestSetup.Field(form, "Axbp_HE1"), RichTextBox).Text)
         End Using
     End Sub
 
