@@ -44,7 +44,8 @@ Public Class ClassKonverterHE
         If Left(o, 5) = "{\rtf" Then Return o
         If Len(o) > 0 Then
             _HE.InitNewDoc()
-            Dim _stringtobyte_utf8 As System.Text.Encoding = System.Text.Encoding.Default
+            ' The editor takes the text as bytes in the ANSI code page of a German Windows, 1252.
+            Dim _stringtobyte_utf8 As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
             _stringtobyte_utf8.GetBytes(o)
             _HE.MemToDoc(_stringtobyte_utf8.GetBytes(o))
             _HE.sDateiname = ""

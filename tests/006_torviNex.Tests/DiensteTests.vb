@@ -179,13 +179,19 @@ Public Class DiensteTests
         Using form As FormElementKatalog = TestSetup.Open()
             Dim tree As EleTreeGrid = TestSetup.Tree(form)
             ' The old catalogue replaces the current one once the question is answered with OK.
+            Dim alt As New cBaseElkat_Elemente With {.ID = 1}
+            alt.Laden()
+            alt.HinweisText = Text.Encoding.Default.GetBytes("Mauerwerk zweischalig, gedämmt")
+            alt.Speichern()
             Dim messages = TestSetup.WithDialogs(Sub() TestSetup.Click(form, "RibbonButtonOldImport"), TestSetup.Answering(DialogResult.OK))
             Assert.Single(messages)
             Assert.Equal({"", "Katalog Version 3", "2012.100 Außenwand Ziegel", "_DummyNode_"}, TestSetup.Rows(tree))
             ' The notes of the old catalogue come as RTF through the window's text editor.
             Dim hinweis As String = TestSetup.Loaded().ElementCache.Cast(Of ClassInnerItem).First(Function(i) i.Nummer = "2012.110").Hinweistext
             Assert.StartsWith("{\rtf", hinweis)
-            Assert.Contains("Mauerwerk zweischalig", hinweis)
+            Using rtf As New RichTextBox With {.Rtf = hinweis}
+                Assert.Equal("Mauerwerk zweischalig, gedämmt", rtf.Text.TrimEnd())
+            End Using
 
             ' The Sirados import replaces it again, and the window loads the new catalogue.
             TestSetup.WithDialogs(Sub() TestSetup.Click(form, "RibbonButtonMDIImport"),
