@@ -258,9 +258,10 @@ Partial Public Class frmAnsichtLB_DIN
                             objC1Flex.Rows.Add()
                             intIndex = objC1Flex.Rows.Count - 1 'new Added Row
                             objC1Flex(intIndex, "NR") = strKostenGrpHead_Kennung_MErk
-                            ' Every header row is labelled with the first matching detail's
-                            ' Bezeichnung, whatever its key.
-                            objC1Flex(intIndex, "BEZEICHNUNG") = objKoKostenGrpDetails(0).Bezeichnung.ToString
+                            ' Each header row is labelled with the Bezeichnung of the detail whose
+                            ' number is its key, or stays empty when no detail has that number.
+                            Dim objKGDetail As Object = objKoKostenGrpDetails.FirstOrDefault(Function(locKG) FeldStr(locKG.DINNummer) = strKostenGrpHead_Kennung_MErk)
+                            objC1Flex(intIndex, "BEZEICHNUNG") = If(objKGDetail Is Nothing, "", objKGDetail.Bezeichnung.ToString)
                             objC1Flex(intIndex, "POSTYP") = ""
                             ' The scheme numbers shown for the group come from the record that
                             ' opened it.
