@@ -50,10 +50,7 @@ Public Class QuantityTests
     <Fact>
     Public Sub ClearingQuantitiesInTheDimColumnKeepsOneBeforeEdit()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(317, "Q-317", 3170)
-        Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 7.5, 50D)
-        wand.MengeKZ = True
-        wand.Speichern()
-        TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMasHead (KennVon, IdVon, Rundung, MasSumme) VALUES (?, ?, ?, ?)", "KSDETAIL", wand.ID, "3", 7.5)
+        Dim wand As cKoBKBNetDetail = PositionMitMassen(kg)
         Dim handlers As Integer
         Dim user As New MainWindowUser
         user.Answer("Yes", "Massenansatz gelöscht")
@@ -75,10 +72,7 @@ Public Class QuantityTests
     <Fact>
     Public Sub CopiedEstimateKeepsTheQuantitiesOfItsPositions()
         Dim kg As cKoBKBNetDetail = NeuesProjekt(320, "Q-32", 3200)
-        Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 7.5, 50D)
-        wand.MengeKZ = True
-        wand.Speichern()
-        TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMasHead (KennVon, IdVon, Rundung, MasSumme) VALUES (?, ?, ?, ?)", "KSDETAIL", wand.ID, "3", 7.5)
+        Dim wand As cKoBKBNetDetail = PositionMitMassen(kg)
         TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMassen (KennVon, IdVon, MasZl, MasAdr, ZlSum, ZlFaktor, RechenText) VALUES (?, ?, ?, ?, ?, ?, ?)",
                           "KSDETAIL", wand.ID, 1, "1", 7.5, 1, "2,5 * 3")
 
@@ -98,4 +92,13 @@ Public Class QuantityTests
         Assert.Equal("2,5 * 3", CStr(Assert.Single(zeilen)("RECHENTEXT")))
         Assert.Equal(7.5, CDbl(zeilen(0)("ZLSUM")))
     End Sub
+
+    ''' <summary>A position 1 "Mauerwerk" (7,5 at 50) under the cost group, its quantity taken from a takeoff of 7,5.</summary>
+    Private Function PositionMitMassen(kg As cKoBKBNetDetail) As cKoBKBNetDetail
+        Dim wand As cKoBKBNetDetail = Position(kg, "1", "Mauerwerk", 7.5, 50D)
+        wand.MengeKZ = True
+        wand.Speichern()
+        TestSetup.Execute(kg.FullDatabaseName, "INSERT INTO TabMasHead (KennVon, IdVon, Rundung, MasSumme) VALUES (?, ?, ?, ?)", "KSDETAIL", wand.ID, "3", 7.5)
+        Return wand
+    End Function
 End Class

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Qualevia.Allgemein.DB
 Imports Xunit
 
@@ -13,11 +12,7 @@ Public Class PriceIndexTests
 
     <Fact>
     Public Sub APriceMovesByTheIndexAlsoWhenNoIndexDateIsStored()
-        Dim database As String = WinPfad("SYSTEM") & "BKB_IDX.BP3DB"
-        File.WriteAllBytes(database, New Byte() {})
-        For Each statement As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BKB_IDX.sql"))
-            If Not statement.StartsWith("--") Then BPDBEngine.SetUpNonSELECT(database, statement)
-        Next
+        Dim database As String = NewSystemDB("BKB_IDX")
         BPDBEngine.SetUpNonSELECT(database, "INSERT INTO BKB_IDX (JAHR, Q1, Q2, Q3, Q4) VALUES ('2020', 100, 100, 110, 110)")
         ' The stored index without its date.
         For Each statement As String In {"CREATE TABLE [Stammtexte]", "ALTER TABLE [Stammtexte] ADD [IndexDatum] DateTime", "ALTER TABLE [Stammtexte] ADD [AktuellerIndex] Double", "INSERT INTO Stammtexte (AktuellerIndex) VALUES (110)"}

@@ -26,15 +26,21 @@ Friend Module TestSetup
     ''' tests look up.
     ''' </summary>
     Private Function NewLanguageDB() As String
-        Dim database As String = WinPfad("SYSTEM") & "LANGUAGE2.BP3DB"
-        File.WriteAllBytes(database, New Byte() {})
-        For Each statement As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LANGUAGE2.sql"))
-            If Not statement.StartsWith("--") Then Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(database, statement)
-        Next
+        Dim database As String = NewSystemDB("LANGUAGE2")
         AddText(New cBaseAusgaben, database, "Datei", "File")
         AddText(New cBaseAusgaben, database, "Ausschreibung", "Tender")
         AddText(New cBaseBeschriftung, database, "Adresse", "Address")
         AddText(New cBaseBeschriftung, database, "Speichern", "Save")
+        Return database
+    End Function
+
+    ''' <summary>An empty database file NAME.BP3DB in the SYSTEM folder with the schema of config/NAME.sql.</summary>
+    Friend Function NewSystemDB(name As String) As String
+        Dim database As String = WinPfad("SYSTEM") & name & ".BP3DB"
+        File.WriteAllBytes(database, New Byte() {})
+        For Each statement As String In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name & ".sql"))
+            If Not statement.StartsWith("--") Then Qualevia.Allgemein.DB.BPDBEngine.SetUpNonSELECT(database, statement)
+        Next
         Return database
     End Function
 

@@ -2,6 +2,7 @@ Imports System.IO
 Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
 Imports NPOI.XSSF.UserModel
+Imports Xunit
 
 ''' <summary>
 ''' Cost-group catalogues as the user has them: Excel workbooks with number, description and VAT in
@@ -44,4 +45,23 @@ Friend Module Catalogues
         head.Laden()
         Return head.KoKostenGrpDetailCol.Cast(Of cKoKostenGrpDetail)().Select(Function(d) d.DINNummer & "|" & d.Bezeichnung & "|" & d.MWSt).ToList()
     End Function
+
+    ''' <summary>
+    ''' Runs the job while the user's own Excel is open (a program named EXCEL, started before the
+    ''' import), handing it a file that is no workbook, and checks that the job left that Excel open.
+    ''' </summary>
+    Friend Sub WhileTheUsersOwnExcelRuns(job As Action(Of String))
+        Dim excel As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "EXCEL")
+        File.Copy("/bin/sleep", excel)
+        Dim notAWorkbook As String = excel & ".txt"
+        File.WriteAllText(notAWorkbook, "keine Mappe")
+        Using own As Process = Process.Start(excel, "120")
+            Try
+                job(notAWorkbook)
+                Assert.False(own.HasExited)
+            Finally
+                If Not own.HasExited Then own.Kill()
+            End Try
+        End Using
+    End Sub
 End Module

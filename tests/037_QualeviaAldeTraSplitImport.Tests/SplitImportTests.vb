@@ -75,14 +75,9 @@ Public Class SplitImportTests
 
     <Fact>
     Public Sub PickedFilesLeaveTheUsersOwnExcelOpenAndAFileThatIsNoWorkbookGivesOneMessage()
-        ' The user's own Excel, open before the import starts (a program named EXCEL).
-        Dim excel As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "EXCEL")
-        File.Copy("/bin/sleep", excel)
-        Dim notAWorkbook As String = excel & ".txt"
-        File.WriteAllText(notAWorkbook, "keine Mappe")
         Dim sheets As String() = Nothing
-        Using own As Process = Process.Start(excel, "120")
-            Try
+        WhileTheUsersOwnExcelRuns(
+            Sub(notAWorkbook)
                 Dim user As New Dialogs
                 user.OnForm(Of frmImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Dialogs.PickFile(f, notAWorkbook)).Answer("OK", "Excelobjektes") _
                     .OnForm(Of frmImport)(Sub(f) Dialogs.ClickNamed(f, "btnOpenFile")).OnForm(Of Form)(Sub(f) Dialogs.PickFile(f, Workbook("Blatt.xlsx", "KG", "100|Grundstück|19"))) _
@@ -91,11 +86,7 @@ Public Class SplitImportTests
                                               Dialogs.ClickNamed(f, "btnAbbruch")
                                           End Sub) _
                     .Run(AddressOf New clsSplitImport().StartImport)
-                Assert.False(own.HasExited)
-            Finally
-                If Not own.HasExited Then own.Kill()
-            End Try
-        End Using
+            End Sub)
         Assert.Equal({"KG"}, sheets)
     End Sub
 
